@@ -1,0 +1,22 @@
+Namespace CRM.EntityObjects
+    Public Class CLS_MarketSegmentInfo
+        Public Property Id As Long
+        Public Property Code As String = String.Empty
+        Public Property Name As String = String.Empty
+        Public Property Description As String = String.Empty
+
+        Public Class FieldName
+            ''' <summary>
+            ''' As in the status entity, Id is stored in column num_doc, while the other names match
+            ''' the properties.
+            ''' </summary>
+            Public Const Id As String = "num_doc"
+            Public Const Code As String = "Code"
+            Public Const Name As String = "Name"
+            Public Const Description As String = "Description"
+        End Class
+
+
+    End Class
+
+End Namespace

@@ -1,0 +1,507 @@
+Imports System.Data.SqlClient
+Imports System.Windows.Forms
+Imports LORVAVEX.EVRERA
+Imports LORVAVEX.EVRERA.DataAccess
+
+Namespace eBook
+Public Class CLS_TAB_EST
+    Dim _TAB_ID As Integer = 0
+    Dim _CLAVE, _DESCRIP, _TABNOM, _CAMPO1, _CAMPO2, _CAMPO3, _CAMPO4, _HEADER1, _HEADER2, _HEADER3, _HEADER4, _STATUS As String
+    Dim _BLQMULTI As Integer
+    Sub New()
+        _CLAVE = String.Empty
+        _DESCRIP = String.Empty
+        _TABNOM = String.Empty
+        _CAMPO1 = String.Empty
+        _CAMPO2 = String.Empty
+        _CAMPO3 = String.Empty
+        _CAMPO4 = String.Empty
+        _HEADER1 = String.Empty
+        _HEADER2 = String.Empty
+        _HEADER3 = String.Empty
+        _HEADER4 = String.Empty
+        _STATUS = "A"
+        _BLQMULTI = 0
+    End Sub
+
+    Sub New(ByVal Tab_id As Integer)
+        _CLAVE = String.Empty
+        _DESCRIP = String.Empty
+        _TABNOM = String.Empty
+        _CAMPO1 = String.Empty
+        _CAMPO2 = String.Empty
+        _CAMPO3 = String.Empty
+        _CAMPO4 = String.Empty
+        _HEADER1 = String.Empty
+        _HEADER2 = String.Empty
+        _HEADER3 = String.Empty
+        _HEADER4 = String.Empty
+        _STATUS = "A"
+        _BLQMULTI = 0
+        _TAB_ID = Tab_id
+        ' A missing record only shows a notice; the object keeps its default values and the given
+        ' TAB_ID.
+        If Not cargar() Then
+            MessageBox.Show("No se encontró la ayuda", "Búsqueda.", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End If
+    End Sub
+
+    Public Property TAB_ID() As Integer
+        Get
+            Return _TAB_ID
+        End Get
+        Set(ByVal Value As Integer)
+            _TAB_ID = Value
+        End Set
+    End Property
+
+    Public Property CLAVE() As String
+        Get
+            Return _CLAVE
+        End Get
+        Set(ByVal Value As String)
+            _CLAVE = Value
+        End Set
+    End Property
+
+    Public Property DESCRIP() As String
+        Get
+            Return _DESCRIP
+        End Get
+        Set(ByVal Value As String)
+            _DESCRIP = Value
+        End Set
+    End Property
+
+    Public Property TABNOM() As String
+        Get
+            Return _TABNOM
+        End Get
+        Set(ByVal Value As String)
+            _TABNOM = Value
+        End Set
+    End Property
+
+    Public Property CAMPO1() As String
+        Get
+            Return _CAMPO1
+        End Get
+        Set(ByVal Value As String)
+            _CAMPO1 = Value
+        End Set
+    End Property
+
+    Public Property CAMPO2() As String
+        Get
+            Return _CAMPO2
+        End Get
+        Set(ByVal Value As String)
+            _CAMPO2 = Value
+        End Set
+    End Property
+
+    Public Property CAMPO3() As String
+        Get
+            Return _CAMPO3
+        End Get
+        Set(ByVal Value As String)
+            _CAMPO3 = Value
+        End Set
+    End Property
+
+    Public Property CAMPO4() As String
+        Get
+            Return _CAMPO4
+        End Get
+        Set(ByVal Value As String)
+            _CAMPO4 = Value
+        End Set
+    End Property
+
+    Public Property HEADER1() As String
+        Get
+            Return _HEADER1
+        End Get
+        Set(ByVal Value As String)
+            _HEADER1 = Value
+        End Set
+    End Property
+
+    Public Property HEADER2() As String
+        Get
+            Return _HEADER2
+        End Get
+        Set(ByVal Value As String)
+            _HEADER2 = Value
+        End Set
+    End Property
+
+    Public Property HEADER3() As String
+        Get
+            Return _HEADER3
+        End Get
+        Set(ByVal Value As String)
+            _HEADER3 = Value
+        End Set
+    End Property
+
+    Public Property HEADER4() As String
+        Get
+            Return _HEADER4
+        End Get
+        Set(ByVal Value As String)
+            _HEADER4 = Value
+        End Set
+    End Property
+
+    Public Property STATUS() As String
+        Get
+            Return _STATUS
+        End Get
+        Set(ByVal Value As String)
+            _STATUS = Value
+        End Set
+    End Property
+
+    Public Property BLQMULTI() As Integer
+        Get
+            Return _BLQMULTI
+        End Get
+        Set(ByVal Value As Integer)
+            _BLQMULTI = Value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Returns the new TAB_ID, or 0 when the data source is not configured or the insert fails,
+    ''' because the function then ends without a Return.
+    ''' </summary>
+    Public Function insert() As Integer
+        Try
+            ' Checks that the configuration exists and the book connection string is not blank
+            ' before a connection is attempted.
+            Dim res As Boolean = LORVAVEX.EVRERA.GLOBAL.CONFIG IsNot Nothing AndAlso LORVAVEX.EVRERA.GLOBAL.CONFIG.CONN_STRING_BOOK.Trim <> String.Empty
+            If res Then
+                ' STATUS is not in the column list, so the stored status is left to the table.
+                ' "select @@identity" makes ExecuteScalar return the key generated by this insert.
+                Dim q As String = "insert into bck_tab_est (CLAVE,DESCRIP,TABNOM,CAMPO1,CAMPO2,CAMPO3,CAMPO4,HEADER1,HEADER2,HEADER3,HEADER4,BLQMULTI) VALUES(" _
+                                  & "@CLAVE,@DESCRIP,@TABNOM,@CAMPO1,@CAMPO2,@CAMPO3,@CAMPO4,@HEADER1,@HEADER2,@HEADER3,@HEADER4,@BLQMULTI);select @@identity"
+                Using cn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+                    cn.Open()
+                    Dim comm As New SqlCommand(q, cn)
+                    With comm.Parameters
+                        ' Nothing becomes an empty string because ADO.NET treats a parameter whose
+                        ' value is Nothing as having no value, and the command would then fail.
+                        .AddWithValue("@CLAVE", If(_CLAVE, String.Empty))
+                        .AddWithValue("@DESCRIP", If(_DESCRIP, String.Empty))
+                        .AddWithValue("@TABNOM", If(TABNOM, String.Empty))
+                        .AddWithValue("@CAMPO1", If(CAMPO1, String.Empty))
+                        .AddWithValue("@CAMPO2", If(CAMPO2, String.Empty))
+                        .AddWithValue("@CAMPO3", If(CAMPO3, String.Empty))
+                        .AddWithValue("@CAMPO4", If(CAMPO4, String.Empty))
+                        .AddWithValue("@HEADER1", If(HEADER1, String.Empty))
+                        .AddWithValue("@HEADER2", If(HEADER2, String.Empty))
+                        .AddWithValue("@HEADER3", If(HEADER3, String.Empty))
+                        .AddWithValue("@HEADER4", If(HEADER4, String.Empty))
+                        .AddWithValue("@BLQMULTI", BLQMULTI)
+                    End With
+                    Return CInt(comm.ExecuteScalar())
+                End Using
+            Else
+                MessageBox.Show("Configure el origen de datos", "Configuración de Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End If
+        Catch ex As Exception
+            MessageBox.Show("[" & ex.TargetSite.Name & "]-" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Only BLQMULTI is written; every other stored column keeps its value, whatever the properties
+    ''' now hold.
+    ''' </summary>
+    Public Sub update()
+        Try
+            Dim _query As String = "update bck_tab_est set " _
+                                   & "BLQMULTI='" & _BLQMULTI & "'" _
+            & " where tab_id=" & _TAB_ID
+            SqlHelper.ExecuteNonQuery(_query, [GLOBAL].CONFIG.CONN_STRING_BOOK)
+        Catch ex As Exception
+            MessageBox.Show("[" & ex.TargetSite.Name & "]-" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Logical delete: the row stays and STATUS becomes 'X', while new objects start with STATUS
+    ''' "A".
+    ''' </summary>
+    Public Sub deleteLogic()
+        Try
+            Dim _query As String = "update bck_tab_est set STATUS='X'" _
+                & " where tab_id=" & _TAB_ID
+            SqlHelper.ExecuteNonQuery(_query, [GLOBAL].CONFIG.CONN_STRING_BOOK)
+        Catch ex As Exception
+            MessageBox.Show("[" & ex.TargetSite.Name & "]-" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fills the fields from the row whose tab_id is _TAB_ID. It returns False when _TAB_ID is 0 or
+    ''' less, when no row matches, or after an error, because the function then ends without a
+    ''' Return.
+    ''' </summary>
+    Private Function cargar() As Boolean
+        Dim dt As New DataTable
+        Dim CIMPLE As DataRow
+        Try
+            Dim ab As Boolean = _TAB_ID > 0
+            If ab Then
+                Dim strsql As String = "select * from bck_tab_est (nolock) where tab_id=" & _TAB_ID
+                Dim cn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+                cn.Open()
+                Dim comm As New SqlCommand
+                With comm
+                    .Connection = cn
+                    .CommandType = CommandType.Text
+                    .CommandText = strsql
+                End With
+                Dim data As New SqlDataAdapter(comm)
+                data.Fill(dt)
+                Dim finded As Boolean = dt.Rows.Count > 0
+                If finded Then
+                    CIMPLE = dt.Rows(0)
+                    ' DBNull.ToString() gives an empty string, so null columns load as "" and not
+                    ' Nothing.
+                    _DESCRIP = CIMPLE("DESCRIP").ToString().Trim()
+                    _TABNOM = CIMPLE("TABNOM").ToString().Trim()
+                    _CAMPO1 = CIMPLE("CAMPO1").ToString().Trim()
+                    _CAMPO2 = CIMPLE("CAMPO2").ToString().Trim()
+                    _CAMPO3 = CIMPLE("CAMPO3").ToString().Trim()
+                    _CAMPO4 = CIMPLE("CAMPO4").ToString().Trim()
+                    _HEADER1 = CIMPLE("HEADER1").ToString().Trim()
+                    _HEADER2 = CIMPLE("HEADER2").ToString().Trim()
+                    _HEADER3 = CIMPLE("HEADER3").ToString().Trim()
+                    _HEADER4 = CIMPLE("HEADER4").ToString().Trim()
+                    ' A null BLQMULTI keeps the current value, 0 for a new object.
+                    Dim isnul As Boolean = Not IsDBNull(CIMPLE("BLQMULTI"))
+                    If isnul Then
+                        _BLQMULTI = CInt(CIMPLE("BLQMULTI"))
+                    End If
+                    Return True
+                Else
+                    Return False
+                End If
+            End If
+        Catch ex As Exception
+            MessageBox.Show("[" & ex.TargetSite.Name & "]-" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The loaded definition must have TAB_ID &gt; 0 and non-blank TABNOM and CAMPO1, or a warning
+    ''' is shown and False is returned.
+    ''' </summary>
+    Public Function ExisteenAyuda(ByVal Value As Object) As Boolean
+        Dim dt As New DataTable
+        Try
+            Dim ab As Boolean = _TAB_ID > 0
+            If ab Then
+                Dim bc As Boolean = _TABNOM.Trim <> String.Empty AndAlso _CAMPO1.Trim <> String.Empty
+                If bc Then
+                    Dim campo As String = QuoteIdent(_CAMPO1)
+                    Dim tabla As String = QuoteIdent(_TABNOM)
+                    ' This first query is used to read the column's data type from the filled
+                    ' DataTable before the filter is built.
+                    Dim strsql As String = "select " & campo & " from " & tabla & " (nolock)"
+                    Dim cn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+                    cn.Open()
+                    Dim comm As New SqlCommand
+                    With comm
+                        .Connection = cn
+                        .CommandType = CommandType.Text
+                        .CommandText = strsql
+                    End With
+                    Dim data As New SqlDataAdapter(comm)
+                    data.Fill(dt)
+                    Dim existeTabnom As Boolean
+                    If dt IsNot Nothing Then
+                        existeTabnom = dt.Columns.Count > 0
+                    Else
+                        existeTabnom = False
+                    End If
+
+                    If existeTabnom Then
+                        ' String and DateTime columns get the value as text, and other types get
+                        ' the object as passed.
+                        Dim campo1IsTypeString As Boolean = GetType(String).Equals(dt.Columns(_CAMPO1).DataType)
+                        If campo1IsTypeString Then
+                            strsql = "select " & campo & " from " & tabla & " (nolock) where " & campo & "=@Value"
+                            comm.Parameters.AddWithValue("@Value", Convert.ToString(Value))
+                        Else
+                            Dim campo1IsTypeDate As Boolean = GetType(DateTime).Equals(dt.Columns(_CAMPO1).DataType)
+                            If campo1IsTypeDate Then
+                                strsql = "select " & campo & " from " & tabla & " (nolock) where " & campo & "=@Value"
+                                comm.Parameters.AddWithValue("@Value", Convert.ToString(Value))
+                            Else
+                                strsql = "select " & campo & " from " & tabla & " (nolock) where " & campo & "=@Value"
+                                comm.Parameters.AddWithValue("@Value", Value)
+                            End If
+                        End If
+                        comm.CommandText = strsql
+                        data = New SqlDataAdapter(comm)
+                        data.Fill(dt)
+                        Dim find As Boolean = dt.Rows.Count > 0
+                        If find Then
+                            Return True
+                        End If
+                    End If
+                Else
+                    MessageBox.Show("Faltan datos en la inforamación básica de la ayuda.", "Búsqueda.", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                End If
+            Else
+                MessageBox.Show("Se requiere de un identificador único." & vbCrLf & "Recargue la información", "Búsqueda.", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            End If
+        Catch ex As Exception
+            MessageBox.Show("[" & ex.TargetSite.Name & "]-" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Returns the rows that reference this definition, or Nothing when TAB_ID is 0 or less. Errors
+    ''' are already reported inside isHelpUsed.
+    ''' </summary>
+    Public Function isUsed() As DataTable
+        Try
+            Dim dt As DataTable = isHelpUsed(_TAB_ID)
+            Return dt
+        Catch ex As Exception
+            MessageBox.Show("[" & ex.TargetSite.Name & "]-" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Shows a selection dialog over TABNOM and returns the chosen row. It returns Nothing when the
+    ''' definition or the configuration is incomplete, or on error.
+    ''' </summary>
+    Public Function showSimpleHelp() As DataRow
+        Dim SQL As String = String.Empty
+        Dim dtAyuda As DataTable
+        Dim drAyuda As DataRow = Nothing
+        Dim ayudaFound As DataRow = Nothing
+        Dim q As String = String.Empty
+
+        Try
+            Dim res As Boolean = LORVAVEX.EVRERA.GLOBAL.CONFIG IsNot Nothing AndAlso LORVAVEX.EVRERA.GLOBAL.CONFIG.CONN_STRING_BOOK <> String.Empty
+            If res Then
+                Dim reqifs As Boolean = _DESCRIP.Trim <> String.Empty AndAlso _CAMPO1.Trim <> String.Empty
+                If reqifs Then
+                    ' Builds the column list from the non-blank CAMPO fields, e.g. CAMPO1 "CLAVE"
+                    ' and CAMPO2 "NOMBRE" give "[CLAVE],[NOMBRE]".
+                    SQL = SQL & QuoteIdent(_CAMPO1) & IIf(_CAMPO2.Trim <> String.Empty, "," & QuoteIdent(_CAMPO2), "") & IIf(_CAMPO3.Trim <> String.Empty, "," & QuoteIdent(_CAMPO3), "") & IIf(_CAMPO4.Trim <> String.Empty, "," & QuoteIdent(_CAMPO4), "")
+                    ' ID is prepended unless the upper-cased list already contains "ID" anywhere.
+                    ' The example above gives "select ID,[CLAVE],[NOMBRE] from [tabla] (nolock)".
+                    q = "select " & IIf(Not SQL.ToUpper.Contains("ID"), "ID,", String.Empty) & SQL & " from " & QuoteIdent(_TABNOM) & " (nolock)"
+                    dtAyuda = SqlHelper.ExecuteDatatable(q, [GLOBAL].CONFIG.CONN_STRING_BOOK)
+                    ' The dialog gets three, two or one column/header pairs, depending on which of
+                    ' CAMPO3, CAMPO2 and CAMPO1 is filled, checked in that order.
+                    Dim isAyudaF4x As Boolean = _CAMPO3 <> String.Empty
+                    If isAyudaF4x Then
+                        drAyuda = Funciones.ayudaF4x_(dtAyuda, String.Empty, _DESCRIP, _CAMPO1, _HEADER1, _CAMPO2, _HEADER2, _CAMPO3, _HEADER3, String.Empty, String.Empty)
+                    Else
+                        Dim isAyudaF3x As Boolean = _CAMPO2 <> String.Empty
+                        If isAyudaF3x Then
+                            drAyuda = Funciones.ayudaF4x_(dtAyuda, String.Empty, _DESCRIP, _CAMPO1, _HEADER1, _CAMPO2, _HEADER2, String.Empty, String.Empty, String.Empty, String.Empty)
+                        Else
+                            Dim isAyudaF2x As Boolean = _CAMPO1 <> String.Empty
+                            If isAyudaF2x Then
+                                drAyuda = Funciones.ayudaF4x_(dtAyuda, String.Empty, _DESCRIP, _CAMPO1, _HEADER1, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty)
+                            End If
+                        End If
+                    End If
+                End If
+            Else
+                MessageBox.Show("Faltan datos en la información de la ayuda", "Búsqueda.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            End If
+            ayudaFound = drAyuda
+        Catch ex As Exception
+            MessageBox.Show("[" & ex.TargetSite.Name & "]-" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+        Return ayudaFound
+    End Function
+
+    ''' <summary>
+    ''' Brackets each dot-separated part of a name, e.g. "dbo.tabla" becomes "[dbo].[tabla]".
+    ''' </summary>
+    Private Shared Function QuoteIdent(ByVal name As String) As String
+        Dim parts As String() = name.Trim().Split("."c)
+        For i As Integer = 0 To parts.Length - 1
+            Dim p As String = parts(i).Trim()
+            ' A part already in brackets is unwrapped first so it is not wrapped twice, e.g.
+            ' "[a]]b]" becomes "a]b" and then "[a]]b]" again.
+            If p.Length >= 2 AndAlso p.StartsWith("[") AndAlso p.EndsWith("]") Then
+                p = p.Substring(1, p.Length - 2).Replace("]]", "]")
+            End If
+            ' Doubling "]" keeps a closing bracket inside the name from ending the quoted
+            ' identifier.
+            parts(i) = "[" & p.Replace("]", "]]") & "]"
+        Next
+        Return String.Join(".", parts)
+    End Function
+
+    ''' <summary>
+    ''' Returns every definition, including those with STATUS 'X', because no filter is applied. It
+    ''' returns Nothing on error.
+    ''' </summary>
+    Public Shared Function GetAyudasTab_Est() As DataTable
+        Dim dt As New DataTable
+        Try
+            Dim strsql As String = "select * from bck_tab_est (nolock)"
+            Dim cn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+            cn.Open()
+            Dim comm As New SqlCommand
+            With comm
+                .Connection = cn
+                .CommandType = CommandType.Text
+                .CommandText = strsql
+            End With
+            Dim data As New SqlDataAdapter(comm)
+            data.Fill(dt)
+            Return dt
+        Catch ex As Exception
+            MessageBox.Show("[" & ex.TargetSite.Name & "]-" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Returns Nothing when idAyuda is 0 or less or on error. An empty table means no record uses
+    ''' the lookup.
+    ''' </summary>
+    Public Shared Function isHelpUsed(ByVal idAyuda As Integer) As DataTable
+        Dim dt As New DataTable
+        Try
+            Dim ab As Boolean = idAyuda > 0
+            If ab Then
+                Dim cn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+                cn.Open()
+                Dim comm As New SqlCommand
+                comm.Connection = cn
+                comm.CommandType = CommandType.Text
+                Dim strsql As String = "select * from bck_lib_b (nolock) where ID1=" & idAyuda
+                comm.CommandText = strsql
+                Dim data As New SqlDataAdapter(comm)
+                data.Fill(dt)
+                ' The second Fill adds to the same DataTable, so the result holds the rows of both
+                ' bck_lib_b and bck_coleccion, with the columns of both tables merged.
+                strsql = "select * from bck_coleccion (nolock) where ID1=" & idAyuda
+                comm.CommandText = strsql
+                data = New SqlDataAdapter(comm)
+                data.Fill(dt)
+                Return dt
+            End If
+        Catch ex As Exception
+            MessageBox.Show("[" & ex.TargetSite.Name & "]-" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+        Return Nothing
+    End Function
+End Class
+End Namespace

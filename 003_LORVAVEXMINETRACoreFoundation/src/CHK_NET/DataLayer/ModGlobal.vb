@@ -1,0 +1,21 @@
+Namespace CHK_NET.DataLayer
+''' <summary>
+''' Script texts for creating and upgrading each database, read from embedded resources when the
+''' module is first accessed. The fields are public and writable, so any assignment changes what
+''' later callers run.
+''' </summary>
+Public Module ModGlobal
+    Public eBookCreateDatabaseScript As String = My.Resources.CreateDatabaseScript
+    Public PassCreateDatabaseScript As String = My.Resources.PassCreateDatabaseScript
+    Public WelraviaCreateDatabaseScript As String = My.Resources.WelraviaCreateDatabaseScript
+    Public eBookUpgradeScript As String = My.Resources.UpgradeScript
+    Public PassUpgradeScript As String = My.Resources.PassUpgradeScript
+    Public WelraviaUpgradeScript As String = My.Resources.WelraviaUpgradeScript
+    Public SPUpdateRelationalCreateScript As String = My.Resources.SPUpdateRelationalCreateScript
+    Public SPSaveRelationalCreateScript As String = My.Resources.SPSaveRelationalCreateScript
+    Public SplitFunctionCreateScript As String = My.Resources.SplitFunctionCreateScript
+    Public MinetraCreateDatabaseScript As String = My.Resources.MinetraCreateDatabaseScript
+    Public MinetraUpgradeScript As String = My.Resources.MinetraUpgradeScript
+
+End Module
+End Namespace

@@ -1,0 +1,3 @@
+Partial Module ConfigWeb
+
+End Module

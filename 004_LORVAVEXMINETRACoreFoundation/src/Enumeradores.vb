@@ -1,0 +1,3 @@
+Partial Public Module Enumeradores
+
+End Module

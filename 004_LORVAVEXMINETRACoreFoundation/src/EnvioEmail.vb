@@ -1,0 +1,5 @@
+Imports System.Net.Mail
+
+Partial Module EnvioEmail
+
+End Module

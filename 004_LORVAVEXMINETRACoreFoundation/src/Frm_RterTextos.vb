@@ -1,0 +1,3 @@
+Partial Public Class Frm_RterTexto
+
+End Class

@@ -1,0 +1,3 @@
+Partial Module MinetraModules
+
+End Module

@@ -1,0 +1,5 @@
+Namespace My.Resources
+    Partial Module Imagenes
+
+    End Module
+End Namespace

@@ -1,0 +1,6 @@
+Namespace My.Resources
+    
+    Partial Friend Module Resources
+        
+    End Module
+End Namespace

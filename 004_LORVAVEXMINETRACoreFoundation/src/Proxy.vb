@@ -1,0 +1,3 @@
+Partial Public Module Proxy
+
+End Module

@@ -1,0 +1,3 @@
+Partial Module Ref_Digital
+
+End Module

@@ -1,0 +1,3 @@
+Partial Public Module ReportesLorvavex
+
+End Module

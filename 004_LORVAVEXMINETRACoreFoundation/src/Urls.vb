@@ -1,0 +1,3 @@
+Partial Public Module Urls
+
+End Module

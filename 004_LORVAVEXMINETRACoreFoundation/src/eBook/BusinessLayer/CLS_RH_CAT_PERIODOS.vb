@@ -1,0 +1,153 @@
+Imports LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
+
+Namespace eBook.BusinessLayer
+    ''' <summary>
+    ''' Layout of the RH_Periodos_Sist book: five fields. Periodo, Proveedor and Contacto are
+    ''' mandatory.
+    ''' </summary>
+    Public Class CLS_RH_CAT_PERIODOS
+        Inherits CLS_InternalBook
+    '
+    '----------------------------------------------
+    'Sistema: eBook
+    'Clase: CLS_RH_CAT_PERIODOS
+    'Requerimiento: Fecha: 12/02/2013
+    'Descripcion: Clase que extiende la clase eBook.BusinessLayer.CLS_InternalBook
+    '                  y que guarda la información de la plantilla Catalogo de Periodos
+
+    '
+#Region "Constante"
+    ''' <summary>
+    ''' Keep equal to the literals in getBookName and BookName.
+    ''' </summary>
+    Public Const m_BookName As String = "RH_Periodos_Sist"
+
+
+    Public Overloads Shared Function getBookName() As String
+      Return "RH_Periodos_Sist"
+    End Function
+#End Region
+
+    Public Overloads ReadOnly Property BookName() As String
+      Get
+        Return "RH_Periodos_Sist"
+      End Get
+    End Property
+
+    Public Shared Function GetTemplateFieldStruct() As CLS_Template_Field_Collection
+      Try
+        'Inicializar la colección de definiciones
+        Dim TemplateFieldStruct As New eBook.BusinessLayer.CLS_Template_Field_Collection
+        'Inicializar definición de campos
+        Dim tmpField As New eBook.BusinessLayer.CLS_Template_Fields
+        '------------------------
+        '-- PERIODOS / EVALUACIONES
+        '------------------------
+        '
+        'Coord_X: 5  Coord_Y: 5
+        'Descripcion: Periodos / Evaluaciones
+        'TabIndex: 0
+        '
+        tmpField.Coord_X = 5
+        tmpField.Coord_Y = 5
+        tmpField.Description = "Periodos / Evaluaciones"
+        ' Labelled "Periodos / Evaluaciones" but named Periodo.
+        tmpField.FieldName = "Periodo"
+        tmpField.FieldType = 1
+        tmpField.isMandatory = True
+        tmpField.Length = 50
+        tmpField.Letter = String.Empty
+        tmpField.Read_Only = False
+        tmpField.SectionType = "E"
+        tmpField.TabIndex = 0
+        '
+        TemplateFieldStruct.Add(tmpField)
+        '
+        'Coord_X: 5  Coord_Y: 25
+        'Descripcion: Descripción
+        'TabIndex: 4
+        '
+        tmpField = New eBook.BusinessLayer.CLS_Template_Fields
+        tmpField.Coord_X = 5
+        tmpField.Coord_Y = 25
+        tmpField.Description = "Descripción"
+        tmpField.FieldName = "Descripcion"
+        tmpField.FieldType = 2
+        tmpField.isMandatory = False
+        tmpField.Length = 250
+        tmpField.Letter = String.Empty
+        tmpField.Read_Only = False
+        tmpField.SectionType = "E"
+        tmpField.TabIndex = 4
+        '
+        TemplateFieldStruct.Add(tmpField)
+        '
+        'Coord_X: 5  Coord_Y: 45
+        'Descripcion: Resultados
+        'TabIndex: 8
+        '
+        tmpField = New eBook.BusinessLayer.CLS_Template_Fields
+        tmpField.Coord_X = 5
+        tmpField.Coord_Y = 45
+        tmpField.Description = "Resultados"
+        tmpField.FieldName = "Resultados"
+        tmpField.FieldType = 2
+        tmpField.isMandatory = False
+        tmpField.Length = 250
+        tmpField.Letter = String.Empty
+        tmpField.Read_Only = False
+        tmpField.SectionType = "E"
+        tmpField.TabIndex = 8
+        '
+        TemplateFieldStruct.Add(tmpField)
+        '
+        'Coord_X: 5  Coord_Y: 65
+        'Descripcion: Proveedor
+        'TabIndex: 12
+        '
+        tmpField = New eBook.BusinessLayer.CLS_Template_Fields
+        tmpField.Coord_X = 5
+        tmpField.Coord_Y = 65
+        tmpField.Description = "Proveedor"
+        tmpField.FieldName = "Proveedor"
+        ' Here Proveedor and Contacto are mandatory with Length 250. The fields of the same names
+        ' in RH_Apoyo_Sist are optional with Length 50, because each book sets its own rules.
+        tmpField.FieldType = 4
+        tmpField.isMandatory = True
+        tmpField.Length = 250
+        tmpField.Letter = String.Empty
+        tmpField.Read_Only = False
+        tmpField.SectionType = "E"
+        tmpField.TabIndex = 12
+        '
+        TemplateFieldStruct.Add(tmpField)
+        '
+        'Coord_X: 5  Coord_Y: 85
+        'Descripcion: Contacto
+        'TabIndex: 16
+        '
+        tmpField = New eBook.BusinessLayer.CLS_Template_Fields
+        tmpField.Coord_X = 5
+        tmpField.Coord_Y = 85
+        tmpField.Description = "Contacto"
+        tmpField.FieldName = "Contacto"
+        tmpField.FieldType = 4
+        tmpField.isMandatory = True
+        tmpField.Length = 250
+        tmpField.Letter = String.Empty
+        tmpField.Read_Only = False
+        tmpField.SectionType = "E"
+        tmpField.TabIndex = 16
+        '
+        TemplateFieldStruct.Add(tmpField)
+        '
+        Return TemplateFieldStruct
+        Catch ex As Exception
+            ' Logs and rethrows, so callers still receive the failure.
+            Console.WriteLine("getTemplateFieldStruct_Error: " & ex.Message)
+            Throw ex
+        End Try
+    End Function
+
+  End Class
+End Namespace
