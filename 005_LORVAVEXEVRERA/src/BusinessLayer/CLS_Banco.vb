@@ -32,11 +32,11 @@ Namespace BusinessLayer
                 Throw New ArgumentException(String.Format("El valor ""{0}"" de la Cuenta Clabe no es un argumento válido porque no tiene 18 dígitos.", If(CuentaClabe Is Nothing, String.Empty, New String(CuentaClabe))))
             End If
             'ponderadores
-            pond = "37137113731371137".ToCharArray()
+            pond = "37137137137137137".ToCharArray()
             ReDim producto(17)
             ' Weights 3, 7, 1 repeat over the first 17 characters. The eighteenth, the check digit
-            ' itself, never enters the sum, so any value there gives the same result. Each product
-            ' keeps only its last digit: 8 with weight 7 gives 56, counted as 6.
+            ' itself, never enters the sum. Each product keeps only its last digit: 8 with weight 7
+            ' gives 56, counted as 6.
             For i = 0 To 16
                 ' multiplica cada dígito del ponderador con el dígito correspondiente
                 ' de la clave primaria
@@ -46,13 +46,12 @@ Namespace BusinessLayer
             Next i
             ' Realiza la suma
             For i = 0 To 16
-                ' The sum is at most 17 × 9 = 153. The value returned is that sum Mod 10; for
-                ' example, kept products 3, 4 and 3 sum to 10 and give 0.
+                ' The sum is at most 17 × 9 = 153.
                 suma = suma + Val(producto(i))
             Next i
-            ' Devolver el último digito de la suma. Debe ser un número entre 0 y 9 y
+            ' Devolver el complemento a 10 del último digito de la suma. Debe ser un número entre 0 y 9 y
             ' debe concordar con el último dígito de la clave primaria
-            Return suma Mod 10
+            Return (10 - suma Mod 10) Mod 10
         End Function
         ''' <summary>
         ''' Oculta los primeros 12 dígitos de la tarjeta de crédito
