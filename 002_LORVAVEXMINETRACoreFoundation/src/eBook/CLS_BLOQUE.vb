@@ -1043,7 +1043,7 @@ ErrBloque:
             refreshWorkSpace(False)
         End Sub
         Public Sub refreshWorkSpace(ByVal BookReplacement As Boolean)
-            Dim dataConfig As New CLS_DATA(CONFIG.CONN_STRING_BOOK)
+            Dim dataConfig As New CLS_SQL_DATA(CONFIG.CONN_STRING_BOOK)
             Try
                 If Not Me.es_AreaTrabajo Then Exit Sub
                 Dim strSelect = "SELECT * FROM BLOQUE WHERE CVE_BLOQ=" & CVE_BLOQ

@@ -5,7 +5,7 @@ Namespace eBOOK.DataLayer
 Public Class CLS_Book_Document
 
 #Region "Atributos"
-    Private _Data As CLS_DATA
+    Private _Data As CLS_SQL_DATA
     Private _nameTabla As String
     Private _bAddCommand As Boolean = False
     Private _connectionString As String
@@ -52,7 +52,7 @@ Public Class CLS_Book_Document
 
     Sub Inicialize(ByVal TableName As String, ByVal ConnectionString As String)
         _connectionString = ConnectionString
-        _Data = New CLS_DATA(ConnectionString)
+        _Data = New CLS_SQL_DATA(ConnectionString)
         _dtDoc = New DataTable(TableName)
         _nameTabla = TableName.Trim
         Schema()

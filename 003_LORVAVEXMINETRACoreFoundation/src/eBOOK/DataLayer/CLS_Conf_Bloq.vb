@@ -78,7 +78,7 @@ Namespace eBOOK.DataLayer
                             "EsLibroInterno, EsLibroExcel, " & _
                             "Parcial1, Parcial2, Parcial3, Parcial4, " & _
                             "Parcial5, ListaTareas1, ListaTareas2, Carpeta, EsForModule, ModuleName, " & _
-                            "IdObjetoObligatorio) " & _
+                            "IdObjetoObligatorio, Notas, Documentacion, Eliminado, PlantillaOrigenId, TablaEncabezado, TablaDetalle, Icono) " & _
                             "VALUES(" & _
                             "'" & sqlEscape(.Name) & "','" & _
                             sqlEscape(.Description) & "'," & _
@@ -86,7 +86,7 @@ Namespace eBOOK.DataLayer
                             .InitialFolio & "," & _
                             .ActualFolio & ",'" & _
                             IIf(.Status = CLS_BookInfo.eStatus.Active, "ACTIVO", "INACTIVO") & "','" & _
-                            sqlEscape(.LastUser) & "',sysdate,'" & _
+                            sqlEscape(.LastUser) & "',GETDATE(),'" & _
                             sqlEscape(.Report1) & "'," & _
                             .Position & ",'" & _
                             IIf(.isMonthlyBook, "Y", "N") & "','" & _
@@ -113,7 +113,7 @@ Namespace eBOOK.DataLayer
                             ",'" & "" & "','" & "" & "'," & "0, " & .TemplateId & _
                             "," & headerTable & _
                             "," & detailTable & _
-                            ", '" & "" & "')" & ""
+                            ", '" & "" & "')" & "; SELECT CAST(SCOPE_IDENTITY() AS INT)"
 
                         result = strSql
                     End With
@@ -234,7 +234,7 @@ Namespace eBOOK.DataLayer
             Dim batch As New StringBuilder
             Try
                 batch.AppendLine("UPDATE CL_LIBROS SET " & _
-                "FechaEliminacion = sysdate, " & _
+                "FechaEliminacion = GETDATE(), " & _
                 "Status = 'INACTIVO' " & _
                 "WHERE Id = " & BookId & ";")
 
@@ -579,9 +579,9 @@ Namespace eBOOK.DataLayer
 
                     If String.Compare(Book.Report1, itemDefault.Report1, True) <> 0 Then
                         If strSql.Trim = String.Empty Then
-                            strSql = strSql & " WHERE REPORTE1='" & sqlEscape(Book.Report1) & "'"
+                            strSql = strSql & " WHERE REPORTEFINAL='" & sqlEscape(Book.Report1) & "'"
                         Else
-                            strSql = strSql & " AND REPORTE1='" & sqlEscape(Book.Report1) & "'"
+                            strSql = strSql & " AND REPORTEFINAL='" & sqlEscape(Book.Report1) & "'"
                         End If
                     End If
 
@@ -800,9 +800,9 @@ Namespace eBOOK.DataLayer
 
                     If String.Compare(Book.Report1, itemDefault.Report1, True) <> 0 Then
                         If strSql.Trim = String.Empty Then
-                            strSql = strSql & " WHERE REPORTE1='" & sqlEscape(Book.Report1) & "'"
+                            strSql = strSql & " WHERE REPORTEFINAL='" & sqlEscape(Book.Report1) & "'"
                         Else
-                            strSql = strSql & " AND REPORTE1='" & sqlEscape(Book.Report1) & "'"
+                            strSql = strSql & " AND REPORTEFINAL='" & sqlEscape(Book.Report1) & "'"
                         End If
                     End If
 

@@ -59,7 +59,7 @@ Public Class CLS_FILE_VIRTUAL_CNF_DATA
         Dim dt2Read As DataSet
         Dim totRows As Integer, i As Integer, cont As Integer = 0
 
-        Dim objData As New CLS_DATA(CONFIG.CONN_STRING_BOOK)
+        Dim objData As New CLS_SQL_DATA(CONFIG.CONN_STRING_BOOK)
         Dim strSQL As String
         dt2Read = New DataSet("dtReadCampos")
 
@@ -145,7 +145,7 @@ Public Class CLS_FILE_VIRTUAL_CNF_DATA
         Dim dt2Read As DataSet
         Dim totRows As Integer, i As Integer, cont As Integer = 0
 
-        Dim objData As New CLS_DATA(CONFIG.CONN_STRING_BOOK)
+        Dim objData As New CLS_SQL_DATA(CONFIG.CONN_STRING_BOOK)
         Dim strSQL As String
         dt2Read = New DataSet("dtReadCampos")
 

@@ -35,7 +35,7 @@ Namespace eBook.DataLayer
                 If FileFieldInfo Is Nothing Then
                     Throw New Exception("No Data Entity Provided")
                 End If
-                Dim sqlcmd As CLS_DATA = New CLS_DATA(ConnectionString)
+                Dim sqlcmd As CLS_SQL_DATA = New CLS_SQL_DATA(ConnectionString)
                 Dim InsertedId As Integer
                 With sqlcmd
                     .SetConnection_()
@@ -89,7 +89,7 @@ Namespace eBook.DataLayer
                 If FileFieldInfo Is Nothing Then
                     Throw New Exception("No Data Entity Provided")
                 End If
-                Dim sqlcmd As CLS_DATA = New CLS_DATA(ConnectionString)
+                Dim sqlcmd As CLS_SQL_DATA = New CLS_SQL_DATA(ConnectionString)
                 Dim InsertedId As Integer
                 With sqlcmd
                     .SetConnection_()

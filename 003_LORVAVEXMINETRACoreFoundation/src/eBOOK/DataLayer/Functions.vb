@@ -86,9 +86,17 @@ Namespace eBOOK.DataLayer
         End Function
 
         ''' <summary>
-        ''' Registros de una tabla que cumplen los filtros (unidos con AND salvo que el filtro indique OR).
+        ''' Columnas indicadas (todas si es Nothing) de los registros de una tabla que cumplen el filtro.
         ''' </summary>
-        Public Function GetSimpleQueryTable(ByVal ConnectionString As String, ByVal TableName As String, ByVal Filters As CLS_GENERAL_FILTER()) As DataTable
+        Public Function GetSimpleQueryTable(ByVal Fields As String(), ByVal TableName As String, ByVal FilterString As String) As DataTable
+            Return SqlHelper.ExecuteDatatable(GetSelect(Fields, TableName) & If(String.IsNullOrEmpty(FilterString), String.Empty, " WHERE " & FilterString), DefaultConnection(Nothing))
+        End Function
+
+        ''' <summary>
+        ''' Columnas indicadas (todas si es Nothing) de los registros de una tabla que cumplen los filtros
+        ''' (unidos con AND salvo que el filtro indique OR).
+        ''' </summary>
+        Public Function GetSimpleQueryTable(ByVal Fields As String(), ByVal TableName As String, ByVal Filters As CLS_GENERAL_FILTER()) As DataTable
             Using cmd As New SqlCommand()
                 Dim Where As New System.Text.StringBuilder()
                 If Filters IsNot Nothing Then
@@ -100,8 +108,8 @@ Namespace eBOOK.DataLayer
                         cmd.Parameters.AddWithValue(ParamName, If(Filter.Value, DBNull.Value))
                     Next
                 End If
-                cmd.CommandText = String.Format("SELECT * FROM {0}{1}", TableName, If(Where.Length > 0, " WHERE " & Where.ToString, String.Empty))
-                Using cn As New SqlConnection(DefaultConnection(ConnectionString))
+                cmd.CommandText = GetSelect(Fields, TableName) & If(Where.Length > 0, " WHERE " & Where.ToString, String.Empty)
+                Using cn As New SqlConnection(DefaultConnection(Nothing))
                     cn.Open()
                     cmd.Connection = cn
                     Dim Result As New DataTable(TableName)
@@ -111,6 +119,12 @@ Namespace eBOOK.DataLayer
                     Return Result
                 End Using
             End Using
+        End Function
+
+        Private Function GetSelect(ByVal Fields As String(), ByVal TableName As String) As String
+            Dim Columns As String = "*"
+            If Fields IsNot Nothing AndAlso Fields.Length > 0 Then Columns = String.Join(",", Fields)
+            Return String.Format("SELECT {0} FROM {1}", Columns, TableName)
         End Function
 #End Region
 
@@ -231,13 +245,25 @@ Namespace eBOOK.DataLayer
             Return UpdateinTables(GetHeaderTableName(BookId, ConnectionString), BookId, Values, Details, Id, ConnectionString)
         End Function
 
+        ''' <summary>
+        ''' Columna identidad de la tabla (la que devuelve SCOPE_IDENTITY() al insertar); si no la hay, su llave primaria.
+        ''' </summary>
+        Private Function GetIdentityField(ByVal TableName As String, ByVal ConnectionString As String) As String
+            Dim Schema As DataTable = getTableSchema(TableName, ConnectionString)
+            For Each Column As DataColumn In Schema.Columns
+                If Column.AutoIncrement Then Return Column.ColumnName
+            Next
+            If Schema.PrimaryKey.Length > 0 Then Return Schema.PrimaryKey(0).ColumnName
+            Return ModEnums.GetFieldFromBookString(TableName, ModEnums.UFC_BOOK.HDR_ID)
+        End Function
+
         Private Function UpdateinTables(ByVal HeaderTable As String, ByVal Book As Object, ByVal Values As List(Of CLS_FieldValues), ByVal Details As List(Of List(Of CLS_FieldValues)), ByVal Id As Long, ByVal ConnectionString As String) As Integer
             If String.IsNullOrEmpty(HeaderTable) Then Throw New Exception(String.Format("No existe la tabla del libro {0}.", Book))
             Dim DetailTable As String = Nothing
             If Details IsNot Nothing Then
                 DetailTable = If(TypeOf Book Is String, GetDetailTableName(CStr(Book), ConnectionString), GetDetailTableName(CInt(Book), ConnectionString))
             End If
-            Dim IdField As String = ModEnums.GetFieldFromBookString(CStr(Book), ModEnums.UFC_BOOK.HDR_ID)
+            Dim IdField As String = GetIdentityField(HeaderTable, ConnectionString)
 
             Using cn As New SqlConnection(ConnectionString)
                 cn.Open()

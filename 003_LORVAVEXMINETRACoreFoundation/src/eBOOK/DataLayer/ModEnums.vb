@@ -20,8 +20,13 @@ Namespace eBOOK.DataLayer
         End Enum
 
         Public Enum eSectionType
-            Encabezado = 0
-            Detalle = 1
+            Header = 0
+            Detail = 1
+        End Enum
+
+        Public Enum eTrueFalse
+            [FALSE] = 0
+            [TRUE] = 1
         End Enum
 
         ''' <summary>

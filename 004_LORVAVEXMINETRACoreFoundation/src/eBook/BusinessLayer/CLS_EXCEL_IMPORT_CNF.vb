@@ -41,7 +41,7 @@ Public Class CLS_EXCEL_IMPORT_CNF
     ''' The object then keeps its defaults or whatever was filled before the failure.
     ''' </summary>
     Public Sub New(ByVal bookCode As Integer, ByVal templatecode As Integer, ByVal bookname As String)
-        Dim oData As New CLS_DATA(CONFIG.SystemConnectionString)
+        Dim oData As New CLS_SQL_DATA(CONFIG.SystemConnectionString)
         Dim oDs As New DataSet("Cnf_Excel_Import")
         Dim cSql As String
         Dim nRowCount As Integer
@@ -109,7 +109,7 @@ Public Class CLS_EXCEL_IMPORT_CNF
     ''' codes at -1.
     ''' </summary>
     Public Sub New(ByVal templatecode As Integer)
-        Dim oData As New CLS_DATA(CONFIG.SystemConnectionString)
+        Dim oData As New CLS_SQL_DATA(CONFIG.SystemConnectionString)
         Dim oDs As New DataSet("Cnf_Excel_Import")
         Dim cSql As String
         Dim nRowCount As Integer

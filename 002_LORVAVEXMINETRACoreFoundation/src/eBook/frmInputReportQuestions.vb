@@ -1,0 +1,5 @@
+Namespace eBook
+    Public Class frmInputReportQuestions
+        Inherits System.Windows.Forms.Form
+    End Class
+End Namespace
