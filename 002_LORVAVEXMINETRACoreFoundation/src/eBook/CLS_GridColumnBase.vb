@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports LORVAVEX.MINETRA.CoreFoundation.Common.EntityObjects
 Imports LORVAVEX.EVRERA.DataAccess
 Imports LORVAVEX.EVRERA.GLOBAL.modFunciones
-Imports LORVAVEX.EVRERA.GLOBAL.CONFIG
+Imports LORVAVEX.EVRERA.[GLOBAL]
 
 Namespace eBook
 Public Class CLS_GridColumnBase
@@ -298,7 +298,7 @@ Public Class CLS_GridColumnBase
                         End If
                 End Select
                 If sQuery.Trim <> String.Empty Then
-                    _id = SqlHelper.ExecuteScalar(sQuery, CONN_STRING_BOOK)
+                    _id = SqlHelper.ExecuteScalar(sQuery, CONFIG.CONN_STRING_BOOK)
                 End If
             Else
                 MessageBox.Show(String.Format("El objeto '{0}' no puede ser agregado mientras conserve el nombre original. Asigne otro nombre diferente para continuar.", _Descripcion.Trim), "Editor de Libros", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -325,7 +325,7 @@ Public Class CLS_GridColumnBase
                         sQuery = sQuery & "UPDATE BNG_CAMPO_DATOS SET TITULO_BNG_CAMPO_DATOS = " & sqlEscape(Descripcion) & "', CONFIGURACION_BNG_CAMPO_DATOS = " & Configuracion & ", VALIDACION_ESPECIAL_BNG_CAMPO_DATOS = " & sqlEscape(Validacion) & ", CAMPO_PADRE_BNG_CAMPO_DATOS = " & sqlEscape(Campo_Padre) & ", CAMPO_FILTRO_BNG_CAMPO_DATOS =" & sqlEscape(Campo_Filtro) & ", BNG_PLANTILLA_BNG_CAMPO_DATOS = " & sqlEscape(Nombre_Campo_BNG) & ", BNG_CAMPO_BNG_CAMPO_DATOS = '" & Es_Campo_Llave_BNG & "', BNG_TABLA_BNG_CAMPO_DATOS = " & Tabla_BNG & ", FORMULA_BNG_CAMPO_DATOS = " & sqlEscape(Formula) & ", ORDENCALCULO_BNG_CAMPO_DATOS = " & OrdenCalculo & ", DUPLICADO_BNG_CAMPO_DATOS = '" & Duplicado & "', RELACION_FIJA_BNG_CAMPO_DATOS = " & Relacional & ", DOCUMENTACION_BNG_CAMPO_DATOS = " & sqlEscape(Documentacion) & ", VALID_ESP_BNG_CAMPO_DATOS = " & sqlEscape(ValidacionEspecial) & ", FUNCION_ESPECIAL_BNG_CAMPO_DATOS = " & sqlEscape(FuncionEspecial) & ", FUNCION_AUTO_BNG_CAMPO_DATOS = " & FuncionAutomatica & ", LINKTOBOOK_BNG_CAMPO_DATOS = " & Me.LinkaVista & ", TOTALIZABLE_BNG_CAMPO_DATOS =" & IIf(_Totalizable, 1, 0) & ", FunctionInParameters_BNG_CAMPO_DATOS = " & sqlEscape(Me.FunctionInParameters) & ", FunctionOutParameters_BNG_CAMPO_DATOS = " & sqlEscape(Me.FunctionOutParameters) & ", NOMBRE_BNG_CAMPO_DATOS = " & sqlEscape(_Nombre.Trim) & " WHERE ID_BNG_CAMPO_DATOS = " & ID_Datos & ";" & vbCrLf
                 End Select
                 If sQuery.Trim <> String.Empty Then
-                result = SqlHelper.ExecuteScalar(sQuery, CONN_STRING_BOOK)
+                result = SqlHelper.ExecuteScalar(sQuery, CONFIG.CONN_STRING_BOOK)
                 End If
             Catch ex As Exception
                 MessageBox.Show(String.Format("No se actualizó el objeto.{0}", ex.Message), "Editor de Libros", MessageBoxButtons.OK, MessageBoxIcon.Error)

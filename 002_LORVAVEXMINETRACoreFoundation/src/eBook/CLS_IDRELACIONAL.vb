@@ -1,5 +1,5 @@
 Imports System.Data.SqlClient
-Imports LORVAVEX.EVRERA.GLOBAL.CONFIG
+Imports LORVAVEX.EVRERA.[GLOBAL]
 
 Namespace eBook
 Public Class CLS_IDRELACIONAL
@@ -11,7 +11,7 @@ Public Class CLS_IDRELACIONAL
         Dim CONN_eBOOK As SqlConnection = Nothing
         Dim SP_eBOOK As SqlCommand = Nothing
         Try
-            CONN_eBOOK = New SqlConnection(CONN_STRING_BOOK)
+            CONN_eBOOK = New SqlConnection(CONFIG.CONN_STRING_BOOK)
             CONN_eBOOK.Open()
             SP_eBOOK = New SqlCommand
             SP_eBOOK.Connection = CONN_eBOOK
@@ -39,7 +39,7 @@ Public Class CLS_IDRELACIONAL
         Dim CONN_eBOOK As SqlConnection = Nothing
         Dim SP_eBOOK As SqlCommand = Nothing
         Try
-            CONN_eBOOK = New SqlConnection(CONN_STRING_BOOK)
+            CONN_eBOOK = New SqlConnection(CONFIG.CONN_STRING_BOOK)
             CONN_eBOOK.Open()
             SP_eBOOK = New SqlCommand
             SP_eBOOK.Connection = CONN_eBOOK

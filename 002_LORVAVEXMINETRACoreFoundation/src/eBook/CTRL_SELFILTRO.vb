@@ -1,4 +1,4 @@
-Imports LORVAVEX.EVRERA.GLOBAL.CONFIG
+Imports LORVAVEX.EVRERA.[GLOBAL]
 Imports LORVAVEX.EVRERA.DataAccess
 Imports LORVAVEX.MINETRA.CoreFoundation.Common.EntityObjects
 
@@ -284,7 +284,7 @@ Public Class CTRL_SELFILTRO
                   Me.m_ctrlFiltro.nomCampo & " FROM " & IIf(Me.m_ctrlFiltro.tipoSec = "Encabezado", Me.m_ctrlFiltro.Tab_Enc, Me.m_ctrlFiltro.Tab_Det) & _
                   " ORDER BY " & Me.m_ctrlFiltro.nomCampo
 
-                dt = SqlHelper.ExecuteDatatable(vQry, CONN_STRING_BOOK)
+                dt = SqlHelper.ExecuteDatatable(vQry, CONFIG.CONN_STRING_BOOK)
 
                 If Not dt Is Nothing Then
                     dtResultado = dt.Rows.Count > 0
@@ -303,7 +303,7 @@ Public Class CTRL_SELFILTRO
                 ' throws.
                 If Me.m_tablaAyuda.Trim <> String.Empty AndAlso Me.m_nomCampo.Trim <> String.Empty Then
                     vQry = "SELECT DISTINCT " & Me.m_nomCampo & " FROM " & Me.m_tablaAyuda & " ORDER BY " & Me.m_nomCampo
-                    dt = SqlHelper.ExecuteDatatable(vQry, CONN_STRING_BOOK)
+                    dt = SqlHelper.ExecuteDatatable(vQry, CONFIG.CONN_STRING_BOOK)
 
                     If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
                         drRow = LORVAVEX.EVRERA.Funciones.ayudaF4x_(dt, String.Empty, "AYUDA: " & Me.m_descFiltro, Me.m_nomCampo, Me.m_descFiltro, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty)

@@ -27,12 +27,12 @@ Public Class CLS_CRM_LISTMASTERFIELDS
         Dim bExists As Boolean
         Dim strRet As String = String.Empty
         Try
-            dt = SqlHelper.ExecuteDatatable("SELECT a.table_name " _
+            dt = SqlHelper.ExecuteDatatable("SELECT a.name AS table_name " _
                         & "FROM sys.tables as a " _
                         & "INNER JOIN sys.extended_properties as b " _
                         & "ON a.object_id=b.major_id " _
                         & "WHERE b.name='ES_CRM_MASTER_FL' and b.value='1' " _
-                        & "ORDER BY a.table_name", CONFIG.SystemConnectionString)
+                        & "ORDER BY a.name", CONFIG.SystemConnectionString)
             If Not dt Is Nothing Then
                 bExists = dt.Rows.Count > 0
             Else

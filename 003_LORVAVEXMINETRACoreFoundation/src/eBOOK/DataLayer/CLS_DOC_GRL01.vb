@@ -1,5 +1,5 @@
 Imports LORVAVEX.EVRERA.DataAccess
-Imports LORVAVEX.EVRERA.GLOBAL.CONFIG
+Imports LORVAVEX.EVRERA.[GLOBAL]
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.ModFunciones
 
 Namespace eBOOK.DataLayer
@@ -112,7 +112,7 @@ Public Class CLS_DOC_GRL01
 
     Public Function Insert() As Integer
 
-        Return Insert(SystemConnectionString)
+        Return Insert(CONFIG.SystemConnectionString)
 
     End Function
     ''' <summary>
@@ -379,7 +379,7 @@ Public Class CLS_DOC_GRL01
     ''' </summary>
     Public Function Update() As Integer
 
-        Return Update(SystemConnectionString)
+        Return Update(CONFIG.SystemConnectionString)
 
     End Function
     ''' <summary>
@@ -405,7 +405,7 @@ Public Class CLS_DOC_GRL01
 
 
             Dim sSQL As String = String.Format("[MINETRA_CORE_CFG_DOCS_GRL01_DELETE] {0}", Id_Dato01)
-            Return CInt(SqlHelper.ExecuteScalar(sSQL, SystemConnectionString))
+            Return CInt(SqlHelper.ExecuteScalar(sSQL, CONFIG.SystemConnectionString))
 
 
         Catch ex As Exception
@@ -419,7 +419,7 @@ Public Class CLS_DOC_GRL01
 
         Try
             Dim sql As String = "  MINETRA_CORE_CFG_DOCS_GRL01_BY_PK " & _Id_Dato01
-            Dim dt As DataTable = SqlHelper.ExecuteDatatable(sql, SystemConnectionString)
+            Dim dt As DataTable = SqlHelper.ExecuteDatatable(sql, CONFIG.SystemConnectionString)
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                 LoadFromDataRow(dt.Rows(0))
             End If
@@ -749,7 +749,7 @@ Public Class CLS_DOC_GRL01
 
                 If (CondSQL.Trim() <> String.Empty) Then CondSQL = " WHERE " & CondSQL
                 Dim Sql As String = "MINETRA_CORE_CFG_DOCS_GRL01_FINDBY " & CondSQL
-                Dim dt As DataTable = SqlHelper.ExecuteDatatable(Sql, SystemConnectionString)
+                Dim dt As DataTable = SqlHelper.ExecuteDatatable(Sql, CONFIG.SystemConnectionString)
                 If (dt IsNot Nothing AndAlso dt.Rows.Count > 0) Then
                     Dim Salida(-1) As CLS_DOC_GRL01
                     For Each Row As DataRow In dt.Rows
@@ -1027,7 +1027,7 @@ Public Class CLS_DOC_GRL01
 
                 If (CondSQL.Trim() <> String.Empty) Then CondSQL = " WHERE " & CondSQL
                 Dim Sql As String = "MINETRA_CORE_CFG_DOCS_GRL01_HELP_FINDBY " & CondSQL
-                Dim dt As DataTable = SqlHelper.ExecuteDatatable(Sql, SystemConnectionString)
+                Dim dt As DataTable = SqlHelper.ExecuteDatatable(Sql, CONFIG.SystemConnectionString)
                 If (dt IsNot Nothing AndAlso dt.Rows.Count > 0) Then
                     Dim Salida(-1) As CLS_DOC_GRL01
                     Dim oTemp As CLS_DOC_GRL01

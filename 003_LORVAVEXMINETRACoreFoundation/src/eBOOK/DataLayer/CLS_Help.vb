@@ -264,7 +264,7 @@ Partial Public Class CLS_HELP
                 If String.Compare(.Code, nHelp.Code, True) <> 0 Then Condition = Condition & " AND Code='" & Replace(.Code, "'", "''") & "'"
                 If String.Compare(.Description, nHelp.Description, True) <> 0 Then Condition = Condition & " AND Description='" & Replace(.Description, "'", "''") & "'"
                 If String.Compare(.Header1, nHelp.Header1, True) <> 0 Then Condition = Condition & " AND Header1='" & Replace(.Header1, "'", "''") & "'"
-                If .Status <> nHelp.Status Then Condition = Condition & (" AND Status='" & IIf(.Status = CLS_TabEstInfo.eStatus.Activated, "1", "0") & "'")
+                If .Status <> nHelp.Status Then Condition = Condition & (" AND Status='" & IIf(.Status = CLS_TabEstInfo.eStatus.Active, "1", "0") & "'")
                 If .Id <> nHelp.Id Then Condition = Condition & " AND Id=" & .Id
                 If String.Compare(.TableName, nHelp.TableName, True) <> 0 Then Condition = Condition & " AND TableName='" & Replace(.TableName, "'", "''") & "'"
 

@@ -170,8 +170,8 @@ Namespace eBOOK.DataLayer
         Private Sub Load(id As Integer)
 
             Try
-                Dim dr As Data.DataRow
-                Dim dt As Data.DataTable
+                Dim dr As System.Data.DataRow
+                Dim dt As System.Data.DataTable
                 Dim strsql As String = [String].Format(p.a(112666797), id)
 
                 dt = SqlHelper.ExecuteDatatable(strsql, [GLOBAL].CONFIG.SystemConnectionString)
@@ -380,9 +380,9 @@ Namespace eBOOK.DataLayer
 
                     If Not IDREC.Tipo_Ayuda = ID.Tipo_Ayuda Then
                         If Str_Where.Trim() = [String].Empty Then
-                            Str_Where += p.a(112668276) & [If](IDREC.Tipo_Ayuda = ModEnums.HelpType.Multiple, p.a(112632002), p.a(112668175)) & p.a(112652777)
+                            Str_Where += p.a(112668276) & If(IDREC.Tipo_Ayuda = ModEnums.HelpType.Multiple, p.a(112632002), p.a(112668175)) & p.a(112652777)
                         Else
-                            Str_Where += p.a(112668183) & [If](IDREC.Tipo_Ayuda = ModEnums.HelpType.Multiple, p.a(112632002), p.a(112668175)) & p.a(112652777)
+                            Str_Where += p.a(112668183) & If(IDREC.Tipo_Ayuda = ModEnums.HelpType.Multiple, p.a(112632002), p.a(112668175)) & p.a(112652777)
                         End If
                     End If
 
@@ -394,16 +394,16 @@ Namespace eBOOK.DataLayer
                         End If
                     End If
 
-                    Str_Where = [If](Str_Where.Trim() = [String].Empty, p.a(112596170), p.a(112711030) & Str_Where & p.a(112710919))
+                    Str_Where = If(Str_Where.Trim() = [String].Empty, p.a(112596170), p.a(112711030) & Str_Where & p.a(112710919))
 
                     Dim Str_SELECT As [String] = p.a(112668628) & Str_Where
 
-                    Dim dt As Data.DataTable = SqlHelper.ExecuteDatatable(Str_SELECT, [GLOBAL].CONFIG.SystemConnectionString)
+                    Dim dt As System.Data.DataTable = SqlHelper.ExecuteDatatable(Str_SELECT, [GLOBAL].CONFIG.SystemConnectionString)
 
                     Dim Rdata As Boolean = dt IsNot Nothing AndAlso dt.Rows.Count > 0
 
                     If Rdata Then
-                        Dim dr As Data.DataRow
+                        Dim dr As System.Data.DataRow
                         Lista_IDs = New List(Of CLS_IDRELACIONAL)()
 
                         For Each dr In dt.Rows

@@ -226,7 +226,7 @@ Namespace eBook.BusinessLayer
                         Next
                         ' Fields returns the same collection here, because it was checked as
                         ' non-Nothing above.
-                        fb.VerifyTemplateFields(ConnString, Me.Fields.ToArray)
+                        fb.VerifyTemplateFields(ConnString, Me.Fields.getFieldsList)
                     End If
 
                     'Guardar los controles complementarios
@@ -312,7 +312,7 @@ Namespace eBook.BusinessLayer
 
                             End If
                         Next
-                        fb.VerifyTemplateFields(ConnString, Me.Fields.ToArray, byCheckaModule)
+                        fb.VerifyTemplateFields(ConnString, Me.Fields.getFieldsList, byCheckaModule)
                     End If
 
                     'Guardar los controles complementarios

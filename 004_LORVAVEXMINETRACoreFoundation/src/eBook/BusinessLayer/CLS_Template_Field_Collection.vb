@@ -129,7 +129,7 @@ Public Class CLS_Template_Field_Collection
                 Dim lst As New ArrayList
                 For Each field As CLS_Template_Fields In Me
                     If Not field Is Nothing Then
-                        lst.Add(field.getKeyFieldStructure())
+                        lst.Add(field.GetEntityObject())
                     End If
                 Next
                 result = lst
