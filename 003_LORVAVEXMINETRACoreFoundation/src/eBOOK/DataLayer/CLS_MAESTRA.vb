@@ -20,7 +20,10 @@ Namespace eBOOK.DataLayer
         & "ACTUALIZADO bit, " _
         & "NUMDOCPADRE numeric(9) DEFAULT (0), " _
         & "BLQPADRE numeric(9) DEFAULT (0), " _
-        & "CONT_ENC int DEFAULT (1) "
+        & "CONT_ENC int DEFAULT (1), " _
+        & "ELIMINADO bit DEFAULT (0), " _
+        & "FHA_BAJA datetime, " _
+        & "USR_BAJA nvarchar(50) "
 #End Region
 
 
@@ -35,7 +38,9 @@ Namespace eBOOK.DataLayer
         & "FHA_CAMBIO datetime, " _
         & "ACTUALIZADO bit, " _
         & "USUARIO char(20), " _
-        & "CONT_DET int DEFAULT (1)"
+        & "CONT_DET int DEFAULT (1), " _
+        & "CONT_ENC int DEFAULT (1), " _
+        & "FHA_BAJA datetime"
 #End Region
 
         Public Sub New()

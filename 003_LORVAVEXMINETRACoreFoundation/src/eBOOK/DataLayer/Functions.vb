@@ -23,7 +23,8 @@ Namespace eBOOK.DataLayer
         ''' Columnas fijas de las tablas de los libros (CLS_MAESTRA.sqlEncCreateFields / sqlDetCreateFields).
         ''' </summary>
         Public ReadOnly ReservedNames As String() = {"CVE_ENC", "CVE_BLOQ", "NUM_DOC", "FHA_ALTA", "FHA_CAMBIO", "USUARIO", "ULTIMOUSR",
-                                                      "ACTUALIZADO", "NUMDOCPADRE", "BLQPADRE", "CONT_ENC", "idDet", "CONT_DET"}
+                                                      "ACTUALIZADO", "NUMDOCPADRE", "BLQPADRE", "CONT_ENC", "ELIMINADO", "FHA_BAJA", "USR_BAJA",
+                                                      "idDet", "CONT_DET"}
 
         Public Function isReservedName(ByVal FieldName As String) As Boolean
             For Each ReservedName As String In ReservedNames

@@ -54,6 +54,11 @@ Namespace eBOOK.DataLayer
         ''' </summary>
         Public Const DELETED_FIELD As String = "deleted"
 
+        ''' <summary>
+        ''' Formato de fecha y hora que se escribe en el texto de las sentencias SQL.
+        ''' </summary>
+        Public Const DATABASE_DATEFORMAT_FULL As String = "yyyy-MM-dd HH:mm:ss"
+
         Public Const V_CompaniaInfoTableName As String = "V_CompaniaInfo"
 
         ''' <summary>

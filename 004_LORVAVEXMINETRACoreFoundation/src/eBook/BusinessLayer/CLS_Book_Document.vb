@@ -590,7 +590,7 @@ Public Class CLS_Book_Document
         Dim BaseTable As String
         Dim CompareTable As String
         If Not Fields Is Nothing AndAlso Fields.Count > 0 AndAlso Not KeyField Is Nothing Then
-            Dim TbM As New CLS_TAB_EST
+            Dim TbM As New DataLayer.CLS_TAB_EST
             hrel = TbM.GetTab_Est(KeyField.BindingTable)
             TempArr = New CLS_Template_Field_Collection
             ' Returns Nothing when the key field's table has no name.
