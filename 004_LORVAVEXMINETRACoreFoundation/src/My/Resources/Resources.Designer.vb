@@ -632,5 +632,312 @@ Namespace My.Resources
                 Return ResourceManager.GetString("cadena_23", resourceCulture)
             End Get
         End Property
+        ' eBook core
+        Friend ReadOnly Property templateSystemSQLSTR() As String
+            Get
+                Return ResourceManager.GetString("templateSystemSQLSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property getEncTableNameSTR() As String
+            Get
+                Return ResourceManager.GetString("getEncTableNameSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property getDetTableNameSTR() As String
+            Get
+                Return ResourceManager.GetString("getDetTableNameSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property getInternalBookIdSTR() As String
+            Get
+                Return ResourceManager.GetString("getInternalBookIdSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property SELECTSTR() As String
+            Get
+                Return ResourceManager.GetString("SELECTSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property getAllPagesSQLSTR() As String
+            Get
+                Return ResourceManager.GetString("getAllPagesSQLSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property getAllPagesSQLSTR2() As String
+            Get
+                Return ResourceManager.GetString("getAllPagesSQLSTR2", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property getAllPagesSQLSTR3() As String
+            Get
+                Return ResourceManager.GetString("getAllPagesSQLSTR3", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property getEncSQLSTR1() As String
+            Get
+                Return ResourceManager.GetString("getEncSQLSTR1", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property getEncSQLSTR2() As String
+            Get
+                Return ResourceManager.GetString("getEncSQLSTR2", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property insertPageSQLSTR() As String
+            Get
+                Return ResourceManager.GetString("insertPageSQLSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property insertPageTableSQLSTR() As String
+            Get
+                Return ResourceManager.GetString("insertPageTableSQLSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property updatePageSQLSTR1() As String
+            Get
+                Return ResourceManager.GetString("updatePageSQLSTR1", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property updatePageSQLSTR2() As String
+            Get
+                Return ResourceManager.GetString("updatePageSQLSTR2", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property updatePageTableSQLSTR() As String
+            Get
+                Return ResourceManager.GetString("updatePageTableSQLSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property deletePageSQLSTR1() As String
+            Get
+                Return ResourceManager.GetString("deletePageSQLSTR1", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property deletePageSQLSTR2() As String
+            Get
+                Return ResourceManager.GetString("deletePageSQLSTR2", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property deletePageSQLSTR3() As String
+            Get
+                Return ResourceManager.GetString("deletePageSQLSTR3", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property METHODSTR() As String
+            Get
+                Return ResourceManager.GetString("METHODSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ERRORSTR() As String
+            Get
+                Return ResourceManager.GetString("ERRORSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ERRORCAPTIONSTR() As String
+            Get
+                Return ResourceManager.GetString("ERRORCAPTIONSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property WarningSTR() As String
+            Get
+                Return ResourceManager.GetString("WarningSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property REQINSERTSTR() As String
+            Get
+                Return ResourceManager.GetString("REQINSERTSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property currentCONFIGERRSTR() As String
+            Get
+                Return ResourceManager.GetString("currentCONFIGERRSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property insertsqlMETHODSTR() As String
+            Get
+                Return ResourceManager.GetString("insertsqlMETHODSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property updateMETHODSTR() As String
+            Get
+                Return ResourceManager.GetString("updateMETHODSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property currentTable0() As String
+            Get
+                Return ResourceManager.GetString("currentTable0", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property currentRecordErrorSTR() As String
+            Get
+                Return ResourceManager.GetString("currentRecordErrorSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property foreignDataErrorSTR() As String
+            Get
+                Return ResourceManager.GetString("foreignDataErrorSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property checkDataIndicationsSTR() As String
+            Get
+                Return ResourceManager.GetString("checkDataIndicationsSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property foreignDataMETHODSTR() As String
+            Get
+                Return ResourceManager.GetString("foreignDataMETHODSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property checkBookSTR() As String
+            Get
+                Return ResourceManager.GetString("checkBookSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property getInternalBookSTR() As String
+            Get
+                Return ResourceManager.GetString("getInternalBookSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property getEncTableNameMETHODSTR() As String
+            Get
+                Return ResourceManager.GetString("getEncTableNameMETHODSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property mastertableNOTFOUNDSTR() As String
+            Get
+                Return ResourceManager.GetString("mastertableNOTFOUNDSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property getAllPagesMETHODSTR() As String
+            Get
+                Return ResourceManager.GetString("getAllPagesMETHODSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property deleteLogicSTR() As String
+            Get
+                Return ResourceManager.GetString("deleteLogicSTR", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ExceptionRegistry() As String
+            Get
+                Return ResourceManager.GetString("ExceptionRegistry", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property sqlUpdateBookHeader() As String
+            Get
+                Return ResourceManager.GetString("sqlUpdateBookHeader", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property sqlUpdateFileData() As String
+            Get
+                Return ResourceManager.GetString("sqlUpdateFileData", resourceCulture)
+            End Get
+        End Property
+
+        Friend Class Messages
+            Friend Shared ReadOnly Property Msg() As String
+                Get
+                    Return ResourceManager.GetString("Messages_Msg", resourceCulture)
+                End Get
+            End Property
+            Friend Shared ReadOnly Property ErrorControls() As String
+                Get
+                    Return ResourceManager.GetString("Messages_ErrorControls", resourceCulture)
+                End Get
+            End Property
+            Friend Shared ReadOnly Property cadSplitText() As String
+                Get
+                    Return ResourceManager.GetString("Messages_cadSplitText", resourceCulture)
+                End Get
+            End Property
+            Friend Shared ReadOnly Property SepSelFilter() As String
+                Get
+                    Return ResourceManager.GetString("Messages_SepSelFilter", resourceCulture)
+                End Get
+            End Property
+            Friend Shared ReadOnly Property typeCharDate() As String
+                Get
+                    Return ResourceManager.GetString("Messages_typeCharDate", resourceCulture)
+                End Get
+            End Property
+            Friend Shared ReadOnly Property labelFilter() As String
+                Get
+                    Return ResourceManager.GetString("Messages_labelFilter", resourceCulture)
+                End Get
+            End Property
+            Friend Shared ReadOnly Property closeQuote() As String
+                Get
+                    Return ResourceManager.GetString("Messages_closeQuote", resourceCulture)
+                End Get
+            End Property
+            Friend Shared ReadOnly Property labelFilterValue() As String
+                Get
+                    Return ResourceManager.GetString("Messages_labelFilterValue", resourceCulture)
+                End Get
+            End Property
+        End Class
+
+        Friend Class MissingLocal
+            Friend Shared ReadOnly Property Cls_View_msg_1() As String
+                Get
+                    Return ResourceManager.GetString("MissingLocal_Cls_View_msg_1", resourceCulture)
+                End Get
+            End Property
+            Friend Shared ReadOnly Property Cls_View_msg_2() As String
+                Get
+                    Return ResourceManager.GetString("MissingLocal_Cls_View_msg_2", resourceCulture)
+                End Get
+            End Property
+            Friend Shared ReadOnly Property Cls_View_msg_3() As String
+                Get
+                    Return ResourceManager.GetString("MissingLocal_Cls_View_msg_3", resourceCulture)
+                End Get
+            End Property
+            Friend Shared ReadOnly Property Cls_View_msg_4() As String
+                Get
+                    Return ResourceManager.GetString("MissingLocal_Cls_View_msg_4", resourceCulture)
+                End Get
+            End Property
+        End Class
+
     End Module
 End Namespace
