@@ -8,10 +8,10 @@ Namespace BusinessLayer
 ''' plain text.
 ''' </summary>
 Public Class CLS_Config99
-    Public CONN_STRING_SIST As String = "Provider=SQLOLEDB.1;Persist Security Info=False;User ID=sa;Password=;Initial Catalog=Lorvavex2;Data Source=DGH;Auto Translate=false;"
+    Public CONN_STRING_SIST As String = "Persist Security Info=False;User ID=sa;Password=;Initial Catalog=Lorvavex2;Data Source=DGH;"
     Public CONN_STRING_PASS As String = String.Empty
-    Public CONN_STRING_BOOK As String = "Provider=SQLOLEDB.1;Persist Security Info=False;User ID=sa;Password=;Initial Catalog=Lorvavex2;Data Source=DGH;Auto Translate=false;"
-    Public CONN_STRING_LICENSE As String = "Provider=SQLOLEDB.1;Persist Security Info=False;User ID=sa;Password=;Initial Catalog=Comun;Data Source=DGH;Auto Translate=false;"
+    Public CONN_STRING_BOOK As String = "Persist Security Info=False;User ID=sa;Password=;Initial Catalog=Lorvavex2;Data Source=DGH;"
+    Public CONN_STRING_LICENSE As String = "Persist Security Info=False;User ID=sa;Password=;Initial Catalog=Comun;Data Source=DGH;"
     Public CONN_STRING_CFD As String = "data source=;initial catalog=facturacion;User ID=sa; Password=;"
     Public PATH_STRING As String = System.Environment.CurrentDirectory()
     Public CLAVE_SISTEMA As String = String.Empty
@@ -145,13 +145,13 @@ Public Class CLS_Config99
             ' This rebuilds one connection string without calling private_Save, so the Pass and
             ' Welravia fallbacks are not applied here.
             If Not String.IsNullOrEmpty(sUsername) Then
-                sSystemConnectionString = String.Format("Provider=SQLOLEDB.1;Persist Security Info=False;User ID={1};Password={2};Initial Catalog={3};Data Source={0};Auto Translate=false;", sServer.Trim, sUsername.Trim,
+                sSystemConnectionString = String.Format("Persist Security Info=False;User ID={1};Password={2};Initial Catalog={3};Data Source={0};", sServer.Trim, sUsername.Trim,
                                                         sPassword.Trim, Me.sDbSystem.Trim)
             Else
                 ' The arguments are in a different order from the branch above: here {0} is the
                 ' catalog and {1} the server. Keep each format string and its arguments together
                 ' when editing.
-                sSystemConnectionString = String.Format("Provider=SQLOLEDB.1;Persist Security Info=False;User ID=sa;Password=;Initial Catalog={0};Data Source={1};Auto Translate=false;", Me.sDbSystem.Trim, sServer.Trim)
+                sSystemConnectionString = String.Format("Persist Security Info=False;User ID=sa;Password=;Initial Catalog={0};Data Source={1};", Me.sDbSystem.Trim, sServer.Trim)
             End If
         End Set
     End Property
@@ -163,11 +163,11 @@ Public Class CLS_Config99
         End Get
         Set(ByVal Value As String)
             sDbPass = Value
-            If Not String.IsNullOrEmpty(sUsername) Then
-                sPassConnectionString = String.Format("Provider=SQLOLEDB.1;Persist Security Info=False;User ID={1};Password={2};Initial Catalog={3};Data Source={0};Auto Translate=false;", sServerPassword.Trim, sUsernamePassword.Trim,
+            If Not String.IsNullOrEmpty(sUsernamePassword) Then
+                sPassConnectionString = String.Format("Persist Security Info=False;User ID={1};Password={2};Initial Catalog={3};Data Source={0};", sServerPassword.Trim, sUsernamePassword.Trim,
                                                         sPasswordPassword.Trim, Me.sDbPass.Trim)
             Else
-                sPassConnectionString = String.Format("Provider=SQLOLEDB.1;Persist Security Info=False;User ID=sa;Password=;Initial Catalog={0};Data Source={1};Auto Translate=false;", Me.sDbPass.Trim, sServerPassword.Trim)
+                sPassConnectionString = String.Format("Persist Security Info=False;User ID=sa;Password=;Initial Catalog={0};Data Source={1};", Me.sDbPass.Trim, sServerPassword.Trim)
             End If
         End Set
     End Property
@@ -179,11 +179,11 @@ Public Class CLS_Config99
         End Get
         Set(ByVal Value As String)
             sDbWelravia = Value
-            If Not String.IsNullOrEmpty(sUsername) Then
-                sWelraviaConnectionString = String.Format("Provider=SQLOLEDB.1;Persist Security Info=False;User ID={1};Password={2};Initial Catalog={3};Data Source={0};Auto Translate=false;", sServerWelravia.Trim, sUsernameWelravia.Trim,
+            If Not String.IsNullOrEmpty(sUsernameWelravia) Then
+                sWelraviaConnectionString = String.Format("Persist Security Info=False;User ID={1};Password={2};Initial Catalog={3};Data Source={0};", sServerWelravia.Trim, sUsernameWelravia.Trim,
                                                         sPasswordWelravia.Trim, Me.sDbWelravia.Trim)
             Else
-                sWelraviaConnectionString = String.Format("Provider=SQLOLEDB.1;Persist Security Info=False;User ID=sa;Password=;Initial Catalog={0};Data Source={1};Auto Translate=false;", Me.sDbWelravia.Trim, sServerWelravia.Trim)
+                sWelraviaConnectionString = String.Format("Persist Security Info=False;User ID=sa;Password=;Initial Catalog={0};Data Source={1};", Me.sDbWelravia.Trim, sServerWelravia.Trim)
             End If
         End Set
     End Property
@@ -278,9 +278,8 @@ Public Class CLS_Config99
         Set(ByVal Value As String)
             sLicenseServer = Value
             ' All four license setters rebuild the whole string from the current fields, so the
-            ' fields can be set in any order. Unlike the other strings, it has no sa fallback and
-            ' no Auto Translate setting.
-            sLicenseConnectionString = "Provider=SQLOLEDB.1;Persist Security Info=False;Data Source=" & sLicenseServer.Trim & ";User ID=" & sLicenseUsername.Trim & ";Password=" & sLicensePassword.Trim & ";Initial Catalog=" & sDbLicense.Trim
+            ' fields can be set in any order. Unlike the other strings, it has no sa fallback.
+            sLicenseConnectionString = "Persist Security Info=False;Data Source=" & sLicenseServer.Trim & ";User ID=" & sLicenseUsername.Trim & ";Password=" & sLicensePassword.Trim & ";Initial Catalog=" & sDbLicense.Trim
         End Set
     End Property
 
@@ -291,7 +290,7 @@ Public Class CLS_Config99
         End Get
         Set(ByVal Value As String)
             sLicenseUsername = Value
-            sLicenseConnectionString = "Provider=SQLOLEDB.1;Persist Security Info=False;Data Source=" & sLicenseServer.Trim & ";User ID=" & sLicenseUsername.Trim & ";Password=" & sLicensePassword.Trim & ";Initial Catalog=" & sDbLicense.Trim
+            sLicenseConnectionString = "Persist Security Info=False;Data Source=" & sLicenseServer.Trim & ";User ID=" & sLicenseUsername.Trim & ";Password=" & sLicensePassword.Trim & ";Initial Catalog=" & sDbLicense.Trim
         End Set
     End Property
 
@@ -302,7 +301,7 @@ Public Class CLS_Config99
         End Get
         Set(ByVal Value As String)
             sLicensePassword = Value
-            sLicenseConnectionString = "Provider=SQLOLEDB.1;Persist Security Info=False;Data Source=" & sLicenseServer.Trim & ";User ID=" & sLicenseUsername.Trim & ";Password=" & sLicensePassword.Trim & ";Initial Catalog=" & sDbLicense.Trim
+            sLicenseConnectionString = "Persist Security Info=False;Data Source=" & sLicenseServer.Trim & ";User ID=" & sLicenseUsername.Trim & ";Password=" & sLicensePassword.Trim & ";Initial Catalog=" & sDbLicense.Trim
         End Set
     End Property
 
@@ -313,7 +312,7 @@ Public Class CLS_Config99
         End Get
         Set(ByVal Value As String)
             sDbLicense = Value
-            sLicenseConnectionString = "Provider=SQLOLEDB.1;Persist Security Info=False;Data Source=" & sLicenseServer.Trim & ";User ID=" & sLicenseUsername.Trim & ";Password=" & sLicensePassword.Trim & ";Initial Catalog=" & sDbLicense.Trim
+            sLicenseConnectionString = "Persist Security Info=False;Data Source=" & sLicenseServer.Trim & ";User ID=" & sLicenseUsername.Trim & ";Password=" & sLicensePassword.Trim & ";Initial Catalog=" & sDbLicense.Trim
         End Set
     End Property
 
@@ -325,6 +324,15 @@ Public Class CLS_Config99
     End Property
 
 
+
+    ''' <summary>
+    ''' The environment the program works on, as shown at login: the server and the system database.
+    ''' </summary>
+    Public ReadOnly Property Ambiente() As String
+        Get
+            Return String.Format("{0} / {1}", sServer, sDbSystem)
+        End Get
+    End Property
 
     Private sConfigFileName As String
     Public Property ConfigFileName() As String
@@ -345,10 +353,10 @@ Public Class CLS_Config99
     Private Sub private_Save()
         'VERSION STRING DE SQL
         If Not String.IsNullOrEmpty(sUsername) Then
-            sSystemConnectionString = String.Format("Provider=SQLOLEDB.1;Persist Security Info=False;User ID={1};Password={2};Initial Catalog={3};Data Source={0};Auto Translate=false;", sServer.Trim, sUsername.Trim,
+            sSystemConnectionString = String.Format("Persist Security Info=False;User ID={1};Password={2};Initial Catalog={3};Data Source={0};", sServer.Trim, sUsername.Trim,
                                                     sPassword.Trim, Me.sDbSystem.Trim)
         Else
-            sSystemConnectionString = String.Format("Provider=SQLOLEDB.1;Persist Security Info=False;User ID=sa;Password=;Initial Catalog={0};Data Source={1};Auto Translate=false;", Me.sDbSystem.Trim, sServer.Trim)
+            sSystemConnectionString = String.Format("Persist Security Info=False;User ID=sa;Password=;Initial Catalog={0};Data Source={1};", Me.sDbSystem.Trim, sServer.Trim)
         End If
 
         ' The test looks only at the Pass server. When that server is blank or whitespace, the
@@ -362,10 +370,10 @@ Public Class CLS_Config99
         ' The Pass string checks its own username. The fallback above therefore has to run first,
         ' so that a copied username selects the first branch.
         If Not String.IsNullOrEmpty(sUsernamePassword) Then
-            sPassConnectionString = String.Format("Provider=SQLOLEDB.1;Persist Security Info=False;User ID={1};Password={2};Initial Catalog={3};Data Source={0};Auto Translate=false;", sServerPassword.Trim, sUsernamePassword.Trim,
+            sPassConnectionString = String.Format("Persist Security Info=False;User ID={1};Password={2};Initial Catalog={3};Data Source={0};", sServerPassword.Trim, sUsernamePassword.Trim,
                                                     sPasswordPassword.Trim, Me.sDbPass.Trim)
         Else
-            sPassConnectionString = String.Format("Provider=SQLOLEDB.1;Persist Security Info=False;User ID=sa;Password=;Initial Catalog={0};Data Source={1};Auto Translate=false;", Me.sDbPass.Trim, sServerPassword.Trim)
+            sPassConnectionString = String.Format("Persist Security Info=False;User ID=sa;Password=;Initial Catalog={0};Data Source={1};", Me.sDbPass.Trim, sServerPassword.Trim)
         End If
 
         ' Works the same way for Welravia: a blank Welravia server copies the main server, username
@@ -377,10 +385,10 @@ Public Class CLS_Config99
         End If
 
         If Not String.IsNullOrEmpty(sUsernameWelravia) Then
-            sWelraviaConnectionString = String.Format("Provider=SQLOLEDB.1;Persist Security Info=False;User ID={1};Password={2};Initial Catalog={3};Data Source={0};Auto Translate=false;", sServerWelravia.Trim, sUsernameWelravia.Trim,
+            sWelraviaConnectionString = String.Format("Persist Security Info=False;User ID={1};Password={2};Initial Catalog={3};Data Source={0};", sServerWelravia.Trim, sUsernameWelravia.Trim,
                                                     sPasswordWelravia.Trim, Me.sDbWelravia.Trim)
         Else
-            sWelraviaConnectionString = String.Format("Provider=SQLOLEDB.1;Persist Security Info=False;User ID=sa;Password=;Initial Catalog={0};Data Source={1};Auto Translate=false;", Me.sDbWelravia.Trim, sServerWelravia.Trim)
+            sWelraviaConnectionString = String.Format("Persist Security Info=False;User ID=sa;Password=;Initial Catalog={0};Data Source={1};", Me.sDbWelravia.Trim, sServerWelravia.Trim)
         End If
     End Sub
 
@@ -616,7 +624,7 @@ Public Class CLS_Config99
 
         ' The license fields are assigned directly rather than through their setters, so the
         ' license string is built once here from all four.
-        sLicenseConnectionString = "Provider=SQLOLEDB.1;Persist Security Info=False;Data Source=" & sLicenseServer.Trim & ";User ID=" & sLicenseUsername.Trim & ";Password=" & sLicensePassword.Trim & ";Initial Catalog=" & sDbLicense.Trim
+        sLicenseConnectionString = "Persist Security Info=False;Data Source=" & sLicenseServer.Trim & ";User ID=" & sLicenseUsername.Trim & ";Password=" & sLicensePassword.Trim & ";Initial Catalog=" & sDbLicense.Trim
 
     End Sub
 
@@ -626,7 +634,7 @@ Public Class CLS_Config99
     ''' </summary>
     Private Function Encript_New(ByVal Value As String) As String
         Dim rVal As String
-        rVal = strEncrypt(Value, "<PASS_PHRASE>", "<SALT_VALUE>", "<HASH_ALGORITHM>", 2, "<INIT_VECTOR>", 256)
+        rVal = Components.CLS_AES.Encrypt(Value, "<PASS_PHRASE>", "<SALT_VALUE>", "<HASH_ALGORITHM>", 2, "<INIT_VECTOR>", 256)
         Encript_New = rVal
     End Function
 
@@ -634,7 +642,7 @@ Public Class CLS_Config99
         Dim sClass As String
         Dim rVal As String
         Try
-            sClass = strDecrypt(File, "<PASS_PHRASE>", "<SALT_VALUE>", "<HASH_ALGORITHM>", 2, "<INIT_VECTOR>", 256)
+            sClass = Components.CLS_AES.Decrypt(File, "<PASS_PHRASE>", "<SALT_VALUE>", "<HASH_ALGORITHM>", 2, "<INIT_VECTOR>", 256)
             rVal = sClass
             Desencript_New = rVal
         Catch Error1 As Exception

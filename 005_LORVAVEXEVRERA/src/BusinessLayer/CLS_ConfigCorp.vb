@@ -179,9 +179,9 @@ Namespace BusinessLayer
     End Sub
 
         ''' <summary> Copia las propiedades de <b>usuario</b> así como el valor asignado a cada de uno de ellas </summary>
-        ''' <returns> Retorna un objeto de la clase <see cref="CLS_Config99"/> </returns>
-        Public Function Copy() As CLS_Config99
-            Dim user As CLS_Config99
+        ''' <returns> Retorna un objeto de la clase <see cref="CLS_ConfigCorp"/> </returns>
+        Public Function Copy() As CLS_ConfigCorp
+            Dim user As CLS_ConfigCorp
 
             user = CLS_Reflection.CopyPropertyValues(Me)
 
@@ -330,7 +330,7 @@ Namespace BusinessLayer
     ''' GetUnsecure. If any of them changes, existing config files decrypt to empty values.
     ''' </summary>
     Private Function GetSecure(value As String) As String
-      GetSecure = CryptoHelper.Encrypt(value, "YOUR_PASS_PHRASE", "YOUR_SALT_VALUE", "", 2, "YOUR_INIT_VECTOR", 256)
+      GetSecure = Components.CLS_AES.Encrypt(value, "YOUR_PASS_PHRASE", "YOUR_SALT_VALUE", "", 2, "YOUR_INIT_VECTOR", 256)
     End Function
 
     ''' <summary>
@@ -342,7 +342,7 @@ Namespace BusinessLayer
       Dim b64 As String
 
       Try
-        b64 = CryptoHelper.Decrypt(value, "YOUR_PASS_PHRASE", "YOUR_SALT_VALUE", "", 2, "YOUR_INIT_VECTOR", 256)
+        b64 = Components.CLS_AES.Decrypt(value, "YOUR_PASS_PHRASE", "YOUR_SALT_VALUE", "", 2, "YOUR_INIT_VECTOR", 256)
         Return b64
       Catch
         Return String.Empty

@@ -24,7 +24,7 @@ Public Class CLS_ITEMS_FILE
         Dim dt As New DataTable
         Dim dr As DataRow
         Try
-            Dim acc As New CLS_DATA([GLOBAL].CONFIG.CONN_STRING_SIST)
+            Dim acc As New CLS_SQL_DATA([GLOBAL].CONFIG.CONN_STRING_SIST)
 
             ' Fill loads the CFG_MENU_DOCS columns, so NewRow has the right schema. Update sends
             ' only rows in the Added state, not the existing rows just loaded.

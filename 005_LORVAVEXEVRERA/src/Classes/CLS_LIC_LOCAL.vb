@@ -302,7 +302,7 @@ Public Class CLS_LIC_LOCAL
     End Function
 
     Public Function SaveLicInfo() As Boolean
-        Dim dao As New CLS_DATA()
+        Dim dao As New CLS_SQL_DATA()
         Dim ds As New DataSet("Table")
         Try
             dao.SetConnection_(R_ConnectionString)
@@ -355,7 +355,7 @@ Public Class CLS_LIC_LOCAL
 
     Public Function ReadLicInfo(ObjectId As String) As Boolean
         Dim ds As DataSet
-        Dim dao As New CLS_DATA()
+        Dim dao As New CLS_SQL_DATA()
         ds = New DataSet("Table")
         Try
             Dim ObjectIdCifrado As String = encrypt(ObjectId)
@@ -757,7 +757,7 @@ Public Class CLS_LIC_LOCAL
     Private Function encrypt(ByVal value As String) As String
 
 
-        Dim encryptedvalue As String = simpleAES.Encryptor(value, "<PASS_PHRASE>", "<SALT_VALUE>", "<HASH_ALGORITHM>", 2, "<INIT_VECTOR>", 256)
+        Dim encryptedvalue As String = Components.CLS_AES.Encrypt(value, "<PASS_PHRASE>", "<SALT_VALUE>", "<HASH_ALGORITHM>", 2, "<INIT_VECTOR>", 256)
         Return encryptedvalue
 
     End Function
@@ -766,7 +766,7 @@ Public Class CLS_LIC_LOCAL
     Private Function decrypt(ByVal value As String) As String
 
 
-        Dim decryptedvalue As String = simpleAES.Decryptor(value, "<PASS_PHRASE>", "<SALT_VALUE>", "<HASH_ALGORITHM>", 2, "<INIT_VECTOR>", 256)
+        Dim decryptedvalue As String = Components.CLS_AES.Decrypt(value, "<PASS_PHRASE>", "<SALT_VALUE>", "<HASH_ALGORITHM>", 2, "<INIT_VECTOR>", 256)
         Return decryptedvalue
 
     End Function
@@ -1210,7 +1210,7 @@ Public Class CLS_LIC_LOCAL
 
         'Inserta la información del cliente
         Dim StrSQL As String
-        Dim dao As New CLS_DATA(licInfo.ConnectionStringLicServer)
+        Dim dao As New CLS_SQL_DATA(licInfo.ConnectionStringLicServer)
         Dim ds As New DataSet("Table")
         Try
             StrSQL = "SELECT * FROM Clients WHERE R_ClientCode ='" & licInfo.ClientCode & "' AND " & "R_ClientName='" & licInfo.ClientName & "' AND " & "R_Address='" & licInfo.ClientAddress & "' AND " & "R_EmailAddress='" & licInfo.ClientEmail & "' AND " & "R_SponsorCode='" & licInfo.ClientComment & "' AND " & "R_IdClientType='" & licInfo.ClientId & "' AND " & "R_Phone='" & licInfo.ClientPhone & "'"

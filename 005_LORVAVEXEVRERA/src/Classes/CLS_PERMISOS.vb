@@ -383,7 +383,7 @@ Public Class CLS_PERMISOS_COLLECTION
             Dim Sist As CLS_PERMISOS
             If Sistems IsNot Nothing Then
                 For Each dr As DataRow In Sistems.Rows
-                    Sist = CLS_PERMISOS.GetPermisosByPuestoAndSystem_(dr("IDSIST"), nIdPuesto)
+                    Sist = CLS_PERMISOS.GetPermisosByPuestoAndSystem_(dr("IDSISTEMA_CO"), nIdPuesto)
                     c.Add(Sist)
                 Next
             End If
@@ -403,7 +403,7 @@ Public Class CLS_PERMISOS_COLLECTION
             Dim Sist As CLS_PERMISOS
             If Sistems IsNot Nothing Then
                 For Each dr As DataRow In Sistems.Rows
-                    Sist = CLS_PERMISOS.GetPermisosByUserAndSystem_(dr("IDSIST"), nIdUser)
+                    Sist = CLS_PERMISOS.GetPermisosByUserAndSystem_(dr("IDSISTEMA_CO"), nIdUser)
                     PermsCol.Add(Sist)
                 Next
             End If

@@ -231,7 +231,7 @@ Partial Public Class CLS_PUESTO
         Catch ex As Exception
             ' Unlike GetAllPuestos_, errors here are rethrown with the resource message, and a
             ' null result is returned as Nothing.
-            Throw New Exception(Format(My.Resources._ClaseExceptoinGetAll, ex.Message))
+            Throw New Exception(String.Format(My.Resources._ClaseExceptoinGetAll, ex.Message))
         End Try
         Return dt
     End Function

@@ -236,7 +236,7 @@ Namespace Classes
 
         Dim sql As String
         Dim IdUsuario As Integer
-        Dim index As New CLS_DATA(CONFIG.CONN_STRING_PASS)
+        Dim index As New CLS_SQL_DATA(CONFIG.CONN_STRING_PASS)
 
         Try
 
@@ -309,7 +309,7 @@ Namespace Classes
         Dim UserFieldExist As Boolean
         Dim Exito As Integer
         Dim data As New DataTable
-        Dim index As New CLS_DATA(CONFIG.CONN_STRING_PASS)
+        Dim index As New CLS_SQL_DATA(CONFIG.CONN_STRING_PASS)
 
         Try
 
@@ -541,7 +541,7 @@ Namespace Classes
 
         Dim sql As String
         Dim Exito As Integer
-        Dim index As New CLS_DATA(ConexionPass)
+        Dim index As New CLS_SQL_DATA(ConexionPass)
 
         Try
             sql = "INSERT USUARIO " &
@@ -574,7 +574,7 @@ Namespace Classes
         Dim sql As String
         Dim Exito As Integer
         Dim data As New DataTable
-        Dim index As New CLS_DATA(ConexionPass)
+        Dim index As New CLS_SQL_DATA(ConexionPass)
         Try
 
             sql = "UPDATE USUARIO " &
@@ -615,7 +615,7 @@ Namespace Classes
         Dim sql As String
         Dim Exito As Integer
         Dim data As New DataTable
-        Dim index As New CLS_DATA(CONFIG.CONN_STRING_PASS)
+        Dim index As New CLS_SQL_DATA(CONFIG.CONN_STRING_PASS)
         Try
 
             sql = "UPDATE USUARIO " &
@@ -665,7 +665,7 @@ Namespace Classes
         Try
 
             Sql = "INSERT USERS " &
-                         "( Iniciales,Name,Login,Password,Email,Position,Level,DayOne,DayFree,Days,TimeIni,TimeEnd,EmployeeNum,BossUserInitials,UseEmail" &
+                         "( Iniciales,Name,Login,Password,Email,Position,Level,DayOne,DayFree,Days,TimeIni,TimeEnd,EmployeeNum,BossUserInitials,UseEmail,License" &
                          ") " &
                        "OUTPUT INSERTED.Id Values(" &
                          "'" & SqlText(m_INICIALES) & "','" & SqlText(m_NOMBRE) & "','" & SqlText(m_LOGIN) & "','" & SqlText(Codifica_(m_PASS)) & "','" & SqlText(m_EMAIL) & "','" & SqlText(ClavePuesto) & "'," &
@@ -1254,8 +1254,8 @@ Namespace Classes
                         End If
                         'Fin del bloque
 
-                        USR.m_GroupId = IIf(IsDBNull(GroupData(0)(CLS_TABLE_GROUP_DETAIL_SCHEME.GROUP_ID)), 1, GroupData(0)(CLS_TABLE_GROUP_DETAIL_SCHEME.GROUP_ID))
-                        USR.m_GroupCode = GroupData(0)(CLS_TABLE_GROUP_SCHEME.Code).ToString.Trim
+                        USR.m_GroupId = IIf(IsDBNull(GroupData.Rows(0)(CLS_TABLE_GROUP_DETAIL_SCHEME.GROUP_ID)), 1, GroupData.Rows(0)(CLS_TABLE_GROUP_DETAIL_SCHEME.GROUP_ID))
+                        USR.m_GroupCode = GroupData.Rows(0)(CLS_TABLE_GROUP_SCHEME.Code).ToString.Trim
                         USR.m_GroupsInfo.Clear()
                         'PASO TODA LA LISTA DE GRUPOS AL MODELO DE OBJETO
                         GroupData.Columns(CLS_TABLE_GROUP_DETAIL_SCHEME.GROUP_ID).ColumnName = CLS_TABLE_USUARIO_SCHEME.ID
@@ -1277,7 +1277,7 @@ Namespace Classes
                         If MySystems IsNot Nothing Then
                             For Each Row As DataRow In MySystems.Rows
                                 If Row(CLS_COMMON_SCHEMA.ID_SISTEMA) = CONFIG.CLAVE_SISTEMA Then
-                                    USR.m_PERMISOS = CLS_PERMISOS.GetAllPerms_(CType(Row(CLS_TABLE_USUARIO_SCHEME.ID), Integer), USR.ID, USR.Puesto, USR.GroupId)
+                                    USR.m_PERMISOS = CLS_PERMISOS.GetAllPerms_(CType(Row("IDSISTEMA_CO"), Integer), USR.ID, USR.Puesto, USR.GroupId)
                                     Exit For
                                 End If
                             Next
@@ -2188,7 +2188,7 @@ Namespace Classes
             Data.Rows.Add(1, "AD", 99, 1, 31, "00:00", "23:59", "XXXXXXX")
         End If
 
-        dr(CLS_TABLE_GROUP_SCHEME.Code) = Data(0)(CLS_TABLE_GROUP_SCHEME.Code)
+        dr(CLS_TABLE_GROUP_SCHEME.Code) = Data.Rows(0)(CLS_TABLE_GROUP_SCHEME.Code)
         dr(CLS_TABLE_USUARIO_SCHEME.LevelGroup) = Data.Compute("MIN(" & CLS_TABLE_USUARIO_SCHEME.LevelGroup & ")", String.Empty)
         dr(CLS_TABLE_USUARIO_SCHEME.FirstDayGroup) = Data.Compute("MIN(" & CLS_TABLE_USUARIO_SCHEME.FirstDayGroup & ")", String.Empty)
         dr(CLS_TABLE_USUARIO_SCHEME.DayEnd) = Data.Compute("MAX(" & CLS_TABLE_USUARIO_SCHEME.DayEnd & ")", String.Empty)

@@ -6,7 +6,7 @@ Public Class Agenda
 
 #Region " Variables de acceso a datos "
 
-    Private dataClient As CLS_DATA
+    Private dataClient As CLS_SQL_DATA
     Private dtsAgenda As DataSet
     Private Permitir_Buscar As Boolean = True
     Private insertando As Boolean = False
@@ -28,7 +28,7 @@ Public Class Agenda
     Private Sub Iniciar(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim myPKArray(0) As DataColumn
         Try
-            dataClient = New CLS_DATA([GLOBAL].CONFIG.CONN_STRING_PASS)
+            dataClient = New CLS_SQL_DATA([GLOBAL].CONFIG.CONN_STRING_PASS)
             dtsAgenda = New DataSet(NameOf(dtsAgenda))
             dataClient.SetDataAdapter_("SELECT * FROM SGA_Top_Agenda")
             dataClient.DataAdapter.Fill(dtsAgenda, "Agenda")

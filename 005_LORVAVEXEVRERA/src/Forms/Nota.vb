@@ -10,7 +10,7 @@ Partial Public Class Nota
     Private Str_Index As String = String.Empty
     Dim XIdForm As String
     Dim XIdControl As String
-    Private Obj_DAT As CLS_DATA
+    Private Obj_DAT As CLS_SQL_DATA
     Private Obj_Ds As DataSet
     Private Existe As Boolean = False
 
@@ -83,7 +83,7 @@ Partial Public Class Nota
         Me.Location = PReq
 
 
-        Obj_DAT = New CLS_DATA([GLOBAL].CONFIG.CONN_STRING_PASS)
+        Obj_DAT = New CLS_SQL_DATA([GLOBAL].CONFIG.CONN_STRING_PASS)
         Obj_Ds = New DataSet("NOTES")
         ' Loads every note for this form. Quotes are doubled so a name with an apostrophe stays
         ' inside the literal.
@@ -212,7 +212,7 @@ Partial Public Class Nota
             Dim PrKey(1) As String
             PrKey(0) = xControl.FindForm.Name.Trim()
             PrKey(1) = xControl.Name.Trim() + xIndex
-            Dim OBJDT As New CLS_DATA
+            Dim OBJDT As New CLS_SQL_DATA
             OBJDT.SetConnection_([GLOBAL].CONFIG.CONN_STRING_PASS)
             OBJDT.SetDataAdapter_("SELECT * FROM SYS_NOTES WHERE FORMNAME='" & PrKey(0).Replace("'", "''") & "' AND ID_CONTROL='" & PrKey(1).Replace("'", "''") & "'")
             Dim Ds As New DataSet()
