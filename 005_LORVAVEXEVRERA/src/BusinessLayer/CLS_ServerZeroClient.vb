@@ -40,7 +40,11 @@ Namespace BusinessLayer
         ''' <summary>
         ''' Devuelve un booleano indicando si la aplicación está conectada al motor estático
         ''' </summary>
-        Public ReadOnly Property Connecting As Boolean = _client.Connecting
+        Public ReadOnly Property Connecting As Boolean
+            Get
+                Return _client.Connecting
+            End Get
+        End Property
 
 #End Region
 

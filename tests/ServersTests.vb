@@ -1,0 +1,99 @@
+Imports System.IO
+Imports System.Threading
+Imports LORVAVEX.EVRERA.BusinessLayer
+
+''' <summary>
+''' The jobs that talk to servers outside the program, each against its server on this machine
+''' (.ci/servers starts them; tests/run exports their ports and folders as LORVAVEX_*).
+''' </summary>
+Public Class ServersTests
+    Private Const Host As String = "127.0.0.1"
+
+    Private Shared Function Setting(name As String) As String
+        Dim value As String = Environment.GetEnvironmentVariable("LORVAVEX_" & name)
+        If String.IsNullOrEmpty(value) Then Throw New Exception("LORVAVEX_" & name & " is not set: run the tests with bash tests/run")
+        Return value
+    End Function
+
+    Private Shared Function Received(server As String) As String
+        Return Path.Combine(Setting("SERVERS_DIR"), server)
+    End Function
+
+    <Fact>
+    Public Sub FtpUploadRenamesATakenNameAndTheFileCanBeFoundFetchedAndDeleted()
+        Dim user As String = Setting("FTP_USER"), pass As String = Setting("FTP_PASSWORD")
+        Dim root As String = String.Format("ftp://{0}:{1}/{2}/", Host, Setting("FTP_PORT"), Setting("FTP_FOLDER"))
+        Dim folder As String = Path.Combine(Received("ftp"), Setting("FTP_FOLDER"))
+        Dim name As String = "rep" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim local As String = Path.GetTempFileName()
+        File.WriteAllText(local, "informe de prueba")
+
+        Assert.Equal(name & ".txt", CLS_FTP.UploadFileUsingFTP(root, name & ".txt", local, user, pass))
+        Assert.Equal(name & "(1).txt", CLS_FTP.UploadFileUsingFTP(root, name & ".txt", local, user, pass))
+        Assert.Equal("informe de prueba", File.ReadAllText(Path.Combine(folder, name & "(1).txt")))
+
+        Assert.True(CLS_FTP.FileExist(root & name & "(1).txt", user, pass))
+        Dim fetched As String = Path.GetTempFileName()
+        CLS_FTP.DownLoadFile(root & name & "(1).txt", fetched, user, pass)
+        Assert.Equal("informe de prueba", File.ReadAllText(fetched))
+
+        CLS_FTP.DeleteFile(root & name & "(1).txt", user, pass)
+        Assert.False(File.Exists(Path.Combine(folder, name & "(1).txt")))
+        Assert.False(CLS_FTP.FileExist(root & name & "(1).txt", user, pass))
+        Assert.True(CLS_FTP.FileExist(root & name & ".txt", user, pass))
+    End Sub
+
+    <Fact>
+    Public Sub ServerZeroClientRegistersSendsARequestAndRaisesTheReply()
+        Dim info As New CLS_ServerZeroClient.Client_Info With {.Id = Guid.NewGuid().ToString(), .Module = "CRM", .Name = "Replicacion"}
+        Dim client As New CLS_ServerZeroClient(info)
+        Dim connected As New ManualResetEvent(False), answered As New ManualResetEvent(False)
+        Dim reply As CLS_ServerZeroClient.Response = Nothing
+        AddHandler client.OnServerZeroConnection, Sub(e) If e.IsConnected Then connected.Set()
+        AddHandler client.OnResponse, Sub(sender, e)
+                                          reply = e
+                                          answered.Set()
+                                      End Sub
+
+        client.Connect(Host, CInt(Setting("SERVERZERO_PORT")))
+        Try
+            Assert.True(connected.WaitOne(10000), "no connection to the ServerZero stand-in")
+            Assert.True(client.Connecting)
+            Dim request As New CLS_ServerZeroClient.Request With {.ResquestType = CLS_ServerZeroClient.eRequestType.INICIAR_PROCESO, .Description = "Iniciar replicacion", .Data = "hotel=7"}
+            client.SendRequest(request)
+            Assert.True(answered.WaitOne(10000), "no reply raised")
+            Assert.Equal(request.Id, reply.RequestId)
+            Assert.True(reply.OK)
+
+            ' What the stand-in received: the registration with the client's info, then the request.
+            Dim json As New System.Web.Script.Serialization.JavaScriptSerializer()
+            Dim lines = File.ReadAllLines(Path.Combine(Received("serverzero"), "received.log")).
+                Select(Function(l) json.Deserialize(Of Dictionary(Of String, Object))(l)).ToList()
+            Dim register = lines.Select(Function(m) json.Deserialize(Of Dictionary(Of String, Object))(CStr(m("Data")))).
+                First(Function(d) d.ContainsKey("Module") AndAlso CStr(d("Id")) = info.Id)
+            Assert.Equal("Replicacion", register("Name"))
+            Dim sent = lines.Where(Function(m) CInt(m("Type")) = CInt(CLS_ServerZeroClient.eMessageType.REQUEST)).
+                Select(Function(m) json.Deserialize(Of Dictionary(Of String, Object))(CStr(m("Data")))).
+                Single(Function(d) CStr(d("Id")) = request.Id)
+            Assert.Equal(CInt(CLS_ServerZeroClient.eRequestType.INICIAR_PROCESO), CInt(sent("ResquestType")))
+            Assert.Equal("Iniciar replicacion", sent("Description"))
+            Assert.Equal("hotel=7", sent("Data"))
+        Finally
+            client.Disconnect()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SocketsSimpleMessageGetsTheHotelServersAcknowledgement()
+        Dim port As Integer = CInt(Setting("HOTEL_PORT"))
+        Dim handshake As String = Chr(15) & Chr(20)
+        Dim record As String = "0" & "0000000131" & "0{TabEst~AB" & Chr(20) & Chr(20)
+
+        Assert.Equal(Chr(21) & Chr(20), CLS_Sockets.SimpleMessage(Host, port, handshake))
+        Assert.Equal(Chr(21) & Chr(20), CLS_Sockets.SimpleMessage(Host, port, 15000, record))
+
+        Dim frames = Directory.GetFiles(Received("hotel")).Select(Function(f) File.ReadAllText(f, System.Text.Encoding.ASCII)).ToList()
+        Assert.Contains(handshake, frames)
+        Assert.Contains(record, frames)
+    End Sub
+End Class
