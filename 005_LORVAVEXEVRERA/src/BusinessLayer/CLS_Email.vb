@@ -69,9 +69,11 @@ Namespace BusinessLayer
             srtMsg.AppendLine("VERSION:2.0")
             srtMsg.AppendLine("METHOD:REQUEST")
             srtMsg.AppendLine("CALNAME:LORVAVEX PROCURADURIA")
-            srtMsg.AppendLine(String.Format("DTSTART:{0}", StartDate.ToUniversalTime))
-            srtMsg.AppendLine(String.Format("DTSTAMP:{0}", DateTime.SpecifyKind(Now, DateTimeKind.Utc)))
-            srtMsg.AppendLine(String.Format("DTEND:{0}", EndDate.ToUniversalTime))
+            srtMsg.AppendLine("BEGIN:VEVENT")
+            ' iCalendar dates are written in UTC as yyyyMMddTHHmmssZ.
+            srtMsg.AppendLine(String.Format("DTSTART:{0:yyyyMMdd\THHmmss\Z}", StartDate.ToUniversalTime))
+            srtMsg.AppendLine(String.Format("DTSTAMP:{0:yyyyMMdd\THHmmss\Z}", DateTime.UtcNow))
+            srtMsg.AppendLine(String.Format("DTEND:{0:yyyyMMdd\THHmmss\Z}", EndDate.ToUniversalTime))
             srtMsg.AppendLine(String.Format("LOCATION:{0}", Location))
             ' A fresh UID on each call makes every invitation a separate event for the receiving
             ' calendar, so sending again does not update an earlier one.
@@ -83,25 +85,27 @@ Namespace BusinessLayer
             srtMsg.AppendLine(String.Format("X-ALT-DESC;FMTTYPE=text/html:{0}", srtMessage))
             srtMsg.AppendLine(String.Format("SUMMARY:{0}", mailMsg.Subject))
             srtMsg.AppendLine(String.Format("ORGANIZER:MAILTO:{0}", SrtFrom))
-            srtMsg.AppendLine(String.Format("TZID: LKI"))
             ' To(0) was built from srTo alone, so DisplayName is empty unless srTo has the "Name
-            ' <address>" form. The doubled quotes in the literal write two quote characters on
-            ' each side of the name.
-            srtMsg.AppendLine(String.Format("ATTENDEE;CN=""""{0}""""" + " ;RSVP=TRUE: MAILTO:{1}", mailMsg.To(0).DisplayName, mailMsg.To(0).Address))
+            ' <address>" form.
+            srtMsg.AppendLine(String.Format("ATTENDEE;CN=""{0}"";RSVP=TRUE:MAILTO:{1}", mailMsg.To(0).DisplayName, mailMsg.To(0).Address))
+            srtMsg.AppendLine("END:VEVENT")
+            srtMsg.AppendLine("BEGIN:VTIMEZONE")
+            srtMsg.AppendLine(String.Format("TZID: LKI"))
             srtMsg.AppendLine("BEGIN:DAYLIGHT")
 
             srtMsg.AppendLine("TZOFFSETFROM:-0000")
             srtMsg.AppendLine("TZOFFSETTO:+0000")
             srtMsg.AppendLine("TZNAME: LMT")
-            srtMsg.AppendLine("END: DAYLIGHT")
+            srtMsg.AppendLine("END:DAYLIGHT")
             srtMsg.AppendLine("END:VTIMEZONE")
 
             srtMsg.AppendLine("END:VCALENDAR")
 
             ' The calendar goes as a text/calendar alternate view next to the plain Body, so the
-            ' message is sent as multipart/alternative with the Body part first.
+            ' message is sent as multipart/alternative with the Body part first. Its method
+            ' parameter is the calendar's METHOD.
             Dim calendarType As New ContentType("text/calendar")
-            calendarType.Parameters.Add("method", "PUBLISH")
+            calendarType.Parameters.Add("method", "REQUEST")
             Dim calendarView As AlternateView = AlternateView.CreateAlternateViewFromString(srtMsg.ToString(), calendarType)
             mailMsg.AlternateViews.Add(calendarView)
             ' Send errors are not caught here and reach the caller as thrown by SmtpClient.

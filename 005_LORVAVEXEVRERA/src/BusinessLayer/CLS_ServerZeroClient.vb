@@ -215,9 +215,7 @@ Namespace BusinessLayer
         Public Class Request
             Public Sub New()
                 Id = Guid.NewGuid.ToString()
-                ' SpecifyKind only relabels the value as Utc; the local clock ticks are kept
-                ' unchanged.
-                _RequestDate = DateTime.SpecifyKind(Now, DateTimeKind.Utc)
+                _RequestDate = DateTime.UtcNow
             End Sub
             Public Property Id As String
             Public Property ResquestType As eRequestType
@@ -239,14 +237,14 @@ Namespace BusinessLayer
         Public Class Response
             Public Sub New()
                 Id = Guid.NewGuid.ToString()
-                _ResponseDate = DateTime.SpecifyKind(Now, DateTimeKind.Utc)
+                _ResponseDate = DateTime.UtcNow
             End Sub
             ''' <summary>
             ''' Use this overload to tie the response to the Id of the request it answers.
             ''' </summary>
             Public Sub New(RequestId As String)
                 Id = Guid.NewGuid.ToString()
-                _ResponseDate = DateTime.SpecifyKind(Now, DateTimeKind.Utc)
+                _ResponseDate = DateTime.UtcNow
                 Me.RequestId = RequestId
             End Sub
             Public Property Id As String
