@@ -43,6 +43,46 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1/MinetraLicenseService/Service.asmx")>  _
+        Public ReadOnly Property PrivoRia_MinetraLicenseService_Service() As String
+            Get
+                Return CType(Me("PrivoRia_MinetraLicenseService_Service"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1/MinetraMxLicenseService/Service.asmx")>  _
+        Public ReadOnly Property PrivoRia_MinetraMxLicenseService_Service() As String
+            Get
+                Return CType(Me("PrivoRia_MinetraMxLicenseService_Service"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1/MinetraToolService/Service1.asmx")>  _
+        Public ReadOnly Property PrivoRia_MinetraToolService_Service1() As String
+            Get
+                Return CType(Me("PrivoRia_MinetraToolService_Service1"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1/DbMinetraWS/Minetra.asmx")>  _
+        Public ReadOnly Property PrivoRia_v5_1_0_10_DbMinetraWS_Minetra() As String
+            Get
+                Return CType(Me("PrivoRia_v5_1_0_10_DbMinetraWS_Minetra"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 

@@ -12,6 +12,7 @@ Public Class CLS_LicenseInfo
   Public Enum eStatus
     Active
     Expired
+    Bloqueada
   End Enum
   Public Enum eType
     Demo
@@ -39,7 +40,7 @@ Public Class CLS_LicenseInfo
   Public Property LibraryName As String = String.Empty
   Public Property Comment As String = String.Empty
   Public Property IsMaster As Boolean
-  Public Property ClientType As ClientType.CLS_ClientInfo.eClientType
+  Public Property ClientType As CLS_ClientInfo.eClientType
 #End Region
 #Region "Methods"
 

@@ -9,7 +9,7 @@ Public Class CLS_LocalLicenseInfo
 #Region "License"
   Public Property LicenseId As Integer
   Public Property ClientId As Integer
-  Public Property ClientType As ClientType.CLS_ClientInfo.eClientType
+  Public Property ClientType As CLS_ClientInfo.eClientType
   Public Property ProjectId As Integer
   Public Property ProjectName As String
   Public Property ExpirationDate As Date
