@@ -9,6 +9,29 @@ Namespace CHK_NET.DataLayer
 
         Const KEY_FIELD_LICENSE As String = "LICNID"
         Const KEY_FIELD_PROJECT As String = "PROJID"
+        Const FIELD_CLNID As String = "CLNID"
+        Const FIELD_CLTYPE As String = "CLTYPE"
+        Const FIELD_XPRDT As String = "XPRDT"
+        Const FIELD_LSTVRFDT As String = "LSTVRFDT"
+        Const FIELD_ISLIBRARY As String = "ISLIBRARY"
+        Const FIELD_LICCD As String = "LICCD"
+        Const FIELD_LICSTA As String = "LICSTA"
+        Const FIELD_LICTYP As String = "LICTYP"
+        Const FIELD_MXPJT As String = "MXPJT"
+        Const FIELD_MXUSRS As String = "MXUSRS"
+        Const FIELD_PDTCN As String = "PDTCN"
+        Const FIELD_PRJNM As String = "PRJNM"
+
+        ' One-row table of the local licence in the System database; every value is stored encrypted.
+        Const MY_BASIC_INSERT_HEADER As String = "INSERT INTO PROCNASALOCALLICENSE ({0}, {1}, {2}, {3}, {4}, {5}, {6}, {7}, {8}, {9}, {10}, {11}, {12}, {13})"
+        Const MY_BASIC_INSERT_VALUES As String = "VALUES ('{0}', '{1}', '{2}'"
+        Const MY_BASIC_INSERT_CONDITION_STRING As String = ", '{0}', '{1}', '{2}'"
+        Const MY_BASIC_INSERT_CONDITION As String = ", '{0}', '{1}'"
+        Const MY_BASIC_INSERT_END As String = ")"
+        Const MY_BASIC_UPDATE_KEY As String = "UPDATE PROCNASALOCALLICENSE SET {0} = '{1}'"
+        Const MY_BASIC_UPDATE_CONDITION As String = ", {0} = '{1}'"
+        Const MY_BASIC_UPDATE_WHERE As String = "WHERE {0} = '{1}'"
+        Const MY_BASIC_UPDATE_END As String = "SELECT @@ROWCOUNT"
 
 #End Region
 
@@ -97,11 +120,8 @@ Namespace CHK_NET.DataLayer
                 Dim _Query As New StringBuilder
 
                 If _LocalLicenseInfo IsNot Nothing Then
-                    _Query.AppendLine(String.Format(MY_BASIC_INSERT_HEADER, FIELD_CLNID, FIELD_CLTYPE, FIELD_XPRDT))
-                    _Query.AppendLine(String.Format(MY_BASIC_INSERT_CONDITION_STRING, FIELD_ISLIBRARY, FIELD_LSTVRFDT, FIELD_LICCD))
-                    _Query.AppendLine(String.Format(MY_BASIC_INSERT_CONDITION_STRING, KEY_FIELD_LICENSE, FIELD_LICSTA, FIELD_LICTYP))
-                    _Query.AppendLine(String.Format(MY_BASIC_INSERT_CONDITION_STRING, FIELD_MXPJT, FIELD_MXUSRS, FIELD_PDTCN))
-                    _Query.AppendLine(String.Format(MY_BASIC_INSERT_HEADER, KEY_FIELD_PROJECT, FIELD_PRJNM))
+                    _Query.AppendLine(String.Format(MY_BASIC_INSERT_HEADER, FIELD_CLNID, FIELD_CLTYPE, FIELD_XPRDT, FIELD_ISLIBRARY, FIELD_LSTVRFDT, FIELD_LICCD,
+                                                    KEY_FIELD_LICENSE, FIELD_LICSTA, FIELD_LICTYP, FIELD_MXPJT, FIELD_MXUSRS, FIELD_PDTCN, KEY_FIELD_PROJECT, FIELD_PRJNM))
                     _Query.AppendLine(String.Format(MY_BASIC_INSERT_VALUES,
                                                     PROCNASA.BusinessLayer.CLS_Encryption.Encrypt(_LocalLicenseInfo.ClientId),
                                                     PROCNASA.BusinessLayer.CLS_Encryption.Encrypt(_LocalLicenseInfo.ClientType),
@@ -146,11 +166,8 @@ Namespace CHK_NET.DataLayer
                 If _HasData Then
                     _Query = New StringBuilder
                     With LocalLicenseInfo
-                        _Query.AppendLine(String.Format(MY_BASIC_INSERT_HEADER, FIELD_CLNID, FIELD_CLTYPE, FIELD_XPRDT))
-                        _Query.AppendLine(String.Format(MY_BASIC_INSERT_CONDITION_STRING, FIELD_ISLIBRARY, FIELD_LSTVRFDT, FIELD_LICCD))
-                        _Query.AppendLine(String.Format(MY_BASIC_INSERT_CONDITION_STRING, KEY_FIELD_LICENSE, FIELD_LICSTA, FIELD_LICTYP))
-                        _Query.AppendLine(String.Format(MY_BASIC_INSERT_CONDITION_STRING, FIELD_MXPJT, FIELD_MXUSRS, FIELD_PDTCN))
-                        _Query.AppendLine(String.Format(MY_BASIC_INSERT_HEADER, KEY_FIELD_PROJECT, FIELD_PRJNM))
+                        _Query.AppendLine(String.Format(MY_BASIC_INSERT_HEADER, FIELD_CLNID, FIELD_CLTYPE, FIELD_XPRDT, FIELD_ISLIBRARY, FIELD_LSTVRFDT, FIELD_LICCD,
+                                                        KEY_FIELD_LICENSE, FIELD_LICSTA, FIELD_LICTYP, FIELD_MXPJT, FIELD_MXUSRS, FIELD_PDTCN, KEY_FIELD_PROJECT, FIELD_PRJNM))
                         _Query.AppendLine(String.Format(MY_BASIC_INSERT_VALUES,
                                                         PROCNASA.BusinessLayer.CLS_Encryption.Encrypt(.ClientId),
                                                         PROCNASA.BusinessLayer.CLS_Encryption.Encrypt(.ClientType),

@@ -318,7 +318,7 @@ Public Class CLS_Project
 				.WelraviaPassword = CStr(row.Item("WelraviaPassword"))
 				.WelraviaServer = CStr(row.Item("WelraviaServer"))
 				.WelraviaUser = CStr(row.Item("WelraviaUser"))
-				.RalriRabase = CStr(row.Item("RalriRabase"))
+				.MinetraDatabase = CStr(row.Item("MinetraDatabase"))
 				.MinetraPassword = CStr(row.Item("MinetraPassword"))
 				.MinetraServer = CStr(row.Item("MinetraServer"))
 				.MinetraUser = CStr(row.Item("MinetraUser"))
@@ -367,7 +367,7 @@ Public Class CLS_Project
 
 			Return projects
 		Catch ex As Exception
-			Throw New Exception(Format(SharedResource.GettingProjects, ex.Message))
+			Throw New Exception(String.Format(SharedResource.GettingProjects, ex.Message))
 		End Try
 	End Function
 
@@ -397,7 +397,7 @@ Public Class CLS_Project
 				.WelraviaPassword = CLS_AES.Decrypt(CStr(row.Item("WelraviaPassword")))
 				.WelraviaServer = CLS_AES.Decrypt(CStr(row.Item("WelraviaServer")))
 				.WelraviaUser = CLS_AES.Decrypt(CStr(row.Item("WelraviaUser")))
-				.RalriRabase = CLS_AES.Decrypt(CStr(row.Item("RalriRabase")))
+				.MinetraDatabase = CLS_AES.Decrypt(CStr(row.Item("MinetraDatabase")))
 				.MinetraPassword = CLS_AES.Decrypt(CStr(row.Item("MinetraPassword")))
 				.MinetraServer = CLS_AES.Decrypt(CStr(row.Item("MinetraServer")))
 				.MinetraUser = CLS_AES.Decrypt(CStr(row.Item("MinetraUser")))

@@ -17,5 +17,12 @@ Public Module ModGlobal
     Public MinetraCreateDatabaseScript As String = My.Resources.MinetraCreateDatabaseScript
     Public MinetraUpgradeScript As String = My.Resources.MinetraUpgradeScript
 
+    ''' <summary>
+    ''' Message format of the CHK_NET data layer errors ({0}: the original message), and the text
+    ''' format of the dates it stores.
+    ''' </summary>
+    Public Const GBL_AREA_NAMESPACE_CHK_NET As String = "CHK_NET: {0}"
+    Public Const FORMAT_STR_DATETIME As String = "yyyy-MM-dd HH:mm:ss"
+
 End Module
 End Namespace

@@ -632,5 +632,107 @@ Namespace My.Resources
                 Return ResourceManager.GetString("cadena_23", resourceCulture)
             End Get
         End Property
+        
+        Friend ReadOnly Property CreateDatabaseScript() As String
+            Get
+                Return ResourceManager.GetString("CreateDatabaseScript", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property PassCreateDatabaseScript() As String
+            Get
+                Return ResourceManager.GetString("PassCreateDatabaseScript", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property WelraviaCreateDatabaseScript() As String
+            Get
+                Return ResourceManager.GetString("WelraviaCreateDatabaseScript", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property UpgradeScript() As String
+            Get
+                Return ResourceManager.GetString("UpgradeScript", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property PassUpgradeScript() As String
+            Get
+                Return ResourceManager.GetString("PassUpgradeScript", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property WelraviaUpgradeScript() As String
+            Get
+                Return ResourceManager.GetString("WelraviaUpgradeScript", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property SPUpdateRelationalCreateScript() As String
+            Get
+                Return ResourceManager.GetString("SPUpdateRelationalCreateScript", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property SPSaveRelationalCreateScript() As String
+            Get
+                Return ResourceManager.GetString("SPSaveRelationalCreateScript", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property SplitFunctionCreateScript() As String
+            Get
+                Return ResourceManager.GetString("SplitFunctionCreateScript", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property MinetraCreateDatabaseScript() As String
+            Get
+                Return ResourceManager.GetString("MinetraCreateDatabaseScript", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property MinetraUpgradeScript() As String
+            Get
+                Return ResourceManager.GetString("MinetraUpgradeScript", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property SELECTPROCNASALOCALLICENSE() As String
+            Get
+                Return ResourceManager.GetString("SELECTPROCNASALOCALLICENSE", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property DELETEPROCNASALOCALLICENSE() As String
+            Get
+                Return ResourceManager.GetString("DELETEPROCNASALOCALLICENSE", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property _Bg59msVwqpHhIRufawNvdb() As String
+            Get
+                Return ResourceManager.GetString("_Bg59msVwqpHhIRufawNvdb", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property _Bjmq4XVmogqlWniEkixGep() As String
+            Get
+                Return ResourceManager.GetString("_Bjmq4XVmogqlWniEkixGep", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property _IFzmNLa7YmU5TVQoOKoD58() As String
+            Get
+                Return ResourceManager.GetString("_IFzmNLa7YmU5TVQoOKoD58", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property _Bk5U4fjouffH2bjTsCj6bo() As String
+            Get
+                Return ResourceManager.GetString("_Bk5U4fjouffH2bjTsCj6bo", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace
