@@ -94,7 +94,6 @@ Public Class CLS_Permission
             If (PermissionInfo IsNot Nothing) Then
                 Dim strSQL As New System.Text.StringBuilder
                 strSQL.AppendLine(String.Format("IF NOT EXISTS(SELECT * FROM Security WHERE {0}={1} AND {2}={3})", "SystemId", PermissionInfo.SystemId, "[Index]", PermissionInfo.Index))
-                strSQL.AppendLine(String.Format("WHERE SystemId={2}", "[Index]", "Description", "SystemId"))
                 ' Single quotes in Description are doubled so the value stays inside its literal,
                 ' e.g. O'Hara is written as 'O''Hara'. A null Description is written as ''.
                 strSQL.Append(String.Format("INSERT INTO Security([Index], [Description], SystemId) VALUES ({0}, '{1}', {2});", PermissionInfo.Index, If(PermissionInfo.Description, String.Empty).Replace("'", "''"), PermissionInfo.SystemId))

@@ -49,7 +49,7 @@ Namespace ABCP.DataLayer
                     sbQuery.AppendFormat("'{0}',{1},'{2}',", Funciones.sqlEscape(User.Email), User.FinalDay, Format(User.FinalHour, "yyyy-MM-dd HH:mm:ss"))
                     sbQuery.AppendFormat("{0},'{1}','{2}',", User.InitialDay, Format(User.InitialHour, "yyyy-MM-dd HH:mm:ss"), Funciones.sqlEscape(User.Initials))
                     sbQuery.AppendFormat("{0},'{1}','{2}',", User.Level, Funciones.sqlEscape(User.Login), Funciones.sqlEscape(User.Name))
-                    sbQuery.AppendFormat("'{0}',{1},{2},", CLS_AES.Encrypt(Funciones.sqlEscape(User.Password)), User.PositionId, IIf(User.UseMail, 1, 0))
+                    sbQuery.AppendFormat("'{0}',{1},{2},", Funciones.Codifica_(Funciones.sqlEscape(User.Password)), User.PositionId, IIf(User.UseMail, 1, 0))
                     sbQuery.AppendFormat("'{0}')", Funciones.sqlEscape(User.Telefono))
 
                     Return sbQuery.ToString
@@ -262,7 +262,7 @@ Namespace ABCP.DataLayer
 
                         If Not .Password.Trim.ToUpper = UserFilter.Password.Trim.ToUpper Then
                             If Filter.ToString.Trim <> String.Empty Then Filter.Append(" AND ")
-                            Filter.Append(String.Format("{0} = '{1}'", EntitySuperUser.ColumnNames.PASSWORD, CLS_Encryption.Encrypt(Funciones.sqlEscape(.Password))))
+                            Filter.Append(String.Format("{0} = '{1}'", EntitySuperUser.ColumnNames.PASSWORD, Funciones.Codifica_(Funciones.sqlEscape(.Password))))
                         End If
 
                         If Not .PositionId = UserFilter.PositionId Then

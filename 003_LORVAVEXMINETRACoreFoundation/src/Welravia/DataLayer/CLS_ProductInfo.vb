@@ -5,8 +5,7 @@ Imports LORVAVEX.EVRERA.DataAccess
 
 Namespace Welravia.DataLayer
 ''' <summary>
-''' Reads and writes the product version row; the table and its version column both take their name
-''' from WelraviaProduct.WelraviaVersion.
+''' Reads and writes the product version row of the WelraviaProduct table.
 ''' </summary>
 Public Class CLS_ProductInfo
 
@@ -28,7 +27,7 @@ Public Class CLS_ProductInfo
 
     Try
 
-      Dim strSQLGetItems = String.Format("SELECT * FROM {0} ", WelraviaProduct.WelraviaVersion)
+      Dim strSQLGetItems = String.Format("SELECT * FROM {0} ", WelraviaProduct.TableName)
 
       Dim Table As DataTable = LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteDatatable(strSQLGetItems, Me.ConnectionString)
       Dim ProductInfo As EntityObjects.CLS_ProductInfo
@@ -95,7 +94,7 @@ Public Class CLS_ProductInfo
       With ProductInfo
         Dim strInsert As New StringBuilder
 
-        strInsert.Append(String.Format("INSERT INTO {0}  ({0}) ", WelraviaProduct.WelraviaVersion))
+        strInsert.Append(String.Format("INSERT INTO {0}  ({1}) ", WelraviaProduct.TableName, WelraviaProduct.WelraviaVersion))
         ' Doubling quotes keeps a quote inside the literal, e.g. 1.0'b is written as '1.0''b'.
         strInsert.Append(String.Format(" values('{0}') ", Replace(.WelraviaVersion, "'", "''")))
         ' SCOPE_IDENTITY gives the identity created by this insert in this batch, returned as the
@@ -124,7 +123,7 @@ Public Class CLS_ProductInfo
         Dim strUpdate As New StringBuilder
 
 
-        strUpdate.Append(String.Format("UPDATE {0} set  {0} = {1} ", WelraviaProduct.WelraviaVersion, LORVAVEX.EVRERA.Funciones.sqlEscape(ProductInfo.WelraviaVersion)))
+        strUpdate.Append(String.Format("UPDATE {0} set  {1} = '{2}' ", WelraviaProduct.TableName, WelraviaProduct.WelraviaVersion, LORVAVEX.EVRERA.Funciones.sqlEscape(ProductInfo.WelraviaVersion)))
         strUpdate.Append(String.Format(" where {0}={1} ", WelraviaProduct.Id, ProductInfo.Id))
         Return LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(strUpdate.ToString, Me.ConnectionString)
 

@@ -82,9 +82,6 @@ Namespace ABCP.BusinessLayer
         SuperUserObject = New CLS_SuperUserInfo
         With SuperUserObject
 
-          ' With Id set to 1, Save takes its update branch. The record with Id 1 is updated, the
-          ' membership below is not inserted by Save, and the result is 1.
-          .Id = 1
           .ChiefId = 1
           .Code = String.Empty
           .Days = "Lun-Mar-Mie-Jue-Vie"

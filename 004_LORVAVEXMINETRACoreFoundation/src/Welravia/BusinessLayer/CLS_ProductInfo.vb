@@ -83,8 +83,7 @@ Namespace Welravia.BusinessLayer
         ''' <remarks></remarks>
         Public Function Save() As Integer
             Try
-                ' The version written is always this fixed value.
-                Dim ProductVersion As String = "0.0.0.1"
+                Dim ProductVersion As String = EntityObjects.CLS_ProductInfo.ProductVersion
                 ' A Nothing result here raises an error in the next assignment, which is caught
                 ' and returns -1.
                 Dim ProductInfoEntityObject As EntityObjects.CLS_ProductInfo = Me.ObjDataLayer.GetEntityObject()
