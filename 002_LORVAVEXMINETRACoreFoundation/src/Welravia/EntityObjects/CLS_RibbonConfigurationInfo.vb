@@ -18,6 +18,15 @@ Public Class FieldName
 End Class
 #End Region
 
+''' <summary>
+''' ItemType values: pages (1), groups of a page (2), menu-option links (5).
+''' </summary>
+Public Enum EItemType
+    RootPage = 1
+    GroupZone = 2
+    LinkMenuItem = 5
+End Enum
+
     Public Property Id As Integer
     Public Property ParentId As Integer
     ''' <summary>

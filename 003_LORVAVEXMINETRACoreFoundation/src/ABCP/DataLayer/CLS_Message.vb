@@ -419,9 +419,9 @@ Public Class CLS_Message
         Try
             Ret = String.Empty
             Select Case Status
-                Case EntityObjects.CLS_MessageInfo.eStatus.Readed
+                Case EntityObjects.CLS_MessageInfo.eStatus.Read
                     Ret = p.a(112635452)
-                Case EntityObjects.CLS_MessageInfo.eStatus.NotReaded
+                Case EntityObjects.CLS_MessageInfo.eStatus.[New]
                     Ret = p.a(112632599)
             End Select
             Return Ret
@@ -482,9 +482,9 @@ Public Class CLS_Message
             If Not String.IsNullOrEmpty(Status) Then
                 Select Case Status
                     Case p.a(112632599)
-                        Return EntityObjects.CLS_MessageInfo.eStatus.NotReaded
+                        Return EntityObjects.CLS_MessageInfo.eStatus.[New]
                     Case p.a(112635452)
-                        Return EntityObjects.CLS_MessageInfo.eStatus.Readed
+                        Return EntityObjects.CLS_MessageInfo.eStatus.Read
                 End Select
             End If
         Catch ex As Exception

@@ -58,7 +58,7 @@ Namespace CRM.DataLayer
                     _Result = _model
                 End If
             Catch ex As Exception
-                Dim _errorMsg As String = String.Format({p.a(112651687)}, ex.Message)
+                Dim _errorMsg As String = String.Format(p.a(112651687), ex.Message)
                 Console.WriteLine(_errorMsg)
                 Throw New Exception(_errorMsg)
             End Try
@@ -91,11 +91,11 @@ Namespace CRM.DataLayer
 
                     _Result = Functions.InsertinBook(BookName, _parameters, Nothing)
                 Else
-                    Throw New Exception({p.a(112651602)})
+                    Throw New Exception(p.a(112651602))
                 End If
 
             Catch ex As Exception
-                Dim _errorMsg As String = String.Format({p.a(112651520)}, ex.Message)
+                Dim _errorMsg As String = String.Format(p.a(112651520), ex.Message)
                 Console.WriteLine(_errorMsg)
                 Throw New Exception(_errorMsg)
             End Try
@@ -130,11 +130,11 @@ Namespace CRM.DataLayer
                     ' The Id is sent both as a field value and as the record key.
                     _Result = Functions.UpdateinBook(BookName, _parameters, Nothing, HotelConfig.Id)
                 Else
-                    Throw New Exception({p.a(112651602)})
+                    Throw New Exception(p.a(112651602))
                 End If
 
             Catch ex As Exception
-                Dim _errorMsg As String = String.Format({p.a(112651557)}, ex.Message)
+                Dim _errorMsg As String = String.Format(p.a(112651557), ex.Message)
                 Console.WriteLine(_errorMsg)
                 Throw New Exception(_errorMsg)
             End Try
@@ -160,40 +160,40 @@ Namespace CRM.DataLayer
                             If .Code <> _Param.Code Then
                                 ' The trimmed-length check keeps the separator off the first
                                 ' filter, so it only goes between filters.
-                                If Not String.IsNullOrEmpty(_Arguments.ToString.Trim) Then _Arguments.Append({p.a(112639626)})
-                                _Arguments.Append(String.Format({p.a(112636537)}, CodeField, sqlEscape(.Code)))
+                                If Not String.IsNullOrEmpty(_Arguments.ToString.Trim) Then _Arguments.Append(p.a(112639626))
+                                _Arguments.Append(String.Format(p.a(112636537), CodeField, sqlEscape(.Code)))
                             End If
                             If .Description <> _Param.Description Then
-                                If Not String.IsNullOrEmpty(_Arguments.ToString.Trim) Then _Arguments.Append({p.a(112639626)})
-                                _Arguments.Append(String.Format({p.a(112636537)}, DescriptionField, sqlEscape(.Description)))
+                                If Not String.IsNullOrEmpty(_Arguments.ToString.Trim) Then _Arguments.Append(p.a(112639626))
+                                _Arguments.Append(String.Format(p.a(112636537), DescriptionField, sqlEscape(.Description)))
                             End If
                             If .Id <> _Param.Id Then
-                                If Not String.IsNullOrEmpty(_Arguments.ToString.Trim) Then _Arguments.Append({p.a(112639626)})
+                                If Not String.IsNullOrEmpty(_Arguments.ToString.Trim) Then _Arguments.Append(p.a(112639626))
                                 ' Id has its own format and skips sqlEscape, unlike the text
                                 ' fields.
-                                _Arguments.Append(String.Format({p.a(112651375)}, .Id))
+                                _Arguments.Append(String.Format(p.a(112651375), .Id))
                             End If
                             If .Name <> _Param.Name Then
-                                If Not String.IsNullOrEmpty(_Arguments.ToString.Trim) Then _Arguments.Append({p.a(112639626)})
-                                _Arguments.Append(String.Format({p.a(112636537)}, NameField, sqlEscape(.Name)))
+                                If Not String.IsNullOrEmpty(_Arguments.ToString.Trim) Then _Arguments.Append(p.a(112639626))
+                                _Arguments.Append(String.Format(p.a(112636537), NameField, sqlEscape(.Name)))
                             End If
                             If .Port <> _Param.Port Then
-                                If Not String.IsNullOrEmpty(_Arguments.ToString.Trim) Then _Arguments.Append({p.a(112639626)})
-                                _Arguments.Append(String.Format({p.a(112636537)}, PortField, sqlEscape(.Port)))
+                                If Not String.IsNullOrEmpty(_Arguments.ToString.Trim) Then _Arguments.Append(p.a(112639626))
+                                _Arguments.Append(String.Format(p.a(112636537), PortField, sqlEscape(.Port)))
                             End If
                             If .StatType <> _Param.StatType Then
-                                If Not String.IsNullOrEmpty(_Arguments.ToString.Trim) Then _Arguments.Append({p.a(112639626)})
-                                _Arguments.Append(String.Format({p.a(112636537)}, StatsTypeField, sqlEscape(.StatType)))
+                                If Not String.IsNullOrEmpty(_Arguments.ToString.Trim) Then _Arguments.Append(p.a(112639626))
+                                _Arguments.Append(String.Format(p.a(112636537), StatsTypeField, sqlEscape(.StatType)))
                             End If
                             ' Server and email are compared trimmed and upper-cased, so a value
                             ' that differs from the default only by case or spaces adds no filter.
                             If .Server.Trim.ToUpper <> _Param.Server.Trim.ToUpper Then
-                                If Not String.IsNullOrEmpty(_Arguments.ToString.Trim) Then _Arguments.Append({p.a(112639626)})
-                                _Arguments.Append(String.Format({p.a(112636537)}, ServerField, sqlEscape(.Server)))
+                                If Not String.IsNullOrEmpty(_Arguments.ToString.Trim) Then _Arguments.Append(p.a(112639626))
+                                _Arguments.Append(String.Format(p.a(112636537), ServerField, sqlEscape(.Server)))
                             End If
                             If .EmailHotelAdministrator.Trim.ToUpper <> _Param.EmailHotelAdministrator.Trim.ToUpper Then
-                                If Not String.IsNullOrEmpty(_Arguments.ToString.Trim) Then _Arguments.Append({p.a(112639626)})
-                                _Arguments.Append(String.Format({p.a(112636537)}, EmailHotelAdminField, sqlEscape(.EmailHotelAdministrator)))
+                                If Not String.IsNullOrEmpty(_Arguments.ToString.Trim) Then _Arguments.Append(p.a(112639626))
+                                _Arguments.Append(String.Format(p.a(112636537), EmailHotelAdminField, sqlEscape(.EmailHotelAdministrator)))
                             End If
                         End With
                     End With
@@ -201,9 +201,9 @@ Namespace CRM.DataLayer
                     ' This fixed clause is always added last, after a separator only when field
                     ' filters exist, so the query stays well-formed even when no field is filled
                     ' in.
-                    If Not String.IsNullOrEmpty(_Arguments.ToString) Then _Arguments.Append({p.a(112639626)})
-                    _Arguments.Append({p.a(112631086)})
-                    Dim _query As String = String.Format({p.a(112651578)}, Functions.GetHeaderTableName(BookName), _Arguments.ToString)
+                    If Not String.IsNullOrEmpty(_Arguments.ToString) Then _Arguments.Append(p.a(112639626))
+                    _Arguments.Append(p.a(112631086))
+                    Dim _query As String = String.Format(p.a(112651578), Functions.GetHeaderTableName(BookName), _Arguments.ToString)
 
                     _Table = SQLDisconectedSchema.ExecuteDatatable(_query, CONFIG.SystemConnectionString)
 
@@ -218,10 +218,10 @@ Namespace CRM.DataLayer
                         _Result = _modelList
                     End If
                 Else
-                    Throw New Exception({p.a(112648937)})
+                    Throw New Exception(p.a(112648937))
                 End If
             Catch ex As Exception
-                Dim _errorMsg As String = String.Format({p.a(112648869)}, ex.Message)
+                Dim _errorMsg As String = String.Format(p.a(112648869), ex.Message)
                 Console.WriteLine(_errorMsg)
                 Throw New Exception(_errorMsg)
             End Try
@@ -241,16 +241,16 @@ Namespace CRM.DataLayer
                 ' the message instead of running a query.
                 If Not String.IsNullOrEmpty(_tableName) Then _exists = True
                 If _exists Then
-                    _query = String.Format({p.a(112648890)}, NameField, _tableName)
+                    _query = String.Format(p.a(112648890), NameField, _tableName)
 
                     _Result = SQLDisconectedSchema.ExecuteDatatable(_query, CONFIG.SystemConnectionString)
 
                 Else
-                    Throw New Exception(String.Format({p.a(112648710)}, BookName))
+                    Throw New Exception(String.Format(p.a(112648710), BookName))
                 End If
 
             Catch ex As Exception
-                Dim _errorMsg As String = String.Format({p.a(112648762)}, ex.Message)
+                Dim _errorMsg As String = String.Format(p.a(112648762), ex.Message)
                 Console.WriteLine(_errorMsg)
                 Throw New Exception(_errorMsg)
             End Try

@@ -62,7 +62,7 @@ Namespace CRM.BusinessLayer
                 With ReportInfo
                     .Name = PendingActivitiesReportName
                     .Description = "Relación de actividades pendientes"
-                    .ReportType = CLS_ReportInfo.eReportType.PlainReport
+                    .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
                     ' The SQL text is copied only when the report is created. An existing report
                     ' keeps its stored statement even if the script later changes.
                     .SQLStatement = CLS_BasicReportsDAL.GetPendingActivitiesReportScript
@@ -101,7 +101,7 @@ Namespace CRM.BusinessLayer
                 With ReportInfo
                     .Name = CompletedActivitiesReportName
                     .Description = "Relación de actividades terminadas"
-                    .ReportType = CLS_ReportInfo.eReportType.PlainReport
+                    .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
                     .SQLStatement = CLS_BasicReportsDAL.GetCompletedActivitiesReportScript
                 End With
                 Dim Passwords As New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks.CLS_PasswordsTable()
@@ -149,7 +149,7 @@ Namespace CRM.BusinessLayer
                 With ReportInfo
                     .Name = PendingsByExecutivesReportName
                     .Description = "Relación de actividades pendientes por ejecutivo"
-                    .ReportType = CLS_ReportInfo.eReportType.PlainReport
+                    .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
                     .SQLStatement = CLS_BasicReportsDAL.GetPendingsByExecutivesReportScript
                 End With
                 Dim Passwords As New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks.CLS_PasswordsTable()
@@ -209,7 +209,7 @@ Namespace CRM.BusinessLayer
                 With ReportInfo
                     .Name = CompaniesAndContactsReportName
                     .Description = "Relación de empresas y sus contactos"
-                    .ReportType = CLS_ReportInfo.eReportType.PlainReport
+                    .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
                     .SQLStatement = CLS_BasicReportsDAL.GetCompaniesAndContactsReportScript
                 End With
                 ' Saved with an empty question list, so this report has no filter prompts.
@@ -226,7 +226,7 @@ Namespace CRM.BusinessLayer
                 With ReportInfo
                     .Name = AllCompaniesReportName
                     .Description = "Todas las empresas"
-                    .ReportType = CLS_ReportInfo.eReportType.PlainReport
+                    .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
                     .SQLStatement = CLS_BasicReportsDAL.GetAllCompaniesReportScript
                 End With
                 Dim Questions As New List(Of CLS_ReportQuestionInfo)
@@ -242,7 +242,7 @@ Namespace CRM.BusinessLayer
                 With ReportInfo
                     .Name = CompaniesByExecutivesReportName
                     .Description = "Empresas por ejecutivo"
-                    .ReportType = CLS_ReportInfo.eReportType.PlainReport
+                    .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
                     .SQLStatement = CLS_BasicReportsDAL.GetCompaniesByExecutivesReportScript
                 End With
                 Dim Passwords As New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks.CLS_PasswordsTable()
@@ -273,7 +273,7 @@ Namespace CRM.BusinessLayer
                 With ReportInfo
                     .Name = CompaniesByCoreBusinessReportName
                     .Description = "Empresas por actividad"
-                    .ReportType = CLS_ReportInfo.eReportType.PlainReport
+                    .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
                     .SQLStatement = CLS_BasicReportsDAL.GetCompaniesByCoreBusinessReportScript
                 End With
                 Dim Passwords As New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks.CLS_PasswordsTable()

@@ -338,7 +338,7 @@ Namespace Chk_Net.BusinessLayer
                 Result.EbookPassword = sProject.EbookPassword
                 Result.EbookServer = sProject.EbookServer
                 Result.EbookUser = sProject.EbookUser
-                Result.WelraviaDatabase = sProject.WelraviaDatabase
+                Result.WelraviaDatabase = sProject.WelraviaDatabsase
                 Result.WelraviaPassword = sProject.WelraviaPassword
                 Result.WelraviaServer = sProject.WelraviaServer
                 Result.WelraviaUser = sProject.WelraviaUser
@@ -373,7 +373,7 @@ Namespace Chk_Net.BusinessLayer
                 Result.Email = s.Email
                 Result.ExpirationDate = s.ExpirationDate
                 Result.Id = s.Id
-                Result.Initial = s.Initial
+                Result.Initial = s.HasNeverBeenUsed
                 Result.IsLibrary = s.IsLibrary
                 Result.IsMaster = s.IsMaster
                 Result.LibraryName = s.LibraryName
@@ -531,8 +531,6 @@ Namespace Chk_Net.BusinessLayer
                     If Not String.IsNullOrEmpty(Saludo) Then
                         ActiveService = eActiveService.Minetra_Com_Mx
                         Return ActiveService
-                    Else
-                        WS = Nothing
                     End If
                 End Using
             Catch
@@ -550,8 +548,6 @@ Namespace Chk_Net.BusinessLayer
                     If Not String.IsNullOrEmpty(Saludo) Then
                         ActiveService = eActiveService.Minetra_Mx
                         Return ActiveService
-                    Else
-                        WS = Nothing
                     End If
                 End Using
             Catch
@@ -649,7 +645,7 @@ Namespace Chk_Net.BusinessLayer
                                 ' A Nothing reply makes the Info member reads below throw, and
                                 ' that error is rethrown in the formatted form.
                                 Dim Info = .GetMinetraConnectionInfo()
-                                Result = New CLS_DatabaseConnectionInfo With {.Server = Decrypt(Info.Server), .UserName = Decrypt(Info.UserName), .Password = Decrypt(Info.Password), .DatabaseType = CLS_DatabaseConnectionInfo.eDatabaseType.SqlServer, .ProgramName = Chr(69) & Chr(67) & Chr(78) & Chr(79) & Chr(83) & Chr(79) & Chr(70) & Chr(84), .ProgramSectionName = Chr(67) & Chr(111) & Chr(110) & Chr(115) & Chr(111) & Chr(102) & Chr(116)}
+                                Result = New CLS_DatabaseConnectionInfo With {.Server = Decrypt(Info.Server), .UserName = Decrypt(Info.UserName), .Password = Decrypt(Info.Password), .DatabaseType = CLS_DatabaseConnectionInfo.eDatabaseType.SQL, .ProgramName = Chr(69) & Chr(67) & Chr(78) & Chr(79) & Chr(83) & Chr(79) & Chr(70) & Chr(84), .ProgramSectionName = Chr(67) & Chr(111) & Chr(110) & Chr(115) & Chr(111) & Chr(102) & Chr(116)}
                             End With
                         End Using
                     Case eActiveService.Minetra_Mx
@@ -658,7 +654,7 @@ Namespace Chk_Net.BusinessLayer
                                 .AuthSoapHdValue = New MinetraMxLicenseService.AuthSoapHd With {.UserName = UserName, .Password = Password}
                                 If Proxy IsNot Nothing Then .Proxy = Proxy
                                 Dim Info = .GetMinetraConnectionInfo()
-                                Result = New CLS_DatabaseConnectionInfo With {.Server = Decrypt(Info.Server), .UserName = Decrypt(Info.UserName), .Password = Decrypt(Info.Password), .DatabaseType = CLS_DatabaseConnectionInfo.eDatabaseType.SqlServer, .ProgramName = Chr(69) & Chr(67) & Chr(78) & Chr(79) & Chr(83) & Chr(79) & Chr(70) & Chr(84), .ProgramSectionName = Chr(67) & Chr(111) & Chr(110) & Chr(115) & Chr(111) & Chr(102) & Chr(116)}
+                                Result = New CLS_DatabaseConnectionInfo With {.Server = Decrypt(Info.Server), .UserName = Decrypt(Info.UserName), .Password = Decrypt(Info.Password), .DatabaseType = CLS_DatabaseConnectionInfo.eDatabaseType.SQL, .ProgramName = Chr(69) & Chr(67) & Chr(78) & Chr(79) & Chr(83) & Chr(79) & Chr(70) & Chr(84), .ProgramSectionName = Chr(67) & Chr(111) & Chr(110) & Chr(115) & Chr(111) & Chr(102) & Chr(116)}
                             End With
                         End Using
 

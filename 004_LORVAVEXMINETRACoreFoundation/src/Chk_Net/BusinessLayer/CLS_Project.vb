@@ -1142,7 +1142,7 @@ Namespace Chk_Net.BusinessLayer
                         ' every backup has succeeded.
                         Bitacora.PushBitacora( _
                             LORVAVEX.EVRERA.[GLOBAL].gUsuario.ID, _
-                            LORVAVEX.MINETRA.CoreFoundation.Welravia.EntityObjects.CLS_BitacoraInfo.eType.BackupBaseDeDatos, _
+                            LORVAVEX.MINETRA.CoreFoundation.Welravia.EntityObjects.CLS_BitacoraInfo.eType.Backup, _
                             String.Format(p.a(1344408530), eBookBackupFile, passBackupFile, welraviaBackupFile))
 
 

@@ -902,7 +902,7 @@ Public Class CLS_TaskList
 
             ' Registra la evidencia en la bitácora de Log del sistema de control array
             bt = New CLS_Bitacora()
-            bt.PushBitacora(gUsuario.ID, CLS_BitacoraInfo.eType.Message, String.Format("Ejecutó Item de Proceso: {0} - {1}", Name, ListDetail(step_).ItemDescription))
+            bt.PushBitacora(gUsuario.ID, CLS_BitacoraInfo.eType.Execute, String.Format("Ejecutó Item de Proceso: {0} - {1}", Name, ListDetail(step_).ItemDescription))
 
             Post_ProcessTask_Item = rdo
         Catch ex As Exception

@@ -120,7 +120,7 @@ Namespace Common.DataLayer.DataAccess.SQL
 
                 ConnectionString = LORVAVEX.EVRERA.DataAccess.SqlHelper.BuildSQLConnectionString(Server, User, Password, Database)
 
-                sqlResult = SQLDisconectedSchema.ExecuteScalar("select serviceproperty('ServerName')", ConnectionString)
+                sqlResult = SQLDisconectedSchema.ExecuteScalar("SELECT SERVERPROPERTY('ServerName')", ConnectionString)
 
                 If Not sqlResult Is Nothing Then
                     sqlResultName = sqlResult.ToString().Trim()
