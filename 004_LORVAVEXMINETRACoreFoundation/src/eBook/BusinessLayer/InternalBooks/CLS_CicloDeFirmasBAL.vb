@@ -37,7 +37,7 @@ Namespace eBook.BusinessLayer.InternalBooks
         ''' The connection string lives only in oDAL, and every CRUD call in this class goes through
         ''' that same instance.
         ''' </summary>
-        Public Property ConnectionString() As String Implements IInternalBook.ConnectionString
+        Public Property ConnectionString() As String
             Get
                 Return oDAL.ConnectionString
             End Get
@@ -49,7 +49,7 @@ Namespace eBook.BusinessLayer.InternalBooks
 
 #Region " CRUD "
 
-        Public Function GetEntityObject(ByVal Row As System.Data.DataRow) As CLS_CicloDeFirmasInfo Implements IInternalBook.GetEntityObject
+        Public Function GetEntityObject(ByVal Row As System.Data.DataRow) As CLS_CicloDeFirmasInfo
             Return oDAL.GetEntityObject(Row)
         End Function
 
@@ -57,7 +57,7 @@ Namespace eBook.BusinessLayer.InternalBooks
         '''   List all of the CicloDeFirmas objects from the dataBase
         ''' </summary>
         ''' <returns>DataTable </returns>
-        Public Function GetEntityObject() As DataTable Implements IInternalBook.GetEntityObject
+        Public Function GetEntityObject() As DataTable
             Return oDAL.GetEntityObject()
         End Function
 
@@ -66,11 +66,11 @@ Namespace eBook.BusinessLayer.InternalBooks
         ''' </summary>
         ''' <param name="Id">Primary key of CLS_CicloDeFirmasInfo the table</param>
         ''' <returns>Returns a entity with CicloDeFirmas information</returns>
-        Public Function GetEntityObject(ByVal Id As Integer) As CLS_CicloDeFirmasInfo Implements IInternalBook.GetEntityObject
+        Public Function GetEntityObject(ByVal Id As Integer) As CLS_CicloDeFirmasInfo
             Return oDAL.GetEntityObject(Id)
         End Function
 
-        Public Function GetEntityObject(ByVal Code As String) As CLS_CicloDeFirmasInfo Implements IInternalBook.GetEntityObject
+        Public Function GetEntityObject(ByVal Code As String) As CLS_CicloDeFirmasInfo
             Return oDAL.GetEntityObject(Code)
         End Function
 
@@ -78,7 +78,7 @@ Namespace eBook.BusinessLayer.InternalBooks
         '''   Insert or Update a CicloDeFirmas in the dataBase
         ''' </summary>
         ''' <returns>Integer</returns>
-        Public Function Save(ByVal CicloDeFirmasInfo As CLS_CicloDeFirmasInfo) As Integer Implements IInternalBook.Save
+        Public Function Save(ByVal CicloDeFirmasInfo As CLS_CicloDeFirmasInfo) As Integer
             ' An Id of 0 inserts and returns the new key from the data layer. Any other Id updates
             ' the row and returns that same Id unchanged.
             If Not CicloDeFirmasInfo Is Nothing AndAlso CicloDeFirmasInfo.Id = 0 Then
@@ -104,7 +104,7 @@ Namespace eBook.BusinessLayer.InternalBooks
         ''' Deletes a specific Entity on the dataBase
         ''' </summary>
         ''' <returns>Integer</returns>
-        Public Function Delete(ByVal Id As Integer) As Integer Implements IInternalBook.Delete
+        Public Function Delete(ByVal Id As Integer) As Integer
             Return oDAL.Delete(Id)
         End Function
 

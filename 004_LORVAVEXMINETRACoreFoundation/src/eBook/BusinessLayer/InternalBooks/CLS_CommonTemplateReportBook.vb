@@ -245,7 +245,7 @@ Namespace eBook.BusinessLayer.InternalBooks
     ''' <summary>
     ''' The value is held only on the DAL object, so this book keeps no copy of its own.
     ''' </summary>
-    Public Property ConnectionString() As String Implements IInternalBook.ConnectionString
+    Public Property ConnectionString() As String
       Get
         Return m_ComplementaryTemplateControlDAL.ConnectionString
       End Get

@@ -171,7 +171,7 @@ Partial Public Class CLS_HEADERDETAILBOOKIMPORT
 #End Region
 
 #Region "Class Methods"
-    Public Function Save() As Integer Implements IInternalBook.Save
+    Public Function Save() As Integer
         Dim c As CLS_HEADERDETAIL_IMPORT
         Try
             If Me.validadte Then
@@ -247,7 +247,7 @@ Partial Public Class CLS_HEADERDETAILBOOKIMPORT
     ''' Returns -1 when no backing configuration is held. Otherwise returns the result of the data
     ''' layer's logical delete.
     ''' </summary>
-    Public Function Delete() As Integer Implements IInternalBook.Delete
+    Public Function Delete() As Integer
         Dim valor As Integer
         Try
             If Me.gb IsNot Nothing Then
@@ -307,7 +307,7 @@ Partial Public Class CLS_HEADERDETAILBOOKIMPORT
     ''' Does the same rebuild as Save, but always calls the data layer UpdateBook whatever the Id.
     ''' TruncateBookTables is passed through unchanged.
     ''' </summary>
-    Public Function UpdateBook(ByVal TruncateBookTables As Boolean) As Integer Implements IInternalBook.UpdateBook
+    Public Function UpdateBook(ByVal TruncateBookTables As Boolean) As Integer
         Dim c As CLS_HEADERDETAIL_IMPORT
         Try
             If Me.validadte Then

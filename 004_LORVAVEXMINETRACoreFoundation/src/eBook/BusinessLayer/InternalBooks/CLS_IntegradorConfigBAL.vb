@@ -47,7 +47,7 @@ Namespace eBook.BusinessLayer.InternalBooks
         ''' including a negative one, is sent to Update. A null argument throws, and that exception
         ''' is wrapped by the Catch below like any other.
         ''' </summary>
-        Public Function Save(ByVal IntegradorConfigInfo As eBook.EntityObjects.InternalBooks.CLS_IntegradorConfigInfo) As Integer Implements IInternalBook.Save
+        Public Function Save(ByVal IntegradorConfigInfo As eBook.EntityObjects.InternalBooks.CLS_IntegradorConfigInfo) As Integer
             Try
                 If Not IntegradorConfigInfo Is Nothing Then
                     If IntegradorConfigInfo.Id = 0 Then
@@ -77,11 +77,11 @@ Namespace eBook.BusinessLayer.InternalBooks
         ''' There are two overloads, one by numeric Id and one by Code. Both return the DAL's entity
         ''' object unchanged.
         ''' </summary>
-        Public Function GetEntityObject(ByVal Id As Integer) As eBook.EntityObjects.InternalBooks.CLS_IntegradorConfigInfo Implements IInternalBook.GetEntityObject
+        Public Function GetEntityObject(ByVal Id As Integer) As eBook.EntityObjects.InternalBooks.CLS_IntegradorConfigInfo
             Return m_BookDAL.GetEntityObject(Id)
         End Function
 
-        Public Function GetEntityObject(ByVal Code As String) As eBook.EntityObjects.InternalBooks.CLS_IntegradorConfigInfo Implements IInternalBook.GetEntityObject
+        Public Function GetEntityObject(ByVal Code As String) As eBook.EntityObjects.InternalBooks.CLS_IntegradorConfigInfo
             Return m_BookDAL.GetEntityObject(Code)
         End Function
 
@@ -89,11 +89,11 @@ Namespace eBook.BusinessLayer.InternalBooks
         ''' Looks up the numeric Id for a Code. What comes back when nothing matches is decided by
         ''' the DAL.
         ''' </summary>
-        Public Function GetId(ByVal Code As String) As Integer Implements IInternalBook.GetId
+        Public Function GetId(ByVal Code As String) As Integer
             Return m_BookDAL.GetId(Code)
         End Function
 
-        Public Function GetSimpleReport() As System.Data.DataTable Implements IInternalBook.GetSimpleReport
+        Public Function GetSimpleReport() As System.Data.DataTable
             Return m_BookDAL.GetSimpleReport
         End Function
         Public Function GetViewTableIntegradorBook(ByVal IntegradorBookId As Integer) As DataTable

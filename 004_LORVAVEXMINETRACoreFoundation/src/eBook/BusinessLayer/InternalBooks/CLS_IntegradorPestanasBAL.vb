@@ -39,7 +39,7 @@ Namespace eBook.BusinessLayer.InternalBooks
             End Set
         End Property
 
-        Public Function GetEntityObject(ByVal Id As Integer) As eBook.EntityObjects.InternalBooks.CLS_IntegradorPestanasInfo Implements IInternalBook.GetEntityObject
+        Public Function GetEntityObject(ByVal Id As Integer) As eBook.EntityObjects.InternalBooks.CLS_IntegradorPestanasInfo
             Return m_BookDAL.GetEntityObject(Id)
         End Function
 
@@ -58,7 +58,7 @@ Namespace eBook.BusinessLayer.InternalBooks
         ''' returns the result of Update rather than the entity's Id, so callers must not assume the
         ''' return value is the Id. A null argument throws and is then wrapped below.
         ''' </summary>
-        Public Function Save(ByVal Additional As eBook.EntityObjects.InternalBooks.CLS_IntegradorPestanasInfo) As Integer Implements IInternalBook.Save
+        Public Function Save(ByVal Additional As eBook.EntityObjects.InternalBooks.CLS_IntegradorPestanasInfo) As Integer
             Try
                 If Not Additional Is Nothing Then
                     If Additional.Id = 0 Then
@@ -87,7 +87,7 @@ Namespace eBook.BusinessLayer.InternalBooks
             Return m_BookDAL.FindBy(Additional)
         End Function
 
-        Public Function GetSimpleReport() As DataTable Implements IInternalBook.GetSimpleReport
+        Public Function GetSimpleReport() As DataTable
             Return m_BookDAL.GetSimpleReport
         End Function
 

@@ -138,7 +138,7 @@ Namespace eBook.BusinessLayer.InternalBooks
         ''' This has no wrapper, so any exception from the data layer reaches the caller as thrown.
         ''' The same holds for Delete and the lookup methods below.
         ''' </summary>
-        Public Function GetEntityObject_dr(row As DataRow) As CLS_PasosFlujoDeTrabajoInfo Implements IInternalBook.GetEntityObject_dr
+        Public Function GetEntityObject_dr(row As DataRow) As CLS_PasosFlujoDeTrabajoInfo
             Return Me.myBD.GetEntityObject_dr(row)
         End Function
 

@@ -38,7 +38,7 @@ Public Class CLS_PasswordsTable
         End Get
     End Property
     Private _ConnectionStringObject As CLS_Config99
-    Public Property ConnectionStringObject As CLS_Config99 Implements IInternalBook.ConnectionStringObject
+    Public Property ConnectionStringObject As CLS_Config99
         Get
             Return _ConnectionStringObject
         End Get
@@ -99,7 +99,7 @@ Public Class CLS_PasswordsTable
             Throw ex
         End Try
     End Function
-    Public Function GetSimpleHelpTable() As DataTable Implements IInternalBook.GetSimpleHelpTable
+    Public Function GetSimpleHelpTable() As DataTable
         Return TabPass.GetSimpleHelpTable
     End Function
     ''' <summary>
@@ -107,7 +107,7 @@ Public Class CLS_PasswordsTable
     ''' it inserts a two-column definition. When the book is not registered (BookId 0 or less),
     ''' nothing is created and the function returns 0.
     ''' </summary>
-    Public Function GetOrCreateHelp() As Integer Implements IInternalBook.GetOrCreateHelp
+    Public Function GetOrCreateHelp() As Integer
         Try
             Dim BookConsult As New CLS_Book
             Dim BookId As Integer = BookConsult.GetId(bUsuario_ConTabPwd)

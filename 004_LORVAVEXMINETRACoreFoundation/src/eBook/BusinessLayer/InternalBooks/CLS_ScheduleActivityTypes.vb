@@ -31,7 +31,7 @@ Public Class CLS_ScheduleActivityTypes
         End Get
     End Property
 
-    Public Property ConnectionString As String Implements IInternalBook.ConnectionString
+    Public Property ConnectionString As String
         Get
             Return ActivityTypeDAL.ConnectionString
         End Get
@@ -46,7 +46,7 @@ Public Class CLS_ScheduleActivityTypes
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function CreateInitialCatalog() As Integer Implements IInternalBook.CreateInitialCatalog
+    Public Function CreateInitialCatalog() As Integer
         ' There is no Return statement, so the function always returns 0 when no exception occurs.
         Try
             Dim MyTable = ActivityTypeDAL.GetSimpleHelpTable()
@@ -105,7 +105,7 @@ Public Class CLS_ScheduleActivityTypes
 #End Region
 
 #Region " Schedule Activity Types Simple Table and Properties "
-    Public Function GetSimpleHelpTable() As DataTable Implements IInternalBook.GetSimpleHelpTable
+    Public Function GetSimpleHelpTable() As DataTable
         Return ActivityTypeDAL.GetSimpleHelpTable()
     End Function
 

@@ -521,7 +521,7 @@ Namespace eBook.BusinessLayer.InternalBooks
         ''' Seeds the header table with one row, and only when the table is empty. Calling it again
         ''' on a table that already has rows inserts nothing.
         ''' </summary>
-        Public Function CreateInitialCatalog() As Integer Implements IInternalBook.CreateInitialCatalog
+        Public Function CreateInitialCatalog() As Integer
             Try
 
                 Dim SQLText As String = String.Empty

@@ -39,7 +39,7 @@ Public Class CLS_SubSet
     ''' <summary>
     ''' Reads and writes go straight to gd. Set it before any lookup, save or delete on this object.
     ''' </summary>
-    Public Property ConnectionString As String Implements IDataObject.ConnectionString
+    Public Property ConnectionString As String
         Get
             Return gd.ConnectionString
         End Get

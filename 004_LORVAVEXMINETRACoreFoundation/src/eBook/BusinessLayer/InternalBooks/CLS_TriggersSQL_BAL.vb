@@ -204,7 +204,7 @@ Public Class CLS_TriggersSQL_BAL : Inherits CLS_InternalBook : Implements IInter
     ''' The help list for this catalogue comes straight from the data layer.
     ''' GetSimpleHelpTable_TriggersBDDSQL below is a separate list outside the interface.
     ''' </summary>
-    Public Function GetSimpleHelpTable() As DataTable Implements IInternalBook.GetSimpleHelpTable
+    Public Function GetSimpleHelpTable() As DataTable
         Return CLS_TriggersSQL_DAL.GetSimpleTableHelp
     End Function
 

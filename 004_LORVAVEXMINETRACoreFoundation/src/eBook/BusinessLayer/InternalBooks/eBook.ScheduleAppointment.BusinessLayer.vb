@@ -44,7 +44,7 @@ Partial Public Class CLS_ScheduleAppointment
         End Get
     End Property
 
-    Public Property ConnectionString As String Implements IInternalBook.ConnectionString
+    Public Property ConnectionString As String
         Get
             Return m_ScheduleAppointmentDAL.ConnectionString
         End Get
@@ -53,7 +53,7 @@ Partial Public Class CLS_ScheduleAppointment
         End Set
     End Property
 
-    Public Property ScheduleConfigInfo As CLS_ScheduleConfigInfo Implements IInternalBook.ScheduleConfigInfo
+    Public Property ScheduleConfigInfo As CLS_ScheduleConfigInfo
         Get
             Return m_ScheduleAppointmentDAL.ScheduleConfigInfo
         End Get
@@ -67,7 +67,7 @@ Partial Public Class CLS_ScheduleAppointment
     ''' </summary>
     ''' <param name="Id">Número de Identificador</param>
     ''' <returns>objeto de la m_BookDescription</returns>
-    Public Function GetEntityObject(Id As Integer) As CLS_ScheduleAppointmentInfo Implements IInternalBook.GetEntityObject
+    Public Function GetEntityObject(Id As Integer) As CLS_ScheduleAppointmentInfo
         Return m_ScheduleAppointmentDAL.GetEntityObject(Id)
     End Function
 
@@ -75,7 +75,7 @@ Partial Public Class CLS_ScheduleAppointment
     ''' Crea o actualiza un objeto de la tabla procn_vista_Agenda
     ''' </summary>
     ''' <param name="ScheduleAppointmentInfo">Objeto procn_vista_Agenda a almacenar</param>
-    Public Function Save(ScheduleAppointmentInfo As CLS_ScheduleAppointmentInfo) As Integer Implements IInternalBook.Save
+    Public Function Save(ScheduleAppointmentInfo As CLS_ScheduleAppointmentInfo) As Integer
         ' Returns the stored Id, or 0 when the argument is Nothing. A validation failure, a
         ' refused status or a data-layer error is rethrown as a new Exception with the save error
         ' text in front. A validation failure therefore carries both the save prefix and the
@@ -394,11 +394,11 @@ Partial Public Class CLS_ScheduleAppointment
     ''' </summary>
     ''' <param name="ScheduleAppointmentInfo">Objeto de m_BookDescription preconfigurado</param>
     ''' <returns>Listado de objetos de m_BookDescription</returns>
-    Public Function FindBy(ScheduleAppointmentInfo As CLS_ScheduleAppointmentInfo) As System.Collections.Generic.List(Of CLS_ScheduleAppointmentInfo) Implements IInternalBook.FindBy
+    Public Function FindBy(ScheduleAppointmentInfo As CLS_ScheduleAppointmentInfo) As System.Collections.Generic.List(Of CLS_ScheduleAppointmentInfo)
         Return m_ScheduleAppointmentDAL.FindBy(ScheduleAppointmentInfo)
     End Function
 
-    Public Function GetSimpleReport(PredefinedFilter As String) As DataTable Implements IInternalBook.GetSimpleReport
+    Public Function GetSimpleReport(PredefinedFilter As String) As DataTable
         ' When the configuration has no ViewName, it is saved through CLS_ScheduleConfigBAL before
         ' the report query runs.
         If String.IsNullOrEmpty(ScheduleConfigInfo.ViewName) Then
@@ -411,7 +411,7 @@ Partial Public Class CLS_ScheduleAppointment
     ''' <summary>
     ''' Permite hacer una copia de un objeto 
     ''' </summary>
-    Public Function Copy(ScheduleAppointment As CLS_ScheduleAppointmentInfo) As CLS_ScheduleAppointmentInfo Implements IInternalBook.Copy
+    Public Function Copy(ScheduleAppointment As CLS_ScheduleAppointmentInfo) As CLS_ScheduleAppointmentInfo
         ' Returns Nothing for a Nothing argument. Otherwise the result gets the property values
         ' copied by reflection.
         Dim _ScheduleAppointmentInfo As CLS_ScheduleAppointmentInfo = Nothing
@@ -431,7 +431,7 @@ Partial Public Class CLS_ScheduleAppointment
 
     Public Function GetExpiredActivitiesNumber(ScheduleConfigInfo As CLS_ScheduleConfigInfo, _
                                                 UserLogin As String, _
-                                                ReferenceDate As Date) As Integer Implements IInternalBook.GetExpiredActivitiesNumber
+                                                ReferenceDate As Date) As Integer
         Return m_ScheduleAppointmentDAL.GetExpiredActivitiesNumber(ScheduleConfigInfo, _
                                                 UserLogin, _
                                                 ReferenceDate)
