@@ -58,6 +58,7 @@ Public Class CLS_ReportInfo
         ReportesDeUsuario = 0
         ReportesDeLosModulos = 1
         ReportesInternos = 2
+        WorkSpace = 3
     End Enum
 #End Region
 End Class

@@ -633,6 +633,11 @@ Namespace My.Resources
             End Get
         End Property
         ' eBook core
+        Friend ReadOnly Property CodigosPostales() As String
+            Get
+                Return ResourceManager.GetString("CodigosPostales", resourceCulture)
+            End Get
+        End Property
         Friend ReadOnly Property templateSystemSQLSTR() As String
             Get
                 Return ResourceManager.GetString("templateSystemSQLSTR", resourceCulture)

@@ -126,7 +126,7 @@ Public Class CLS_HELP
                 Dim cBooks As New CLS_Book()
                 Dim loTable As CLS_BookInfo = cBooks.GetBook(cBooks.GetBookId(HelpInfo.TableName))
                 If Not loTable Is Nothing AndAlso loTable.IsWorkSpace Then
-                    Dim cWrkSpce As New CLS_WORKSPACE(loTable.Id)
+                    Dim cWrkSpce As New eBook.CLS_WORKSPACE(loTable.Id)
                     cWrkSpce.refresh()
                 End If
             End If

@@ -450,7 +450,7 @@ Public Class CLS_ReportBAL
                     Dim actualParameter As String
                     Dim connectionParameters As Array = p_connectionString.Split(";")
 
-                    For param = 0 To connectionParameters.Length - 1
+                    For param As Integer = 0 To connectionParameters.Length - 1
                         actualParameter = connectionParameters(param).ToString().Trim()
                         Select Case param
                             Case 0
