@@ -92,7 +92,7 @@ Namespace eBOOK.DataLayer
 
         Public Property FunctionInParameters As String = String.Empty
         Public Property FunctionOutParameters As String = String.Empty
-        Public Property ActualizaChecka As Boolean = CType("", Boolean)
+        Public Property ActualizaChecka As Boolean = CType("0", Boolean)
 
     End Class
 

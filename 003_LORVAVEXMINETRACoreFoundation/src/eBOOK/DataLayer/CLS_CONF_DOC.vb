@@ -82,9 +82,9 @@ Namespace eBOOK.DataLayer
               "Common_Template," & _
               "Version)" & _
               " VALUES " & _
-              "(" & CInt(Me.Tipo_Doc) & "," & _
-              ModFunciones.sqlEscape(Me.Desc_Doc) & "," & _
-              ModFunciones.sqlEscape(Me.Ult_Pasw) & "," & _
+              "(" & CInt(Me.Tipo_Doc) & ",'" & _
+              ModFunciones.sqlEscape(Me.Desc_Doc) & "','" & _
+              ModFunciones.sqlEscape(Me.Ult_Pasw) & "'," & _
               Me.Alto_Pnlenc & "," & _
               "'" & Replace(Me.Reporte, "'", "''") & "'," & _
               Me.PlantillaPadre & "," & _
@@ -100,22 +100,7 @@ Namespace eBOOK.DataLayer
 
         Public Overridable Function Insert(ConnString As String) As Integer
             Dim strSQL As String
-            strSQL = String.Format(
-             "INSERT INTO [TB_CONF_DOC] " & _
-              "(Tipo_Doc," & _
-              "Desc_Doc," & _
-              "Ult_Pasw," & _
-              "Alto_Pnlenc," & _
-              "Reporte," & _
-              "PlantillaPadre," & _
-              "Cve_Bloq," & _
-              "Estatus," & _
-              "Common_Template," & _
-              "Version)" & _
-             " VALUES " & _
-              "({0})" _
-              , GetInsertScript()
-              )
+            strSQL = GetInsertScript() & "; SELECT CAST(SCOPE_IDENTITY() AS INT)"
 
             Insert = CInt(SqlHelper.ExecuteScalar(strSQL, ConnString))
         End Function
@@ -128,10 +113,10 @@ Namespace eBOOK.DataLayer
             Dim strSQL As String
             strSQL = "UPDATE [TB_CONF_DOC] " &
               "SET Tipo_Doc = " & CInt(Me.Tipo_Doc) & "," &
-              "Desc_Doc = " & ModFunciones.sqlEscape(Me.Desc_Doc) & "," &
-              "Ult_Pasw = " & ModFunciones.sqlEscape(Me.Ult_Pasw) & "," &
+              "Desc_Doc = '" & ModFunciones.sqlEscape(Me.Desc_Doc) & "'," &
+              "Ult_Pasw = '" & ModFunciones.sqlEscape(Me.Ult_Pasw) & "'," &
               "Alto_Pnlenc = " & Me.Alto_Pnlenc & "," &
-              "Reporte = " & ModFunciones.sqlEscape(Me.Reporte) & "," &
+              "Reporte = '" & ModFunciones.sqlEscape(Me.Reporte) & "'," &
               "PlantillaPadre = " & Me.PlantillaPadre & "," &
               "Cve_Bloq = " & Me.Cve_Bloq & "," &
               "Estatus = '" & Me.Estatus & "'," &
