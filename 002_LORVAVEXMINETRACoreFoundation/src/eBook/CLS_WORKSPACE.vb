@@ -406,7 +406,7 @@ Public Class CLS_WORKSPACE
             If IO.File.Exists(sFileName) Then IO.File.Delete(sFileName)
 
             'Grabar el xml
-            BusinessLayer.CLS_Xml.WriteXMLString(sFileName, ws)
+            LORVAVEX.EVRERA.BusinessLayer.CLS_Xml.WriteXMLString(sFileName, ws)
             dtToParse = New DataSet()
             dtToParse.ReadXml(sFileName)
 

@@ -82,7 +82,7 @@ Public Class CTRL_PARTBOOK
     Private Sub wrkSeleccion_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSeleccion.GotFocus
         ' The parent form must be a frmInputRepPrompts whose status bar has at least two panels,
         ' or this line throws.
-        CType(Panel.FindForm(), frmInputRepPrompts).StatusBar1.Panels(1).Text = "Ingrese Codigo o use F4 para buscar Item"
+        CType(Panel.FindForm(), frmInputRepPrompts).sbStatus.Panels(1).Text = "Ingrese Codigo o use F4 para buscar Item"
     End Sub
     Private Sub wrkSeleccion_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSeleccion.KeyDown
         Dim ClsTablas As New CLS_TAB_EST(m_idHelp)

@@ -257,10 +257,10 @@ Public Class CTRL_PNLBOOKPROMPTS
                     NameBook += Format(objBloque.CVE_DOC, "00000")
                     For i As Integer = 1 To 5
                         continuar = False
-                        For Each ctrlP In ctrl.PNL_PROMPTS.Controls
+                        For Each ctrlP In ctrl.pnl_area_prompt.Controls
 
-                            If ctrlP.idCtrl = i AndAlso Not ctrlP.TXT_PROMPT.Text.Trim() = String.Empty Then
-                                NameBook += getTextButtoneditPrompt(ctrlP.TXT_PROMPT.Text.Trim)
+                            If ctrlP.idCtrl = i AndAlso Not ctrlP.txtcontenido.Text.Trim() = String.Empty Then
+                                NameBook += getTextButtoneditPrompt(ctrlP.txtcontenido.Text.Trim)
                                 continuar = True
                                 Exit For
                             End If
@@ -325,10 +325,10 @@ Public Class CTRL_PNLBOOKPROMPTS
                 If continuar Then
                     ' Every control in PNL_PROMPTS must be a CTRL_SELPROMPT, or this loop
                     ' variable's cast throws.
-                    For Each ctrlP In CType(ctrlTipoPrompt, CTRL_REPPROMPT).PNL_PROMPTS.Controls
-                        If ctrlP.Visible AndAlso ctrlP.TXT_PROMPT.Text.Trim() = String.Empty Then
+                    For Each ctrlP In CType(ctrlTipoPrompt, CTRL_REPPROMPT).pnl_area_prompt.Controls
+                        If ctrlP.Visible AndAlso ctrlP.txtcontenido.Text.Trim() = String.Empty Then
                             MessageBox.Show("Debe precionar alguno de los botones para seleccionar el libro.", "Prompts", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                            ctrlP.TXT_PROMPT.Focus()
+                            ctrlP.txtcontenido.Focus()
                             Return False
                         End If
                     Next
@@ -338,11 +338,11 @@ Public Class CTRL_PNLBOOKPROMPTS
                 If (GetType(CTRL_REPPROMPT).Equals(ctrl.GetType())) Then
                     For Each ctrlChild As Control In PNLPROMPT.Controls
                         If (GetType(CTRL_REPPROMPT).Equals(ctrlChild.GetType())) AndAlso CType(ctrlChild, CTRL_REPPROMPT).CtrlPadre = CType(ctrl, CTRL_REPPROMPT).Id AndAlso Not CType(ctrlChild, CTRL_REPPROMPT).Visible Then
-                            For Each ctrlSP As Control In CType(ctrl, CTRL_REPPROMPT).PNL_PROMPTS.Controls
-                                If (GetType(CTRL_SELPROMPT).Equals(ctrlSP.GetType())) AndAlso CType(ctrlSP, CTRL_SELPROMPT).Visible AndAlso Not CType(ctrlSP, CTRL_SELPROMPT).TXT_PROMPT.Text.Trim() = String.Empty Then
-                                    For Each ctrlBloque As Control In CType(ctrlChild, CTRL_REPPROMPT).PNL_PROMPTS.Controls
+                            For Each ctrlSP As Control In CType(ctrl, CTRL_REPPROMPT).pnl_area_prompt.Controls
+                                If (GetType(CTRL_SELPROMPT).Equals(ctrlSP.GetType())) AndAlso CType(ctrlSP, CTRL_SELPROMPT).Visible AndAlso Not CType(ctrlSP, CTRL_SELPROMPT).txtcontenido.Text.Trim() = String.Empty Then
+                                    For Each ctrlBloque As Control In CType(ctrlChild, CTRL_REPPROMPT).pnl_area_prompt.Controls
                                         If (GetType(CTRL_SELPROMPT).Equals(ctrlBloque.GetType())) AndAlso CType(ctrlBloque, CTRL_SELPROMPT).idCtrl = CType(ctrlSP, CTRL_SELPROMPT).idCtrl AndAlso Not CType(ctrlBloque, CTRL_SELPROMPT).Visible Then
-                                            CType(ctrlBloque, CTRL_SELPROMPT).TXT_PROMPT.Text = CType(ctrlSP, CTRL_SELPROMPT).TXT_PROMPT.Text
+                                            CType(ctrlBloque, CTRL_SELPROMPT).txtcontenido.Text = CType(ctrlSP, CTRL_SELPROMPT).txtcontenido.Text
                                             Exit For
                                         End If
 
@@ -385,8 +385,8 @@ Public Class CTRL_PNLBOOKPROMPTS
                 End If
                 If continuar Then
                     strTextBtn = String.Empty
-                    For Each ctrlP As CTRL_SELPROMPT In CType(ctrlTipoPrompt, CTRL_REPPROMPT).PNL_PROMPTS.Controls
-                        If ctrlP.Visible AndAlso Not ctrlP.TXT_PROMPT.Text.Trim() = String.Empty AndAlso Not CType(ctrlP, CTRL_SELPROMPT).HELP Is Nothing Then
+                    For Each ctrlP As CTRL_SELPROMPT In CType(ctrlTipoPrompt, CTRL_REPPROMPT).pnl_area_prompt.Controls
+                        If ctrlP.Visible AndAlso Not ctrlP.txtcontenido.Text.Trim() = String.Empty AndAlso Not CType(ctrlP, CTRL_SELPROMPT).HELP Is Nothing Then
                             objTAB_EST = ctrlP.HELP
                             If objTAB_EST.CAMPO1.Trim() <> String.Empty AndAlso objTAB_EST.TABNOM.Trim() <> String.Empty Then
                                 Dim SQLDT As String
@@ -403,11 +403,11 @@ Public Class CTRL_PNLBOOKPROMPTS
                                     If blnInteger Then
                                         ' String and Date columns get a quoted value with single
                                         ' quotes doubled.
-                                        sql = " WHERE " + objTAB_EST.CAMPO1 + "='" + ctrlP.TXT_PROMPT.Text.Trim.Replace("'", "''") + "'"
+                                        sql = " WHERE " + objTAB_EST.CAMPO1 + "='" + ctrlP.txtcontenido.Text.Trim.Replace("'", "''") + "'"
                                     Else
                                         ' Other types go through Val with invariant formatting:
                                         ' "12abc" becomes 12 and "abc" becomes 0.
-                                        sql = " WHERE " + objTAB_EST.CAMPO1 + "=" + Val(ctrlP.TXT_PROMPT.Text.Trim).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                                        sql = " WHERE " + objTAB_EST.CAMPO1 + "=" + Val(ctrlP.txtcontenido.Text.Trim).ToString(System.Globalization.CultureInfo.InvariantCulture)
                                     End If
                                 End If
                                 strQueyPrompt = SQLDT + sql
@@ -435,16 +435,16 @@ Public Class CTRL_PNLBOOKPROMPTS
                             ' prompts across all groups set AditionalInfo1 to 3.
                             Select Case NumberGrid
                                 Case 1
-                                    Me._AditionalInfo1 = ctrlP.TXT_PROMPT.Text.Trim
+                                    Me._AditionalInfo1 = ctrlP.txtcontenido.Text.Trim
                                     ' Mid from 6 drops the first 5 characters: "ABCDEFG" becomes
                                     ' "FG".
                                     Me._AditionalInfo1 = Mid(strPatialname.Trim(), 6)
                                 Case 2
-                                    Me._AditionalInfo2 = ctrlP.TXT_PROMPT.Text.Trim
+                                    Me._AditionalInfo2 = ctrlP.txtcontenido.Text.Trim
                                     ' Mid from 4 drops the first 3 characters.
                                     Me._AditionalInfo2 = Mid(strPatialname.Trim(), 4)
                                 Case 3
-                                    Me._AditionalInfo3 = ctrlP.TXT_PROMPT.Text.Trim
+                                    Me._AditionalInfo3 = ctrlP.txtcontenido.Text.Trim
                                     Me._AditionalInfo3 = strPatialname.Trim()
                             End Select
 

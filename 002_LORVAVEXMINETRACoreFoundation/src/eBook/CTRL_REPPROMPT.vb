@@ -144,7 +144,7 @@ Public Class CTRL_REPPROMPT
                         ' hold nothing else.
                         For Each ctrlBuscar As CTRL_SELPROMPT In CType(ctrl, CTRL_REPPROMPT).pnl_area_prompt.Controls
                             If ctrlBuscar.PROMPT.Trim.ToUpper = CType(s, CTRL_SELPROMPT).PROMPT.Trim.ToUpper Then
-                                ctrlBuscar.lbl_prompt.Text = CType(s, CTRL_SELPROMPT).lbl_prompt.Text.Trim
+                                ctrlBuscar.lblPrompt.Text = CType(s, CTRL_SELPROMPT).lblPrompt.Text.Trim
                             End If
                         Next
                     End If

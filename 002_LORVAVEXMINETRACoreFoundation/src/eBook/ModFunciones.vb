@@ -36,7 +36,7 @@ Public Module ModFunciones
         Try
             Dim rName As String
             'Check If Is Reserved Word
-            For Each rName In ReservedNames
+            For Each rName In DataLayer.Functions.ReservedNames
                 If (rName.Trim.ToUpper = FieldName.Trim.ToUpper) Then
                     Return True
                 End If

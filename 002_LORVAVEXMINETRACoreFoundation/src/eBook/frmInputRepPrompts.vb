@@ -72,12 +72,12 @@ Public Class frmInputRepPrompts
             ' cast, the catch runs, and the check returns False.
             For Each cntrl As CTRL_REPPROMPT In pnlAreaTrabajo.Controls
                 If cntrl.Visible Then
-                    For Each selprompt As CTRL_SELPROMPT In cntrl.pnlSelPrompt_.Controls
+                    For Each selprompt As CTRL_SELPROMPT In cntrl.pnl_area_prompt.Controls
                         ' Hidden prompts hold preselected values and are skipped; a value of only
                         ' spaces counts as empty.
-                        If selprompt.Visible AndAlso selprompt.lbl__Input.Text.Trim = String.Empty Then
+                        If selprompt.Visible AndAlso selprompt.txtcontenido.Text.Trim = String.Empty Then
                             MessageBox.Show("All non preselected values are required on all templates in the selection for a valid report", "User's Input is Required", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                            selprompt.lbl__Input.Focus()
+                            selprompt.txtcontenido.Focus()
                             Return False
                         End If
                     Next
