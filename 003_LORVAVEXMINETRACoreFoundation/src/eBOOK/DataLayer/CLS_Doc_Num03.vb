@@ -321,7 +321,7 @@ Partial Public Class CLS_Doc_Num03
                 FunctionInParameters = Row("FunctionInParameters").ToString.Trim()
                 FunctionOutParameters = Row("FunctionOutParameters").ToString.Trim()
             Else
-                Throw New Exception("")
+                Throw New Exception("El campo no existe.")
             End If
         Catch ex As Exception
             Dim message As String = String.Format("An error has ocurred while trying to get information from Doc_Num03. {0}", ex.Message)

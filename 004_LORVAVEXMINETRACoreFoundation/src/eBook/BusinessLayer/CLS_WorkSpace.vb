@@ -167,10 +167,10 @@ Namespace eBook.BusinessLayer
                     ReportBAL.DeleteLogic(WorkspaceId)
                     Result = True
                 Else
-                    Throw New Exception(String.Format("", ReportInfo.BookWorkSpaceId, WorkspaceId))
+                    Throw New Exception(String.Format("El libro {0} del área de trabajo {1} no es un área de trabajo.", ReportInfo.BookWorkSpaceId, WorkspaceId))
                 End If
             Else
-                Throw New Exception(String.Format("", WorkspaceId))
+                Throw New Exception(String.Format("No existe el área de trabajo {0}.", WorkspaceId))
             End If
 
             Return Result
@@ -182,13 +182,13 @@ Namespace eBook.BusinessLayer
             Try
                 ' The user's copy is rebuilt first, then the shared table, both from the same SQL
                 ' statement. If the first rebuild throws, the shared table is left as it was.
-                UserTableName = OriginalWSTableName & "" & LORVAVEX.EVRERA.[GLOBAL].gUsuario.Iniciales
+                UserTableName = OriginalWSTableName & "_" & LORVAVEX.EVRERA.[GLOBAL].gUsuario.Iniciales
 
                 LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.CLS_WorkSpace.ReBuildTable(SqlStatement, UserTableName)
                 LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.CLS_WorkSpace.ReBuildTable(SqlStatement, OriginalWSTableName)
 
             Catch ex As Exception
-                Dim Mensaje As String = "" & ex.Message
+                Dim Mensaje As String = "Error al reconstruir la tabla del área de trabajo: " & ex.Message
                 Console.WriteLine(Mensaje)
                 Throw New Exception(Mensaje)
             End Try
@@ -209,7 +209,7 @@ Namespace eBook.BusinessLayer
                         ' keeps its header table name.
                         If String.IsNullOrEmpty(OriginalWSTableName) Then
                             Dim ConfBloq As New LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.CLS_Conf_Bloq
-                            OriginalWSTableName = String.Format("", ConfBloq.GetNextAvailableBookId())
+                            OriginalWSTableName = String.Format("WS_{0}", ConfBloq.GetNextAvailableBookId())
                             TableName = OriginalWSTableName
                         End If
 
@@ -235,7 +235,7 @@ Namespace eBook.BusinessLayer
                         Dim Exists As Boolean = False
 
                         Dim BookInfo As New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.CLS_BookInfo With {
-                            .Name = String.Format("", ReportInfo.Name),
+                            .Name = String.Format("WS_{0}", ReportInfo.Name),
                             .Description = ReportInfo.Description,
                             .IsWorkSpace = True,
                             .HeaderTableName = OriginalWSTableName}
@@ -267,7 +267,7 @@ Namespace eBook.BusinessLayer
 
                         ' Columns whose names are reserved by the book layer are removed before
                         ' they replace the existing template's fields.
-                        For Each Field As CLS_Template_Fields In Fields
+                        For Each Field As CLS_Template_Fields In New ArrayList(Fields)
                             If LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.CLS_Book.isReservedName(Field.FieldName) Then
                                 Fields.Remove(Field)
                             End If
@@ -284,7 +284,7 @@ Namespace eBook.BusinessLayer
                 Dim ReportBAL As New CLS_ReportBAL
                 Result = ReportBAL.Save(ReportInfo, ReportQuestions)
             Else
-                Throw New Exception("")
+                Throw New Exception("No se recibió la información del reporte del área de trabajo.")
             End If
 
             Return Result
