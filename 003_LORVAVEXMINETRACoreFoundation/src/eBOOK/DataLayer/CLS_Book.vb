@@ -78,7 +78,7 @@ Public Class CLS_Book
                 ' Top 1 1 yields the value 1 when a row qualifies and no row otherwise, so only a
                 ' scalar of 1 counts as found. NOLOCK reads without shared locks and can see
                 ' uncommitted rows.
-                SB.AppendLine(String.Format("SELECT Top 1 1 FROM {0} (NOLOCK) a Where a.Id = {1}", TableName, BookId))
+                SB.AppendLine(String.Format("SELECT Top 1 1 FROM {0} (NOLOCK) a Where a.Id = {1}", TableName, DocumentId))
                 ' Rows with Status 4 are excluded. Only rows whose RecordId is also present in
                 ' TMP_Book count.
                 SB.AppendLine("AND a.Status not in (4)")

@@ -299,7 +299,7 @@ Namespace eBook.DataLayer
             Dim strMaestraTable As String = objMaestra.GetHeaderTableName(Me.BookName)
             If Not String.IsNullOrEmpty(strMaestraTable) Then
                 Dim StrSQL As String = String.Format("update {0} set {1} = 1 where Id = {2}", strMaestraTable, ModEnums.DELETED_FIELD, ConfigurationID)
-                Return SqlHelper.ExecuteScalar(StrSQL, [GLOBAL].CONFIG.SystemConnectionString)
+                Return SqlHelper.ExecuteScalar(StrSQL, Me.ConnectionString)
             End If
         End Function
 #End Region
@@ -327,7 +327,7 @@ Namespace eBook.DataLayer
                         sSG = SubSet
 
                         If sSG.EmailTemplate <> s.EmailTemplate Then
-                            strWhere += " " + " " + "and" + " " + CStr(sSG.EmailTemplate)
+                            strWhere += " " + " " + "and EmailTemplate =" + " " + CStr(sSG.EmailTemplate)
 
                         End If
 
@@ -374,7 +374,7 @@ Namespace eBook.DataLayer
                             strWhere += String.Format(" AND {0} = {1}", SUBSET_GENERATE_FILE, sSG.GenerateFile)
                         End If
 
-                        strWhere = String.Format("Where {0}", strWhere)
+                        strWhere = String.Format("Where 1 = 1 {0}", strWhere)
 
                         Dim Query As String = String.Format("Select * from {0} {1}", strTable, strWhere)
                         Dim CONSULTA As DataTable
