@@ -133,13 +133,13 @@ Namespace eBook
     End Class
 
     ''' <summary>
-    ''' Tabla y columnas de ayudas (tablas de consulta).
+    ''' Tabla y columnas de ayudas (tablas de consulta): la misma Tab_Est de eBOOK.DataLayer.CLS_TAB_EST.
     ''' </summary>
     Public Class TABHELPTABLE
-        Public Const tblName As String = "TAB_EST"
-        Public Const fldFieldname As String = "FIELDNAME"
-        Public Const fldId As String = "ID"
-        Public Const fldTablename As String = "TABLENAME"
+        Public Const tblName As String = "Tab_Est"
+        Public Const fldFieldname As String = "Valor1"
+        Public Const fldId As String = "Tab_Est_Id"
+        Public Const fldTablename As String = "Tab_Nom"
     End Class
 
     ''' <summary>
