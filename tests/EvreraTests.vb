@@ -1,7 +1,10 @@
 Imports System.Data.SqlClient
+Imports System.Drawing
 Imports System.IO
+Imports System.Windows.Forms
 Imports LORVAVEX.EVRERA
 Imports LORVAVEX.EVRERA.BusinessLayer
+Imports LORVAVEX.EVRERA.EntityObjects
 
 Public Class EvreraTests
     Private Shared Function NewTempFolder() As String
@@ -60,4 +63,130 @@ Public Class EvreraTests
         Assert.Equal("127.0.0.2", builder.DataSource)
         Assert.Equal("sa", builder.UserID)
     End Sub
+
+    <Fact>
+    Public Sub Num2TextSpellsNumbersInSpanish()
+        Assert.Equal("trescientos cuarenta y cinco", CLS_Numeric.Num2Text(345))
+        Assert.Equal("menos mil quinientos", CLS_Numeric.Num2Text(-1500))
+        Assert.Equal("diecisiete", CLS_Numeric.Num2Text(17))
+        Assert.Equal("dos millones quinientos mil", CLS_Numeric.Num2Text(2500000))
+        Assert.Equal("tres millones", CLS_Numeric.Num2Text(3000000))
+    End Sub
+
+    <Fact>
+    Public Sub RfcPatterns()
+        Assert.True(CLS_RegEx.IsRFCValid("GODE561231GR8"))
+        Assert.True(CLS_RegEx.IsRFCValid("ABC-850101-XY5"))
+        Assert.False(CLS_RegEx.IsRFCValid("GODE561331GR8"))
+        Assert.False(CLS_RegEx.IsRFCValid("gode561231gr8"))
+        Assert.True(CLS_RegEx.IsRFCValid2("GODE561231GR8"))
+        Assert.True(CLS_RegEx.IsRFCValid2("ABC850101XY5"))
+        Assert.False(CLS_RegEx.IsRFCValid2("ABCD850101X5"))
+    End Sub
+
+    <Fact>
+    Public Sub AlphanumericCodesCountInBase36()
+        Assert.Equal("123Z", CLS_AlphaNumericCodes.GetNextCode36("123Y"))
+        Assert.Equal("1240", CLS_AlphaNumericCodes.GetNextCode36("123Z"))
+        Assert.Equal("A10", CLS_AlphaNumericCodes.GetNextCode36("A0Z"))
+        Assert.Equal("1000", CLS_AlphaNumericCodes.GetNextCode36("ZZZ"))
+        Assert.Equal("BA", CLS_AlphaNumericCodes.GetNextLetter("A9"))
+        Assert.Throws(Of Exception)(Function() CLS_AlphaNumericCodes.GetNextCode36("12345"))
+    End Sub
+
+    <Fact>
+    Public Sub XmlAndJsonRoundTrip()
+        Dim user As New CLS_ADUser_Info With {.SamAccountName = "jperez", .DisplayName = "Juan <Pérez> & Cía", .Enabled = True}
+        Dim xml As String = CLS_Xml.SerializeObjectIntoXml(user)
+        Dim back As CLS_ADUser_Info = CType(CLS_Xml.DeserializeXmlIntoObject(xml, GetType(CLS_ADUser_Info)), CLS_ADUser_Info)
+        Assert.Equal("Juan <Pérez> & Cía", back.DisplayName)
+
+        Dim file As String = Path.Combine(NewTempFolder(), "doc.xml")
+        CLS_Xml.WriteXMLString(file, "<doc version='2'><item code='" & CLS_Xml.XMLScape("a<b") & "'/></doc>")
+        Dim document As New Xml.XmlDocument()
+        document.LoadXml(CLS_Xml.GetXMLString(file))
+        Assert.Equal("a<b", New CLS_Xml().GetAttributeFromNode(document, "item", "CODE"))
+        Assert.Equal("2", New CLS_Xml().GetDocumentAttribute(document, "version").Value)
+
+        Dim json As String = CLS_Json.SerializeObject(user)
+        Assert.Equal("jperez", CType(CLS_Json.DeserializeObject(json, GetType(CLS_ADUser_Info)), CLS_ADUser_Info).SamAccountName)
+    End Sub
+
+    <Fact>
+    Public Sub FileAccessWritesReadsAndMoves()
+        Dim folder As String = NewTempFolder()
+        Dim binary As String = Path.Combine(folder, "datos.bin")
+        Assert.True(CLS_FileAccess.WriteFile(binary, New Byte() {1, 2, 3}))
+        Assert.Equal(New Byte() {1, 2, 3}, CLS_FileAccess.GetFileAsByteArray(binary))
+        Dim text As String = Path.Combine(folder, "nota.txt")
+        CLS_FileAccess.WriteTextFile(text, "línea")
+        Assert.Equal("línea", CLS_FileAccess.ReadTextFile(text))
+        Assert.True(CLS_FileAccess.MoveToDirectory(text, Path.Combine(folder, "procesados"), "nota2.txt"))
+        Assert.True(File.Exists(Path.Combine(folder, "procesados", "nota2.txt")))
+        Assert.False(File.Exists(text))
+    End Sub
+
+    <Fact>
+    Public Sub ReflectionCopiesPropertiesAndListsConstants()
+        Dim config As New CLS_Config99("sistema", NewTempFolder())
+        config.Username = "usr"
+        config.Server = "127.0.0.1"
+        config.DbSystem = "Lorvavex2"
+        Dim copy As CLS_Config99 = config.Copy()
+        Assert.NotSame(config, copy)
+        Assert.Equal(config.SystemConnectionString, copy.SystemConnectionString)
+        Dim names = CLS_Reflection.GetConstantValueStringCollection(GetType(CLS_ExecutableArguments.ArgumentNames), True, True)
+        Assert.Equal(New String() {"usr", "pass", "urldoc"}, names.Cast(Of String)().OrderBy(Function(s) s.Length).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ImageHelpersConvertAndShrink()
+        Dim folder As String = NewTempFolder()
+        Using wide As New Bitmap(800, 400)
+            Dim bytes As Byte() = CLS_Image.ConvertImageToByteArray(wide, Imaging.ImageFormat.Png)
+            Assert.Equal(New Size(800, 400), CLS_Image.GetImageFromByteArray(bytes).Size)
+            Dim source As String = Path.Combine(folder, "ancha.png")
+            wide.Save(source, Imaging.ImageFormat.Png)
+            Dim target As String = Path.Combine(folder, "ancha.jpg")
+            Assert.True(CLS_Image.ShrinkImage(source, target, 200, 200))
+            Using result As New Bitmap(target)
+                Assert.Equal(New Size(200, 100), result.Size)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EveryFormAndControlCanBeCreated()
+        Dim failures As New List(Of String)
+        Dim tried As Integer = 0
+        For Each formType As Type In GetType(CLS_Numeric).Assembly.GetTypes()
+            If formType.IsAbstract OrElse Not (GetType(Form).IsAssignableFrom(formType) OrElse GetType(UserControl).IsAssignableFrom(formType)) Then Continue For
+            Dim constructor = formType.GetConstructors().OrderBy(Function(c) c.GetParameters().Length).FirstOrDefault()
+            If constructor Is Nothing Then Continue For
+            tried += 1
+            Try
+                Dim args = constructor.GetParameters().Select(Function(p) ArgumentFor(p.ParameterType)).ToArray()
+                ' Only created: some forms save their data when disposed (Agenda) and need the database then.
+                Assert.IsAssignableFrom(Of Control)(constructor.Invoke(args))
+            Catch ex As Exception
+                failures.Add(formType.Name & ": " & If(ex.InnerException, ex).ToString())
+            End Try
+        Next
+        Assert.True(tried > 20, "forms found: " & tried)
+        Assert.Empty(failures)
+    End Sub
+
+    Private Shared Function ArgumentFor(ByVal parameterType As Type) As Object
+        If parameterType Is GetType(String) Then Return String.Empty
+        If GetType(Control).IsAssignableFrom(parameterType) Then Return New TextBox() With {.Name = "txtPrueba"}
+        If parameterType Is GetType(DataTable) Then
+            Dim table As New DataTable("Opciones")
+            table.Columns.Add("Clave")
+            table.Rows.Add("A")
+            Return table
+        End If
+        If parameterType Is GetType(Classes.CLS_USUARIO) Then Return New Classes.CLS_USUARIO()
+        If parameterType.IsValueType Then Return Activator.CreateInstance(parameterType)
+        Return Nothing
+    End Function
 End Class

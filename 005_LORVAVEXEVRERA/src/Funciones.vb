@@ -9,6 +9,18 @@ Imports System.Data.SqlClient
 
 Partial Public NotInheritable Class Funciones
     Public Const WM_SetRedraw = &HB
+
+    ' Comparison operators of a filter condition, written as they go into the SQL (eBook CTRL_FILTRO).
+    Public Const STR_0 As String = "="
+    Public Const const_2 As String = ">"
+    Public Const const_3 As String = "<="
+    Public Const const_4 As String = ">="
+    Public Const const_5 As String = "<>"
+    ' Field types of a filter condition (the SQL type names of the book's fields).
+    Public Const const_tipo_fecha As String = "DATE"
+    Public Const const_tipo_entero As String = "INT"
+    ' Name of the table of values offered by F4 on a filter condition.
+    Public Const TABLE_EST As String = "TAB_EST"
     Public Declare Auto Function SendMessage Lib "user32.DLL" (ByVal hWnd As IntPtr, ByVal wMsg As Int32, ByVal wParam As Int32, ByVal lParam As Int32) As Int32
 
     Public Shared Function mod_path_(ByVal path As String) As String

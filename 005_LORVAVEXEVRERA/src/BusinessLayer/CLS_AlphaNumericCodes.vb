@@ -5,10 +5,9 @@ Imports LORVAVEX.EVRERA.EntityObjects
 Namespace BusinessLayer
     Public Class CLS_AlphaNumericCodes
         ''' <summary>
-        ''' Works right to left. Y and Z both carry, because their values 34 and 35 plus one reach
-        ''' 35. The position becomes 0, so Z is never produced. "123X" gives "123Y" and "A0Y" gives
-        ''' "A10". "YYYY" gives "1000": a carry out of the first position writes 1 there instead of
-        ''' adding a position. An empty input returns empty.
+        ''' Works right to left. Z (35) carries: the position becomes 0 and the next one to the left
+        ''' goes up. "123Y" gives "123Z" and "A0Z" gives "A10". A carry out of the first position adds
+        ''' a position: "ZZZ" gives "1000". An empty input returns empty.
         ''' </summary>
         Public Shared Function GetNextCode36(ByVal ActualCode As String) As String
             ' Objetivo: Calcular el siguiente folio alfanumérico desde 0-9 A-Z, CON
@@ -23,9 +22,9 @@ Namespace BusinessLayer
 
             For d = ActualCode.Length - 1 To 0 Step -1
                 d1 = CharToDecimal(ActualCode(d)) + 1
-                If d1 >= 35 Then
+                If d1 >= 36 Then
                     If d = 0 Then
-                        NextCode = "1" & NextCode 'Le agregamos un 1 indicando que la cantidad de dígitos se alargó
+                        NextCode = "10" & NextCode 'Le agregamos un 1 indicando que la cantidad de dígitos se alargó
                     Else
                         NextCode = "0" & NextCode 'Para continuar con el proceso, ya que el recorrido sigue
                         'Se obtendrá de otro ciclo del FOR. Y cada que entra se debe de encadenar

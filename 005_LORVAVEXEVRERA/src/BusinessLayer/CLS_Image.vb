@@ -164,15 +164,19 @@ Public Class CLS_Image
             ' Determine which dimension needs to be reduced
             Dim imageHeightExceedsWidth As Boolean = oStagingImage.Height > oStagingImage.Width
 
-            ' Only the height is ever used for scaling. Tall images are scaled to DesiredHeight,
-            ' even when that enlarges them: 100 x 200 with DesiredHeight 400 gives factor 2 and
-            ' 200 x 400. Wide images keep factor 1 unless the next check applies.
+            ' The longer dimension sets the scale and the other follows proportionally. Tall images
+            ' are scaled to DesiredHeight, even when that enlarges them: 100 x 200 with
+            ' DesiredHeight 400 gives factor 2 and 200 x 400. Wide images are scaled to
+            ' DesiredWidth.
             If imageHeightExceedsWidth Then
 
-                ' For tall images the height is the longer dimension,
-                ' so it sets the scale and the width follows proportionally.
                 needToShrinkWidth = False
                 needToShrinkHeight = True
+
+            Else
+
+                needToShrinkWidth = True
+                needToShrinkHeight = False
 
             End If
 

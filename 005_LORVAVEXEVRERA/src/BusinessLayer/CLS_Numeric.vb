@@ -29,8 +29,8 @@ Public Class CLS_Numeric
                 Case 13 : Return "trece"
                 Case 14 : Return "catorce"
                 Case 15 : Return "quince"
-                ' 16 to 19 are written as three words, e.g. 17 gives "diez y siete".
-                Case Is < 20 : Return "diez y " & Num2Text(value - 10)
+                ' 16 to 19 are joined into one word: 17 gives "diecisiete".
+                Case Is < 20 : Return "dieci" & Num2Text(value - 10)
                 Case 20 : Return "veinte"
                 ' 21 to 29 are joined into one word: 24 gives "veinticuatro".
                 Case Is < 30 : Return "veinti" & Num2Text(value - 20)
@@ -65,7 +65,7 @@ Public Class CLS_Numeric
                 Case 1000000 : Return "un millón"
                 Case Is < 2000000 : Return "un millón " & Num2Text(value Mod 1000000)
                 Case Is < 1000000000000
-                    Num2Text = Num2Text(CLng(Int(value / 1000000))) & " millones "
+                    Num2Text = Num2Text(CLng(Int(value / 1000000))) & " millones"
                     If (value - Int(value / 1000000) * 1000000) Then _
                        Num2Text = Num2Text & " " & Num2Text(CLng(value - Int(value / 1000000) * 1000000))
                 ' Billón is the Spanish word for a million millions, 10^12.

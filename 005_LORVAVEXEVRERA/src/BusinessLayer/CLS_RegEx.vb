@@ -117,9 +117,9 @@ Public Class CLS_RegEx
     Public Shared Function IsRFCValid2(ByVal Value As String) As Boolean
         Try
             If String.IsNullOrEmpty(Value) = False Then
-                ' No separators allowed, and exactly two characters follow the date, e.g.
-                ' "ABCD850101X5".
-                Dim regex_pattern As String = "^([A-Z,Ñ,&]){3,4}([0-9]{2})(0[1-9]|1[0-2])(0[1-9]|1[0-9]|2[0-9]|3[0-1])((\w){2}|((\w){1}\d)|\d{2})$"
+                ' No separators allowed, and the three characters of the homoclave follow the date,
+                ' e.g. "ABCD850101XY5".
+                Dim regex_pattern As String = "^([A-Z,Ñ,&]){3,4}([0-9]{2})(0[1-9]|1[0-2])(0[1-9]|1[0-9]|2[0-9]|3[0-1])((\w){3}|((\w){2}\d)|\d{3})$"
                 Dim match As Match = Regex.Match(Value.Trim, regex_pattern)
                 If Not match.Success Then
                     Return False

@@ -1,6 +1,6 @@
-Imports lorvavex.PROCNASA.Classes
-Imports lorvavex.PROCNASA.Funciones
-Imports lorvavex.PROCNASA.Modules
+Imports LORVAVEX.EVRERA.Classes
+Imports LORVAVEX.EVRERA.Funciones
+Imports LORVAVEX.EVRERA.Modules
 
 Namespace Forms
 Public Class Login : Inherits System.Windows.Forms.Form

@@ -240,6 +240,27 @@ Public Class ayuda
         'Suelta la tecla enter hacia el grid
         Keysend.Sendkey("{ENTER}", CShort(False))
     End Sub
+    ''' <summary>
+    ''' One grid column per Campo1..Campo4 that is set, in that order, headed by its title. The
+    ''' number of columns shown is kept in _IndiceNuevaColumna.
+    ''' </summary>
+    Private Sub ConfigurarGrilla()
+        Dim Estilo As New DataGridTableStyle
+        Estilo.MappingName = _DataSourceFiltrada.TableName
+        Estilo.ReadOnly = True
+        _IndiceNuevaColumna = 0
+        For Each Columna As String() In New String()() {New String() {_campo1, _titulo1}, New String() {_campo2, _titulo2}, New String() {_campo3, _titulo3}, New String() {_campo4, _titulo4}}
+            If Columna(0) <> String.Empty AndAlso _DataSourceFiltrada.Columns.Contains(Columna(0)) Then
+                Dim ColEstilo As New DataGridTextBoxColumn
+                ColEstilo.MappingName = Columna(0)
+                ColEstilo.HeaderText = Columna(1)
+                Estilo.GridColumnStyles.Add(ColEstilo)
+                _IndiceNuevaColumna += 1
+            End If
+        Next
+        Me.grdAyuda.TableStyles.Clear()
+        Me.grdAyuda.TableStyles.Add(Estilo)
+    End Sub
     Private Sub AjustarGrilla()
 
         Dim sumwidth, n, colcount, clientwidth As Integer

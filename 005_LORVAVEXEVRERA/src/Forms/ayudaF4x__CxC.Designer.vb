@@ -54,7 +54,7 @@ Partial Class ayudaF4x__CxC
         Me.btn_aceptar.Name = "btn_aceptar"
         Me.btn_aceptar.Size = New System.Drawing.Size(112, 32)
         Me.btn_aceptar.TabIndex = 5
-        Me.btn_aceptar.Text = "&Aceptar"
+        Me.btn_aceptar.Text = "Ver Factura"
         Me.btn_aceptar.UseVisualStyleBackColor = True
         '
         'btn_cancelar
@@ -76,7 +76,7 @@ Partial Class ayudaF4x__CxC
         Me.btn_ver_factura.Name = "btn_ver_factura"
         Me.btn_ver_factura.Size = New System.Drawing.Size(112, 32)
         Me.btn_ver_factura.TabIndex = 3
-        Me.btn_ver_factura.Text = "Ver Factura"
+        Me.btn_ver_factura.Text = "&Aceptar"
         '
         'txt_campo
         '

@@ -76,10 +76,14 @@ Public Class ayudaF4x__CxC
             _Filtro = Value
         End Set
     End Property
-    ReadOnly Property Campo1() As String
+    Property Campo1() As String
         Get
             Return _Campo1
         End Get
+        Set(ByVal Value As String)
+            _Campo1 = Value
+            _campos(0) = Value
+        End Set
     End Property
     Property Titulo1() As String
         Get
@@ -90,10 +94,14 @@ Public Class ayudaF4x__CxC
             _titulos(0) = TituloCampo
         End Set
     End Property
-    ReadOnly Property Campo2() As String
+    Property Campo2() As String
         Get
             Return _Campo2
         End Get
+        Set(ByVal Value As String)
+            _Campo2 = Value
+            _campos(1) = Value
+        End Set
     End Property
     Property Titulo2() As String
         Get
@@ -104,10 +112,14 @@ Public Class ayudaF4x__CxC
             _titulos(1) = Titulocampo2
         End Set
     End Property
-    ReadOnly Property Campo3() As String
+    Property Campo3() As String
         Get
             Return _Campo3
         End Get
+        Set(ByVal Value As String)
+            _Campo3 = Value
+            _campos(2) = Value
+        End Set
     End Property
     Property Titulo3() As String
         Get
@@ -118,10 +130,14 @@ Public Class ayudaF4x__CxC
             _titulos(2) = Titulocampo3
         End Set
     End Property
-    ReadOnly Property Campo4() As String
+    Property Campo4() As String
         Get
             Return _Campo4
         End Get
+        Set(ByVal Value As String)
+            _Campo4 = Value
+            _campos(3) = Value
+        End Set
     End Property
     Property Titulo4() As String
         Get
@@ -134,10 +150,14 @@ Public Class ayudaF4x__CxC
     End Property
     Dim _Campo5 As String
     Dim _TituloCampo5 As String
-    ReadOnly Property Campo5() As String
+    Property Campo5() As String
         Get
             Return _Campo5
         End Get
+        Set(ByVal Value As String)
+            _Campo5 = Value
+            _campos(4) = Value
+        End Set
     End Property
     Property Titulo5() As String
         Get
@@ -150,10 +170,14 @@ Public Class ayudaF4x__CxC
     End Property
     Dim _Campo6 As String
     Dim _TituloCampo6 As String
-    ReadOnly Property Campo6() As String
+    Property Campo6() As String
         Get
             Return _Campo6
         End Get
+        Set(ByVal Value As String)
+            _Campo6 = Value
+            _campos(5) = Value
+        End Set
     End Property
     Property Titulo6() As String
         Get
@@ -349,6 +373,27 @@ Public Class ayudaF4x__CxC
         Catch ex As Exception
             System.Windows.Forms.MessageBox.Show(ex.Message)
         End Try
+    End Sub
+    ''' <summary>
+    ''' One grid column per Campo1..Campo6 that is set, in that order, headed by its title; the number
+    ''' of columns shown is kept in _countCampos.
+    ''' </summary>
+    Private Sub Grid__DarFormato()
+        Dim estilo As New DataGridTableStyle
+        estilo.MappingName = _DSDatos.TableName
+        estilo.ReadOnly = True
+        _countCampos = 0
+        For i As Integer = 0 To 5
+            If Not String.IsNullOrEmpty(_campos(i)) AndAlso _DSDatos.Columns.Contains(_campos(i)) Then
+                Dim columna As New DataGridTextBoxColumn
+                columna.MappingName = _campos(i)
+                columna.HeaderText = _titulos(i)
+                estilo.GridColumnStyles.Add(columna)
+                _countCampos += 1
+            End If
+        Next
+        Grid.TableStyles.Clear()
+        Grid.TableStyles.Add(estilo)
     End Sub
     Private Sub Grid__CalculaColumnas()
         Dim i As Integer

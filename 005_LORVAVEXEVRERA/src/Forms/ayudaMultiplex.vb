@@ -50,10 +50,14 @@ Namespace Forms
             End Set
         End Property
 
-        Public ReadOnly Property Campo1() As String
+        Public Property Campo1() As String
             Get
                 Return mCampo1
             End Get
+            Set(ByVal Value As String)
+                mCampo1 = Value
+                mCaptionCampo(0) = Value
+            End Set
         End Property
 
         Public Property Titulo1() As String
@@ -68,10 +72,14 @@ Namespace Forms
             End Set
         End Property
 
-        Public ReadOnly Property Campo2() As String
+        Public Property Campo2() As String
             Get
                 Return mCampo2
             End Get
+            Set(ByVal Value As String)
+                mCampo2 = Value
+                mCaptionCampo(1) = Value
+            End Set
         End Property
 
         Public Property Titulo2() As String
@@ -84,10 +92,14 @@ Namespace Forms
             End Set
         End Property
 
-        Public ReadOnly Property Campo3() As String
+        Public Property Campo3() As String
             Get
                 Return mCampo3
             End Get
+            Set(ByVal Value As String)
+                mCampo3 = Value
+                mCaptionCampo(2) = Value
+            End Set
         End Property
 
         Public Property Titulo3() As String
@@ -100,10 +112,14 @@ Namespace Forms
             End Set
         End Property
 
-        Public ReadOnly Property Campo4() As String
+        Public Property Campo4() As String
             Get
                 Return mCampo4
             End Get
+            Set(ByVal Value As String)
+                mCampo4 = Value
+                mCaptionCampo(3) = Value
+            End Set
         End Property
 
         Public Property Titulo4() As String
@@ -248,15 +264,20 @@ Namespace Forms
         End Function
 
         ''' <summary>
-        ''' Only one column is created, titled from Titulo1 and measured on mCaptionCampo(0). Errors
-        ''' jump to ErrSub and are only shown.
+        ''' One column per field that is set (Campo1 to Campo4), titled from its Titulo and measured on
+        ''' its values, as the rows carry one sub-item per such field. Errors jump to ErrSub and are only
+        ''' shown.
         ''' </summary>
         Private Sub CrearListViewColumnas()
             On Error GoTo ErrSub
             Dim i As Integer
 
             'Agrega las columnas del DataTable al ListView
-            Me.ListView1.Columns.Add(mTituloCampo(0), CInt(CheckWidth(mCaptionCampo(0), mTituloCampo(0))), HorizontalAlignment.Left)
+            For i = 0 To 3
+                If Not String.IsNullOrEmpty(mCaptionCampo(i)) Then
+                    Me.ListView1.Columns.Add(mTituloCampo(i), CInt(CheckWidth(mCaptionCampo(i), mTituloCampo(i))), HorizontalAlignment.Left)
+                End If
+            Next
             Exit Sub
 ErrSub:
             MessageBox.Show("Error en " & System.Reflection.MethodInfo.GetCurrentMethod.Name & " - " & Err.Description, "Error de Sistema", MessageBoxButtons.OK, MessageBoxIcon.Hand)
