@@ -539,8 +539,8 @@ Public Class Emitter
         Dim name = ""
         If TypeOf x Is ColumnReferenceExpression Then
             name = DirectCast(x, ColumnReferenceExpression).MultiPartIdentifier.Identifiers.Last().Value
-        ElseIf TypeOf x Is StringLiteral Then
-            name = DirectCast(x, StringLiteral).Value
+        ElseIf TypeOf x Is Literal Then
+            name = DirectCast(x, Literal).Value
         End If
         Select Case name.ToLowerInvariant()
             Case "year", "yy", "yyyy" : Return "YEAR"

@@ -131,7 +131,7 @@ Public Class Session
                 Return False
             End If
             Db.ChangeDatabase(Catalog.MariaName(real))
-            Database = real
+            Me.Database = real
         Catch ex As Exception
             W.Message(True, 4060, 1, 11, "The stand-in could not reach MariaDB: " & ex.Message, "", 1)
             W.Done(&HFD, 2, 0, 0)
@@ -140,7 +140,7 @@ Public Class Session
         End Try
         Dim size = Math.Max(512, Math.Min(32767, If(packetSize = 0, 4096, packetSize)))
         W.LoginAck()
-        W.EnvChangeString(1, Database, "master")
+        W.EnvChangeString(1, Me.Database, "master")
         W.EnvChangeBytes(7, TdsWriter.Collation, Array.Empty(Of Byte)())
         W.EnvChangeString(4, size.ToString(), "4096")
         W.Done(&HFD, 0, 0, 0)
