@@ -19,6 +19,89 @@ Public Class ServersTests
         Return Path.Combine(Setting("SERVERS_DIR"), server)
     End Function
 
+    ''' <summary>The messages the SMTP sink kept for this recipient (one Maildir file each).</summary>
+    Private Shared Function MailsTo(address As String) As List(Of String)
+        Return Directory.GetFiles(Path.Combine(Received("mail"), "new")).Select(Function(f) File.ReadAllText(f)).
+            Where(Function(m) m.Contains("X-RcptTo: " & address & vbLf)).ToList()
+    End Function
+
+    Private Shared Function Unique(prefix As String) As String
+        Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
+
+    Private Shared Function Attachment(text As String) As String
+        Dim name As String = Path.Combine(Path.GetTempPath(), Unique("acta") & ".txt")
+        File.WriteAllText(name, text)
+        Return name
+    End Function
+
+    <Fact>
+    Public Sub EmailMessageGoesToEachRecipientWithSubjectAndAttachment()
+        Dim first As String = Unique("ana") & "@minetra.test", second As String = Unique("luis") & "@minetra.test"
+        Dim subject As String = Unique("Reporte diario ")
+        Dim attached As String = Attachment("contenido del adjunto")
+
+        CLS_Email.SendEmailMessage(Host, CInt(Setting("SMTP_PORT")), "", "", "avisos@minetra.test", "Avisos Minetra",
+                                   New List(Of String) From {first, "no es correo", second}, subject, "Cuerpo del reporte",
+                                   False, False, New List(Of String) From {attached})
+
+        For Each address In {first, second}
+            Dim mail As String = MailsTo(address).Single()
+            Assert.Contains("Subject: " & subject, mail)
+            Assert.Contains("X-MailFrom: avisos@minetra.test", mail)
+            Assert.Contains("name=" & Path.GetFileName(attached), mail)
+            Assert.Contains(Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes("contenido del adjunto")), mail)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub NotificationEmailCarriesTheCalendarInvitation()
+        Dim address As String = Unique("agenda") & "@minetra.test"
+        Dim subject As String = Unique("Junta de seguimiento ")
+        Dim start As New Date(2024, 3, 4, 10, 0, 0)
+
+        CLS_Email.SendNotificationEmail(Host, CInt(Setting("SMTP_PORT")), "", "", False, "avisos@minetra.test", "Laura Vega <" & address & ">", "Avisos Minetra",
+                                        subject, "Revision de avances", start, start.AddHours(1), "Sala 2")
+
+        Dim mail As String = MailsTo(address).Single()
+        Assert.Contains("Subject: " & subject, mail)
+        Assert.Contains("content-type: text/calendar; method=REQUEST", mail)
+        ' The calendar part is quoted-printable: join its soft line breaks and decode =XX.
+        Dim calendar As String = Text.RegularExpressions.Regex.Replace(mail.Substring(mail.IndexOf("BEGIN:VCALENDAR")).Replace("=" & vbLf, ""),
+            "=([0-9A-F]{2})", Function(m) Chr(Convert.ToInt32(m.Groups(1).Value, 16)))
+        Dim lines = calendar.Split({vbCrLf, vbLf}, StringSplitOptions.None).ToList()
+        Dim eventLines = lines.Skip(lines.IndexOf("BEGIN:VEVENT")).TakeWhile(Function(l) l <> "END:VEVENT").ToList()
+        Assert.Contains("DTSTART:" & start.ToUniversalTime().ToString("yyyyMMdd\THHmmss\Z"), eventLines)
+        Assert.Contains("DTEND:" & start.AddHours(1).ToUniversalTime().ToString("yyyyMMdd\THHmmss\Z"), eventLines)
+        Assert.Contains("SUMMARY:" & subject, eventLines)
+        Assert.Contains("ATTENDEE;CN=""Laura Vega"";RSVP=TRUE:MAILTO:" & address, eventLines)
+        Assert.Contains("END:VEVENT", lines)
+    End Sub
+
+    <Fact>
+    Public Sub SendGridMailGoesOverStartTlsToEveryToAndCcAddress()
+        Dim toAddress As String = Unique("gerencia") & "@minetra.test", ccAddress As String = Unique("copia") & "@minetra.test"
+        Dim subject As String = Unique("Cierre mensual ")
+        Dim attached As String = Attachment("cierre")
+        Dim localCertificate As New System.Security.Cryptography.X509Certificates.X509Certificate2(Setting("SMTP_CERT"))
+        Dim previous = Net.ServicePointManager.ServerCertificateValidationCallback
+        ' Only the certificate of the SMTP sink on this machine is trusted.
+        Net.ServicePointManager.ServerCertificateValidationCallback =
+            Function(sender, certificate, chain, errors) certificate IsNot Nothing AndAlso certificate.GetCertHashString() = localCertificate.GetCertHashString()
+        Try
+            CLS_Email.SendEmailBySendGrid(Host, CInt(Setting("SMTP_TLS_PORT")), "avisos@minetra.test", "", subject, "Cierre listo", "avisos@minetra.test", "Avisos Minetra",
+                                          New List(Of String) From {toAddress}, New List(Of String) From {ccAddress}, New List(Of String) From {attached})
+        Finally
+            Net.ServicePointManager.ServerCertificateValidationCallback = previous
+        End Try
+
+        For Each address In {toAddress, ccAddress}
+            Dim mail As String = MailsTo(address).Single()
+            Assert.Contains("Subject: " & subject, mail)
+            Assert.Contains("name=" & Path.GetFileName(attached), mail)
+        Next
+    End Sub
+
     <Fact>
     Public Sub FtpUploadRenamesATakenNameAndTheFileCanBeFoundFetchedAndDeleted()
         Dim user As String = Setting("FTP_USER"), pass As String = Setting("FTP_PASSWORD")
