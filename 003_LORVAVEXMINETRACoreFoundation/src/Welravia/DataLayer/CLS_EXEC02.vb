@@ -42,7 +42,7 @@ Public Class CLS_EXEC02
     Public Function Insert(ExeConfig As CLS_OptionTypeInfo) As Integer
         Try
             If ExeConfig Is Nothing Then Throw New Exception("El parámetro 'ExeConfig' no debe ser Nulo")
-            Dim sSql As String = "INSERT INTO EJ_CTEXECONF (EXEC_TYPE,EXEC_PATH,EXEC_ICON) VALUES ('" & sqlEscape(ExeConfig.OptionType) & "','" & sqlEscape(ExeConfig.Path) & "','" & sqlEscape(ExeConfig.Icon) & "')"
+            Dim sSql As String = "INSERT INTO EJ_CTEXECONF (EXEC_TYPE,EXEC_PATH,EXEC_ICON) VALUES ('" & PROCNASA.Funciones.sqlEscape(ExeConfig.OptionType) & "','" & PROCNASA.Funciones.sqlEscape(ExeConfig.Path) & "','" & PROCNASA.Funciones.sqlEscape(ExeConfig.Icon) & "')"
             Return CInt(SQL.SQLDisconectedSchema.ExecuteScalar(sSql, _connectionString))
         Catch ex As Exception
             Dim msg As String = String.Format("Error insert {0}", ex.Message)
@@ -56,7 +56,7 @@ Public Class CLS_EXEC02
             If ExeConfig Is Nothing Then Throw New Exception("El parámetro 'ExeConfig' no debe ser Nulo")
             ' All three columns are overwritten, so empty properties on ExeConfig clear the stored
             ' values. The row is chosen by Id alone.
-            Dim sSql As String = String.Format("UPDATE EJ_CTEXECONF SET EXEC_TYPE='{0}', EXEC_PATH='{1}', EXEC_ICON='{2}' WHERE ID={3}", sqlEscape(ExeConfig.OptionType), sqlEscape(ExeConfig.Path), sqlEscape(ExeConfig.Icon), ExeConfig.Id)
+            Dim sSql As String = String.Format("UPDATE EJ_CTEXECONF SET EXEC_TYPE='{0}', EXEC_PATH='{1}', EXEC_ICON='{2}' WHERE ID={3}", PROCNASA.Funciones.sqlEscape(ExeConfig.OptionType), PROCNASA.Funciones.sqlEscape(ExeConfig.Path), PROCNASA.Funciones.sqlEscape(ExeConfig.Icon), ExeConfig.Id)
             Return CInt(SQL.SQLDisconectedSchema.ExecuteScalar(sSql, _connectionString))
         Catch ex As Exception
             Dim msg As String = String.Format("Error update {0}", ex.Message)
@@ -106,7 +106,7 @@ Public Class CLS_EXEC02
     Public Function GetEntityObject(OptionType As String) As CLS_OptionTypeInfo
         Dim res As CLS_OptionTypeInfo = Nothing
         Try
-            Dim _sql As String = String.Format("SELECT ID,EXEC_TYPE,EXEC_PATH,EXEC_ICON FROM EJ_CTEXECONF WHERE EXEC_TYPE='{0}'", sqlEscape(OptionType))
+            Dim _sql As String = String.Format("SELECT ID,EXEC_TYPE,EXEC_PATH,EXEC_ICON FROM EJ_CTEXECONF WHERE EXEC_TYPE='{0}'", PROCNASA.Funciones.sqlEscape(OptionType))
             Dim dt As DataTable = SQL.SQLDisconectedSchema.ExecuteDatatable(_sql, _connectionString)
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                 ' If several rows share the same EXEC_TYPE, only the first row returned is used.
@@ -151,7 +151,7 @@ Public Class CLS_EXEC02
     End Function
 
     Public Function GetId(OptionType As String) As Integer
-        Dim _sql As String = String.Format("SELECT ID FROM EJ_CTEXECONF WHERE EXEC_TYPE='{0}'", sqlEscape(OptionType))
+        Dim _sql As String = String.Format("SELECT ID FROM EJ_CTEXECONF WHERE EXEC_TYPE='{0}'", PROCNASA.Funciones.sqlEscape(OptionType))
         Return CInt(SqlHelper.ExecuteScalar(_sql, ConnectionString))
     End Function
 
@@ -239,7 +239,7 @@ Public Class CLS_EXEC02
         If Not String.IsNullOrEmpty(currentKeys) Then
             sSql.Append(" AND ")
         End If
-        sSql.Append(String.Format(" {0} = '{1}'", fieldName, sqlEscape(fieldValue)))
+        sSql.Append(String.Format(" {0} = '{1}'", fieldName, PROCNASA.Funciones.sqlEscape(fieldValue)))
 
         Return sSql.ToString
     End Function

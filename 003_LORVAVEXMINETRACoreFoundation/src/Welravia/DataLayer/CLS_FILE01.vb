@@ -66,7 +66,7 @@ Public Class CLS_FILE01
     Public Function SaveFileAndIconData(OptionId As Integer, Icon As Byte(), FileData As Byte()) As Boolean
         If OptionId > 0 AndAlso ((Icon IsNot Nothing AndAlso Icon.Length > 0) OrElse
                 (FileData IsNot Nothing AndAlso FileData.Length > 0)) Then
-            Dim dataOption As New CLS_DATA(ConnectionString)
+            Dim dataOption As New CLS_SQL_DATA(ConnectionString)
             dataOption.SetDataAdapter_("select * from Opciones_Menu where Id = " & OptionId)
 
             Dim dt As New DataTable
@@ -114,7 +114,7 @@ Public Class CLS_FILE01
 
                     If OptionId > 0 Then
                         If (.Icon IsNot Nothing AndAlso .Icon.Length > 0) OrElse (.FileData IsNot Nothing AndAlso .FileData.Length > 0) Then
-                            Dim dataOption As New CLS_DATA([GLOBAL].CONFIG.WelraviaConnectionString)
+                            Dim dataOption As New CLS_SQL_DATA([GLOBAL].CONFIG.WelraviaConnectionString)
                             dataOption.SetDataAdapter_("select * from Opciones_Menu where Id = " & .Id)
                             Dim dt As New DataTable
                             dataOption.DataAdapter.Fill(dt)

@@ -14,6 +14,11 @@ Public Class CLS_ModuleVariablesDAL
     Sub New(ByVal ModuleVariablesInfo As CLS_ModuleVariablesInfo)
         CargarDatos(ModuleVariablesInfo)
     End Sub
+    ''' <summary>
+    ''' Empty data layer for the business layer, which sets the connection string first.
+    ''' </summary>
+    Sub New()
+    End Sub
     Public Property ConnectionString As String
 
     Public Function Insert(ByVal ModuleVariablesInfo As CLS_ModuleVariablesInfo) As Integer

@@ -31,8 +31,8 @@ Public Class CLS_NIVMEN00
                 ' The id comes from the sequence SQ_NIVMEN00, not from Menu.Id. Booleans are
                 ' written as 1 or 0.
                 GetInsertScript = "INSERT INTO NIVMEN00 (id, MENPAD, NIVCOD, MENDES, MENSHR,MENACT,PRGSYS,PRGMEN,PRGTYP,VRA_ONLN,PRGSHT,PRG_MEN,PRGFIL) VALUES(SQ_NIVMEN00.NEXTVAL, " _
-                & .ParentId & ",'" & sqlEscape(.Code) & "','" & sqlEscape(.OptionName) & "','" & sqlEscape(.Description) & "'," _
-                & IIf(.IsActive, 1, 0) & "," & .SystemId & "," & .Permit & "," & IIf(.IsShortcut, 1, 0) & ",'" & sqlEscape(.ProgramCode) & "',0)"
+                & .ParentId & ",'" & PROCNASA.Funciones.sqlEscape(.Code) & "','" & PROCNASA.Funciones.sqlEscape(.OptionName) & "','" & PROCNASA.Funciones.sqlEscape(.Description) & "'," _
+                & IIf(.IsActive, 1, 0) & "," & .SystemId & "," & .Permit & "," & IIf(.IsShortcut, 1, 0) & ",'" & PROCNASA.Funciones.sqlEscape(.ProgramCode) & "',0)"
             End With
         Else
             ' A Nothing menu is refused here, so no statement is ever built for it.
@@ -84,7 +84,7 @@ Public Class CLS_NIVMEN00
                     ' Id picks the row. All other listed columns are overwritten with the object's
                     ' current values.
                     Sql = String.Format("update NIVMEN00 Set MENPAD={0},NIVCOD='{1}',MENDES='{2}',MENSHR='{3}',MENACT={4},PRGSYS={5},PRGMEN={6},PRG_MEN={7},PRGSHT='{8}' where Id={9}",
-                                        .ParentId, sqlEscape(.Code), sqlEscape(.OptionName), sqlEscape(.Description), IIf(.IsActive, 1, 0), .SystemId, .Permit, IIf(.IsShortcut, 1, 0), sqlEscape(.ProgramCode), .Id)
+                                        .ParentId, PROCNASA.Funciones.sqlEscape(.Code), PROCNASA.Funciones.sqlEscape(.OptionName), PROCNASA.Funciones.sqlEscape(.Description), IIf(.IsActive, 1, 0), .SystemId, .Permit, IIf(.IsShortcut, 1, 0), PROCNASA.Funciones.sqlEscape(.ProgramCode), .Id)
 
                 End With
             Else
@@ -261,13 +261,13 @@ Public Class CLS_NIVMEN00
                         If Not String.IsNullOrEmpty(Str.ToString().Trim()) Then
                             Str.Append(" AND ")
                         End If
-                        Str.Append(String.Format("NIVCOD='{0}'", sqlEscape(.Code)))
+                        Str.Append(String.Format("NIVCOD='{0}'", PROCNASA.Funciones.sqlEscape(.Code)))
                     End If
                     If Not .Description.Trim().ToUpper() = Aux.Description.Trim().ToUpper() Then
                         If Not String.IsNullOrEmpty(Str.ToString().Trim()) Then
                             Str.Append(" AND ")
                         End If
-                        Str.Append(String.Format("MENSHR='{0}'", sqlEscape(.Description)))
+                        Str.Append(String.Format("MENSHR='{0}'", PROCNASA.Funciones.sqlEscape(.Description)))
                     End If
                     If Not .Id = Aux.Id Then
                         If Not String.IsNullOrEmpty(Str.ToString().Trim()) Then
@@ -285,7 +285,7 @@ Public Class CLS_NIVMEN00
                         If Not String.IsNullOrEmpty(Str.ToString().Trim()) Then
                             Str.Append(" AND ")
                         End If
-                        Str.Append(String.Format("MENDES='{0}'", sqlEscape(.OptionName)))
+                        Str.Append(String.Format("MENDES='{0}'", PROCNASA.Funciones.sqlEscape(.OptionName)))
                     End If
                     If Not .Permit = Aux.Permit Then
                         If Not String.IsNullOrEmpty(Str.ToString().Trim()) Then
@@ -297,13 +297,13 @@ Public Class CLS_NIVMEN00
                         If Not String.IsNullOrEmpty(Str.ToString().Trim()) Then
                             Str.Append(" AND ")
                         End If
-                        Str.Append(String.Format("PRGSHT='{0}'", sqlEscape(.ProgramCode)))
+                        Str.Append(String.Format("PRGSHT='{0}'", PROCNASA.Funciones.sqlEscape(.ProgramCode)))
                     End If
                     If Not .ProgramCode = Aux.ProgramCode Then
                         If Not String.IsNullOrEmpty(Str.ToString().Trim()) Then
                             Str.Append(" AND ")
                         End If
-                        Str.Append(String.Format("PRGSHT='{0}'", sqlEscape(.ProgramCode)))
+                        Str.Append(String.Format("PRGSHT='{0}'", PROCNASA.Funciones.sqlEscape(.ProgramCode)))
                     End If
                     If Not .SystemId = Aux.SystemId Then
                         If Not String.IsNullOrEmpty(Str.ToString().Trim()) Then
@@ -431,7 +431,7 @@ Public Class CLS_NIVMEN00
 
                     '_____________________________________________
                     'CREATE OPTION MENU
-                    Str.AppendLine(String.Format("SELECT  MAX(id) FROM nivmen00 WHERE menpad={0} AND mendes='{1}'", MenuConfig.ParentId, sqlEscape(MenuConfig.OptionName)))
+                    Str.AppendLine(String.Format("SELECT  MAX(id) FROM nivmen00 WHERE menpad={0} AND mendes='{1}'", MenuConfig.ParentId, PROCNASA.Funciones.sqlEscape(MenuConfig.OptionName)))
                     Result = SqlHelper.ExecuteScalar(Str.ToString(), SQLCon, Trans)
 
 
@@ -448,10 +448,10 @@ Public Class CLS_NIVMEN00
                             For Each u As CLS_UserInfo In listUser
 
                                 Str = New StringBuilder
-                                Str.AppendLine(String.Format("INSERT INTO segopc00(menid,codigo) values({1},'{0}')", sqlEscape(u.Initials), Result.ToString()))
+                                Str.AppendLine(String.Format("INSERT INTO segopc00(menid,codigo) values({1},'{0}')", PROCNASA.Funciones.sqlEscape(u.Initials), Result.ToString()))
 
                                 Str.AppendLine("END;")
-                                Str.AppendLine(String.Format("SELECT id FROM segopc00 WHERE Menid = {1} and CODIGO='{0}'", sqlEscape(u.Initials), Result.ToString()))
+                                Str.AppendLine(String.Format("SELECT id FROM segopc00 WHERE Menid = {1} and CODIGO='{0}'", PROCNASA.Funciones.sqlEscape(u.Initials), Result.ToString()))
                                 SqlHelper.ExecuteNonQuery(Str.ToString(), SQLCon, Trans, 0)
 
                             Next
@@ -568,11 +568,11 @@ Public Class CLS_NIVMEN00
 
         ' Matching mantab00 rows are marked inactive rather than deleted. The match is on any key
         ' containing the program code.
-        Str.AppendLine(String.Format("update mantab00 m set inacti=1 where (m.mantab like 'RESUMENES%' OR m.mantab like 'INFORMES%') AND m.manclv LIKE '%{0}%'", sqlEscape(ProgramCode)))
+        Str.AppendLine(String.Format("update mantab00 m set inacti=1 where (m.mantab like 'RESUMENES%' OR m.mantab like 'INFORMES%') AND m.manclv LIKE '%{0}%'", PROCNASA.Funciones.sqlEscape(ProgramCode)))
         ' Option files are removed before their menu entries. Both match program codes ending with
         ' the given code.
-        Str.AppendLine(String.Format("delete FROM opcfil00 f WHERE f.menid IN (SELECT a.id FROM {0} a WHERE a.PRGSHT LIKE '%{1}')", NIVMEN00Const.Str_TableName, sqlEscape(ProgramCode)))
-        Str.AppendLine(String.Format("delete FROM NIVMEN00 a WHERE a.{0} LIKE '%{1}'", NIVMEN00Const.Col_PRGSHT, sqlEscape(ProgramCode)))
+        Str.AppendLine(String.Format("delete FROM opcfil00 f WHERE f.menid IN (SELECT a.id FROM {0} a WHERE a.PRGSHT LIKE '%{1}')", NIVMEN00Const.Str_TableName, PROCNASA.Funciones.sqlEscape(ProgramCode)))
+        Str.AppendLine(String.Format("delete FROM NIVMEN00 a WHERE a.{0} LIKE '%{1}'", NIVMEN00Const.Col_PRGSHT, PROCNASA.Funciones.sqlEscape(ProgramCode)))
 
         SqlHelper.ExecuteNonQuery(Str.ToString(), ConnectionString)
 

@@ -35,7 +35,7 @@ Namespace Welravia.DataLayer
         Public Function Insert() As Integer
             Try
                 Dim _qInsert As String = "INSERT INTO SESS_VARS_CAT([Module_Name],[Var_Name],[Var_Desc],[Var_Type],[Create_Date],[Var_Mode]) VALUES(" & sqlEscape(Module_Name) & "," & sqlEscape(Var_Name) & "," & sqlEscape(Var_Desc) & "," & sqlEscape(Var_Type) & "," & Create_Date & "," & sqlEscape(Var_Mode) & ")"
-                Return CInt(DataAccess.SqlHelper.ExecuteScalar(_qInsert, WelraviaConnectionString))
+                Return CInt(DataAccess.SqlHelper.ExecuteScalar(_qInsert, CONFIG.WelraviaConnectionString))
             Catch ex As Exception
                 Console.WriteLine("DataLayer: Error in Insert: " & ex.TargetSite.Name & " - " & ex.Message)
                 Return -1
@@ -45,7 +45,7 @@ Namespace Welravia.DataLayer
         Public Function Update() As Integer
             Try
                 Dim _qUpdate As String = "UPDATE SESS_VARS_CAT Set [Module_Name]=" & sqlEscape(Module_Name) & ",[Var_Name]=" & sqlEscape(Var_Name) & ",[Var_Desc]=" & sqlEscape(Var_Desc) & ",[Var_Type]=" & sqlEscape(Var_Type) & ",[Create_Date]=" & Create_Date & ",[Var_Mode]=" & sqlEscape(Var_Mode) & " WHERE [Module_Name]=" & sqlEscape(Module_Name) & " AND [Var_Name]=" & sqlEscape(Var_Name) & ""
-                Return CInt(DataAccess.SqlHelper.ExecuteScalar(_qUpdate, WelraviaConnectionString))
+                Return CInt(DataAccess.SqlHelper.ExecuteScalar(_qUpdate, CONFIG.WelraviaConnectionString))
             Catch ex As Exception
                 Console.WriteLine("DataLayer: Error in Update: " & ex.TargetSite.Name & " - " & ex.Message)
                 Return -1
@@ -55,7 +55,7 @@ Namespace Welravia.DataLayer
         Public Function Delete() As Integer
             Try
                 Dim _qDelete As String = "DELETE FROM SESS_VARS_CAT WHERE [Module_Name]=" & sqlEscape(Module_Name) & " AND [Var_Name]=" & sqlEscape(Var_Name) & ""
-                Return CInt(DataAccess.SqlHelper.ExecuteScalar(_qDelete, WelraviaConnectionString))
+                Return CInt(DataAccess.SqlHelper.ExecuteScalar(_qDelete, CONFIG.WelraviaConnectionString))
             Catch ex As Exception
                 Console.WriteLine("DataLayer: Error in Delete: " & ex.TargetSite.Name & " - " & ex.Message)
                 Return -1
@@ -69,7 +69,7 @@ Namespace Welravia.DataLayer
         Private Sub LoadfromDB(mName As String, vName As String)
             Try
                 Dim _qRead As String = "SELECT * FROM SESS_VARS_CAT WHERE [Module_Name]=" & sqlEscape(mName) & " AND [Var_Name]=" & sqlEscape(vName) & ""
-                Dim _Tab As DataTable = DataAccess.SqlHelper.ExecuteDatatable(_qRead, WelraviaConnectionString)
+                Dim _Tab As DataTable = DataAccess.SqlHelper.ExecuteDatatable(_qRead, CONFIG.WelraviaConnectionString)
                 If _Tab IsNot Nothing AndAlso _Tab.Rows.Count > 0 Then
                     With Me
                         .Module_Name = _Tab.Rows(0)("Module_Name").ToString.Trim
@@ -143,7 +143,7 @@ Namespace Welravia.DataLayer
 
                     If _qFind.Trim <> String.Empty Then _qFind = " WHERE " & _qFind
                     Dim _qRead As String = "SELECT * FROM SESS_VARS_CAT" & _qFind & ""
-                    Dim _Tab As DataTable = DataAccess.SqlHelper.ExecuteDatatable(_qRead, WelraviaConnectionString)
+                    Dim _Tab As DataTable = DataAccess.SqlHelper.ExecuteDatatable(_qRead, CONFIG.WelraviaConnectionString)
                     If _Tab IsNot Nothing AndAlso _Tab.Rows.Count > 0 Then
                         Dim _Found() As CLS_SESS_VARS_CAT = New CLS_SESS_VARS_CAT() {}
                         For Each _r As DataRow In _Tab.Rows

@@ -50,16 +50,16 @@ Public Class CLS_TASKLIST_DET
                     "VALUES (" & _
                     Entity.TaskListId & "," & _
                     Entity.ItemId & "," & _
-                    "'" & sqlEscape(Entity.ItemDescription) & "'," & _
+                    "'" & PROCNASA.Funciones.sqlEscape(Entity.ItemDescription) & "'," & _
                     Entity.ItemTypeId & "," & _
-                    "'" & sqlEscape(Entity.ItemParam) & "'," & _
+                    "'" & PROCNASA.Funciones.sqlEscape(Entity.ItemParam) & "'," & _
                     Entity.ItemOrder & "," & _
                     Entity.NextItemSucc & "," & _
                     Entity.NextItemFail & "," & _
                     Entity.EnabledStatus & "," & _
                     Entity.ExecutionStatus & "," & _
-                    "'" & sqlEscape(Entity.InputVariables) & "'," & _
-                    "'" & sqlEscape(Entity.OutputVariables) & "'" & _
+                    "'" & PROCNASA.Funciones.sqlEscape(Entity.InputVariables) & "'," & _
+                    "'" & PROCNASA.Funciones.sqlEscape(Entity.OutputVariables) & "'" & _
                     ")"
 
                 id = SqlHelper.ExecuteScalar(sql, ConnectionString)
@@ -104,16 +104,16 @@ Public Class CLS_TASKLIST_DET
                                      {
                                         Entity.TaskListId, _
                                         Entity.ItemId, _
-                                        sqlEscape(Entity.ItemDescription), _
+                                        PROCNASA.Funciones.sqlEscape(Entity.ItemDescription), _
                                         Entity.ItemTypeId, _
-                                        sqlEscape(Entity.ItemParam), _
+                                        PROCNASA.Funciones.sqlEscape(Entity.ItemParam), _
                                         Entity.ItemOrder, _
                                         Entity.NextItemSucc, _
                                         Entity.NextItemFail, _
                                         Entity.EnabledStatus, _
                                         Entity.ExecutionStatus, _
-                                        sqlEscape(Entity.InputVariables), _
-                                        sqlEscape(Entity.OutputVariables)}
+                                        PROCNASA.Funciones.sqlEscape(Entity.InputVariables), _
+                                        PROCNASA.Funciones.sqlEscape(Entity.OutputVariables)}
                                      )
 
                 performed = Sqlhelper.ExecuteScalar(sql, Connectionstring)
@@ -256,9 +256,9 @@ Public Class CLS_TASKLIST_DET
                 ' fields must match exactly.
                 If String.Compare(TaskItem.ItemDescription, tli.ItemDescription, True) <> 0 Then
                     If sqlwhere.Trim = String.Empty Then
-                        sqlwhere = sqlwhere & String.Format("ItemDescription LIKE '%{0}%'", sqlEscape(TaskItem.ItemDescription))
+                        sqlwhere = sqlwhere & String.Format("ItemDescription LIKE '%{0}%'", PROCNASA.Funciones.sqlEscape(TaskItem.ItemDescription))
                     Else
-                        sqlwhere = sqlwhere & String.Format(" AND ItemDescription LIKE '%{0}%'", sqlEscape(TaskItem.ItemDescription))
+                        sqlwhere = sqlwhere & String.Format(" AND ItemDescription LIKE '%{0}%'", PROCNASA.Funciones.sqlEscape(TaskItem.ItemDescription))
                     End If
                 End If
                 If TaskItem.ItemId <> tli.ItemId Then
@@ -298,23 +298,23 @@ Public Class CLS_TASKLIST_DET
                 End If
                 If String.Compare(TaskItem.OutputVariables, tli.OutputVariables, True) <> 0 Then
                     If sqlwhere.Trim = String.Empty Then
-                        sqlwhere = sqlwhere & String.Format("OutputVariables = '{0}'", sqlEscape(TaskItem.OutputVariables))
+                        sqlwhere = sqlwhere & String.Format("OutputVariables = '{0}'", PROCNASA.Funciones.sqlEscape(TaskItem.OutputVariables))
                     Else
-                        sqlwhere = sqlwhere & String.Format(" AND OutputVariables = '{0}'", sqlEscape(TaskItem.OutputVariables))
+                        sqlwhere = sqlwhere & String.Format(" AND OutputVariables = '{0}'", PROCNASA.Funciones.sqlEscape(TaskItem.OutputVariables))
                     End If
                 End If
                 If String.Compare(TaskItem.InputVariables, tli.InputVariables, True) <> 0 Then
                     If sqlwhere.Trim = String.Empty Then
-                        sqlwhere = sqlwhere & String.Format("InputVariables = '{0}'", sqlEscape(TaskItem.InputVariables))
+                        sqlwhere = sqlwhere & String.Format("InputVariables = '{0}'", PROCNASA.Funciones.sqlEscape(TaskItem.InputVariables))
                     Else
-                        sqlwhere = sqlwhere & String.Format(" AND InputVariables = '{0}'", sqlEscape(TaskItem.InputVariables))
+                        sqlwhere = sqlwhere & String.Format(" AND InputVariables = '{0}'", PROCNASA.Funciones.sqlEscape(TaskItem.InputVariables))
                     End If
                 End If
                 If String.Compare(TaskItem.ItemParam, tli.ItemParam, True) <> 0 Then
                     If sqlwhere.Trim = String.Empty Then
-                        sqlwhere = sqlwhere & String.Format("ItemParam = '{0}'", sqlEscape(TaskItem.ItemParam))
+                        sqlwhere = sqlwhere & String.Format("ItemParam = '{0}'", PROCNASA.Funciones.sqlEscape(TaskItem.ItemParam))
                     Else
-                        sqlwhere = sqlwhere & String.Format(" AND ItemParam = '{0}'", sqlEscape(TaskItem.ItemParam))
+                        sqlwhere = sqlwhere & String.Format(" AND ItemParam = '{0}'", PROCNASA.Funciones.sqlEscape(TaskItem.ItemParam))
                     End If
                 End If
                 If TaskItem.ExecutionStatus <> tli.ExecutionStatus Then

@@ -37,9 +37,9 @@ Public Class CLS_TASKLIST_LOG
         Try
             Dim sql As String = "INSERT INTO OPER_MINETRA_TASKLIST_LOG" _
                                 & "(TaskList_Id,TaskList_Name,Item_Id,Item_Desc,Item_Order,Event_Type,Event_Date,Event_Desc,Event_Result,Event_User) " _
-                                & "VALUES (" & TaskList_id & "," & sqlEscape(TaskList_Name) & "," & Item_Id & "," & sqlEscape(Item_Desc) _
-                                & "," & Item_Order & "," & Event_Type & "," & Event_Date & "," & sqlEscape(Event_Desc) _
-                                & "," & Event_Result & "," & sqlEscape(Event_User) & ") "
+                                & "VALUES (" & TaskList_id & "," & PROCNASA.Funciones.sqlEscape(TaskList_Name) & "," & Item_Id & "," & PROCNASA.Funciones.sqlEscape(Item_Desc) _
+                                & "," & Item_Order & "," & Event_Type & "," & Event_Date & "," & PROCNASA.Funciones.sqlEscape(Event_Desc) _
+                                & "," & Event_Result & "," & PROCNASA.Funciones.sqlEscape(Event_User) & ") "
             Return SqlHelper.ExecuteScalar(sql, [GLOBAL].CONFIG.WelraviaConnectionString)
         Catch ex As Exception
             Console.WriteLine("Error en " & ex.TargetSite.Name & ": " & ex.Message)

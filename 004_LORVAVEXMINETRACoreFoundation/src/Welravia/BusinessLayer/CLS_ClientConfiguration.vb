@@ -15,7 +15,7 @@ Namespace Welravia.BusinessLayer
         ''' The data object is created with the field, so ConnectionString can be used right after
         ''' construction.
         ''' </summary>
-        Private WithEvents dal As New CLS_CONFIG99
+        Private WithEvents dal As New DataLayer.CLS_CONFIG99
 
         Public Property ConnectionString() As String
             Get

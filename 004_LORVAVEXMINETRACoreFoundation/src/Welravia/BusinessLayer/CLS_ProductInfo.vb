@@ -61,7 +61,7 @@ Namespace Welravia.BusinessLayer
                     Ctrl.LicenseServiceActive()
                     ' ProjectCode must convert to an Integer. If it does not, the conversion error
                     ' is swallowed by the Catch below.
-                    Ctrl.UpdateProjectVersion(CInt(ProjectCode), ProductInfo.WelraviaVersion)
+                    Ctrl.UpdateProjectVersion(CInt(LORVAVEX.EVRERA.GLOBAL.CONFIG.ProjectCode), ProductInfo.WelraviaVersion)
                 Catch
 
                 End Try
