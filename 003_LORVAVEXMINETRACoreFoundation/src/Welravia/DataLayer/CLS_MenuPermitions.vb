@@ -50,7 +50,7 @@ Public Class CLS_MenuPermitions
             Dim sqlStr As New StringBuilder
             For Each drItem As DataRow In dtMenu.Rows
                 sqlStr.AppendLine($"INSERT INTO NIVMEN19 (nms_initials, nms_item, Permition)
-                                    VALUES ('{SqlText(Initials)}', {drItem("nms_item")}, {1})")
+                                    VALUES ('{SqlText(Initials)}', {drItem("id")}, {1})")
             Next
             SqlHelper.ExecuteNonQuery(sqlStr.ToString(), ConnectionString)
             Return True

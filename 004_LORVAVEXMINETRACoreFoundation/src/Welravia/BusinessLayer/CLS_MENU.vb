@@ -257,7 +257,7 @@ Namespace Welravia.BusinessLayer
                 ' original order.
                 Dim menu_select As DataTable = Menu.Clone
                 For Each dr As DataRow In Menu.Rows
-                    Dim id_menu As Integer = dr("ID_MENU")
+                    Dim id_menu As Integer = dr("id")
                     If (ExisteenMenuUsuario(id_menu, MenuUsuario)) Then
                         menu_select.ImportRow(dr)
                     End If
