@@ -176,12 +176,12 @@ Public Class CLS_CRM : Inherits CLS_AssemblyStructure
                 w_MenuData.CreateMenuOption(w_MasterId, CRM.My.Resources.Common.CaptMenu_Table, String.Empty, Front.My.Resources.CaptAsm_Front, String.Format(Front.My.Resources.OpenMethod, Front.My.Resources.CLS_GeneralConfig), Front.My.Resources.CaptBook_Table, Nothing, String.Empty, CRM.My.Resources.CLS_CRM)
 
                 'Libros Maestros Comunes
-                w_MenuData.CreateMenuOption(w_MasterId, CRM.My.Resources.Common.CaptMenu_Countries, String.Empty, Front.My.Resources.CaptAsm_Front, w_bookData.GetId(eBook.My.Resources.Common.NameBook_Country), Nothing, String.Empty, CRM.My.Resources.CLS_CRM)
-                w_MenuData.CreateMenuOption(w_MasterId, CRM.My.Resources.Common.CaptMenu_States, String.Empty, Front.My.Resources.CaptAsm_Front, w_bookData.GetId(eBook.My.Resources.Common.NameBook_State), Nothing, String.Empty, CRM.My.Resources.CLS_CRM)
+                w_MenuData.CreateMenuOption(w_MasterId, CRM.My.Resources.Common.CaptMenu_Countries, String.Empty, Front.My.Resources.CaptAsm_Front, w_bookData.GetId(CoreFoundation.eBOOK.DataLayer.DefaultBooks.Country.BookName), Nothing, String.Empty, CRM.My.Resources.CLS_CRM)
+                w_MenuData.CreateMenuOption(w_MasterId, CRM.My.Resources.Common.CaptMenu_States, String.Empty, Front.My.Resources.CaptAsm_Front, w_bookData.GetId(CoreFoundation.eBOOK.DataLayer.DefaultBooks.State.BookName), Nothing, String.Empty, CRM.My.Resources.CLS_CRM)
 
                 w_MenuData.CreateMenuOption(w_MasterId, CRM.My.Resources.Common.CaptMenu_Supplier, String.Empty, Front.My.Resources.CaptAsm_Front, String.Format(Front.My.Resources.OpenMethod, CRM.My.Resources.Common.CaptMenu_Supplier), CRM.My.Resources.Libro_Proveedores, Nothing, String.Empty, CRM.My.Resources.CLS_CRM)
 
-                w_MenuData.CreateMenuOption(w_MasterId, CRM.My.Resources.Common.CaptMenu_Clients, String.Empty, Front.My.Resources.CaptAsm_Front, w_bookData.GetId(eBook.My.Resources.Common.NameBook_Client), Nothing, String.Empty, CRM.My.Resources.CLS_CRM)
+                w_MenuData.CreateMenuOption(w_MasterId, CRM.My.Resources.Common.CaptMenu_Clients, String.Empty, Front.My.Resources.CaptAsm_Front, w_bookData.GetId(CoreFoundation.eBook.BusinessLayer.DefaultBooks.Client.BookName), Nothing, String.Empty, CRM.My.Resources.CLS_CRM)
                 w_MenuData.CreateMenuOption(w_MasterId, CRM.My.Resources.Common.CaptMenu_MarketSegment, String.Empty, Front.My.Resources.CaptAsm_Front, w_bookData.GetId(CRM.My.Resources.Common.NameBook_MarketSegment), Nothing, String.Empty, CRM.My.Resources.CLS_CRM)
                 w_MenuData.CreateMenuOption(w_MasterId, CRM.My.Resources.Common.CaptMenu_Status, String.Empty, Front.My.Resources.CaptAsm_Front, w_bookData.GetId(CRM.My.Resources.Common.NameBook_Status), Nothing, String.Empty, CRM.My.Resources.CLS_CRM)
                 w_MenuData.CreateMenuOption(w_MasterId, CRM.My.Resources.Common.CaptMenu_CoreBusines, String.Empty, Front.My.Resources.CaptAsm_Front, String.Format(Front.My.Resources.OpenMethod, Front.My.Resources.CLS_GeneralConfig), Front.My.Resources.CaptBook_CoreBusiness, Nothing, String.Empty, CRM.My.Resources.CLS_CRM)
@@ -443,9 +443,9 @@ Public Class CLS_CRM : Inherits CLS_AssemblyStructure
             Return New CoreFoundation.eBook.BusinessLayer.CLS_BookStructure(CRM.My.Resources.CLS_CRM, w_BookInfo, w_NameBook, w_Template)
 
         Catch w_Exp As Exception
-            ' Errors here are formatted with the eBook resource ErrM_PO_Invalid_BooksInfo rather
-            ' than the CRM resource the other methods use.
-            FaultMethod = String.Format(eBook.My.Resources.ErrM_PO_Invalid_BooksInfo, w_Exp.Message)
+            ' Errors here are formatted with ErrM_PO_Invalid_BooksInfo rather than the message the
+            ' other methods use.
+            FaultMethod = String.Format(CRM.My.Resources.ErrM_PO_Invalid_BooksInfo, w_Exp.Message)
             Console.WriteLine(FaultMethod)
             Throw New Exception(FaultMethod)
         End Try
@@ -542,7 +542,7 @@ Public Class CLS_CRM : Inherits CLS_AssemblyStructure
             Return New CoreFoundation.eBook.BusinessLayer.CLS_BookStructure(CRM.My.Resources.CLS_CRM, w_BookInfo, w_NameBook, w_Template)
 
         Catch w_Exp As Exception
-            FaultMethod = String.Format(eBook.My.Resources.ErrM_PO_Invalid_BooksInfo, w_Exp.Message)
+            FaultMethod = String.Format(CRM.My.Resources.ErrM_PO_Invalid_BooksInfo, w_Exp.Message)
             Console.WriteLine(FaultMethod)
             Throw New Exception(FaultMethod)
         End Try

@@ -736,3 +736,565 @@ Namespace My.Resources
         End Property
     End Module
 End Namespace
+
+' Texts of the CRM and Front modules (CRM.My.Resources, Front.My.Resources), read from the same .resx.
+Namespace CRM.My.Resources
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module Resources
+        
+        Friend ReadOnly Property CRM_ModuleDescription() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_CRM_ModuleDescription", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CLS_CRM() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_CLS_CRM", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CLS_Client() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_CLS_Client", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property BaseReports_Methods() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_BaseReports_Methods", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Libro_Proveedores() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Libro_Proveedores", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Libro_Oficinas_Venta() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Libro_Oficinas_Venta", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Libro_Ejecutivos_Venta() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Libro_Ejecutivos_Venta", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Libro_Gestion_Campanas() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Libro_Gestion_Campanas", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Cap_SegmentAnalytic() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Cap_SegmentAnalytic", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CaptBook_CampainManagment() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_CaptBook_CampainManagment", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CaptBook_EndUserName() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_CaptBook_EndUserName", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CaptClientBirthDate() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_CaptClientBirthDate", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CaptClientCode() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_CaptClientCode", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CaptClientStatus() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_CaptClientStatus", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CaptColumn_Folder() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_CaptColumn_Folder", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CaptFields_ClientsBook() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_CaptFields_ClientsBook", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CaptFields_ClientsBookName() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_CaptFields_ClientsBookName", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CaptFields_ClientsBookSurname() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_CaptFields_ClientsBookSurname", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CaptFields_ClientsBookSurnameName() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_CaptFields_ClientsBookSurnameName", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property ErrM_PO_Invalid_BooksInfo() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_ErrM_PO_Invalid_BooksInfo", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property FieldID() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_FieldID", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property FieldBookId() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_FieldBookId", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property FieldPageName() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_FieldPageName", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property FieldPageDescription() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_FieldPageDescription", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property FieldRelationFieldName() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_FieldRelationFieldName", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property FieldRelationType() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_FieldRelationType", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property FieldViewId() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_FieldViewId", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property SQLGetCustomerAdditional_By_Id() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_SQLGetCustomerAdditional_By_Id", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property SQLSeparadorRestricciones() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_SQLSeparadorRestricciones", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property SQLAsignacionIgualQue() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_SQLAsignacionIgualQue", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property SQLAsignacionSimilarA() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_SQLAsignacionSimilarA", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property SQL1isEqual1() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_SQL1isEqual1", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property SQLSelectFiltradoConOrden() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_SQLSelectFiltradoConOrden", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property SQLSelectFiltradoOrdenSimple() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_SQLSelectFiltradoOrdenSimple", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property ReportInitSQL() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_ReportInitSQL", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property ReportLibro() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_ReportLibro", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property ReportSelectSQLstr() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_ReportSelectSQLstr", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property ReportSelectSQLstrstr() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_ReportSelectSQLstrstr", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property ReportSelectSQLstrnum() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_ReportSelectSQLstrnum", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property ReportFromSQL() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_ReportFromSQL", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property ReportWhereSQL() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_ReportWhereSQL", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Error_No_Existe_Libro_Sistema() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Error_No_Existe_Libro_Sistema", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Error_No_Existe_Libro_Reporte() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Error_No_Existe_Libro_Reporte", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Error_Obtener_Entidad() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Error_Obtener_Entidad", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Error_Datatable_Invalido() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Error_Datatable_Invalido", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Error_ObjetoNulo_Para_Insertar() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Error_ObjetoNulo_Para_Insertar", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Error_ObjetoNulo_Para_Buscar() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Error_ObjetoNulo_Para_Buscar", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Error_Insertar_Objeto_BD() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Error_Insertar_Objeto_BD", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Error_Actualizar_Objeto_BD() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Error_Actualizar_Objeto_BD", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Error_Buscar_Objetos() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Error_Buscar_Objetos", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Error_Obtener_datatable() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Error_Obtener_datatable", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+    End Module
+
+    Friend NotInheritable Class Common
+        
+        Friend Shared ReadOnly Property CaptMsg_RemoveBook() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMsg_RemoveBook", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property MsgErr_VerifyTemplate() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_MsgErr_VerifyTemplate", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptName() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptName", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptClientSurname() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptClientSurname", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptClientType() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptClientType", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptClientStatus() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptClientStatus", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptClientCode() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptClientCode", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptClientBirthDate() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptClientBirthDate", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property NameBook_ClientsBook() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_NameBook_ClientsBook", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property NameBook_MarketSegment() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_NameBook_MarketSegment", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property NameBook_Status() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_NameBook_Status", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMenu_Maestro() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMenu_Maestro", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMenu_Table() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMenu_Table", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMenu_Countries() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMenu_Countries", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMenu_States() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMenu_States", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMenu_Supplier() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMenu_Supplier", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMenu_Clients() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMenu_Clients", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMenu_MarketSegment() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMenu_MarketSegment", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMenu_Status() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMenu_Status", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMenu_CoreBusines() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMenu_CoreBusines", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMenu_EndUser() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMenu_EndUser", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMenu_SalesOffice() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMenu_SalesOffice", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMenu_SalesOfficeExecutive() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMenu_SalesOfficeExecutive", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMenu_BasicReports() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMenu_BasicReports", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMenu_ClientSubset() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMenu_ClientSubset", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMnu_Mngr() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMnu_Mngr", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMnu_Rpts() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMnu_Rpts", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMnu_GestionRpt() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMnu_GestionRpt", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMnu_GestionRptByClient() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMnu_GestionRptByClient", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMnu_Visit() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMnu_Visit", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptMnu_ZoneGestionRpt() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptMnu_ZoneGestionRpt", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptBook_ListOfClients() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptBook_ListOfClients", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptBook_SalesVendorsRpts() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptBook_SalesVendorsRpts", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptBook_CampainGestion() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptBook_CampainGestion", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property CaptSegment_Analytic() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CRM_Common_CaptSegment_Analytic", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+    End Class
+End Namespace
+
+Namespace Front.My.Resources
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module Resources
+        
+        Friend ReadOnly Property CaptAsm_Front() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("Front_CaptAsm_Front", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property OpenMethod() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("Front_OpenMethod", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CLS_GeneralConfig() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("Front_CLS_GeneralConfig", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CaptBook_Table() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("Front_CaptBook_Table", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CaptBook_CoreBusiness() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("Front_CaptBook_CoreBusiness", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+    End Module
+End Namespace

@@ -1,0 +1,18 @@
+Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
+Imports LORVAVEX.MINETRA.CoreFoundation.CRM.EntityObjects
+
+Namespace CRM.BusinessLayer
+    ''' <summary>
+    ''' Book of the client status values.
+    ''' </summary>
+    Public Class CLS_StatusBAL
+        Public Const BookName As String = "CRM_Status"
+
+        Public Shared Function GetBookStructure(ByVal AssemblyName As String) As CLS_BookStructure
+            Return NewBookStructure(AssemblyName, BookName, "Estatus de clientes",
+                                    NewField(CLS_StatusInfo.FieldName.Code, "Código", "String", 20),
+                                    NewField(CLS_StatusInfo.FieldName.Name, "Nombre", "String", 100),
+                                    NewField(CLS_StatusInfo.FieldName.Description, "Descripción", "String", 255))
+        End Function
+    End Class
+End Namespace
