@@ -24,16 +24,15 @@ Public Class CLS_ModuleVariablesDAL
     Public Function Insert(ByVal ModuleVariablesInfo As CLS_ModuleVariablesInfo) As Integer
         Try
             Dim sqlstring As String
-            ' The sqlEscape output is placed without added quotes, so it must produce a complete
-            ' literal; only CreateDate gets its quotes here. CStr writes the date in the current
-            ' culture's format, so the server has to accept that format.
+            ' Every text value is quoted here after sqlEscape doubles its quotes. CStr writes the date
+            ' in the current culture's format, so the server has to accept that format.
             sqlstring = "INSERT INTO NOMINA65 (ModuleName, VariableName,Description,Type,CreateDate, Mode)" &
-                        "VALUES (" & Funciones.sqlEscape(ModuleVariablesInfo.ModuleName) & ", " &
-                                  Funciones.sqlEscape(ModuleVariablesInfo.VariableName) & ", " &
-                                  Funciones.sqlEscape(ModuleVariablesInfo.Description) & ", " &
-                                  Funciones.sqlEscape(ModuleVariablesInfo.Type) & ", " &
+                        "VALUES (" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.ModuleName) & "'" & ", " &
+                                  "'" & Funciones.sqlEscape(ModuleVariablesInfo.VariableName) & "'" & ", " &
+                                  "'" & Funciones.sqlEscape(ModuleVariablesInfo.Description) & "'" & ", " &
+                                  "'" & Funciones.sqlEscape(ModuleVariablesInfo.Type) & "'" & ", " &
                                   "'" & CStr(ModuleVariablesInfo.CreateDate) & "'" & ", " &
-                                  Funciones.sqlEscape(ModuleVariablesInfo.Mode) & ")"
+                                  "'" & Funciones.sqlEscape(ModuleVariablesInfo.Mode) & "'" & ")"
             ' Any exception is written to the console and turned into -1, so callers must check
             ' for -1 rather than catch.
             Dim i As Integer = CInt(LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(sqlstring, [GLOBAL].CONFIG.WelraviaConnectionString))
@@ -49,14 +48,14 @@ Public Class CLS_ModuleVariablesDAL
             Dim sqlstring As String
             ' The WHERE matches on the same ModuleName and VariableName being set, so these key
             ' fields cannot be renamed through this method.
-            sqlstring = "UPDATE NOMINA65 SET ModuleName=" & Funciones.sqlEscape(ModuleVariablesInfo.ModuleName) & ", " &
-                                            "VariableName=" & Funciones.sqlEscape(ModuleVariablesInfo.VariableName) & ", " &
-                                            "Description=" & Funciones.sqlEscape(ModuleVariablesInfo.Description) & ", " &
-                                            "Type=" & Funciones.sqlEscape(ModuleVariablesInfo.Type) & ", " &
+            sqlstring = "UPDATE NOMINA65 SET ModuleName=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.ModuleName) & "'" & ", " &
+                                            "VariableName=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.VariableName) & "'" & ", " &
+                                            "Description=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.Description) & "'" & ", " &
+                                            "Type=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.Type) & "'" & ", " &
                                             "CreateDate='" & CStr(ModuleVariablesInfo.CreateDate) & "', " &
-                                            "Mode=" & Funciones.sqlEscape(ModuleVariablesInfo.Mode) & " " &
-                                            "WHERE ModuleName=" & Funciones.sqlEscape(ModuleVariablesInfo.ModuleName) &
-                                            " AND VariableName=" & Funciones.sqlEscape(ModuleVariablesInfo.VariableName)
+                                            "Mode=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.Mode) & "'" & " " &
+                                            "WHERE ModuleName=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.ModuleName) & "'" &
+                                            " AND VariableName=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.VariableName) & "'"
             Dim i As Integer = CInt(LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(sqlstring, [GLOBAL].CONFIG.WelraviaConnectionString))
             Return i
         Catch ex As Exception
@@ -68,8 +67,8 @@ Public Class CLS_ModuleVariablesDAL
         Try
             Dim sqlstring As String
             ' Removes only rows matching both ModuleName and VariableName. Any exception gives -1.
-            sqlstring = "DELETE NOMINA65 WHERE ModuleName=" & Funciones.sqlEscape(ModuleVarianlesInfo.ModuleName) & " AND " &
-                                               "VariableName=" & Funciones.sqlEscape(ModuleVarianlesInfo.VariableName)
+            sqlstring = "DELETE NOMINA65 WHERE ModuleName=" & "'" & Funciones.sqlEscape(ModuleVarianlesInfo.ModuleName) & "'" & " AND " &
+                                               "VariableName=" & "'" & Funciones.sqlEscape(ModuleVarianlesInfo.VariableName) & "'"
             Dim i As Integer = CInt(LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(sqlstring, [GLOBAL].CONFIG.WelraviaConnectionString))
             Return i
         Catch ex As Exception
@@ -110,8 +109,8 @@ Public Class CLS_ModuleVariablesDAL
     Private Sub CargarDatos(ByVal ModuleVariablesInfo As CLS_ModuleVariablesInfo)
         Dim dt As DataTable
         Try
-            Dim sqlstring As String = "SELECT * FROM NOMINA65 WHERE ModuleName=" & Funciones.sqlEscape(ModuleVariablesInfo.ModuleName) & " AND " &
-                                                               "VariableName=" & Funciones.sqlEscape(ModuleVariablesInfo.VariableName)
+            Dim sqlstring As String = "SELECT * FROM NOMINA65 WHERE ModuleName=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.ModuleName) & "'" & " AND " &
+                                                               "VariableName=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.VariableName) & "'"
             dt = LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteDatatable(sqlstring, [GLOBAL].CONFIG.WelraviaConnectionString)
             Dim dtRowValida As Boolean
             If dt IsNot Nothing Then
@@ -211,7 +210,10 @@ Public Class CLS_ModuleVariablesDAL
                     Dim Vars(-1) As CLS_ModuleVariablesInfo
                     For Each dr As DataRow In dt.Rows
                         ReDim Preserve Vars(Vars.Length)
-                        Vars(Vars.Length - 1) = New CLS_ModuleVariablesInfo
+                        Vars(Vars.Length - 1) = New CLS_ModuleVariablesInfo With {
+                            .ModuleName = dr("ModuleName").ToString.Trim(), .VariableName = dr("VariableName").ToString.Trim(),
+                            .Description = dr("Description").ToString.Trim(), .Type = dr("Type").ToString.Trim(), .Mode = dr("Mode").ToString.Trim()}
+                        If Not IsDBNull(dr("CreateDate")) Then Vars(Vars.Length - 1).CreateDate = CDate(dr("CreateDate"))
                     Next
                     Return Vars
                 End If
