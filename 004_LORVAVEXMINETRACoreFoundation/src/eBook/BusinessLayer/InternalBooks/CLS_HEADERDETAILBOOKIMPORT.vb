@@ -16,6 +16,9 @@ Partial Public Class CLS_HEADERDETAILBOOKIMPORT
     Public Const m_FixedTableName As Boolean = True
 
 #Region "Constructors"
+    Sub New()
+    End Sub
+
     Sub New(ByVal Id As Integer)
         Me.setData(Id)
     End Sub

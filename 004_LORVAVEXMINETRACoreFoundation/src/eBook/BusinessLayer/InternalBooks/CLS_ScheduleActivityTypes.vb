@@ -46,7 +46,7 @@ Public Class CLS_ScheduleActivityTypes
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function CreateInitialCatalog() As Integer
+    Public Function GetOrInstallDefaultScheduleActivities() As Integer
         ' There is no Return statement, so the function always returns 0 when no exception occurs.
         Try
             Dim MyTable = ActivityTypeDAL.GetSimpleHelpTable()

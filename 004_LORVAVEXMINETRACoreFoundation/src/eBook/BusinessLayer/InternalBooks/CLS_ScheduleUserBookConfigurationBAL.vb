@@ -17,7 +17,7 @@ Namespace eBook.BusinessLayer.InternalBooks
 
         ''' <summary>
         ''' Public constants so the Shared methods can use the book name without an instance. Save
-        ''' and CreateInitialCatalog both pass m_BookName to GetBook to find the header table, so
+        ''' and GetOrInstallDefaultScheduleActivities both pass m_BookName to GetBook to find the header table, so
         ''' renaming it changes which book record they look up.
         ''' </summary>
         Public Const m_BookName As String = "iScheduleUserConfig"
@@ -480,7 +480,7 @@ Namespace eBook.BusinessLayer.InternalBooks
                 Dim dt As DataTable
                 dt = LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteDatatable(SQLText, CONFIG.CONN_STRING_BOOK)
 
-                ' A row seeded by CreateInitialCatalog counts here. After seeding, Save always
+                ' A row seeded by GetOrInstallDefaultScheduleActivities counts here. After seeding, Save always
                 ' takes the Update path.
                 If dt IsNot Nothing Then
                     If dt.Rows.Count > 0 Then
@@ -505,7 +505,7 @@ Namespace eBook.BusinessLayer.InternalBooks
 
         ''' <summary>
         ''' Loads the settings straight through the DAL without looking up the book, unlike Save and
-        ''' CreateInitialCatalog. The result is returned as the DAL gives it.
+        ''' GetOrInstallDefaultScheduleActivities. The result is returned as the DAL gives it.
         ''' </summary>
         Public Shared Function GetEntityObject() As CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ScheduleUserConfigurationInfo
 
@@ -521,7 +521,7 @@ Namespace eBook.BusinessLayer.InternalBooks
         ''' Seeds the header table with one row, and only when the table is empty. Calling it again
         ''' on a table that already has rows inserts nothing.
         ''' </summary>
-        Public Function CreateInitialCatalog() As Integer
+        Public Function GetOrInstallDefaultScheduleActivities() As Integer
             Try
 
                 Dim SQLText As String = String.Empty
@@ -562,7 +562,7 @@ Namespace eBook.BusinessLayer.InternalBooks
 
             Catch ex As Exception
                 ' The error is written to the console and then rethrown, so callers of
-                ' CreateInitialCatalog see the failure. Save, by contrast, stops at a message box.
+                ' GetOrInstallDefaultScheduleActivities see the failure. Save, by contrast, stops at a message box.
                 Console.WriteLine("Ocurrió un Error iniciando la Tabla NAICOSu " & ex.Message)
                 Throw ex
             End Try
