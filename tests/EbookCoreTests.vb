@@ -1,6 +1,11 @@
+Imports System.Data.SqlClient
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects
 Imports LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
+Imports CLS_FieldValues = LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.CLS_FieldValues
+Imports CLS_GENERAL_FILTER = LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.CLS_GENERAL_FILTER
+Imports Functions = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.Functions
+Imports ModEnums = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.ModEnums
 
 Public Class EbookCoreTests
     ' Job 7: the layouts of the fixed eBook tables, as Chk_Net's VerifyEbookDatabaseSchema takes them.
@@ -32,6 +37,110 @@ Public Class EbookCoreTests
         Assert.Equal(Columns.Split(","c).Length, Values.Replace("GETDATE()", "GETDATE").Split(","c).Length)
         Assert.DoesNotContain("sysdate", Sql)
         Assert.Contains("SCOPE_IDENTITY()", Sql)
+    End Sub
+
+    ' ---- Jobs against the SQL Server stand-in (tests/run exports LORVAVEX_SQLSERVER*) ----
+
+    Private Shared Function Setting(name As String) As String
+        Dim value As String = Environment.GetEnvironmentVariable("LORVAVEX_" & name)
+        If String.IsNullOrEmpty(value) Then Throw New Exception("LORVAVEX_" & name & " is not set: run the tests with bash tests/run")
+        Return value
+    End Function
+
+    ''' <summary>
+    ''' A new database with the eBook tables these tests rely on; CONFIG points at it.
+    ''' </summary>
+    Private Shared Function NewEbookDatabase() As String
+        Dim Server As String = String.Format("Data Source={0};User ID={1};Password={2};", Setting("SQLSERVER"), Setting("SQLSERVER_USER"), Setting("SQLSERVER_PASSWORD"))
+        Dim Name As String = "ebook_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Using cn As New SqlConnection(Server & "Initial Catalog=master")
+            cn.Open()
+            Using cmd As New SqlCommand("CREATE DATABASE " & Name, cn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim ConnectionString As String = Server & "Initial Catalog=" & Name
+        Using cn As New SqlConnection(ConnectionString)
+            cn.Open()
+            For Each Sql As String In {
+                "CREATE TABLE CL_LIBROS (Id int IDENTITY(1,1) PRIMARY KEY, Nombre nvarchar(100), Descripcion nvarchar(500), ConfPlantillasId int, FechaCreacion datetime, FechaCierre datetime, FolioInicial int, FolioActual int, Status nvarchar(10), UltimoUsuario nvarchar(50), FechaUltimaModificacion datetime, ReporteFinal nvarchar(255), Posicion int, EsMensual char(1), ReporteIntermedio nvarchar(255), OptionalProcess nvarchar(255), OptionalParameters nvarchar(255), MandatoryProcess nvarchar(255), MandatoryParameters nvarchar(255), EsVirtual bit, EsAreaDeTrabajo bit, EsLibroInterno bit, EsLibroExcel bit, Parcial1 nvarchar(100), Parcial2 nvarchar(100), Parcial3 nvarchar(100), Parcial4 nvarchar(100), Parcial5 nvarchar(100), ListaTareas1 int, ListaTareas2 int, Carpeta nvarchar(255), EsForModule bit, ModuleName nvarchar(100), IdObjetoObligatorio int, Notas nvarchar(500), Documentacion nvarchar(max), Eliminado bit, PlantillaOrigenId int, TablaEncabezado nvarchar(128), TablaDetalle nvarchar(128), Icono nvarchar(255), FechaEliminacion datetime)",
+                "CREATE TABLE TB_CONF_DOC (Cve_Doc int IDENTITY(1,1) PRIMARY KEY, Tipo_Doc int, Desc_Doc nvarchar(255), Ult_Pasw nvarchar(50), Ult_Acc datetime, Alto_Pnlenc int, Reporte nvarchar(255), PlantillaPadre int, Cve_Bloq int, Estatus char(1), Common_Template int, Version nvarchar(50))",
+                "CREATE TABLE ebook_documentos_capturados_enc (id int, nom_tabla nvarchar(100), nombre nvarchar(128))",
+                "CREATE TABLE ebook_documentos_capturados_details (id int, nom_tabla nvarchar(100), nombre nvarchar(128))"}
+                Using cmd As New SqlCommand(Sql, cn)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+        LORVAVEX.EVRERA.[GLOBAL].CONFIG = New LORVAVEX.EVRERA.BusinessLayer.CLS_Config99() With {.SystemConnectionString = ConnectionString, .CONN_STRING_BOOK = ConnectionString}
+        Return ConnectionString
+    End Function
+
+    Private Shared Sub Execute(ConnectionString As String, Sql As String)
+        Using cn As New SqlConnection(ConnectionString)
+            cn.Open()
+            Using cmd As New SqlCommand(Sql, cn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    ' Job 1: a book row is saved in CL_LIBROS and read back by its new Id.
+    <Fact>
+    Public Sub BookIsSavedAndReadBackById()
+        Dim ConnectionString As String = NewEbookDatabase()
+        Dim Books As New CLS_Conf_Bloq(ConnectionString)
+        Dim Id As Integer = Books.Insert(New CLS_BookInfo With {.Name = "CLIENTES", .Description = "Libro de clientes", .TemplateId = 3,
+                                                               .isMonthlyBook = True, .HeaderTableName = "bloqenc_clientes", .DetailTableName = "bloqdet_clientes"})
+        Assert.True(Id > 0)
+        Dim Book As CLS_BookInfo = Books.GetBook(Id)
+        Assert.Equal("CLIENTES", Book.Name)
+        Assert.Equal(3, Book.TemplateId)
+        Assert.True(Book.isMonthlyBook)
+        Assert.Equal("bloqenc_clientes", Book.HeaderTableName)
+    End Sub
+
+    ' Job 2: a template is saved in TB_CONF_DOC and loaded again by its key.
+    <Fact>
+    Public Sub TemplateIsSavedAndLoadedByKey()
+        Dim ConnectionString As String = NewEbookDatabase()
+        Dim Template As New CLS_Template With {.Tipo_Doc = CLS_TemplateInfo.eType.classic, .Desc_Doc = "Plantilla O'Brien", .Estatus = "A"c, .Version = "1.0"}
+        Dim Id As Integer = Template.Insert(ConnectionString)
+        Assert.True(Id > 0)
+        Dim Loaded As New CLS_Template(Id)
+        Assert.Equal("Plantilla O'Brien", Loaded.Desc_Doc)
+        Assert.Equal(CLS_TemplateInfo.eType.classic, Loaded.Tipo_Doc)
+    End Sub
+
+    ' Job 5: a record is saved in a book's header table (found through ebook_documentos_capturados_enc),
+    ' changed by the identity the insert returned, and read back.
+    <Fact>
+    Public Sub RecordIsSavedChangedAndReadBackInItsBook()
+        Dim ConnectionString As String = NewEbookDatabase()
+        Execute(ConnectionString, "CREATE TABLE bloqenc_1 (" & CLS_MAESTRA.sqlEncCreateFields & ", Cliente nvarchar(50), Importe numeric(18,2), Alta datetime)")
+        Execute(ConnectionString, "CREATE TABLE bloqdet_1 (" & CLS_MAESTRA.sqlDetCreateFields & ", Partida nvarchar(50))")
+        Execute(ConnectionString, "INSERT INTO ebook_documentos_capturados_enc VALUES (1, 'VENTAS', 'bloqenc_1')")
+        Execute(ConnectionString, "INSERT INTO ebook_documentos_capturados_details VALUES (1, 'VENTAS', 'bloqdet_1')")
+
+        Dim Header As New List(Of CLS_FieldValues) From {
+            New CLS_FieldValues("Cliente", "Ana O'Neil"),
+            New CLS_FieldValues("Importe", "150.5", ModEnums.FieldType.Numero),
+            New CLS_FieldValues("Alta", "2024-03-01", ModEnums.FieldType.Fecha)}
+        Dim Lines As New List(Of List(Of CLS_FieldValues)) From {
+            New List(Of CLS_FieldValues) From {New CLS_FieldValues("Partida", "A")},
+            New List(Of CLS_FieldValues) From {New CLS_FieldValues("Partida", "B")}}
+        Dim Id As Integer = Functions.InsertinBook("VENTAS", Header, Lines, ConnectionString)
+        Assert.True(Id > 0)
+
+        Dim Changed As Integer = Functions.UpdateinBook("VENTAS", New List(Of CLS_FieldValues) From {New CLS_FieldValues("Importe", 99, ModEnums.FieldType.Numero)}, Nothing, Id, ConnectionString)
+        Assert.Equal(1, Changed)
+
+        Dim Row As DataRow = Functions.GetSimpleQueryTable(Nothing, "bloqenc_1", New CLS_GENERAL_FILTER() {
+            New CLS_GENERAL_FILTER(CLS_GENERAL_FILTER.JoinFilterOperator.None, "CVE_ENC", CLS_GENERAL_FILTER.Comparators.Equal, Id)}).Rows(0)
+        Assert.Equal("Ana O'Neil", Row("Cliente").ToString.Trim)
+        Assert.Equal(99D, CDec(Row("Importe")))
+        Assert.Equal(New Date(2024, 3, 1), CDate(Row("Alta")))
+        Assert.Equal(2, Functions.GetSimpleQueryTable({"Partida"}, "bloqdet_1", "CVE_ENC = " & Id).Rows.Count)
     End Sub
 
     Private Class BookInsertScript
