@@ -143,6 +143,32 @@ Public Class EbookCoreTests
         Assert.Equal(2, Functions.GetSimpleQueryTable({"Partida"}, "bloqdet_1", "CVE_ENC = " & Id).Rows.Count)
     End Sub
 
+    ' Job 1: a book's header and detail tables are created from the fixed columns and the template's
+    ' columns in catalogos.dbo.dic_datos.
+    <Fact>
+    Public Sub BookTablesAreCreatedWithFixedAndTemplateColumns()
+        Dim ConnectionString As String = NewEbookDatabase()
+        ' Only the column CLS_MAESTRA writes (the stand-in does not skip an identity column in INSERT ... VALUES without a column list).
+        Execute(ConnectionString, "CREATE TABLE eBOOK_AREAS (area nvarchar(128))")
+        Execute(ConnectionString, "IF DB_ID('catalogos') IS NULL CREATE DATABASE catalogos")
+        Execute(ConnectionString, "IF OBJECT_ID('catalogos.dbo.dic_datos') IS NULL CREATE TABLE catalogos.dbo.dic_datos (nom_col nvarchar(128), tipo_col char(1), tamano int, id_ref int, nom_tabla nvarchar(128))")
+        Dim TemplateId As Integer = New Random().Next(1000, 100000)
+        Execute(ConnectionString, String.Format("INSERT INTO catalogos.dbo.dic_datos VALUES ('Cliente', 'C', 60, {0}, '{0}'), ('Importe', 'N', 0, {0}, '{0}')", TemplateId))
+
+        Dim Maestra As New CLS_MAESTRA With {.ConnectionString = ConnectionString}
+        Maestra.CreateTabEnc("bloqenc_" & TemplateId, TemplateId)
+        Maestra.CreateTabDet("bloqdet_" & TemplateId, TemplateId)
+
+        Dim Header As DataTable = Functions.getTableSchema("bloqenc_" & TemplateId, ConnectionString)
+        For Each Column As String In {"CVE_ENC", "CVE_BLOQ", "NUM_DOC", "USUARIO", "ELIMINADO", "Cliente", "Importe"}
+            Assert.True(Header.Columns.Contains(Column), Column)
+        Next
+        Assert.True(Header.Columns("CVE_ENC").AutoIncrement)
+        Dim Detail As DataTable = Functions.getTableSchema("bloqdet_" & TemplateId, ConnectionString)
+        Assert.True(Detail.Columns.Contains("CVE_ENC") AndAlso Detail.Columns.Contains("Cliente"))
+        Assert.Equal(2, Functions.GetSimpleQueryTable(Nothing, "eBOOK_AREAS", "area LIKE 'bloq%_" & TemplateId & "'").Rows.Count)
+    End Sub
+
     Private Class BookInsertScript
         Inherits CLS_Conf_Bloq
         Public Function Script(ByVal Book As CLS_BookInfo) As String
