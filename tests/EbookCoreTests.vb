@@ -169,6 +169,23 @@ Public Class EbookCoreTests
         Assert.Equal(2, Functions.GetSimpleQueryTable(Nothing, "eBOOK_AREAS", "area LIKE 'bloq%_" & TemplateId & "'").Rows.Count)
     End Sub
 
+    ' Job 15: a file is attached to a record and read back with its data, by section and by Id.
+    <Fact>
+    Public Sub AttachedFileIsReadBackBySectionAndId()
+        Dim ConnectionString As String = NewEbookDatabase()
+        Execute(ConnectionString, "CREATE TABLE FileAttach (Id int IDENTITY(1,1) PRIMARY KEY, FileName nvarchar(255), FileSize int, FileData varbinary(max), ContentType nvarchar(100), ProgramSec nvarchar(100), IdSec int, AttachDate datetime DEFAULT (getdate()))")
+        Dim Files As New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.CLS_FileAttach With {.ConnectionString = ConnectionString}
+        Dim Data As Byte() = System.Text.Encoding.UTF8.GetBytes("contrato firmado")
+        Dim Id As Integer = Files.Save(New CLS_FileAttachInfo With {.FileName = "contrato.pdf", .FileSize = Data.Length, .FileData = Data, .ContentType = "application/pdf", .ProgramSec = "VENTAS", .IdSec = 12})
+        Assert.True(Id > 0)
+        Dim Found As CLS_FileAttachInfo = Files.GetFileAttach("VENTAS", 12, True)
+        Assert.Equal(Id, Found.Id)
+        Assert.Equal("contrato.pdf", Found.FileName)
+        Assert.Equal(Data, Found.FileData)
+        Assert.Equal(Data, Files.GetFileData(Id))
+        Assert.Null(Files.GetFileAttach(Id, False).FileData)
+    End Sub
+
     Private Class BookInsertScript
         Inherits CLS_Conf_Bloq
         Public Function Script(ByVal Book As CLS_BookInfo) As String
