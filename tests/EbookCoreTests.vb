@@ -100,6 +100,17 @@ Public Class EbookCoreTests
         Assert.Equal("bloqenc_clientes", Book.HeaderTableName)
     End Sub
 
+    ' Job 1: books are found by example; the final report is one of the criteria.
+    <Fact>
+    Public Sub BooksAreFoundByTheirFinalReport()
+        Dim ConnectionString As String = NewEbookDatabase()
+        Dim Books As New CLS_Conf_Bloq(ConnectionString)
+        Books.Insert(New CLS_BookInfo With {.Name = "VENTAS", .Report1 = "RPT_VENTAS"})
+        Books.Insert(New CLS_BookInfo With {.Name = "COMPRAS", .Report1 = "RPT_COMPRAS"})
+        Dim Found As List(Of CLS_BookInfo) = Books.FindBy(New CLS_BookInfo With {.Report1 = "RPT_COMPRAS"})
+        Assert.Equal("COMPRAS", Found.Single().Name)
+    End Sub
+
     ' Job 2: a template is saved in TB_CONF_DOC and loaded again by its key.
     <Fact>
     Public Sub TemplateIsSavedAndLoadedByKey()
