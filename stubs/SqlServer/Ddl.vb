@@ -301,6 +301,10 @@ Partial Public Class Engine
         For Each c In st.Definition.TableConstraints
             If TypeOf c Is DefaultConstraintDefinition Then
                 Dim d = DirectCast(c, DefaultConstraintDefinition)
+                Dim ident = ReadRows(New Emitter(Me), $"SELECT COUNT(*) FROM information_schema.columns WHERE table_schema = {Catalog.Lit(DbOf(n))} AND table_name = {Catalog.Lit(MName(n))} AND column_name = {Catalog.Lit(d.Column.Value)} AND extra LIKE '%auto_increment%'")
+                If Convert.ToInt32(ident(0)(0)) > 0 Then
+                    Throw New TSqlError(1754, $"Defaults cannot be created on columns with an IDENTITY attribute. Table '{n.BaseIdentifier.Value}', column '{d.Column.Value}'.")
+                End If
                 parts.Add($"ALTER COLUMN {Catalog.Q(d.Column.Value)} SET DEFAULT ({em.F(d.Expression)})")
                 If d.ConstraintIdentifier IsNot Nothing Then defaults.Add((d.ConstraintIdentifier.Value, d.Column.Value))
             Else

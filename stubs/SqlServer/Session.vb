@@ -34,6 +34,7 @@ Public Class Session
         End Get
     End Property
     Public Database As String = "master"
+    Public LoginDatabase As String = "master"
     Public LoginName As String = ""
     Public NoCount As Boolean
     Public FmtOnly As Boolean
@@ -70,6 +71,7 @@ Public Class Session
             Dim type As Byte
             Dim msg = Channel.ReadMessage(type)
             If msg Is Nothing Then Exit Do
+            If Channel.ResetRequested AndAlso type <> TdsChannel.PktLogin7 AndAlso type <> TdsChannel.PktPreLogin Then ResetConnection()
             Select Case type
                 Case TdsChannel.PktPreLogin : PreLogin()
                 Case TdsChannel.PktLogin7 : If Not Login(msg) Then Exit Do
@@ -132,6 +134,7 @@ Public Class Session
             End If
             Db.ChangeDatabase(Catalog.MariaName(real))
             Me.Database = real
+            LoginDatabase = real
         Catch ex As Exception
             W.Message(True, 4060, 1, 11, "The stand-in could not reach MariaDB: " & ex.Message, "", 1)
             W.Done(&HFD, 2, 0, 0)
@@ -150,8 +153,14 @@ Public Class Session
     End Function
 
     ''' <summary>Writes an error token; the message keeps the client's SqlException informative.</summary>
-    Public Sub WriteError(ex As Exception, procName As String)
+    Public Sub WriteError(ex As Exception, procName As String, Optional text As String = Nothing)
         Dim e = Engine.ToTSqlError(ex)
+        ' MariaDB names objects in lower case; the message takes the spelling of the statement text.
+        Dim m = RegularExpressions.Regex.Match(e.Message, "'([^']+)'")
+        If text IsNot Nothing AndAlso m.Success Then
+            Dim at = text.IndexOf(m.Groups(1).Value, StringComparison.OrdinalIgnoreCase)
+            If at >= 0 Then e = New TSqlError(e.Number, e.Message.Replace("'" & m.Groups(1).Value & "'", "'" & text.Substring(at, m.Groups(1).Value.Length) & "'"), e.Severity, e.State)
+        End If
         LastError = e.Number
         W.Message(True, e.Number, e.State, e.Severity, e.Message, procName, 1)
     End Sub
@@ -167,7 +176,7 @@ Public Class Session
             eng.RunBatchText(text)
         Catch ex As Exception
             If Program.Verbose Then Console.WriteLine($"[{Spid}] error: {ex.Message}")
-            WriteError(ex, "")
+            WriteError(ex, "", text)
             failed = True
         End Try
         W.Done(&HFD, If(failed, 2, 0) Or If(TranCount > 0, 4, 0), 0, 0)
@@ -258,6 +267,26 @@ Public Class Session
             Case Else : Return Nothing
         End Select
     End Function
+
+    ''' <summary>What sp_reset_connection does: back to the login's database and options, no open transaction or temp tables.</summary>
+    Private Sub ResetConnection()
+        Try
+            If TranCount > 0 Then Exec("ROLLBACK")
+            TranCount = 0 : TranDescriptor = 0
+            NoCount = False : FmtOnly = False : Browse = False : DateFormat = "mdy"
+            Identity = DBNull.Value : RowCount = 0 : LastError = 0
+            If HasTempTables Then
+                Db.Close()
+                Db.Open()
+                Catalog.PrepareConnection(Db)
+                HasTempTables = False
+            End If
+            Db.ChangeDatabase(Catalog.MariaName(LoginDatabase))
+            Database = LoginDatabase
+        Catch ex As Exception
+            If Program.Verbose Then Console.WriteLine($"[{Spid}] reset failed: {ex.Message}")
+        End Try
+    End Sub
 
     Public Sub Exec(sql As String)
         Using cmd As New MySqlCommand(sql, Db)

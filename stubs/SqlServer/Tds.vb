@@ -15,6 +15,8 @@ Public Class TdsChannel
 
     Private ReadOnly _s As Stream
     Public PacketSize As Integer = 4096
+    ''' <summary>The last message asked for a connection reset (a pooled connection taken again).</summary>
+    Public ResetRequested As Boolean
     Private ReadOnly _out As New MemoryStream()
     Private _packetId As Byte = 1
 
@@ -36,9 +38,11 @@ Public Class TdsChannel
     Public Function ReadMessage(ByRef type As Byte) As Byte()
         Dim data As New MemoryStream()
         Dim header(7) As Byte
+        Dim first = True
         Do
             If Not ReadExact(header, 8) Then Return Nothing
             type = header(0)
+            If first Then ResetRequested = (header(1) And &H18) <> 0 : first = False
             Dim length = (CInt(header(2)) << 8) Or header(3)
             Dim body(length - 9) As Byte
             If length > 8 AndAlso Not ReadExact(body, length - 8) Then Return Nothing
