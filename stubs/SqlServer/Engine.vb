@@ -393,6 +393,7 @@ Partial Public Class Engine
                 Dim l As Long
                 If Long.TryParse(DirectCast(x, IntegerLiteral).Value, l) Then Return l
             Case TypeOf x Is NullLiteral : Return DBNull.Value
+            Case TypeOf x Is IdentifierLiteral : Return DirectCast(x, IdentifierLiteral).Value
             Case TypeOf x Is VariableReference : Return GetVar(DirectCast(x, VariableReference).Name)
             Case TypeOf x Is UnaryExpression AndAlso TypeOf DirectCast(x, UnaryExpression).Expression Is IntegerLiteral AndAlso
                  DirectCast(x, UnaryExpression).UnaryExpressionType = UnaryExpressionType.Negative
@@ -693,6 +694,10 @@ Partial Public Class Engine
                     InsertExec(em, spec, exec)
                     Return
                 End If
+                If spec.OutputClause IsNot Nothing OrElse spec.OutputIntoClause IsNot Nothing Then
+                    InsertOutput(em, prefix, spec)
+                    Return
+                End If
                 RunNonQuery(em, prefix & InsertText(em, spec), &HC3, True)
             Case TypeOf st Is UpdateStatement
                 RunNonQuery(em, prefix & UpdateText(em, DirectCast(st, UpdateStatement).UpdateSpecification), &HC5, True)
@@ -751,6 +756,27 @@ Partial Public Class Engine
         End If
         Return sb.ToString()
     End Function
+
+    ''' <summary>INSERT ... OUTPUT INSERTED.x: the new rows are read back by their IDENTITY values.</summary>
+    Private Sub InsertOutput(em As Emitter, prefix As String, spec As InsertSpecification)
+        If spec.OutputIntoClause IsNot Nothing Then Throw New TSqlError(50000, "OUTPUT ... INTO is not supported by the stand-in.")
+        Dim target = TargetRef(em, spec.Target)
+        Dim n As Long, first As Long
+        Using cmd = Command(em, prefix & InsertText(em, spec))
+            n = cmd.ExecuteNonQuery()
+            first = cmd.LastInsertedId
+        End Using
+        If first > 0 AndAlso n > 0 Then
+            S.Identity = first + n - 1 : Sc.ScopeIdentity = first + n - 1
+        End If
+        S.RowCount = n
+        Dim sel As New Emitter(Me)
+        Dim idCol = Catalog.Columns(S.Db, target.Db, target.Table).Values.FirstOrDefault(Function(c) c.IsIdentity)
+        If idCol Is Nothing OrElse first <= 0 Then Throw New TSqlError(50000, "OUTPUT INSERTED needs an IDENTITY column on the stand-in.")
+        Dim tname = If(target.Table.StartsWith("#"), Catalog.Q(target.Table), Catalog.Q(target.Db) & "." & Catalog.Q(target.Table))
+        Dim cols = String.Join(", ", spec.OutputClause.SelectColumns.Select(Function(c) sel.F(c)))
+        RunQuery(sel, $"SELECT {cols} FROM {tname} AS `INSERTED` WHERE {Catalog.Q(idCol.Name)} BETWEEN {first} AND {first + n - 1} ORDER BY {Catalog.Q(idCol.Name)}")
+    End Sub
 
     Private Sub InsertExec(em As Emitter, spec As InsertSpecification, exec As ExecuteInsertSource)
         ' INSERT ... EXEC: the procedure's rows are collected into a temporary table first.
