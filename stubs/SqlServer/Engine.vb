@@ -171,9 +171,28 @@ Partial Public Class Engine
 
     Public Sub ExecList(stmts As IEnumerable(Of TSqlStatement))
         For Each st In stmts
-            ExecStmt(st)
+            If S.TryDepth > 0 Then
+                ExecStmt(st)
+                Continue For
+            End If
+            Try
+                ExecStmt(st)
+            Catch ex As Exception When IsStatementError(ex)
+                ' As on SQL Server, a statement-level error is reported and the batch goes on.
+                S.WriteError(ex, Sc.ProcName)
+                S.BatchFailed = True
+            End Try
         Next
     End Sub
+
+    Private Shared ReadOnly StatementErrors As New HashSet(Of Integer) From {2627, 2601, 547, 515, 8152, 3701, 245, 8134, 1754, 4924, 3728, 2714, 1801, 50000}
+
+    Private Shared Function IsStatementError(ex As Exception) As Boolean
+        If TypeOf ex Is ReturnSignal OrElse TypeOf ex Is BreakSignal OrElse TypeOf ex Is ContinueSignal Then Return False
+        If Not (TypeOf ex Is TSqlError OrElse TypeOf ex Is MySqlException) Then Return False
+        Dim e = ToTSqlError(ex)
+        Return e.Severity <= 16 AndAlso StatementErrors.Contains(e.Number)
+    End Function
 
     Public Sub ExecStmt(st As TSqlStatement)
         If S.FmtOnly AndAlso Not (TypeOf st Is SelectStatement OrElse TypeOf st Is SetCommandStatement OrElse TypeOf st Is PredicateSetStatement OrElse
@@ -223,7 +242,12 @@ Partial Public Class Engine
             Case TypeOf st Is TryCatchStatement
                 Dim tc = DirectCast(st, TryCatchStatement)
                 Try
-                    ExecList(tc.TryStatements.Statements)
+                    S.TryDepth += 1
+                    Try
+                        ExecList(tc.TryStatements.Statements)
+                    Finally
+                        S.TryDepth -= 1
+                    End Try
                 Catch ex As Exception When Not (TypeOf ex Is ReturnSignal OrElse TypeOf ex Is BreakSignal OrElse TypeOf ex Is ContinueSignal)
                     Sc.ErrorInfo = ToTSqlError(ex)
                     S.LastError = Sc.ErrorInfo.Number

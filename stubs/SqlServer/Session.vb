@@ -46,6 +46,8 @@ Public Class Session
     Public LastError As Integer
     Public DateFormat As String = "mdy"
     Public HasTempTables As Boolean
+    Public TryDepth As Integer
+    Public BatchFailed As Boolean
     Public ReadOnly Spid As Integer
     Private Shared _nextSpid As Integer = 51
     Private Shared _nextDescriptor As Long = 1
@@ -171,6 +173,7 @@ Public Class Session
         Dim text = Encoding.Unicode.GetString(msg, r.Pos, msg.Length - r.Pos)
         If Program.Verbose Then Console.WriteLine($"[{Spid}] batch: {text}")
         Dim failed = False
+        BatchFailed = False : TryDepth = 0
         Try
             Dim eng As New Engine(Me, New Scope())
             eng.RunBatchText(text)
@@ -179,7 +182,7 @@ Public Class Session
             WriteError(ex, "", text)
             failed = True
         End Try
-        W.Done(&HFD, If(failed, 2, 0) Or If(TranCount > 0, 4, 0), 0, 0)
+        W.Done(&HFD, If(failed OrElse BatchFailed, 2, 0) Or If(TranCount > 0, 4, 0), 0, 0)
         Channel.EndMessage()
     End Sub
 
@@ -207,6 +210,7 @@ Public Class Session
             End While
             If Program.Verbose Then Console.WriteLine($"[{Spid}] rpc {procName}: " & String.Join(", ", params.Select(Function(x) $"{x.Name}={x.Value}")))
             Dim status1 = 0
+            BatchFailed = False : TryDepth = 0
             Try
                 Dim eng As New Engine(Me, New Scope() With {.InProc = True})
                 eng.RunRpc(procName, params)
@@ -217,7 +221,7 @@ Public Class Session
             End Try
             Dim more = Not r.AtEnd
             If more Then r.B()
-            W.Done(&HFE, status1 Or If(more, 1, 0) Or If(TranCount > 0, 4, 0), 0, 0)
+            W.Done(&HFE, status1 Or If(BatchFailed, 2, 0) Or If(more, 1, 0) Or If(TranCount > 0, 4, 0), 0, 0)
         End While
         Channel.EndMessage()
     End Sub
