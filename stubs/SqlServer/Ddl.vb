@@ -594,11 +594,13 @@ Partial Public Class Engine
             inner.Vars(pname) = New Variable With {.Name = pname, .Type = t, .Value = t.Coerce(v)}
         Next
         Dim status = 0
+        Dim saved = S.SaveOptions()
         Try
             eng.ExecList(body.StatementList.Statements)
         Catch r As ReturnSignal
             status = r.Value
         Finally
+            S.RestoreOptions(saved)
             For Each tt In inner.TempTables
                 Try
                     S.Exec("DROP TEMPORARY TABLE IF EXISTS " & Catalog.Q(tt))
@@ -647,7 +649,12 @@ Partial Public Class Engine
         If TypeOf spec.ExecutableEntity Is ExecutableStringList Then
             Dim text = String.Concat(DirectCast(spec.ExecutableEntity, ExecutableStringList).Strings.Select(Function(s) TdsType.ToText(Eval(s))))
             Dim eng As New Engine(S, New Scope With {.InProc = Sc.InProc, .Depth = Sc.Depth + 1, .ProcName = Sc.ProcName})
-            eng.RunInScope(text)
+            Dim saved = S.SaveOptions()
+            Try
+                eng.RunInScope(text)
+            Finally
+                S.RestoreOptions(saved)
+            End Try
             Return
         End If
         Dim pr = DirectCast(spec.ExecutableEntity, ExecutableProcedureReference)
@@ -714,7 +721,12 @@ Partial Public Class Engine
                     inner.Vars(d.Name) = New Variable With {.Name = d.Name, .Type = d.Type, .Value = d.Type.Coerce(If(a Is Nothing, DBNull.Value, a.Value))}
                 Next
                 Dim eng As New Engine(S, inner)
-                eng.RunInScope(Str(map, "@stmt"))
+                Dim saved = S.SaveOptions()
+                Try
+                    eng.RunInScope(Str(map, "@stmt"))
+                Finally
+                    S.RestoreOptions(saved)
+                End Try
                 For Each a In rest.Where(Function(x) x.IsOutput AndAlso x.BoundName IsNot Nothing)
                     a.Value = inner.Vars(a.BoundName).Value
                 Next

@@ -121,7 +121,12 @@ Partial Public Class Engine
                 inner.Vars(d.Name) = New Variable With {.Name = d.Name, .Type = d.Type, .Value = d.Type.Coerce(v)}
             Next
             Dim eng As New Engine(S, inner)
-            eng.RunInScope(stmt)
+            Dim saved = S.SaveOptions()
+            Try
+                eng.RunInScope(stmt)
+            Finally
+                S.RestoreOptions(saved)
+            End Try
             For Each p In params.Skip(2).Where(Function(x) x.IsOutput)
                 Dim v = inner.Vars(p.Name)
                 outputs.Add((p.Name, p.Type, v.Value))

@@ -292,6 +292,15 @@ Public Class Session
         End Try
     End Sub
 
+    ''' <summary>SET options made inside a procedure or dynamic SQL end with it, as on SQL Server.</summary>
+    Public Function SaveOptions() As (NoCount As Boolean, FmtOnly As Boolean, Browse As Boolean)
+        Return (NoCount, FmtOnly, Browse)
+    End Function
+
+    Public Sub RestoreOptions(o As (NoCount As Boolean, FmtOnly As Boolean, Browse As Boolean))
+        NoCount = o.NoCount : FmtOnly = o.FmtOnly : Browse = o.Browse
+    End Sub
+
     Public Sub Exec(sql As String)
         Using cmd As New MySqlCommand(sql, Db)
             cmd.ExecuteNonQuery()
