@@ -174,6 +174,7 @@ Public Class Emitter
                 Return "(" & F(d.QueryExpression) & ")" & If(d.Alias IsNot Nothing, " AS " & F(d.Alias), " AS `_dt`")
             Case TypeOf x Is TableHint, TypeOf x Is OptimizerHint : Return ""
             Case TypeOf x Is LikePredicate : Return Like_(DirectCast(x, LikePredicate))
+            Case TypeOf x Is ExistsPredicate : Return "EXISTS (" & F(DirectCast(x, ExistsPredicate).Subquery.QueryExpression) & ")"
             Case TypeOf x Is BooleanTernaryExpression
                 Dim b = DirectCast(x, BooleanTernaryExpression)
                 Dim dateLike = TypeClass(b.FirstExpression) = "d"c
