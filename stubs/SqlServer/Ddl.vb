@@ -162,7 +162,7 @@ Partial Public Class Engine
                     hasKey = True
                     If u.IsPrimaryKey AndAlso u.ConstraintIdentifier IsNot Nothing Then _pkName = u.ConstraintIdentifier.Value
                 Case TypeOf c Is CheckConstraintDefinition
-                    sb.Append(" CHECK (" & em.F(DirectCast(c, CheckConstraintDefinition).CheckCondition) & ")")
+                    sb.Append(" CHECK (" & em.Pred(DirectCast(c, CheckConstraintDefinition).CheckCondition) & ")")
                 Case TypeOf c Is ForeignKeyConstraintDefinition
                     Dim fk = DirectCast(c, ForeignKeyConstraintDefinition)
                     extra.Add(ForeignKey(em, fk, {cd.ColumnIdentifier.Value}))
@@ -228,7 +228,7 @@ Partial Public Class Engine
                 Return ForeignKey(em, fk, fk.Columns.Select(Function(x) x.Value))
             Case TypeOf c Is CheckConstraintDefinition
                 Dim ck = DirectCast(c, CheckConstraintDefinition)
-                Return named(ck.ConstraintIdentifier) & "CHECK (" & em.F(ck.CheckCondition) & ")"
+                Return named(ck.ConstraintIdentifier) & "CHECK (" & em.Pred(ck.CheckCondition) & ")"
             Case Else
                 Throw New TSqlError(50000, "This constraint is not supported by the stand-in: " & c.GetType().Name)
         End Select
@@ -473,12 +473,12 @@ Partial Public Class Engine
                     sb.Append(sql & " LIMIT 1; ")
                 Case TypeOf st Is IfStatement
                     Dim i = DirectCast(st, IfStatement)
-                    sb.Append($"IF {em.F(i.Predicate)} THEN {RoutineBody(em, {i.ThenStatement}, decls)}")
+                    sb.Append($"IF {em.Pred(i.Predicate)} THEN {RoutineBody(em, {i.ThenStatement}, decls)}")
                     If i.ElseStatement IsNot Nothing Then sb.Append($" ELSE {RoutineBody(em, {i.ElseStatement}, decls)}")
                     sb.Append(" END IF; ")
                 Case TypeOf st Is WhileStatement
                     Dim w = DirectCast(st, WhileStatement)
-                    sb.Append($"WHILE {em.F(w.Predicate)} DO {RoutineBody(em, {w.Statement}, decls)} END WHILE; ")
+                    sb.Append($"WHILE {em.Pred(w.Predicate)} DO {RoutineBody(em, {w.Statement}, decls)} END WHILE; ")
                 Case TypeOf st Is BeginEndBlockStatement
                     sb.Append(RoutineBody(em, DirectCast(st, BeginEndBlockStatement).StatementList.Statements, decls))
                 Case TypeOf st Is ReturnStatement

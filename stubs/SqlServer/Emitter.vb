@@ -132,7 +132,7 @@ Public Class Emitter
                 Return Cast(c.Parameter, SqlType.FromRef(c.DataType), c.Style)
             Case TypeOf x Is IIfCall
                 Dim c = DirectCast(x, IIfCall)
-                Return $"IF({F(c.Predicate)}, {F(c.ThenExpression)}, {F(c.ElseExpression)})"
+                Return $"IF({Pred(c.Predicate)}, {F(c.ThenExpression)}, {F(c.ElseExpression)})"
             Case TypeOf x Is ParameterlessCall
                 Select Case DirectCast(x, ParameterlessCall).ParameterlessCallType
                     Case ParameterlessCallType.CurrentTimestamp : Return "NOW(3)"
@@ -174,7 +174,6 @@ Public Class Emitter
                 Return "(" & F(d.QueryExpression) & ")" & If(d.Alias IsNot Nothing, " AS " & F(d.Alias), " AS `_dt`")
             Case TypeOf x Is TableHint, TypeOf x Is OptimizerHint : Return ""
             Case TypeOf x Is LikePredicate : Return Like_(DirectCast(x, LikePredicate))
-            Case TypeOf x Is ExistsPredicate : Return "EXISTS (" & F(DirectCast(x, ExistsPredicate).Subquery.QueryExpression) & ")"
             Case TypeOf x Is BooleanTernaryExpression
                 Dim b = DirectCast(x, BooleanTernaryExpression)
                 Dim dateLike = TypeClass(b.FirstExpression) = "d"c
@@ -185,6 +184,21 @@ Public Class Emitter
             Case Else
                 Return Generic(x)
         End Select
+    End Function
+
+    ''' <summary>
+    ''' A condition written on its own (IF, WHILE, IIF, CHECK). The EXISTS keyword of an EXISTS
+    ''' predicate lies outside the predicate's tokens, so it is put back here.
+    ''' </summary>
+    Public Function Pred(b As BooleanExpression) As String
+        Dim sql = F(b)
+        Dim i = b.FirstTokenIndex - 1
+        Dim toks = b.ScriptTokenStream
+        While i >= 0 AndAlso (toks(i).TokenType = TSqlTokenType.WhiteSpace OrElse toks(i).TokenType = TSqlTokenType.SingleLineComment OrElse toks(i).TokenType = TSqlTokenType.MultilineComment)
+            i -= 1
+        End While
+        If i >= 0 AndAlso toks(i).TokenType = TSqlTokenType.Exists Then sql = "EXISTS " & sql
+        Return sql
     End Function
 
     Public Function Expr(x As ScalarExpression) As String

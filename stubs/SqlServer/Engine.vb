@@ -442,7 +442,7 @@ Partial Public Class Engine
 
     Public Function Test(p As BooleanExpression) As Boolean
         Dim em As New Emitter(Me)
-        Using cmd = Command(em, "SELECT CASE WHEN " & em.F(p) & " THEN 1 ELSE 0 END")
+        Using cmd = Command(em, "SELECT CASE WHEN " & em.Pred(p) & " THEN 1 ELSE 0 END")
             Return Convert.ToInt32(cmd.ExecuteScalar()) = 1
         End Using
     End Function
