@@ -308,11 +308,15 @@ Partial Public Class Engine
             Case TypeOf st Is CloseCursorStatement, TypeOf st Is DeallocateCursorStatement
                 Dim name = DirectCast(st, CursorStatement).Cursor.Name.Value
                 If TypeOf st Is DeallocateCursorStatement Then Sc.Cursors.Remove(name) Else If Sc.Cursors.ContainsKey(name) Then Sc.Cursors(name).Rows = Nothing
+            Case TypeOf st Is WaitForStatement
+                Dim wf = DirectCast(st, WaitForStatement)
+                Dim span As TimeSpan
+                If wf.WaitForOption = WaitForOption.Delay AndAlso TimeSpan.TryParse(TdsType.ToText(Eval(wf.Parameter)), span) Then Threading.Thread.Sleep(span)
             Case TypeOf st Is DbccStatement, TypeOf st Is CheckpointStatement, TypeOf st Is BackupTransactionLogStatement, TypeOf st Is AlterDatabaseStatement,
                  TypeOf st Is SetIdentityInsertStatement, TypeOf st Is GrantStatement, TypeOf st Is RevokeStatement, TypeOf st Is DenyStatement,
                  TypeOf st Is CreateUserStatement, TypeOf st Is CreateLoginStatement, TypeOf st Is AlterTableConstraintModificationStatement,
                  TypeOf st Is AlterTableSetStatement, TypeOf st Is AlterTableTriggerModificationStatement, TypeOf st Is AlterTableRebuildStatement,
-                 TypeOf st Is UpdateStatisticsStatement, TypeOf st Is KillStatement, TypeOf st Is WaitForStatement, TypeOf st Is GoToStatement,
+                 TypeOf st Is UpdateStatisticsStatement, TypeOf st Is KillStatement, TypeOf st Is GoToStatement,
                  TypeOf st Is LabelStatement, TypeOf st Is ReconfigureStatement, TypeOf st Is AlterIndexStatement
                 ' nothing to do on MariaDB
             Case Else
