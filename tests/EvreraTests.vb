@@ -95,6 +95,16 @@ Public Class EvreraTests
     End Sub
 
     <Fact>
+    Public Sub ZipCompressesAndExtracts()
+        Dim folder As String = NewTempFolder()
+        Dim zip As String = Path.Combine(folder, "factura.zip")
+        Assert.True(CLS_Zip.CompressFile("factura.xml", "<factura total='10.50'/>", zip))
+        Dim target As String = Path.Combine(folder, "salida")
+        Assert.Equal(target, CLS_Zip.DecompressFile(zip, target))
+        Assert.Equal("<factura total='10.50'/>", File.ReadAllText(Path.Combine(target, "factura.xml")))
+    End Sub
+
+    <Fact>
     Public Sub XmlAndJsonRoundTrip()
         Dim user As New CLS_ADUser_Info With {.SamAccountName = "jperez", .DisplayName = "Juan <Pérez> & Cía", .Enabled = True}
         Dim xml As String = CLS_Xml.SerializeObjectIntoXml(user)
