@@ -166,6 +166,38 @@ Public Class EvreraTests
     End Sub
 
     <Fact>
+    Public Sub LookupDialogsShowTheColumnsTheyAreGiven()
+        Dim table As New DataTable("Clientes")
+        table.Columns.Add("Clave")
+        table.Columns.Add("Nombre")
+        table.Columns.Add("Ciudad")
+        table.Rows.Add("01", "Uno", "Monterrey")
+        table.Rows.Add("02", "Dos", "Puebla")
+
+        Dim multiple As New Forms.ayudaMultiplex With {.DataSource = table, .Campo1 = "Clave", .Titulo1 = "Clave", .Campo2 = "Nombre", .Titulo2 = "Nombre", .Seleccion = "02"}
+        multiple.Show()
+        Dim list As ListView = CType(multiple.Controls.Find("ListView1", True)(0), ListView)
+        Assert.Equal(2, list.Columns.Count)
+        Assert.Equal(2, list.Items.Count)
+        Assert.True(list.Items(1).Checked)
+        multiple.Close()
+
+        Dim lookup As New Forms.ayudaF4x With {.DataSource = table, .Campo1 = "Clave", .Titulo1 = "Clave", .Campo2 = "Ciudad", .Titulo2 = "Ciudad"}
+        lookup.Show()
+        Dim grid As DataGrid = CType(lookup.Controls.Find("Grid", True)(0), DataGrid)
+        Assert.Equal(New String() {"Clave", "Ciudad"}, grid.TableStyles(0).GridColumnStyles.Cast(Of DataGridColumnStyle)().Select(Function(c) c.MappingName).ToArray())
+        Assert.True(CType(lookup.Controls.Find("btn_ver_factura", True)(0), Button).Text.Contains("Aceptar"))
+        lookup.Close()
+
+        Dim simple As New Forms.ayuda With {.DataSource = table, .Filtro = "un", .Campo1 = "Nombre", .Titulo1 = "Nombre", .Campo2 = "Clave", .Titulo2 = "Clave"}
+        simple.Show()
+        Dim simpleGrid As DataGrid = CType(simple.Controls.Find("grdAyuda", True)(0), DataGrid)
+        Assert.Equal(New String() {"Nombre", "Clave"}, simpleGrid.TableStyles(0).GridColumnStyles.Cast(Of DataGridColumnStyle)().Select(Function(c) c.MappingName).ToArray())
+        Assert.Equal(1, CType(simpleGrid.DataSource, DataTable).Rows.Count)
+        simple.Close()
+    End Sub
+
+    <Fact>
     Public Sub EveryFormAndControlCanBeCreated()
         Dim failures As New List(Of String)
         Dim tried As Integer = 0

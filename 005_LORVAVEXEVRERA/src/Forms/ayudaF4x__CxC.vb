@@ -208,7 +208,8 @@ Public Class ayudaF4x__CxC
             _DSDatos.DefaultView.Sort = _Campo1
             With Grid
                 .DataSource = _DSDatos
-                Call .Expand(-1)
+                ' No Expand(-1): the table has no child rows to expand, and Mono's DataGrid rejects
+                ' the row -1 (all rows) with an exception.
                 Call .NavigateTo(0, _DSDatos.TableName)
                 .AllowSorting = False
             End With
