@@ -36,7 +36,7 @@ Public Class CLS_ModuleVariablesInfo
     [ReadOnly](False),
     Description("Indica el nombre del modulo de minetra."),
     DisplayName("Nombre del Modulo")>
-    Public Property ModuleName As String
+    Public Property ModuleName As String = String.Empty
 
     <Category("Datos")>
     <Browsable(True)>
@@ -45,7 +45,7 @@ Public Class CLS_ModuleVariablesInfo
     <[ReadOnly](False)>
     <Description("Indica el nombre de la variable para minetra.")>
     <DisplayName("Nombre de Variable")>
-    Public Property VariableName As String
+    Public Property VariableName As String = String.Empty
 
     <Category("Datos")>
     <Browsable(True)>
@@ -54,7 +54,7 @@ Public Class CLS_ModuleVariablesInfo
     <[ReadOnly](False)>
     <Description("Indica la descripcion de la variable.")>
     <DisplayName("Descripcion")>
-    Public Property Description As String
+    Public Property Description As String = String.Empty
 
     <Category("Datos")>
     <Browsable(True)>
@@ -63,7 +63,7 @@ Public Class CLS_ModuleVariablesInfo
     <[ReadOnly](False)>
     <Description("Indica el tipo de dato de la variable de minetra.")>
     <DisplayName("Tipo de dato")>
-    Public Property Type As String
+    Public Property Type As String = String.Empty
 
 
     ''' <summary>
@@ -88,7 +88,7 @@ Public Class CLS_ModuleVariablesInfo
     <[ReadOnly](False)>
     <Description("Indica si l a variable es de entrada o salida")>
     <DisplayName("Modalidad")>
-    Public Property Mode() As String
+    Public Property Mode() As String = String.Empty
 
 
 #End Region

@@ -35,7 +35,7 @@ Public Class CLS_ProjectPermit
 
     Public Function GetProjectPermitionsDbMinetra(Iniciales As String) As List(Of (Permiso As String, Habilitado As Boolean, Level As Integer))
         Dim liPermisos As New List(Of (Permiso As String, Habilitado As Boolean, Level As Integer))
-        Dim strSQL As String = String.Format("SELECT cPermiso,lPermiso FROM PermisosPro WHERE cIniciales='{0}'", If(Iniciales, String.Empty).Replace("'", "''"))
+        Dim strSQL As String = String.Format("SELECT cPermiso,lPermiso,Level FROM PermisosPro WHERE cIniciales='{0}'", If(Iniciales, String.Empty).Replace("'", "''"))
         Dim dt As DataTable = LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteDatatable(strSQL, Me.ConnectionString)
         If (dt IsNot Nothing AndAlso dt.Rows.Count > 0) Then
             For Each dr As DataRow In dt.Rows

@@ -156,8 +156,8 @@ Public Class CLS_ModuleVariablesDAL
                         Where &= " AND CreateDate='" & CStr(Var.CreateDate) & "'"
                     End If
                 End If
-                ' If any of these string fields is Nothing, Trim throws and the catch makes the
-                ' result Nothing.
+                ' A string field set to Nothing makes Trim throw, and the catch makes the result
+                ' Nothing.
                 Dim ModuleNameChange As Boolean = Var.ModuleName.Trim.ToUpper <> DefaultVar.ModuleName.Trim.ToUpper
                 If ModuleNameChange Then
                     If Where.Trim = String.Empty Then
