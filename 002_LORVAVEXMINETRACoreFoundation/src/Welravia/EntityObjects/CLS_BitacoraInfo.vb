@@ -35,6 +35,7 @@ Public Enum eType
     Backup = 11
     Satellites = 12
     Chk_Version = 13
+    BOK = 14
 End Enum
 
 #End Region

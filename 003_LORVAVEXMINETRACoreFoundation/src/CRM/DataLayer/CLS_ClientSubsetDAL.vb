@@ -20,7 +20,7 @@ Public Class CLS_ClientSubsetDAL
         Dim Result As CLS_ClientSubsetInfo = Nothing
 
         Try
-            ClientSubsetTable = Functions.GetHeaderTableName(BookName)
+            ClientSubsetTable = eBOOK.DataLayer.Functions.GetHeaderTableName(BookName)
             If Not String.IsNullOrEmpty(ClientSubsetTable) Then
                 FilterSentence = String.Format("{0}.ID = {1}", ClientSubsetTable, Id)
                 ds = DataAccess.SQL.SQLDisconectedSchema.ExecuteDatatable(FilterSentence, [GLOBAL].CONFIG.SystemConnectionString)
@@ -163,7 +163,7 @@ Public Class CLS_ClientSubsetDAL
             If ViewConfig IsNot Nothing Then
 
                 'Libros / Grid
-                ClientSubsetTable = Functions.GetHeaderTableName(BookName)
+                ClientSubsetTable = eBOOK.DataLayer.Functions.GetHeaderTableName(BookName)
 
 
                 If Not String.IsNullOrEmpty(ClientSubsetTable) Then
@@ -264,7 +264,7 @@ Public Class CLS_ClientSubsetDAL
 
         Try
 
-            MainTable = Functions.GetHeaderTableName(BookName)
+            MainTable = eBOOK.DataLayer.Functions.GetHeaderTableName(BookName)
 
             If Not String.IsNullOrEmpty(MainTable) Then
                 SelectSentence = New System.Text.StringBuilder()
@@ -300,7 +300,7 @@ Public Class CLS_ClientSubsetDAL
         Dim Message As String
 
         Try
-            MainTable = Functions.GetHeaderTableName(BookName)
+            MainTable = eBOOK.DataLayer.Functions.GetHeaderTableName(BookName)
 
             If Not String.IsNullOrEmpty(MainTable) Then
                 SelectSentence = New System.Text.StringBuilder()
@@ -340,9 +340,9 @@ Public Class CLS_ClientSubsetDAL
         Dim CustomerTable As String
 
         Try
-            ClientSubsetTable = Functions.GetHeaderTableName(BookName)
-            ClientSubsetDetailTable = Functions.GetHeaderTableName(CLS_ClientSubsetDetailDAL.BookName)
-            CustomerTable = Functions.GetHeaderTableName(CLS_CustomerDAL.BookName)
+            ClientSubsetTable = eBOOK.DataLayer.Functions.GetHeaderTableName(BookName)
+            ClientSubsetDetailTable = eBOOK.DataLayer.Functions.GetHeaderTableName(CLS_ClientSubsetDetailDAL.BookName)
+            CustomerTable = eBOOK.DataLayer.Functions.GetHeaderTableName(CLS_CustomerDAL.BookName)
 
             If Not String.IsNullOrEmpty(ClientSubsetTable) AndAlso Not String.IsNullOrEmpty(ClientSubsetDetailTable) AndAlso Not String.IsNullOrEmpty(CustomerTable) Then
                 Dim SelectDefaultViewQuery As System.Text.StringBuilder

@@ -12,7 +12,7 @@ Public Class CLS_CustomerAdditionalDAL
     Public Shared Function GetEntityObject(ByVal Id As Integer) As CLS_CustomerAdditionalInfo
         Dim Additional As CLS_CustomerAdditionalInfo = Nothing
         Try
-            Dim BookTable As String = Functions.GetHeaderTableName(BookName)
+            Dim BookTable As String = eBOOK.DataLayer.Functions.GetHeaderTableName(BookName)
             If Not String.IsNullOrEmpty(BookTable) Then
                 Dim Sql As String = String.Format(My.Resources.SQLGetCustomerAdditional_By_Id,
                                                   BookTable, Id)
@@ -95,7 +95,7 @@ Public Class CLS_CustomerAdditionalDAL
                     Valores.Add(New CLS_FieldValues(My.Resources.FieldRelationFieldName, .RelationFieldName, eBOOK.DataLayer.ModEnums.FieldType.Texto))
                     Valores.Add(New CLS_FieldValues(My.Resources.FieldRelationType, .RelationType, eBOOK.DataLayer.ModEnums.FieldType.Numero))
                     Valores.Add(New CLS_FieldValues(My.Resources.FieldViewId, .ViewId, eBOOK.DataLayer.ModEnums.FieldType.Numero))
-                    Return Functions.InsertinBook(BookName, Valores, Nothing)
+                    Return eBOOK.DataLayer.Functions.InsertinBook(BookName, Valores, Nothing)
                 End With
             Else
                 Throw New Exception(My.Resources.Error_ObjetoNulo_Para_Insertar)
@@ -123,7 +123,7 @@ Public Class CLS_CustomerAdditionalDAL
                     Valores.Add(New CLS_FieldValues(My.Resources.FieldRelationFieldName, .RelationFieldName, eBOOK.DataLayer.ModEnums.FieldType.Texto))
                     Valores.Add(New CLS_FieldValues(My.Resources.FieldRelationType, .RelationType, eBOOK.DataLayer.ModEnums.FieldType.Numero))
                     Valores.Add(New CLS_FieldValues(My.Resources.FieldViewId, .ViewId, eBOOK.DataLayer.ModEnums.FieldType.Numero))
-                    Return Functions.UpdateinBook(BookName, Valores, Nothing, .Id)
+                    Return eBOOK.DataLayer.Functions.UpdateinBook(BookName, Valores, Nothing, .Id)
                 End With
             Else
                 ' A null object here raises the same resource message used by Insert.
@@ -145,7 +145,7 @@ Public Class CLS_CustomerAdditionalDAL
         Dim Resul As List(Of CLS_CustomerAdditionalInfo) = Nothing
         Try
             If Additional IsNot Nothing Then
-                Dim BookTable As String = Functions.GetHeaderTableName(BookName)
+                Dim BookTable As String = eBOOK.DataLayer.Functions.GetHeaderTableName(BookName)
                 If Not String.IsNullOrEmpty(BookTable) Then
                     Dim ent As New CLS_CustomerAdditionalInfo
                     Dim Restricciones As New System.Text.StringBuilder
@@ -228,7 +228,7 @@ Public Class CLS_CustomerAdditionalDAL
         ' from, where and order by id. Changing the order breaks the SQL.
         Dim Resul As DataTable
         Try
-            Dim BookTable As String = Functions.GetHeaderTableName(BookName)
+            Dim BookTable As String = eBOOK.DataLayer.Functions.GetHeaderTableName(BookName)
             If Not String.IsNullOrEmpty(BookTable) Then
                 Dim sql As New System.Text.StringBuilder
                 With sql

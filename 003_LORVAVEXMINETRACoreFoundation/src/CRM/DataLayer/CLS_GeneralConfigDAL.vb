@@ -12,7 +12,7 @@ Public Class CLS_GeneralConfigDAL
     Public Shared Function GetEntityObject() As EntityObjects.CLS_GeneralConfigInfo
         Try
             Dim EntObj As EntityObjects.CLS_GeneralConfigInfo = Nothing
-            Dim HeaderTableName As String = Functions.GetHeaderTableName(BookName)
+            Dim HeaderTableName As String = eBOOK.DataLayer.Functions.GetHeaderTableName(BookName)
             ' An empty header table name means the book is not set up, and that is treated as an
             ' error.
             If Not String.IsNullOrEmpty(HeaderTableName) Then
@@ -78,7 +78,7 @@ Public Class CLS_GeneralConfigDAL
                     Fields.Add(New CLS_FieldValues(CLS_CodeConfigDAL.FieldClientNextCode, .ClientNextCode, FieldType.Texto))
                     ' Stored as 1/0 to match the "= 1" test used when reading.
                     Fields.Add(New CLS_FieldValues(CLS_CodeConfigDAL.FieldAllowFrontReplicate, IIf(.AllowFrontReplication, 1, 0), FieldType.Numero))
-                    Return Functions.InsertinBook(BookName, Fields, Nothing)
+                    Return eBOOK.DataLayer.Functions.InsertinBook(BookName, Fields, Nothing)
                 End With
             Else
                 Throw New Exception("GeneralCfg parameter cannot empty.")
@@ -102,7 +102,7 @@ Public Class CLS_GeneralConfigDAL
                     Fields.Add(New CLS_FieldValues(CLS_CodeConfigDAL.FieldAllowFrontReplicate, IIf(.AllowFrontReplication, 1, 0), FieldType.Numero))
                     ' The object's own Id selects the record to update; this method does not check
                     ' it.
-                    Return Functions.UpdateinBook(BookName, Fields, Nothing, .Id)
+                    Return eBOOK.DataLayer.Functions.UpdateinBook(BookName, Fields, Nothing, .Id)
                 End With
             Else
                 Throw New Exception("GeneralCfg parameter cannot empty.")

@@ -60,7 +60,7 @@ Public Class CLS_HotelCompanyRelationDAL
                     Fields.Add(New CLS_FieldValues(CompanyIdField, .CompanyId, FieldType.Numero))
                     Fields.Add(New CLS_FieldValues(HotelIdField, .HotelId, FieldType.Numero))
                 End With
-                Return Functions.InsertinBook(BookName, Fields, Nothing)
+                Return eBOOK.DataLayer.Functions.InsertinBook(BookName, Fields, Nothing)
             Else
                 Throw New Exception("Relation parameter cannot empty.")
             End If
@@ -86,7 +86,7 @@ Public Class CLS_HotelCompanyRelationDAL
                     Fields.Add(New CLS_FieldValues(HotelIdField, .HotelId, FieldType.Numero))
                 End With
                 ' The Id is both sent as a field and passed as the record key.
-                Return Functions.UpdateinBook(BookName, Fields, Nothing, Relation.Id)
+                Return eBOOK.DataLayer.Functions.UpdateinBook(BookName, Fields, Nothing, Relation.Id)
             Else
                 Throw New Exception("Relation parameter cannot empty.")
             End If
@@ -152,7 +152,7 @@ Public Class CLS_HotelCompanyRelationDAL
                 End If
                 SBQuery.Append($"Activo<>'No'")
 
-                Dim Query As String = $"SELECT * FROM {Functions.GetHeaderTableName(BookName)}  WHERE {SBQuery.ToString} "
+                Dim Query As String = $"SELECT * FROM {eBOOK.DataLayer.Functions.GetHeaderTableName(BookName)}  WHERE {SBQuery.ToString} "
                 stResults = SQLDisconectedSchema.ExecuteDatatable(Query, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
                 If stResults IsNot Nothing AndAlso stResults.Rows.Count > 0 Then
                     Dim RList As New List(Of CLS_HotelCompanyRelationInfo)

@@ -41,8 +41,8 @@ Namespace CRM.DataLayer
                         .Description = Row(DescriptionField).ToString.Trim
                         ' Id and Port are set only when the column is not DBNull. Otherwise the
                         ' entity keeps its defaults, which FindBy treats as "not a filter".
-                        If Not IsDBNull(Row(IDField)) Then
-                            .Id = Row(IDField)
+                        If Not IsDBNull(Row(eBOOK.DataLayer.FieldId)) Then
+                            .Id = Row(eBOOK.DataLayer.FieldId)
                         End If
                         .Name = Row(NameField).ToString.Trim
 
@@ -89,7 +89,7 @@ Namespace CRM.DataLayer
                         _parameters.Add(New CLS_FieldValues(EmailHotelAdminField, .EmailHotelAdministrator, ModEnums.FieldType.Texto))
                     End With
 
-                    _Result = Functions.InsertinBook(BookName, _parameters, Nothing)
+                    _Result = eBOOK.DataLayer.Functions.InsertinBook(BookName, _parameters, Nothing)
                 Else
                     Throw New Exception(p.a(112651602))
                 End If
@@ -114,7 +114,7 @@ Namespace CRM.DataLayer
                     Dim _parameters As New List(Of CLS_FieldValues)
 
                     With HotelConfig
-                        _parameters.Add(New CLS_FieldValues(IDField, .Id, ModEnums.FieldType.Numero))
+                        _parameters.Add(New CLS_FieldValues(eBOOK.DataLayer.FieldId, .Id, ModEnums.FieldType.Numero))
                         _parameters.Add(New CLS_FieldValues(CodeField, .Code, ModEnums.FieldType.Clave))
                         _parameters.Add(New CLS_FieldValues(NameField, .Name, ModEnums.FieldType.Texto))
                         _parameters.Add(New CLS_FieldValues(DescriptionField, .Description, ModEnums.FieldType.Texto))
@@ -128,7 +128,7 @@ Namespace CRM.DataLayer
                     End With
 
                     ' The Id is sent both as a field value and as the record key.
-                    _Result = Functions.UpdateinBook(BookName, _parameters, Nothing, HotelConfig.Id)
+                    _Result = eBOOK.DataLayer.Functions.UpdateinBook(BookName, _parameters, Nothing, HotelConfig.Id)
                 Else
                     Throw New Exception(p.a(112651602))
                 End If
@@ -203,7 +203,7 @@ Namespace CRM.DataLayer
                     ' in.
                     If Not String.IsNullOrEmpty(_Arguments.ToString) Then _Arguments.Append(p.a(112639626))
                     _Arguments.Append(p.a(112631086))
-                    Dim _query As String = String.Format(p.a(112651578), Functions.GetHeaderTableName(BookName), _Arguments.ToString)
+                    Dim _query As String = String.Format(p.a(112651578), eBOOK.DataLayer.Functions.GetHeaderTableName(BookName), _Arguments.ToString)
 
                     _Table = SQLDisconectedSchema.ExecuteDatatable(_query, CONFIG.SystemConnectionString)
 
@@ -235,7 +235,7 @@ Namespace CRM.DataLayer
             Dim _Result As DataTable
             Try
                 Dim _query As String
-                Dim _tableName As String = Functions.GetHeaderTableName(BookName)
+                Dim _tableName As String = eBOOK.DataLayer.Functions.GetHeaderTableName(BookName)
                 Dim _exists As Boolean
                 ' An empty table name means the book has no table, so this throws with BookName in
                 ' the message instead of running a query.
