@@ -268,5 +268,31 @@ Public Class CoreOtherDatabaseTests
         Assert.Equal(1, Configuration.GetOptionType())
     End Sub
 
+    <Fact>
+    Public Sub TaskListIsSavedAndLoadedWithItsItemsInOrder()
+        Dim Db As String = NewDatabase(
+            "CREATE TABLE TASKLIST_HDR (ID INT IDENTITY(1,1) PRIMARY KEY, CODE NVARCHAR(50) NULL, NAME NVARCHAR(100) NULL, DESCRIPTION NVARCHAR(500) NULL, ENABLED_STATUS INT NULL, CREATION_DATE DATETIME NULL, CREATION_USER NVARCHAR(20) NULL, CURRENT_STEP INT NULL, IS_SILENCE_MODE BIT NULL)",
+            "CREATE TABLE KL_TASKLIST_DETAILS (TaskListId INT NOT NULL, ItemId INT NULL, ItemDescription NVARCHAR(200) NULL, ItemTypeId INT NULL, ItemParam NVARCHAR(500) NULL, ItemOrder INT NULL, NextItemSucc INT NULL, NextItemFail INT NULL, EnabledStatus INT NULL, ExecutionStatus INT NULL, LastExecution DATETIME NULL, InputVariables NVARCHAR(MAX) NULL, OutputVariables NVARCHAR(MAX) NULL)")
+        Dim PreviousUser = [GLOBAL].gUsuario
+        Using WithConfig(Db)
+            Try
+                [GLOBAL].gUsuario = New Classes.CLS_USUARIO With {.Iniciales = "ALO"}
+                Dim Tasks As New Welravia.BusinessLayer.CLS_TaskList With {.Code = "CIERRE", .Name = "Cierre de mes", .Description = "Pasos del cierre"}
+                Tasks.ListDetail = New List(Of Welravia.EntityObjects.CLS_TaskItemInfo) From {
+                    New Welravia.EntityObjects.CLS_TaskItemInfo With {.ItemDescription = "Respaldo", .ItemParam = "respaldo.exe", .ItemTypeId = 1},
+                    New Welravia.EntityObjects.CLS_TaskItemInfo With {.ItemDescription = "Pólizas", .ItemParam = "polizas.exe", .ItemTypeId = 1}}
+                Dim Id As Integer = Tasks.SaveTaskList()
+                Assert.True(Id > 0)
+                Dim Loaded As New Welravia.BusinessLayer.CLS_TaskList(Id)
+                Assert.Equal("Cierre de mes", Loaded.Name)
+                Assert.Equal({"Respaldo", "Pólizas"}, Loaded.ItemDesc)
+                Assert.Equal({1, 2}, Loaded.ListDetail.Select(Function(i) i.ItemOrder).ToArray())
+                Assert.Equal("polizas.exe", Loaded.ListDetail(1).ItemParam)
+            Finally
+                [GLOBAL].gUsuario = PreviousUser
+            End Try
+        End Using
+    End Sub
+
 End Class
 

@@ -597,10 +597,9 @@ Public Class CLS_TaskList
                 Rows = Me.ListDetail.Count - 1
                 For i = 0 To Rows
                     item = Me.ListDetail(i)
-                    ' ItemOrder is renumbered from 0 here, so the first item gets 0.
-                    ' InsertTaskList and UpdateTaskList number from 1, and Delete and
-                    ' GetTaskListItem look items up by this order.
-                    item.ItemOrder = i
+                    ' ItemOrder is renumbered from 1, as InsertTaskList and UpdateTaskList do; Delete
+                    ' and GetTaskListItem look items up by this order.
+                    item.ItemOrder = i + 1
 
                     item.TaskListId = Me.taskListInfo.Id
                     _taskDetail_DAL.Insert(item)
