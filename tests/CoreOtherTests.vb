@@ -294,5 +294,17 @@ Public Class CoreOtherDatabaseTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SystemPermissionIsStoredAndFoundBySystemAndIndex()
+        Dim Db As String = NewDatabase("CREATE TABLE Security (Id INT IDENTITY(1,1) PRIMARY KEY, [Index] INT NULL, Description NVARCHAR(200) NULL, SystemId INT NULL)")
+        Dim Permissions As New ABCP.BusinessLayer.CLS_Permission With {.ConnectionString = Db}
+        Dim Id As Integer = Permissions.Save(New CLS_PermissionInfo With {.SystemId = 3, .Index = 12, .Description = "Cierre de mes"})
+        Assert.True(Id > 0)
+        Dim Found As CLS_PermissionInfo = Permissions.GetEntityObject(3, 12)
+        Assert.Equal(Id, Found.Id)
+        Assert.Equal("Cierre de mes", Found.Description)
+        Assert.Null(Permissions.GetEntityObject(3, 13))
+    End Sub
+
 End Class
 
