@@ -22,7 +22,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                 Dim Maestra As New CLS_MAESTRA
                 ' Looking up the table name at construction means each instance queries a single
                 ' table for its whole lifetime.
-                TableName = Maestra.GetHeaderTableName(AccountingSystem)
+                TableName = Maestra.GetHeaderTableName(BookName)
             End If
         End Sub
 
@@ -273,7 +273,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                     Fields.Add(New CLS_FieldValues("lBloquearEditarPolizas", oCLS_AccountingSystemInfo.lBloquearEditarPolizas, FieldType.Texto))
                     ' A Nothing argument skips this call, and the function then returns 0, the
                     ' Integer default.
-                    Return Functions.InsertinBook(AccountingSystem, Fields, Nothing, Me.ConnectionString)
+                    Return Functions.InsertinBook(BookName, Fields, Nothing, Me.ConnectionString)
                 End If
             Catch ex As Exception
                 Dim stmerror As String = ex.Message
@@ -318,7 +318,7 @@ Namespace eBOOK.DataLayer.InternalBooks
 
                     ' The record key is widened to Long for UpdateinBook. A Nothing argument skips
                     ' the update and returns 0.
-                    Return Functions.UpdateinBook(AccountingSystem, Fields, Nothing, CLng(oCLS_AccountingSystemInfo.Id), Me.ConnectionString)
+                    Return Functions.UpdateinBook(BookName, Fields, Nothing, CLng(oCLS_AccountingSystemInfo.Id), Me.ConnectionString)
                 End If
             Catch ex As Exception
                 Dim stmerror As String = ex.Message

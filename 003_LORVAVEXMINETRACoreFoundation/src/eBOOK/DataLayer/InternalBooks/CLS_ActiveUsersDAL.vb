@@ -37,10 +37,10 @@ Public Class CLS_ActiveUsersDAL
             If IsHeaderTAbleNameDefined Then
                 Dim l_Item As New CLS_ActiveUsersEntity
                 'Get ID VAlue from Control
-                If Not IsDBNull(Row(Columns.Id)) Then l_Item.Id = Row(Columns.Id)
-                If Not IsDBNull(Row(Columns.UsuarioActivo)) Then l_Item.UsuarioActivo = Row(Columns.UsuarioActivo)
-                If Not IsDBNull(Row(Columns.FechaInicio)) Then l_Item.FechaDeInicio = Row(Columns.FechaInicio)
-                If Not IsDBNull(Row(Columns.seccion)) Then l_Item.Seccion = Row(Columns.seccion)
+                If Not IsDBNull(Row(CLS_ActiveUsersEntity.DataBaseFieldNames.Id)) Then l_Item.Id = Row(CLS_ActiveUsersEntity.DataBaseFieldNames.Id)
+                If Not IsDBNull(Row(CLS_ActiveUsersEntity.DataBaseFieldNames.UsuarioActivo)) Then l_Item.UsuarioActivo = Row(CLS_ActiveUsersEntity.DataBaseFieldNames.UsuarioActivo)
+                If Not IsDBNull(Row(CLS_ActiveUsersEntity.DataBaseFieldNames.FechaDeInicio)) Then l_Item.FechaDeInicio = Row(CLS_ActiveUsersEntity.DataBaseFieldNames.FechaDeInicio)
+                If Not IsDBNull(Row(CLS_ActiveUsersEntity.DataBaseFieldNames.Seccion)) Then l_Item.Seccion = Row(CLS_ActiveUsersEntity.DataBaseFieldNames.Seccion)
                 If Not IsDBNull(Row("IdCaptura")) Then l_Item.IdCaptura = Row("IdCaptura")
 
                 Return l_Item
@@ -121,9 +121,9 @@ Public Class CLS_ActiveUsersDAL
                 ' Insert and Update build the same column list. Keep them in step so both write
                 ' the same fields.
                 Dim FieldValues = New List(Of CLS_FieldValues)
-                FieldValues.Add(New CLS_FieldValues(Columns.UsuarioActivo, l_Item.UsuarioActivo, ModEnums.FieldType.Texto))
-                FieldValues.Add(New CLS_FieldValues(Columns.FechaInicio, CStr(l_Item.FechaDeInicio), ModEnums.FieldType.Fecha))
-                FieldValues.Add(New CLS_FieldValues(Columns.seccion, l_Item.Seccion, ModEnums.FieldType.Texto))
+                FieldValues.Add(New CLS_FieldValues(CLS_ActiveUsersEntity.DataBaseFieldNames.UsuarioActivo, l_Item.UsuarioActivo, ModEnums.FieldType.Texto))
+                FieldValues.Add(New CLS_FieldValues(CLS_ActiveUsersEntity.DataBaseFieldNames.FechaDeInicio, CStr(l_Item.FechaDeInicio), ModEnums.FieldType.Fecha))
+                FieldValues.Add(New CLS_FieldValues(CLS_ActiveUsersEntity.DataBaseFieldNames.Seccion, l_Item.Seccion, ModEnums.FieldType.Texto))
                 FieldValues.Add(New CLS_FieldValues("IdCaptura", CStr(l_Item.IdCaptura), ModEnums.FieldType.Numero))
                 ' 0 is returned when the entity is Nothing or the table name is blank; otherwise
                 ' InsertinBook's result is returned.
@@ -150,9 +150,9 @@ Public Class CLS_ActiveUsersDAL
             If IsEntityDefined Then
                 Dim l_Item As CLS_ActiveUsersEntity = ActiveUsersEntity
                 Dim FieldValues = New List(Of CLS_FieldValues)
-                FieldValues.Add(New CLS_FieldValues(Columns.UsuarioActivo, l_Item.UsuarioActivo, ModEnums.FieldType.Texto))
-                FieldValues.Add(New CLS_FieldValues(Columns.FechaInicio, CStr(l_Item.FechaDeInicio), ModEnums.FieldType.Fecha))
-                FieldValues.Add(New CLS_FieldValues(Columns.seccion, l_Item.Seccion, ModEnums.FieldType.Texto))
+                FieldValues.Add(New CLS_FieldValues(CLS_ActiveUsersEntity.DataBaseFieldNames.UsuarioActivo, l_Item.UsuarioActivo, ModEnums.FieldType.Texto))
+                FieldValues.Add(New CLS_FieldValues(CLS_ActiveUsersEntity.DataBaseFieldNames.FechaDeInicio, CStr(l_Item.FechaDeInicio), ModEnums.FieldType.Fecha))
+                FieldValues.Add(New CLS_FieldValues(CLS_ActiveUsersEntity.DataBaseFieldNames.Seccion, l_Item.Seccion, ModEnums.FieldType.Texto))
                 FieldValues.Add(New CLS_FieldValues("IdCaptura", CStr(l_Item.IdCaptura), ModEnums.FieldType.Numero))
                 ' The row to change is identified by the entity's Id, passed as Long.
                 If Not String.IsNullOrWhiteSpace(m_HeaderTableName) Then

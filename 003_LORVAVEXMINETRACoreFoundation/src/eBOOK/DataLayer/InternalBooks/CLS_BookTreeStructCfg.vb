@@ -55,7 +55,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                 CoreBook.ConnectionString = Me.ConnectionString
                 Dim TableName As String = CoreBook.GetHeaderTableName(BookName)
                 If Not String.IsNullOrEmpty(TableName) Then
-                    Dim Sql As String = String.Format("SELECT * FROM {0} WHERE {1}={2}", TableName, NomFields_BookTreeStructCfg.Id, Id)
+                    Dim Sql As String = String.Format("SELECT * FROM {0} WHERE {1}={2}", TableName, CLS_BookTreeStructCfgInfo.FieldName.Id, Id)
                     CoreData = SQLDisconectedSchema.ExecuteDatatable(Sql, Me.ConnectionString)
                     If CoreData IsNot Nothing AndAlso CoreData.Rows.Count > 0 Then
                         Dim objRow As DataRow = CoreData.Rows(0)
@@ -75,41 +75,41 @@ Namespace eBOOK.DataLayer.InternalBooks
 
                 If Row IsNot Nothing Then
                     With obj
-                        If Not IsDBNull(Row.Item(NomFields_BookTreeStructCfg.Id)) Then
-                            .Id = Row.Item(NomFields_BookTreeStructCfg.Id)
+                        If Not IsDBNull(Row.Item(CLS_BookTreeStructCfgInfo.FieldName.Id)) Then
+                            .Id = Row.Item(CLS_BookTreeStructCfgInfo.FieldName.Id)
                         End If
-                        If Not IsDBNull(Row.Item(NomFields_BookTreeStructCfg.AllowAddNew)) AndAlso Row.Item(NomFields_BookTreeStructCfg.AllowAddNew) = 0 Then
+                        If Not IsDBNull(Row.Item(CLS_BookTreeStructCfgInfo.FieldName.AllowAddNew)) AndAlso Row.Item(CLS_BookTreeStructCfgInfo.FieldName.AllowAddNew) = 0 Then
                             .AllowAddNew = 0
                         End If
-                        If Not IsDBNull(Row.Item(NomFields_BookTreeStructCfg.AllowEdit)) AndAlso Row.Item(NomFields_BookTreeStructCfg.AllowEdit) = 0 Then
+                        If Not IsDBNull(Row.Item(CLS_BookTreeStructCfgInfo.FieldName.AllowEdit)) AndAlso Row.Item(CLS_BookTreeStructCfgInfo.FieldName.AllowEdit) = 0 Then
                             .AllowEdit = 0
                         End If
-                        If Not IsDBNull(Row.Item(NomFields_BookTreeStructCfg.AllowExportExcel)) AndAlso Row.Item(NomFields_BookTreeStructCfg.AllowExportExcel) = 0 Then
+                        If Not IsDBNull(Row.Item(CLS_BookTreeStructCfgInfo.FieldName.AllowExportExcel)) AndAlso Row.Item(CLS_BookTreeStructCfgInfo.FieldName.AllowExportExcel) = 0 Then
                             .AllowExportExcel = 0
                         End If
-                        If Not IsDBNull(Row.Item(NomFields_BookTreeStructCfg.AllowMoveTree)) AndAlso Row.Item(NomFields_BookTreeStructCfg.AllowMoveTree) = 0 Then
+                        If Not IsDBNull(Row.Item(CLS_BookTreeStructCfgInfo.FieldName.AllowMoveTree)) AndAlso Row.Item(CLS_BookTreeStructCfgInfo.FieldName.AllowMoveTree) = 0 Then
                             .AllowMoveTree = 0
                         End If
-                        If Not IsDBNull(Row.Item(NomFields_BookTreeStructCfg.AllowPrintPreview)) AndAlso Row.Item(NomFields_BookTreeStructCfg.AllowPrintPreview) = 0 Then
+                        If Not IsDBNull(Row.Item(CLS_BookTreeStructCfgInfo.FieldName.AllowPrintPreview)) AndAlso Row.Item(CLS_BookTreeStructCfgInfo.FieldName.AllowPrintPreview) = 0 Then
                             .AllowPrintPreview = 0
                         End If
-                        If Not IsDBNull(Row.Item(NomFields_BookTreeStructCfg.AllowDelete)) AndAlso Row.Item(NomFields_BookTreeStructCfg.AllowDelete) = 0 Then
+                        If Not IsDBNull(Row.Item(CLS_BookTreeStructCfgInfo.FieldName.AllowDelete)) AndAlso Row.Item(CLS_BookTreeStructCfgInfo.FieldName.AllowDelete) = 0 Then
                             .AllowDelete = 0
                         End If
-                        If Not IsDBNull(Row.Item(NomFields_BookTreeStructCfg.BookId)) Then
-                            .BookId = Row.Item(NomFields_BookTreeStructCfg.BookId)
+                        If Not IsDBNull(Row.Item(CLS_BookTreeStructCfgInfo.FieldName.BookId)) Then
+                            .BookId = Row.Item(CLS_BookTreeStructCfgInfo.FieldName.BookId)
                         End If
-                        .Code = Row.Item(NomFields_BookTreeStructCfg.Code).ToString.Trim
-                        .Title = Row.Item(NomFields_BookTreeStructCfg.Title).ToString.Trim
-                        .ParentFieldName = Row.Item(NomFields_BookTreeStructCfg.ParentFieldName).ToString.Trim
-                        If Not IsDBNull(Row.Item(NomFields_BookTreeStructCfg.BookCategoryId)) Then
-                            .BookCategoryId = Row.Item(NomFields_BookTreeStructCfg.BookCategoryId)
+                        .Code = Row.Item(CLS_BookTreeStructCfgInfo.FieldName.Code).ToString.Trim
+                        .Title = Row.Item(CLS_BookTreeStructCfgInfo.FieldName.Title).ToString.Trim
+                        .ParentFieldName = Row.Item(CLS_BookTreeStructCfgInfo.FieldName.ParentFieldName).ToString.Trim
+                        If Not IsDBNull(Row.Item(CLS_BookTreeStructCfgInfo.FieldName.BookCategoryId)) Then
+                            .BookCategoryId = Row.Item(CLS_BookTreeStructCfgInfo.FieldName.BookCategoryId)
                         End If
-                        If Not IsDBNull(Row.Item(NomFields_BookTreeStructCfg.IsAccountingCatalog)) Then
-                            .IsAccountingCatalog = Row.Item(NomFields_BookTreeStructCfg.IsAccountingCatalog)
+                        If Not IsDBNull(Row.Item(CLS_BookTreeStructCfgInfo.FieldName.IsAccountingCatalog)) Then
+                            .IsAccountingCatalog = Row.Item(CLS_BookTreeStructCfgInfo.FieldName.IsAccountingCatalog)
                         End If
-                        If Not IsDBNull(Row.Item(NomFields_BookTreeStructCfg.AccountCaracterNumber)) Then
-                            .AccountCaracterNumber = Row.Item(NomFields_BookTreeStructCfg.AccountCaracterNumber)
+                        If Not IsDBNull(Row.Item(CLS_BookTreeStructCfgInfo.FieldName.AccountCaracterNumber)) Then
+                            .AccountCaracterNumber = Row.Item(CLS_BookTreeStructCfgInfo.FieldName.AccountCaracterNumber)
                         End If
                         Dim objFields As New CLS_BookTreeStructFieldInfo
                         objFields.TreeCfgId = .Id
@@ -130,19 +130,19 @@ Namespace eBOOK.DataLayer.InternalBooks
                 Dim Campos As New List(Of CLS_FieldValues)
                 With TreeCfgInfo
 
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.BookId, .BookId, ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.Code, .Code, ModEnums.FieldType.Clave))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.Title, .Title, ModEnums.FieldType.Texto))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.AllowAddNew, IIf(.AllowAddNew, 1, 0), ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.AllowEdit, IIf(.AllowEdit, 1, 0), ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.AllowExportExcel, IIf(.AllowExportExcel, 1, 0), ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.AllowMoveTree, IIf(.AllowMoveTree, 1, 0), ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.AllowPrintPreview, IIf(.AllowPrintPreview, 1, 0), ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.AllowDelete, IIf(.AllowDelete, 1, 0), ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.ParentFieldName, .ParentFieldName, ModEnums.FieldType.Texto))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.BookCategoryId, .BookCategoryId, ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.IsAccountingCatalog, IIf(.IsAccountingCatalog, 1, 0), ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.AccountCaracterNumber, .AccountCaracterNumber, ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.BookId, .BookId, ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.Code, .Code, ModEnums.FieldType.Clave))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.Title, .Title, ModEnums.FieldType.Texto))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.AllowAddNew, IIf(.AllowAddNew, 1, 0), ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.AllowEdit, IIf(.AllowEdit, 1, 0), ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.AllowExportExcel, IIf(.AllowExportExcel, 1, 0), ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.AllowMoveTree, IIf(.AllowMoveTree, 1, 0), ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.AllowPrintPreview, IIf(.AllowPrintPreview, 1, 0), ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.AllowDelete, IIf(.AllowDelete, 1, 0), ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.ParentFieldName, .ParentFieldName, ModEnums.FieldType.Texto))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.BookCategoryId, .BookCategoryId, ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.IsAccountingCatalog, IIf(.IsAccountingCatalog, 1, 0), ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.AccountCaracterNumber, .AccountCaracterNumber, ModEnums.FieldType.Numero))
 
                 End With
                 Dim Resultado As Integer = InsertinBook(BookName, Campos, Nothing, Me.ConnectionString)
@@ -157,20 +157,20 @@ Namespace eBOOK.DataLayer.InternalBooks
             Try
                 Dim Campos As New List(Of CLS_FieldValues)
                 With TreeCfgInfo
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.Id, .Id, ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.BookId, .BookId, ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.Code, .Code, ModEnums.FieldType.Clave))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.Title, .Title, ModEnums.FieldType.Texto))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.AllowAddNew, IIf(.AllowAddNew, 1, 0), ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.AllowEdit, IIf(.AllowEdit, 1, 0), ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.AllowExportExcel, IIf(.AllowExportExcel, 1, 0), ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.AllowMoveTree, IIf(.AllowMoveTree, 1, 0), ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.AllowPrintPreview, IIf(.AllowPrintPreview, 1, 0), ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.AllowDelete, IIf(.AllowDelete, 1, 0), ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.ParentFieldName, .ParentFieldName, ModEnums.FieldType.Texto))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.BookCategoryId, .BookCategoryId, ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.IsAccountingCatalog, IIf(.IsAccountingCatalog, 1, 0), ModEnums.FieldType.Numero))
-                    Campos.Add(New CLS_FieldValues(NomFields_BookTreeStructCfg.AccountCaracterNumber, .AccountCaracterNumber, ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.Id, .Id, ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.BookId, .BookId, ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.Code, .Code, ModEnums.FieldType.Clave))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.Title, .Title, ModEnums.FieldType.Texto))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.AllowAddNew, IIf(.AllowAddNew, 1, 0), ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.AllowEdit, IIf(.AllowEdit, 1, 0), ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.AllowExportExcel, IIf(.AllowExportExcel, 1, 0), ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.AllowMoveTree, IIf(.AllowMoveTree, 1, 0), ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.AllowPrintPreview, IIf(.AllowPrintPreview, 1, 0), ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.AllowDelete, IIf(.AllowDelete, 1, 0), ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.ParentFieldName, .ParentFieldName, ModEnums.FieldType.Texto))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.BookCategoryId, .BookCategoryId, ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.IsAccountingCatalog, IIf(.IsAccountingCatalog, 1, 0), ModEnums.FieldType.Numero))
+                    Campos.Add(New CLS_FieldValues(CLS_BookTreeStructCfgInfo.FieldName.AccountCaracterNumber, .AccountCaracterNumber, ModEnums.FieldType.Numero))
 
                     Dim Resultado As Long = UpdateinBook(BookName, Campos, Nothing, .Id, Me.ConnectionString)
                     Return Resultado
@@ -186,7 +186,7 @@ Namespace eBOOK.DataLayer.InternalBooks
             objCoreBook.ConnectionString = Me.ConnectionString
             Dim TableName As String = objCoreBook.GetHeaderTableName(BookName)
             If Not String.IsNullOrEmpty(TableName) Then
-                Dim Sql As String = String.Format("DELETE FROM {0} WHERE " & NomFields_BookTreeStructCfg.Id & "={1}", TableName, Id)
+                Dim Sql As String = String.Format("DELETE FROM {0} WHERE " & CLS_BookTreeStructCfgInfo.FieldName.Id & "={1}", TableName, Id)
                 SqlHelper.ExecuteNonQuery(Sql, Me.ConnectionString)
                 Return True
             Else
@@ -214,49 +214,49 @@ Namespace eBOOK.DataLayer.InternalBooks
                                         patronBusqueda.Append(vbCrLf & " AND ")
                                     End If
 
-                                    patronBusqueda.Append(String.Format("({0}='{1}')", NomFields_BookTreeStructCfg.BookId, TreeCfgInfo.BookId))
+                                    patronBusqueda.Append(String.Format("({0}='{1}')", CLS_BookTreeStructCfgInfo.FieldName.BookId, TreeCfgInfo.BookId))
                                 End If
                                 If TreeCfgInfo.Id <> objBusca.Id Then
                                     If patronBusqueda.ToString.Trim <> String.Empty Then
                                         patronBusqueda.Append(vbCrLf & " AND ")
                                     End If
 
-                                    patronBusqueda.Append(String.Format("({0}='{1}')", NomFields_BookTreeStructCfg.Id, TreeCfgInfo.Id))
+                                    patronBusqueda.Append(String.Format("({0}='{1}')", CLS_BookTreeStructCfgInfo.FieldName.Id, TreeCfgInfo.Id))
                                 End If
                                 If TreeCfgInfo.Title.Trim.ToUpper <> objBusca.Title.Trim.ToUpper Then
                                     If patronBusqueda.ToString.Trim <> String.Empty Then
                                         patronBusqueda.Append(vbCrLf & " AND ")
                                     End If
 
-                                    patronBusqueda.Append(String.Format("({0} LIKE '{1}')", NomFields_BookTreeStructCfg.Title, sqlEscape(TreeCfgInfo.Title)))
+                                    patronBusqueda.Append(String.Format("({0} LIKE '{1}')", CLS_BookTreeStructCfgInfo.FieldName.Title, sqlEscape(TreeCfgInfo.Title)))
                                 End If
                                 If String.Compare(TreeCfgInfo.Code, objBusca.Code, True) <> 0 Then
                                     If patronBusqueda.ToString.Trim <> String.Empty Then
                                         patronBusqueda.Append(vbCrLf & " AND ")
                                     End If
 
-                                    patronBusqueda.Append(String.Format("({0} LIKE '{1}')", NomFields_BookTreeStructCfg.Code, sqlEscape(TreeCfgInfo.Code)))
+                                    patronBusqueda.Append(String.Format("({0} LIKE '{1}')", CLS_BookTreeStructCfgInfo.FieldName.Code, sqlEscape(TreeCfgInfo.Code)))
                                 End If
                                 If String.Compare(TreeCfgInfo.ParentFieldName, objBusca.ParentFieldName, True) <> 0 Then
                                     If patronBusqueda.ToString.Trim <> String.Empty Then
                                         patronBusqueda.Append(vbCrLf & " AND ")
                                     End If
 
-                                    patronBusqueda.Append(String.Format("({0} LIKE '{1}')", NomFields_BookTreeStructCfg.ParentFieldName, sqlEscape(TreeCfgInfo.ParentFieldName)))
+                                    patronBusqueda.Append(String.Format("({0} LIKE '{1}')", CLS_BookTreeStructCfgInfo.FieldName.ParentFieldName, sqlEscape(TreeCfgInfo.ParentFieldName)))
                                 End If
                                 If TreeCfgInfo.BookCategoryId <> objBusca.BookCategoryId Then
                                     If patronBusqueda.ToString.Trim <> String.Empty Then
                                         patronBusqueda.Append(vbCrLf & " AND ")
                                     End If
 
-                                    patronBusqueda.Append(String.Format("({0}='{1}')", NomFields_BookTreeStructCfg.BookCategoryId, TreeCfgInfo.BookCategoryId))
+                                    patronBusqueda.Append(String.Format("({0}='{1}')", CLS_BookTreeStructCfgInfo.FieldName.BookCategoryId, TreeCfgInfo.BookCategoryId))
                                 End If
                                 If TreeCfgInfo.AccountCaracterNumber <> objBusca.AccountCaracterNumber Then
                                     If patronBusqueda.ToString.Trim <> String.Empty Then
                                         patronBusqueda.Append(vbCrLf & " AND ")
                                     End If
 
-                                    patronBusqueda.Append(String.Format("({0}='{1}')", NomFields_BookTreeStructCfg.AccountCaracterNumber, TreeCfgInfo.AccountCaracterNumber))
+                                    patronBusqueda.Append(String.Format("({0}='{1}')", CLS_BookTreeStructCfgInfo.FieldName.AccountCaracterNumber, TreeCfgInfo.AccountCaracterNumber))
                                 End If
 
 
@@ -265,7 +265,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                                 patronBusqueda.Append(vbCrLf & " AND ")
                             End If
 
-                            patronBusqueda.Append(String.Format("({0}>0)", NomFields_BookTreeStructCfg.Id))
+                            patronBusqueda.Append(String.Format("({0}>0)", CLS_BookTreeStructCfgInfo.FieldName.Id))
                         End With
                         Sql = String.Format("SELECT * FROM {0} WHERE {1} ORDER BY Codigo_nun", NomTabla, patronBusqueda.ToString)
                         CoreData = SqlHelper.ExecuteDatatable(Sql, Me.ConnectionString)
@@ -303,7 +303,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                     Dim HeaderTableName As String = Maestra.GetHeaderTableName(BookId)
                     If Not String.IsNullOrEmpty(HeaderTableName) Then
                         Dim Sql As New StringBuilder
-                        Sql.Append(String.Format("SELECT {0},{1},", NomFields_BookTreeStructCfg.Id, ParentFieldName))
+                        Sql.Append(String.Format("SELECT {0},{1},", CLS_BookTreeStructCfgInfo.FieldName.Id, ParentFieldName))
                         Sql.Append(CamposVisibles.ToString())
                         Sql.Append(String.Format(" FROM {0} ", HeaderTableName))
                         Sql.Append(" ORDER BY ")
@@ -333,8 +333,8 @@ Namespace eBOOK.DataLayer.InternalBooks
                         TableName = Maestra.GetHeaderTableName(BookId)
 
                         For Each objRow As DataRow In Rows
-                            Sqls.Append(String.Format("UPDATE {0} SET {1}='{2}' ", TableName, ParentFieldName, objRow.Item(NomFields_TreeDatos.CoreTreeId).ToString.Replace("'", "''")))
-                            Sqls.Append(String.Format("WHERE (" & NomFields_TreeDatos.CoreTreeId & "='{0}');", objRow.Item(NomFields_TreeDatos.CoreTreeId).ToString.Replace("'", "''")))
+                            Sqls.Append(String.Format("UPDATE {0} SET {1}='{2}' ", TableName, ParentFieldName, objRow.Item(ParentFieldName).ToString.Replace("'", "''")))
+                            Sqls.Append(String.Format("WHERE (" & CLS_BookTreeStructCfgInfo.FieldName.Id & "='{0}');", objRow.Item(CLS_BookTreeStructCfgInfo.FieldName.Id).ToString.Replace("'", "''")))
                         Next
 
                         SqlHelper.ExecuteNonQuery(Sqls.ToString, [GLOBAL].CONFIG.SystemConnectionString)
@@ -383,7 +383,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                     Dim Sql As New StringBuilder
 
                     With Sql
-                        .AppendLine(String.Format("SELECT {0} AS Id, {1} AS Codigo", NomFields_BookTreeStructCfg.Id, NomFields_BookTreeStructCfg.Title))
+                        .AppendLine(String.Format("SELECT {0} AS Id, {1} AS Codigo", CLS_BookTreeStructCfgInfo.FieldName.Id, CLS_BookTreeStructCfgInfo.FieldName.Title))
                         .AppendLine(String.Format("FROM {0}", TableName))
                         .AppendLine("WHERE (Nid>0)")
                     End With

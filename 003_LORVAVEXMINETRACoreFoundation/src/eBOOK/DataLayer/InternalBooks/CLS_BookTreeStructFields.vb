@@ -32,7 +32,7 @@ Public Class CLS_BookTreeStructFields
             If Not String.IsNullOrEmpty(EntityTable) Then
                 Dim SQL As String =
                     String.Format("SELECT * FROM {0} WHERE {1} = {2}",
-                                  EntityTable, [ENUM].TreeStructFieldFields.Id.ToString(), Id)
+                                  EntityTable, CLS_BookTreeStructFieldInfo.FieldNames.Id.ToString(), Id)
 
                 Dim dt As DataTable = DataAccess.SQL.SQLDisconectedSchema.ExecuteDatatable(SQL, CONFIG.SystemConnectionString)
 
@@ -70,17 +70,17 @@ Public Class CLS_BookTreeStructFields
 
                     ' Null Id, TreeCfgId and OrderPosition columns leave the property at the value
                     ' the new instance was constructed with.
-                    If Not IsDBNull(Row(TreeStructFieldFields.Id.ToString())) Then _
-                        .Id = CInt(Row(TreeStructFieldFields.Id.ToString()))
-                    If Not IsDBNull(Row(TreeStructFieldFields.TreeCfgId.ToString())) Then _
-                        .TreeCfgId = CInt(Row(TreeStructFieldFields.TreeCfgId.ToString()))
+                    If Not IsDBNull(Row(CLS_BookTreeStructFieldInfo.FieldNames.Id.ToString())) Then _
+                        .Id = CInt(Row(CLS_BookTreeStructFieldInfo.FieldNames.Id.ToString()))
+                    If Not IsDBNull(Row(CLS_BookTreeStructFieldInfo.FieldNames.TreeCfgId.ToString())) Then _
+                        .TreeCfgId = CInt(Row(CLS_BookTreeStructFieldInfo.FieldNames.TreeCfgId.ToString()))
                     ' A database Null turns into an empty string here, because DBNull converts to
                     ' an empty string. Name and description are therefore never Nothing after
                     ' loading.
-                    .FieldName = Row(TreeStructFieldFields.FieldName.ToString()).ToString().Trim()
-                    .FieldDescription = Row(TreeStructFieldFields.FieldDescription.ToString()).ToString().Trim()
-                    If Not IsDBNull(Row(TreeStructFieldFields.OrderPosition.ToString())) Then _
-                        .Order = CInt(Row(TreeStructFieldFields.OrderPosition.ToString()))
+                    .FieldName = Row(CLS_BookTreeStructFieldInfo.FieldNames.FieldName.ToString()).ToString().Trim()
+                    .FieldDescription = Row(CLS_BookTreeStructFieldInfo.FieldNames.FieldDescription.ToString()).ToString().Trim()
+                    If Not IsDBNull(Row(CLS_BookTreeStructFieldInfo.FieldNames.Order.ToString())) Then _
+                        .Order = CInt(Row(CLS_BookTreeStructFieldInfo.FieldNames.Order.ToString()))
                 End With
             Else
                 Throw New Exception("GetEntityObject error: Row no puede ser vacio.")
@@ -107,10 +107,10 @@ Public Class CLS_BookTreeStructFields
 
             With FieldCfg
                 ' The Id is not sent. InsertinBook assigns it and returns the new identifier.
-                ListaFieldsValue.Add(New CLS_FieldValues(TreeStructFieldFields.TreeCfgId.ToString(), CStr(.TreeCfgId), FieldType.Numero))
-                ListaFieldsValue.Add(New CLS_FieldValues(TreeStructFieldFields.FieldName.ToString(), .FieldName, FieldType.Texto))
-                ListaFieldsValue.Add(New CLS_FieldValues(TreeStructFieldFields.FieldDescription.ToString(), .FieldDescription, FieldType.Texto))
-                ListaFieldsValue.Add(New CLS_FieldValues(TreeStructFieldFields.OrderPosition.ToString(), CStr(.Order), FieldType.Numero))
+                ListaFieldsValue.Add(New CLS_FieldValues(CLS_BookTreeStructFieldInfo.FieldNames.TreeCfgId.ToString(), CStr(.TreeCfgId), FieldType.Numero))
+                ListaFieldsValue.Add(New CLS_FieldValues(CLS_BookTreeStructFieldInfo.FieldNames.FieldName.ToString(), .FieldName, FieldType.Texto))
+                ListaFieldsValue.Add(New CLS_FieldValues(CLS_BookTreeStructFieldInfo.FieldNames.FieldDescription.ToString(), .FieldDescription, FieldType.Texto))
+                ListaFieldsValue.Add(New CLS_FieldValues(CLS_BookTreeStructFieldInfo.FieldNames.Order.ToString(), CStr(.Order), FieldType.Numero))
 
             End With
 
@@ -135,11 +135,11 @@ Public Class CLS_BookTreeStructFields
         Try
             Dim ListaFieldsValue As New List(Of CLS_FieldValues)
             With FieldCfgInfo
-                ListaFieldsValue.Add(New CLS_FieldValues(TreeStructFieldFields.Id.ToString(), CStr(.Id), FieldType.Numero))
-                ListaFieldsValue.Add(New CLS_FieldValues(TreeStructFieldFields.TreeCfgId.ToString(), CStr(.TreeCfgId), FieldType.Numero))
-                ListaFieldsValue.Add(New CLS_FieldValues(TreeStructFieldFields.FieldName.ToString(), .FieldName, FieldType.Texto))
-                ListaFieldsValue.Add(New CLS_FieldValues(TreeStructFieldFields.FieldDescription.ToString(), .FieldDescription, FieldType.Texto))
-                ListaFieldsValue.Add(New CLS_FieldValues(TreeStructFieldFields.OrderPosition.ToString(), CStr(.Order), FieldType.Numero))
+                ListaFieldsValue.Add(New CLS_FieldValues(CLS_BookTreeStructFieldInfo.FieldNames.Id.ToString(), CStr(.Id), FieldType.Numero))
+                ListaFieldsValue.Add(New CLS_FieldValues(CLS_BookTreeStructFieldInfo.FieldNames.TreeCfgId.ToString(), CStr(.TreeCfgId), FieldType.Numero))
+                ListaFieldsValue.Add(New CLS_FieldValues(CLS_BookTreeStructFieldInfo.FieldNames.FieldName.ToString(), .FieldName, FieldType.Texto))
+                ListaFieldsValue.Add(New CLS_FieldValues(CLS_BookTreeStructFieldInfo.FieldNames.FieldDescription.ToString(), .FieldDescription, FieldType.Texto))
+                ListaFieldsValue.Add(New CLS_FieldValues(CLS_BookTreeStructFieldInfo.FieldNames.Order.ToString(), CStr(.Order), FieldType.Numero))
 
                 ' The Id travels both in the field list and as the record key passed to
                 ' UpdateinBook.
@@ -182,7 +182,7 @@ Public Class CLS_BookTreeStructFields
                             If SQL.ToString().Trim() <> String.Empty Then _
                                 SQL.Append(" AND ")
 
-                            SQL.Append(String.Format("{0} = '{1}'", TreeStructFieldFields.TreeCfgId.ToString(), .TreeCfgId))
+                            SQL.Append(String.Format("{0} = '{1}'", CLS_BookTreeStructFieldInfo.FieldNames.TreeCfgId.ToString(), .TreeCfgId))
                         End If
                         ' Whether the name counts as filled in is decided after trimming and
                         ' ignoring case, so a name of only blanks adds no filter. Single quotes
@@ -191,26 +191,26 @@ Public Class CLS_BookTreeStructFields
                             If SQL.ToString().Trim() <> String.Empty Then _
                                 SQL.Append(" AND ")
 
-                            SQL.Append(String.Format("UPPER({0}) = '{1}'", TreeStructFieldFields.FieldName.ToString(), .FieldName.Replace("'", "''")))
+                            SQL.Append(String.Format("UPPER({0}) = '{1}'", CLS_BookTreeStructFieldInfo.FieldNames.FieldName.ToString(), .FieldName.Replace("'", "''")))
                         End If
                         If .FieldDescription.Trim().ToUpper() <> firstAttribute.FieldDescription.Trim().ToUpper() Then
                             If SQL.ToString().Trim() <> String.Empty Then _
                                 SQL.Append(" AND ")
 
-                            SQL.Append(String.Format("UPPER({0}) = '{1}'", TreeStructFieldFields.FieldDescription.ToString(), .FieldDescription.Replace("'", "''")))
+                            SQL.Append(String.Format("UPPER({0}) = '{1}'", CLS_BookTreeStructFieldInfo.FieldNames.FieldDescription.ToString(), .FieldDescription.Replace("'", "''")))
                         End If
 
                         If .Id <> firstAttribute.Id Then
                             If SQL.ToString().Trim() <> String.Empty Then _
                                 SQL.Append(" AND ")
 
-                            SQL.Append(String.Format("{0} = '{1}'", TreeStructFieldFields.Id.ToString(), .Id))
+                            SQL.Append(String.Format("{0} = '{1}'", CLS_BookTreeStructFieldInfo.FieldNames.Id.ToString(), .Id))
                         End If
                         If .Order <> firstAttribute.Order Then
                             If SQL.ToString().Trim() <> String.Empty Then _
                                 SQL.Append(" AND ")
 
-                            SQL.Append(String.Format("{0} = '{1}'", TreeStructFieldFields.OrderPosition.ToString(), .Order))
+                            SQL.Append(String.Format("{0} = '{1}'", CLS_BookTreeStructFieldInfo.FieldNames.Order.ToString(), .Order))
                         End If
                     End With
 
@@ -220,10 +220,10 @@ Public Class CLS_BookTreeStructFields
                     ' This condition is always appended, so the WHERE clause is never empty. With
                     ' no fields filled in, the query becomes "WHERE Id IS NOT NULL ORDER BY
                     ' OrderPosition" and returns every definition in the book.
-                    SQL.Append(String.Format("{0} IS NOT NULL", TreeStructFieldFields.Id.ToString()))
+                    SQL.Append(String.Format("{0} IS NOT NULL", CLS_BookTreeStructFieldInfo.FieldNames.Id.ToString()))
 
                     Dim strSQL As String = String.Format("SELECT * FROM {0} WHERE {1} ORDER BY {2}",
-                                                         bookName, SQL.ToString(), TreeStructFieldFields.OrderPosition.ToString())
+                                                         bookName, SQL.ToString(), CLS_BookTreeStructFieldInfo.FieldNames.Order.ToString())
 
                     Dim dt As DataTable = SqlHelper.ExecuteDatatable(strSQL, CONFIG.SystemConnectionString)
 
@@ -273,7 +273,7 @@ Public Class CLS_BookTreeStructFields
 
                 ' This removes every field of the tree in one statement. It is meant to run before
                 ' the tree's fields are inserted again, otherwise old and new definitions coexist.
-                Dim strsql = String.Format("DELETE FROM {0} WHERE {1} = '{2}'", bookName, TreeStructFieldFields.TreeCfgId.ToString(), TreeCfgId)
+                Dim strsql = String.Format("DELETE FROM {0} WHERE {1} = '{2}'", bookName, CLS_BookTreeStructFieldInfo.FieldNames.TreeCfgId.ToString(), TreeCfgId)
 
                 SqlHelper.ExecuteScalar(strsql, CONFIG.SystemConnectionString)
                 ' The method returns True or throws, and never returns False.

@@ -28,7 +28,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                 If HasTable Then
                     ' The id is formatted straight into the statement. Only the first row is used
                     ' if more than one comes back.
-                    Dim SQLQuery = String.Format("select * from {0} where {1}={2}", TableName, FieldId, Id)
+                    Dim SQLQuery = String.Format("select * from {0} where {1}={2}", TableName, CLS_ButtonInfo.FieldName.Id, Id)
                     Dim _dataTable = SqlHelper.ExecuteDatatable(SQLQuery, CONFIG.SystemConnectionString)
 
                     If (Not _dataTable Is Nothing AndAlso _dataTable.Rows.Count > 0) Then Entity = GetEntityObject(_dataTable.Rows(0))
@@ -56,12 +56,12 @@ Namespace eBOOK.DataLayer.InternalBooks
                     SQLQuery.AppendLine(String.Format("SELECT * FROM {0}", TableName))
                     ' Nothing is sent as an empty string, so a missing argument matches rows whose
                     ' column is blank rather than rows where it is NULL.
-                    SQLQuery.AppendLine(String.Format(" WHERE {0}='{1}'", FieldProgramName, Funciones.sqlEscape(If(ProgramName, String.Empty))))
-                    SQLQuery.AppendLine(String.Format(" AND {0}='{1}'", FieldProgramSectionName, Funciones.sqlEscape(If(SectionName, String.Empty))))
-                    SQLQuery.AppendLine(String.Format(" AND {0}='{1}'", FieldPrompt, Funciones.sqlEscape(If(Prompt, String.Empty))))
+                    SQLQuery.AppendLine(String.Format(" WHERE {0}='{1}'", CLS_ButtonInfo.FieldName.ProgramName, Funciones.sqlEscape(If(ProgramName, String.Empty))))
+                    SQLQuery.AppendLine(String.Format(" AND {0}='{1}'", CLS_ButtonInfo.FieldName.ProgramSectionName, Funciones.sqlEscape(If(SectionName, String.Empty))))
+                    SQLQuery.AppendLine(String.Format(" AND {0}='{1}'", CLS_ButtonInfo.FieldName.Prompt, Funciones.sqlEscape(If(Prompt, String.Empty))))
                     ' Ordering by id makes the row taken below the lowest id when several buttons
                     ' share the same program, section and prompt.
-                    SQLQuery.AppendLine(String.Format(" ORDER BY {0}", FieldId))
+                    SQLQuery.AppendLine(String.Format(" ORDER BY {0}", CLS_ButtonInfo.FieldName.Id))
 
                     Dim _dataTable = SqlHelper.ExecuteDatatable(SQLQuery.ToString(), CONFIG.SystemConnectionString)
 
@@ -87,35 +87,35 @@ Namespace eBOOK.DataLayer.InternalBooks
 
                     ' NULL numeric columns are skipped, so the property keeps its constructor
                     ' value rather than failing on the cast.
-                    If (Not IsDBNull(Row(FieldId))) Then Entity.Id = Row(FieldId)
+                    If (Not IsDBNull(Row(CLS_ButtonInfo.FieldName.Id))) Then Entity.Id = Row(CLS_ButtonInfo.FieldName.Id)
                     ' ToString turns DBNull into an empty string, so text properties are never
                     ' Nothing here. They are trimmed, so padding stored in the column is lost.
-                    Entity.Description = Row(FieldDescription).ToString.Trim
-                    Entity.ExeFullPath = Row(FieldExeFullPath).ToString.Trim
+                    Entity.Description = Row(CLS_ButtonInfo.FieldName.Description).ToString.Trim
+                    Entity.ExeFullPath = Row(CLS_ButtonInfo.FieldName.ExeFullPath).ToString.Trim
 
-                    If (Not IsDBNull(Row(FieldOrder))) Then Entity.Order = Row(FieldOrder)
-                    If (Not IsDBNull(Row(FieldProcessType))) Then Entity.ProcessType = Row(FieldProcessType)
-                    Entity.ProgramName = Row(FieldProgramName).ToString.Trim
-                    Entity.ProgramSectionName = Row(FieldProgramSectionName).ToString.Trim
-                    Entity.Prompt = Row(FieldPrompt).ToString.Trim
-                    Entity.StoredProcedure = Row(FieldStoredProcedure).ToString.Trim
-                    Entity.IconPath = Row(FieldIconPath).ToString.Trim
-                    Entity.ExeParameters = Row(FieldExeParameters).ToString.Trim
+                    If (Not IsDBNull(Row(CLS_ButtonInfo.FieldName.Order))) Then Entity.Order = Row(CLS_ButtonInfo.FieldName.Order)
+                    If (Not IsDBNull(Row(CLS_ButtonInfo.FieldName.ProcessType))) Then Entity.ProcessType = Row(CLS_ButtonInfo.FieldName.ProcessType)
+                    Entity.ProgramName = Row(CLS_ButtonInfo.FieldName.ProgramName).ToString.Trim
+                    Entity.ProgramSectionName = Row(CLS_ButtonInfo.FieldName.ProgramSectionName).ToString.Trim
+                    Entity.Prompt = Row(CLS_ButtonInfo.FieldName.Prompt).ToString.Trim
+                    Entity.StoredProcedure = Row(CLS_ButtonInfo.FieldName.StoredProcedure).ToString.Trim
+                    Entity.IconPath = Row(CLS_ButtonInfo.FieldName.IconPath).ToString.Trim
+                    Entity.ExeParameters = Row(CLS_ButtonInfo.FieldName.ExeParameters).ToString.Trim
 
-                    If (Not IsDBNull(Row(FieldMinetraOptionType))) Then Entity.MinetraOptionType = Row(FieldMinetraOptionType)
-                    Entity.OptionTypeId = Row(FieldOptionTypeId).ToString.Trim
+                    If (Not IsDBNull(Row(CLS_ButtonInfo.FieldName.OptionType))) Then Entity.MinetraOptionType = Row(CLS_ButtonInfo.FieldName.OptionType)
+                    Entity.OptionTypeId = Row(CLS_ButtonInfo.FieldName.IdOptionType).ToString.Trim
 
-                    If (Not IsDBNull(Row(FieldIdConfiguracion))) Then Entity.IdConfiguracion = Row(FieldIdConfiguracion)
-                    Entity.MinetraParameters = Row(FieldMinetraParameters).ToString.Trim
+                    If (Not IsDBNull(Row(CLS_ButtonInfo.FieldName.IdConfiguracion))) Then Entity.IdConfiguracion = Row(CLS_ButtonInfo.FieldName.IdConfiguracion)
+                    Entity.MinetraParameters = Row(CLS_ButtonInfo.FieldName.MinetraParameters).ToString.Trim
 
                     ' A NULL flag reads as True, and so does 1. Any other stored value leaves the
                     ' property as CLS_ButtonInfo set it on construction. Insert and Update write
                     ' these flags back as 1 or 0.
-                    If (Not IsDBNull(Row(FieldUpdateAfterExecution)) AndAlso Row(FieldUpdateAfterExecution) = 1) Then Entity.UpdateAfterExecution = True
-                    If (IsDBNull(Row(FieldUpdateAfterExecution))) Then Entity.UpdateAfterExecution = True
+                    If (Not IsDBNull(Row(CLS_ButtonInfo.FieldName.UpdateAfterExecution)) AndAlso Row(CLS_ButtonInfo.FieldName.UpdateAfterExecution) = 1) Then Entity.UpdateAfterExecution = True
+                    If (IsDBNull(Row(CLS_ButtonInfo.FieldName.UpdateAfterExecution))) Then Entity.UpdateAfterExecution = True
 
-                    If (Not IsDBNull(Row(FieldEnabled)) AndAlso Row(FieldEnabled) = 1) Then Entity.Enabled = True
-                    If (IsDBNull(Row(FieldEnabled))) Then Entity.Enabled = True
+                    If (Not IsDBNull(Row(CLS_ButtonInfo.FieldName.Enabled)) AndAlso Row(CLS_ButtonInfo.FieldName.Enabled) = 1) Then Entity.Enabled = True
+                    If (IsDBNull(Row(CLS_ButtonInfo.FieldName.Enabled))) Then Entity.Enabled = True
 
 
                 Else
@@ -139,8 +139,7 @@ Namespace eBOOK.DataLayer.InternalBooks
         Public Overloads Function Delete(ByVal Id As Integer) As Boolean
             Dim oMaestra As New CLS_MAESTRA()
             Dim TableName As String = oMaestra.GetHeaderTableName(BookName)
-            ' The key column is written as the literal "id", not FieldId.
-            Dim SQLQuery = String.Format("delete from {0} where id={1}", TableName, Id)
+            Dim SQLQuery = String.Format("delete from {0} where {1}={2}", TableName, CLS_ButtonInfo.FieldName.Id, Id)
             SqlHelper.ExecuteDatatable(SQLQuery, CONFIG.SystemConnectionString)
             ' True is returned whenever no exception is thrown, whether or not a row was removed.
             Return True
@@ -152,24 +151,24 @@ Namespace eBOOK.DataLayer.InternalBooks
         Public Overloads Shared Function Insert(ByVal ProcessInfo As CLS_ButtonInfo) As Integer
             Dim ValuesToInsert As List(Of CLS_FieldValues) = New List(Of CLS_FieldValues)
             With ProcessInfo
-                ValuesToInsert.Add(New CLS_FieldValues(FieldDescription, .Description, FieldType.Texto))
-                ValuesToInsert.Add(New CLS_FieldValues(FieldExeFullPath, .ExeFullPath, FieldType.Texto))
-                ValuesToInsert.Add(New CLS_FieldValues(FieldOrder, .Order, FieldType.Numero))
-                ValuesToInsert.Add(New CLS_FieldValues(FieldProcessType, .ProcessType, FieldType.Numero))
-                ValuesToInsert.Add(New CLS_FieldValues(FieldProgramName, .ProgramName, FieldType.Texto))
-                ValuesToInsert.Add(New CLS_FieldValues(FieldProgramSectionName, .ProgramSectionName, FieldType.Texto))
-                ValuesToInsert.Add(New CLS_FieldValues(FieldPrompt, .Prompt, FieldType.Texto))
-                ValuesToInsert.Add(New CLS_FieldValues(FieldStoredProcedure, .StoredProcedure, FieldType.Texto))
-                ValuesToInsert.Add(New CLS_FieldValues(FieldIconPath, .IconPath, FieldType.Texto))
-                ValuesToInsert.Add(New CLS_FieldValues(FieldExeParameters, .ExeParameters, FieldType.Texto))
-                ValuesToInsert.Add(New CLS_FieldValues(FieldMinetraOptionType, .MinetraOptionType, FieldType.Numero))
-                ValuesToInsert.Add(New CLS_FieldValues(FieldOptionTypeId, .OptionTypeId, FieldType.Numero))
-                ValuesToInsert.Add(New CLS_FieldValues(FieldIdConfiguracion, .IdConfiguracion, FieldType.Numero))
-                ValuesToInsert.Add(New CLS_FieldValues(FieldMinetraParameters, .MinetraParameters, FieldType.Texto))
+                ValuesToInsert.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.Description, .Description, FieldType.Texto))
+                ValuesToInsert.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.ExeFullPath, .ExeFullPath, FieldType.Texto))
+                ValuesToInsert.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.Order, .Order, FieldType.Numero))
+                ValuesToInsert.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.ProcessType, .ProcessType, FieldType.Numero))
+                ValuesToInsert.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.ProgramName, .ProgramName, FieldType.Texto))
+                ValuesToInsert.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.ProgramSectionName, .ProgramSectionName, FieldType.Texto))
+                ValuesToInsert.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.Prompt, .Prompt, FieldType.Texto))
+                ValuesToInsert.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.StoredProcedure, .StoredProcedure, FieldType.Texto))
+                ValuesToInsert.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.IconPath, .IconPath, FieldType.Texto))
+                ValuesToInsert.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.ExeParameters, .ExeParameters, FieldType.Texto))
+                ValuesToInsert.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.OptionType, .MinetraOptionType, FieldType.Numero))
+                ValuesToInsert.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.IdOptionType, .OptionTypeId, FieldType.Numero))
+                ValuesToInsert.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.IdConfiguracion, .IdConfiguracion, FieldType.Numero))
+                ValuesToInsert.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.MinetraParameters, .MinetraParameters, FieldType.Texto))
                 ' Booleans are stored as 1 or 0 so that GetEntityObject's "= 1" check reads them
                 ' back as True.
-                ValuesToInsert.Add(New CLS_FieldValues(FieldUpdateAfterExecution, If(.UpdateAfterExecution, 1, 0), FieldType.Numero))
-                ValuesToInsert.Add(New CLS_FieldValues(FieldEnabled, If(.Enabled, 1, 0), FieldType.Numero))
+                ValuesToInsert.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.UpdateAfterExecution, If(.UpdateAfterExecution, 1, 0), FieldType.Numero))
+                ValuesToInsert.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.Enabled, If(.Enabled, 1, 0), FieldType.Numero))
             End With
 
             Dim Id As Integer = InsertinBook(BookName, ValuesToInsert, Nothing)
@@ -185,24 +184,24 @@ Namespace eBOOK.DataLayer.InternalBooks
 
                 ' The id is sent both as a field value and as the key argument to UpdateinBook,
                 ' and the two come from the same property.
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldId, .Id, FieldType.Numero))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.Id, .Id, FieldType.Numero))
 
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldDescription, .Description, FieldType.Texto))
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldExeFullPath, .ExeFullPath, FieldType.Texto))
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldOrder, .Order, FieldType.Numero))
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldProcessType, .ProcessType, FieldType.Numero))
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldProgramName, .ProgramName, FieldType.Texto))
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldProgramSectionName, .ProgramSectionName, FieldType.Texto))
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldPrompt, .Prompt, FieldType.Texto))
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldStoredProcedure, .StoredProcedure, FieldType.Texto))
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldIconPath, .IconPath, FieldType.Texto))
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldExeParameters, .ExeParameters, FieldType.Texto))
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldMinetraOptionType, .MinetraOptionType, FieldType.Numero))
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldOptionTypeId, .OptionTypeId, FieldType.Numero))
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldIdConfiguracion, .IdConfiguracion, FieldType.Numero))
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldMinetraParameters, .MinetraParameters, FieldType.Texto))
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldUpdateAfterExecution, If(.UpdateAfterExecution, 1, 0), FieldType.Numero))
-                ValuesToUpdate.Add(New CLS_FieldValues(FieldEnabled, If(.Enabled, 1, 0), FieldType.Numero))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.Description, .Description, FieldType.Texto))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.ExeFullPath, .ExeFullPath, FieldType.Texto))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.Order, .Order, FieldType.Numero))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.ProcessType, .ProcessType, FieldType.Numero))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.ProgramName, .ProgramName, FieldType.Texto))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.ProgramSectionName, .ProgramSectionName, FieldType.Texto))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.Prompt, .Prompt, FieldType.Texto))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.StoredProcedure, .StoredProcedure, FieldType.Texto))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.IconPath, .IconPath, FieldType.Texto))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.ExeParameters, .ExeParameters, FieldType.Texto))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.OptionType, .MinetraOptionType, FieldType.Numero))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.IdOptionType, .OptionTypeId, FieldType.Numero))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.IdConfiguracion, .IdConfiguracion, FieldType.Numero))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.MinetraParameters, .MinetraParameters, FieldType.Texto))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.UpdateAfterExecution, If(.UpdateAfterExecution, 1, 0), FieldType.Numero))
+                ValuesToUpdate.Add(New CLS_FieldValues(CLS_ButtonInfo.FieldName.Enabled, If(.Enabled, 1, 0), FieldType.Numero))
 
             End With
 
@@ -240,14 +239,14 @@ Namespace eBOOK.DataLayer.InternalBooks
                                 If (SQLQueryBuilder.ToString().Trim() <> String.Empty) Then
                                     SQLQueryBuilder.Append(vbCrLf & " and")
                                 End If
-                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", FieldDescription, Funciones.sqlEscape(.Description)))
+                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", CLS_ButtonInfo.FieldName.Description, Funciones.sqlEscape(.Description)))
                             End If
 
                             If (String.Compare(.ExeFullPath, FromButtonInfo.ExeFullPath, True) <> 0) Then
                                 If (SQLQueryBuilder.ToString().Trim() <> String.Empty) Then
                                     SQLQueryBuilder.Append(vbCrLf & " and")
                                 End If
-                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", FieldExeFullPath, Funciones.sqlEscape(.ExeFullPath)))
+                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", CLS_ButtonInfo.FieldName.ExeFullPath, Funciones.sqlEscape(.ExeFullPath)))
                             End If
 
                             ' The id is written unquoted, unlike the text fields, which are
@@ -256,77 +255,77 @@ Namespace eBOOK.DataLayer.InternalBooks
                                 If (SQLQueryBuilder.ToString().Trim() <> String.Empty) Then
                                     SQLQueryBuilder.Append(vbCrLf & " and")
                                 End If
-                                SQLQueryBuilder.Append(String.Format(vbCrLf & " {0}={1}", FieldId, .Id))
+                                SQLQueryBuilder.Append(String.Format(vbCrLf & " {0}={1}", CLS_ButtonInfo.FieldName.Id, .Id))
                             End If
 
                             If (.Order <> FromButtonInfo.Order) Then
                                 If (SQLQueryBuilder.ToString().Trim() <> String.Empty) Then
                                     SQLQueryBuilder.Append(vbCrLf & " and")
                                 End If
-                                SQLQueryBuilder.Append(String.Format(vbCrLf & " {0}={1}", FieldOrder, .Order))
+                                SQLQueryBuilder.Append(String.Format(vbCrLf & " {0}={1}", CLS_ButtonInfo.FieldName.Order, .Order))
                             End If
 
                             If (String.Compare(.ProgramName, FromButtonInfo.ProgramName, True) <> 0) Then
                                 If (SQLQueryBuilder.ToString().Trim() <> String.Empty) Then
                                     SQLQueryBuilder.Append(vbCrLf & " and")
                                 End If
-                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", FieldProgramName, Funciones.sqlEscape(.ProgramName)))
+                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", CLS_ButtonInfo.FieldName.ProgramName, Funciones.sqlEscape(.ProgramName)))
                             End If
 
                             If (String.Compare(.ProgramSectionName, FromButtonInfo.ProgramSectionName, True) <> 0) Then
                                 If (SQLQueryBuilder.ToString().Trim() <> String.Empty) Then
                                     SQLQueryBuilder.Append(vbCrLf & " and")
                                 End If
-                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", FieldProgramSectionName, Funciones.sqlEscape(.ProgramSectionName)))
+                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", CLS_ButtonInfo.FieldName.ProgramSectionName, Funciones.sqlEscape(.ProgramSectionName)))
                             End If
 
                             If (String.Compare(.Prompt, FromButtonInfo.Prompt, True) <> 0) Then
                                 If (SQLQueryBuilder.ToString().Trim() <> String.Empty) Then
                                     SQLQueryBuilder.Append(vbCrLf & " and")
                                 End If
-                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", FieldPrompt, Funciones.sqlEscape(.Prompt)))
+                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", CLS_ButtonInfo.FieldName.Prompt, Funciones.sqlEscape(.Prompt)))
                             End If
 
                             If (String.Compare(.StoredProcedure, FromButtonInfo.StoredProcedure, True) <> 0) Then
                                 If (SQLQueryBuilder.ToString().Trim() <> String.Empty) Then
                                     SQLQueryBuilder.Append(vbCrLf & " and")
                                 End If
-                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", FieldStoredProcedure, Funciones.sqlEscape(.StoredProcedure)))
+                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", CLS_ButtonInfo.FieldName.StoredProcedure, Funciones.sqlEscape(.StoredProcedure)))
                             End If
 
                             If (String.Compare(.IconPath, FromButtonInfo.IconPath, True) <> 0) Then
                                 If (SQLQueryBuilder.ToString().Trim() <> String.Empty) Then
                                     SQLQueryBuilder.Append(vbCrLf & " and")
                                 End If
-                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", FieldIconPath, Funciones.sqlEscape(.IconPath)))
+                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", CLS_ButtonInfo.FieldName.IconPath, Funciones.sqlEscape(.IconPath)))
                             End If
 
                             If (String.Compare(.ExeParameters, FromButtonInfo.ExeParameters, True) <> 0) Then
                                 If (SQLQueryBuilder.ToString().Trim() <> String.Empty) Then
                                     SQLQueryBuilder.Append(vbCrLf & " and")
                                 End If
-                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", FieldExeParameters, Funciones.sqlEscape(.ExeParameters)))
+                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", CLS_ButtonInfo.FieldName.ExeParameters, Funciones.sqlEscape(.ExeParameters)))
                             End If
 
                             If (String.Compare(.OptionTypeId, FromButtonInfo.OptionTypeId, True) <> 0) Then
                                 If (SQLQueryBuilder.ToString().Trim() <> String.Empty) Then
                                     SQLQueryBuilder.Append(vbCrLf & " and")
                                 End If
-                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", FieldOptionTypeId, Funciones.sqlEscape(.OptionTypeId)))
+                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", CLS_ButtonInfo.FieldName.IdOptionType, Funciones.sqlEscape(.OptionTypeId)))
                             End If
 
                             If (.MinetraOptionType <> FromButtonInfo.MinetraOptionType) Then
                                 If (SQLQueryBuilder.ToString().Trim() <> String.Empty) Then
                                     SQLQueryBuilder.Append(vbCrLf & " and")
                                 End If
-                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", FieldMinetraOptionType, Funciones.sqlEscape(CInt(.MinetraOptionType))))
+                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", CLS_ButtonInfo.FieldName.OptionType, Funciones.sqlEscape(CInt(.MinetraOptionType))))
                             End If
 
                             If (.IdConfiguracion <> FromButtonInfo.IdConfiguracion) Then
                                 If (SQLQueryBuilder.ToString().Trim() <> String.Empty) Then
                                     SQLQueryBuilder.Append(vbCrLf & " and")
                                 End If
-                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", FieldIdConfiguracion, Funciones.sqlEscape(.IdConfiguracion)))
+                                SQLQueryBuilder.Append(String.Format(" {0}='{1}'", CLS_ButtonInfo.FieldName.IdConfiguracion, Funciones.sqlEscape(.IdConfiguracion)))
                             End If
 
                         End With
@@ -334,12 +333,12 @@ Namespace eBOOK.DataLayer.InternalBooks
                         If (SQLQueryBuilder.ToString().Trim() <> String.Empty) Then
                             SQLQueryBuilder.Append(vbCrLf & " and")
                         End If
-                        SQLQueryBuilder.Append(String.Format(" WHERE {0} > 0", FieldId))
+                        SQLQueryBuilder.Append(String.Format(" WHERE {0} > 0", CLS_ButtonInfo.FieldName.Id))
 
                         ' With no filters the statement is "select * from T  WHERE Id > 0 order by
                         ' Order", returning every button with a positive id, sorted by display
                         ' order.
-                        Dim SQLQuery = String.Format("select * from {0} {1} order by {2}", TableName, SQLQueryBuilder.ToString(), FieldOrder)
+                        Dim SQLQuery = String.Format("select * from {0} {1} order by {2}", TableName, SQLQueryBuilder.ToString(), CLS_ButtonInfo.FieldName.Order)
                         Dim _dataTable = SqlHelper.ExecuteDatatable(SQLQuery, CONFIG.SystemConnectionString)
 
                         ' Returns Nothing, not an empty list, when no row matches, so callers must

@@ -268,7 +268,7 @@ Namespace eBook.DataLayer.InternalBooks
             ' is returned.
             Try
                 Dim ProcessBookName As String = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.GetHeaderTableName(CLS_CicloDeFirmasDAL.BookName2, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
-                Dim Query As String = String.Format("SELECT {0},{1},{2} FROM {3}  where {4} = {5}", FIELD_ID, LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.FIELD_NOMBRE, LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.FIELD_TITULO, "PROCESOTERMINALCICLO", hTableName, ProcessBookName, CicloId)
+                Dim Query As String = String.Format("SELECT {0},{1},{2} FROM {5}  where {3} = {6}", FIELD_ID, LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.FIELD_NOMBRE, LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.FIELD_TITULO, "PROCESOTERMINALCICLO", hTableName, ProcessBookName, CicloId)
                 Table = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(Query, ConnectionString)
             Catch
             End Try

@@ -28,7 +28,7 @@ Namespace eBOOK.DataLayer.InternalBooks
 
         Public Shared Function GetEntityObject(Id As Long) As CLS_DatabaseConnectionInfo
             Dim sTableName As String
-            Dim oDT As Data.DataTable
+            Dim oDT As DataTable
             Dim oItem As CLS_DatabaseConnectionInfo = Nothing
 
             Try
@@ -38,13 +38,13 @@ Namespace eBOOK.DataLayer.InternalBooks
                     ' Nothing.
                     If sTableName IsNot Nothing AndAlso (sTableName.Trim <> String.Empty) Then
                         ' Id is a Long, so it goes into the SQL as a plain number with no quotes.
-                        Dim sSQL As String = String.Format("SELECT * FROM {0} WHERE {1}={2}", sTableName, ConstantesAplicacion.FieldName_Id, Id)
+                        Dim sSQL As String = String.Format("SELECT * FROM {0} WHERE {1}={2}", sTableName, CLS_DatabaseConnectionInfo.FieldName.Id, Id)
 
                         oDT = Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteDatatable(sSQL, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
 
                         ' Only the first row is used if several share the Id.
                         If oDT IsNot Nothing AndAlso oDT.Rows.Count > 0 Then
-                            Dim oRow As Data.DataRow = oDT.Rows(0)
+                            Dim oRow As DataRow = oDT.Rows(0)
 
                             oItem = GetEntityObject(oRow)
                         End If
@@ -67,7 +67,7 @@ Namespace eBOOK.DataLayer.InternalBooks
         ''' <remarks></remarks>
         Public Function GetEntityObject(ProgramName As String, SectionName As String) As CLS_DatabaseConnectionInfo
             Dim sTableName As String
-            Dim oDT As Data.DataTable
+            Dim oDT As DataTable
             Dim oItem As CLS_DatabaseConnectionInfo = Nothing
             Dim sCnnString As String
             Dim osbSQL As StringBuilder
@@ -84,16 +84,16 @@ Namespace eBOOK.DataLayer.InternalBooks
                     If sTableName IsNot Nothing AndAlso (sTableName.Trim <> String.Empty) Then
                         osbSQL = New StringBuilder
                         osbSQL.AppendLine(String.Format("SELECT * FROM {0} WHERE ", sTableName))
-                        osbSQL.AppendLine(String.Format("({0}='{1}') AND ", ConstantesAplicacion.FieldName_ProgramName, Funciones.sqlEscape(ProgramName)))
+                        osbSQL.AppendLine(String.Format("({0}='{1}') AND ", CLS_DatabaseConnectionInfo.FieldName.ProgramName, Funciones.sqlEscape(ProgramName)))
                         ' Rows with Id 0 are excluded. Only the first matching row is returned,
                         ' and the result is Nothing when no row matches or the table name is
                         ' blank.
-                        osbSQL.AppendLine(String.Format("({0}='{1}') AND ({2}<>0) ", ConstantesAplicacion.FieldName_ProgramSectionName, Funciones.sqlEscape(SectionName), ConstantesAplicacion.FieldName_Id))
+                        osbSQL.AppendLine(String.Format("({0}='{1}') AND ({2}<>0) ", CLS_DatabaseConnectionInfo.FieldName.ProgramSectionName, Funciones.sqlEscape(SectionName), CLS_DatabaseConnectionInfo.FieldName.Id))
 
                         oDT = Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteDatatable(osbSQL.ToString, sCnnString)
 
                         If oDT IsNot Nothing AndAlso oDT.Rows.Count > 0 Then
-                            Dim oRow As Data.DataRow = oDT.Rows(0)
+                            Dim oRow As DataRow = oDT.Rows(0)
 
                             oItem = GetEntityObject(oRow)
                         End If
@@ -109,7 +109,7 @@ Namespace eBOOK.DataLayer.InternalBooks
 
         End Function
 
-        Public Shared Function GetEntityObject(Row As Data.DataRow) As CLS_DatabaseConnectionInfo
+        Public Shared Function GetEntityObject(Row As DataRow) As CLS_DatabaseConnectionInfo
             Dim oInst As New CLS_DatabaseConnectionInfo
             Dim oItem As CLS_DatabaseConnectionInfo
 
@@ -119,19 +119,19 @@ Namespace eBOOK.DataLayer.InternalBooks
                         ' Id and DatabaseType keep their default values when the column is DBNull.
                         ' The text fields below turn DBNull into an empty string through ToString
                         ' and are then trimmed.
-                        If Not IsDBNull(Row(ConstantesAplicacion.FieldName_Id)) Then
-                            .Id = Row(ConstantesAplicacion.FieldName_Id)
+                        If Not IsDBNull(Row(CLS_DatabaseConnectionInfo.FieldName.Id)) Then
+                            .Id = Row(CLS_DatabaseConnectionInfo.FieldName.Id)
                         End If
 
-                        .Database = Row(ConstantesAplicacion.FieldName_Database).ToString.Trim
-                        If Not IsDBNull(Row(ConstantesAplicacion.FieldName_DatabaseType)) Then
-                            .DatabaseType = Row(ConstantesAplicacion.FieldName_DatabaseType)
+                        .Database = Row(CLS_DatabaseConnectionInfo.FieldName.Database).ToString.Trim
+                        If Not IsDBNull(Row(CLS_DatabaseConnectionInfo.FieldName.DatabaseType)) Then
+                            .DatabaseType = Row(CLS_DatabaseConnectionInfo.FieldName.DatabaseType)
                         End If
-                        .Password = Row(ConstantesAplicacion.FieldName_Password).ToString.Trim
-                        .ProgramName = Row(ConstantesAplicacion.FieldName_ProgramName).ToString.Trim
-                        .ProgramSectionName = Row(ConstantesAplicacion.FieldName_ProgramSectionName).ToString.Trim
-                        .Server = Row(ConstantesAplicacion.FieldName_Server).ToString.Trim
-                        .UserName = Row(ConstantesAplicacion.FieldName_UserName).ToString.Trim
+                        .Password = Row(CLS_DatabaseConnectionInfo.FieldName.Password).ToString.Trim
+                        .ProgramName = Row(CLS_DatabaseConnectionInfo.FieldName.ProgramName).ToString.Trim
+                        .ProgramSectionName = Row(CLS_DatabaseConnectionInfo.FieldName.ProgramSectionName).ToString.Trim
+                        .Server = Row(CLS_DatabaseConnectionInfo.FieldName.Server).ToString.Trim
+                        .UserName = Row(CLS_DatabaseConnectionInfo.FieldName.UserName).ToString.Trim
 
                     End With
 
@@ -159,13 +159,13 @@ Namespace eBOOK.DataLayer.InternalBooks
 
                 With ConnInfo
                     ' Id is not sent. Whatever InsertinBook returns is passed back unchanged.
-                    oItemValues.Add(New CLS_FieldValues(ConstantesAplicacion.FieldName_Database, .Database, FieldType.Texto))
-                    oItemValues.Add(New CLS_FieldValues(ConstantesAplicacion.FieldName_DatabaseType, .DatabaseType, FieldType.Numero))
-                    oItemValues.Add(New CLS_FieldValues(ConstantesAplicacion.FieldName_Password, .Password, FieldType.Texto))
-                    oItemValues.Add(New CLS_FieldValues(ConstantesAplicacion.FieldName_ProgramName, .ProgramName, FieldType.Texto))
-                    oItemValues.Add(New CLS_FieldValues(ConstantesAplicacion.FieldName_ProgramSectionName, .ProgramSectionName, FieldType.Texto))
-                    oItemValues.Add(New CLS_FieldValues(ConstantesAplicacion.FieldName_Server, .Server, FieldType.Texto))
-                    oItemValues.Add(New CLS_FieldValues(ConstantesAplicacion.FieldName_UserName, .UserName, FieldType.Texto))
+                    oItemValues.Add(New CLS_FieldValues(CLS_DatabaseConnectionInfo.FieldName.Database, .Database, FieldType.Texto))
+                    oItemValues.Add(New CLS_FieldValues(CLS_DatabaseConnectionInfo.FieldName.DatabaseType, .DatabaseType, FieldType.Numero))
+                    oItemValues.Add(New CLS_FieldValues(CLS_DatabaseConnectionInfo.FieldName.Password, .Password, FieldType.Texto))
+                    oItemValues.Add(New CLS_FieldValues(CLS_DatabaseConnectionInfo.FieldName.ProgramName, .ProgramName, FieldType.Texto))
+                    oItemValues.Add(New CLS_FieldValues(CLS_DatabaseConnectionInfo.FieldName.ProgramSectionName, .ProgramSectionName, FieldType.Texto))
+                    oItemValues.Add(New CLS_FieldValues(CLS_DatabaseConnectionInfo.FieldName.Server, .Server, FieldType.Texto))
+                    oItemValues.Add(New CLS_FieldValues(CLS_DatabaseConnectionInfo.FieldName.UserName, .UserName, FieldType.Texto))
                 End With
 
                 FID = Functions.InsertinBook(CLS_DatabaseConnection.BookName, oItemValues, Nothing)
@@ -185,14 +185,14 @@ Namespace eBOOK.DataLayer.InternalBooks
                 Dim oItemValues As New List(Of CLS_FieldValues)
 
                 With ConnInfo
-                    oItemValues.Add(New CLS_FieldValues(ConstantesAplicacion.FieldName_Id, .Id, FieldType.Numero))
-                    oItemValues.Add(New CLS_FieldValues(ConstantesAplicacion.FieldName_Database, .Database, FieldType.Texto))
-                    oItemValues.Add(New CLS_FieldValues(ConstantesAplicacion.FieldName_DatabaseType, .DatabaseType, FieldType.Numero))
-                    oItemValues.Add(New CLS_FieldValues(ConstantesAplicacion.FieldName_Password, .Password, FieldType.Texto))
-                    oItemValues.Add(New CLS_FieldValues(ConstantesAplicacion.FieldName_ProgramName, .ProgramName, FieldType.Texto))
-                    oItemValues.Add(New CLS_FieldValues(ConstantesAplicacion.FieldName_ProgramSectionName, .ProgramSectionName, FieldType.Texto))
-                    oItemValues.Add(New CLS_FieldValues(ConstantesAplicacion.FieldName_Server, .Server, FieldType.Texto))
-                    oItemValues.Add(New CLS_FieldValues(ConstantesAplicacion.FieldName_UserName, .UserName, FieldType.Texto))
+                    oItemValues.Add(New CLS_FieldValues(CLS_DatabaseConnectionInfo.FieldName.Id, .Id, FieldType.Numero))
+                    oItemValues.Add(New CLS_FieldValues(CLS_DatabaseConnectionInfo.FieldName.Database, .Database, FieldType.Texto))
+                    oItemValues.Add(New CLS_FieldValues(CLS_DatabaseConnectionInfo.FieldName.DatabaseType, .DatabaseType, FieldType.Numero))
+                    oItemValues.Add(New CLS_FieldValues(CLS_DatabaseConnectionInfo.FieldName.Password, .Password, FieldType.Texto))
+                    oItemValues.Add(New CLS_FieldValues(CLS_DatabaseConnectionInfo.FieldName.ProgramName, .ProgramName, FieldType.Texto))
+                    oItemValues.Add(New CLS_FieldValues(CLS_DatabaseConnectionInfo.FieldName.ProgramSectionName, .ProgramSectionName, FieldType.Texto))
+                    oItemValues.Add(New CLS_FieldValues(CLS_DatabaseConnectionInfo.FieldName.Server, .Server, FieldType.Texto))
+                    oItemValues.Add(New CLS_FieldValues(CLS_DatabaseConnectionInfo.FieldName.UserName, .UserName, FieldType.Texto))
 
                     ' The Id is sent both in the value list and as the key of the row to update.
                     LID = Functions.UpdateinBook(CLS_DatabaseConnection.BookName, oItemValues, Nothing, .Id)
@@ -226,7 +226,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                     ' Only SqlServer produces a string. Any other type returns an empty string
                     ' without raising an error.
                     Select Case osConnInfo.DatabaseType
-                        Case CLS_DatabaseConnectionInfo.eDatabaseType.SqlServer
+                        Case CLS_DatabaseConnectionInfo.eDatabaseType.SQL
                             sResponse = SqlHelper.BuildSQLConnectionString(osConnInfo.Server, osConnInfo.UserName, osConnInfo.Password, osConnInfo.Database)
 
                     End Select
@@ -258,7 +258,7 @@ Namespace eBOOK.DataLayer.InternalBooks
         Public Shared Function FindBy(ConnString As CLS_DatabaseConnectionInfo) As List(Of CLS_DatabaseConnectionInfo)
             Dim sLib As String
             Dim oResult As List(Of CLS_DatabaseConnectionInfo) = Nothing, oList As List(Of CLS_DatabaseConnectionInfo)
-            Dim oDT As Data.DataTable
+            Dim oDT As DataTable
             Dim sbSQL As StringBuilder, oItem As CLS_DatabaseConnectionInfo
             Dim sMsg As String
             Dim sSQL As String
@@ -285,7 +285,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                                     sbSQL.Append(" AND ")
                                 End If
 
-                                sbSQL.Append(String.Format("({0}='{1}') ", ConstantesAplicacion.FieldName_Database, Funciones.sqlEscape(.Database)))
+                                sbSQL.Append(String.Format("({0}='{1}') ", CLS_DatabaseConnectionInfo.FieldName.Database, Funciones.sqlEscape(.Database)))
                             End If
 
                             If .DatabaseType <> oItem.DatabaseType Then
@@ -295,7 +295,7 @@ Namespace eBOOK.DataLayer.InternalBooks
 
                                 ' DatabaseType and Id go in unquoted because they are compared as
                                 ' numbers.
-                                sbSQL.Append(String.Format("({0}={1}) ", ConstantesAplicacion.FieldName_DatabaseType, Funciones.sqlEscape(.DatabaseType)))
+                                sbSQL.Append(String.Format("({0}={1}) ", CLS_DatabaseConnectionInfo.FieldName.DatabaseType, Funciones.sqlEscape(.DatabaseType)))
                             End If
 
                             If .Id <> oItem.Id Then
@@ -303,7 +303,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                                     sbSQL.Append(" AND ")
                                 End If
 
-                                sbSQL.Append(String.Format("({0}={1}) ", ConstantesAplicacion.FieldName_Id, Funciones.sqlEscape(.Id)))
+                                sbSQL.Append(String.Format("({0}={1}) ", CLS_DatabaseConnectionInfo.FieldName.Id, Funciones.sqlEscape(.Id)))
                             End If
 
                             If .Password.Trim.ToUpper <> oItem.Password.Trim.ToUpper Then
@@ -311,7 +311,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                                     sbSQL.Append(" AND ")
                                 End If
 
-                                sbSQL.Append(String.Format("({0}='{1}') ", ConstantesAplicacion.FieldName_Password, Funciones.sqlEscape(.Password)))
+                                sbSQL.Append(String.Format("({0}='{1}') ", CLS_DatabaseConnectionInfo.FieldName.Password, Funciones.sqlEscape(.Password)))
                             End If
 
                             If .ProgramName.Trim.ToUpper <> oItem.ProgramName.Trim.ToUpper Then
@@ -319,7 +319,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                                     sbSQL.Append(" AND ")
                                 End If
 
-                                sbSQL.Append(String.Format("({0}='{1}') ", ConstantesAplicacion.FieldName_ProgramName, Funciones.sqlEscape(.ProgramName)))
+                                sbSQL.Append(String.Format("({0}='{1}') ", CLS_DatabaseConnectionInfo.FieldName.ProgramName, Funciones.sqlEscape(.ProgramName)))
                             End If
 
                             If .ProgramSectionName.Trim.ToUpper <> oItem.ProgramSectionName.Trim.ToUpper Then
@@ -327,7 +327,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                                     sbSQL.Append(" AND ")
                                 End If
 
-                                sbSQL.Append(String.Format("({0}='{1}') ", ConstantesAplicacion.FieldName_ProgramSectionName, Funciones.sqlEscape(.ProgramSectionName)))
+                                sbSQL.Append(String.Format("({0}='{1}') ", CLS_DatabaseConnectionInfo.FieldName.ProgramSectionName, Funciones.sqlEscape(.ProgramSectionName)))
                             End If
 
                             If .Server.Trim.ToUpper <> oItem.Server.Trim.ToUpper Then
@@ -335,7 +335,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                                     sbSQL.Append(" AND ")
                                 End If
 
-                                sbSQL.Append(String.Format("({0}='{1}') ", ConstantesAplicacion.FieldName_Server, Funciones.sqlEscape(.Server)))
+                                sbSQL.Append(String.Format("({0}='{1}') ", CLS_DatabaseConnectionInfo.FieldName.Server, Funciones.sqlEscape(.Server)))
                             End If
 
                             If .UserName.Trim.ToUpper <> oItem.UserName.Trim.ToUpper Then
@@ -343,7 +343,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                                     sbSQL.Append(" AND ")
                                 End If
 
-                                sbSQL.Append(String.Format("({0}='{1}') ", ConstantesAplicacion.FieldName_UserName, Funciones.sqlEscape(.UserName)))
+                                sbSQL.Append(String.Format("({0}='{1}') ", CLS_DatabaseConnectionInfo.FieldName.UserName, Funciones.sqlEscape(.UserName)))
                             End If
 
                         End With
@@ -356,7 +356,7 @@ Namespace eBOOK.DataLayer.InternalBooks
 
                         ' This test is always added, so rows with Id 0 are never returned. When no
                         ' field was set, the query returns every other row of the table.
-                        sbSQL.Append(String.Format(" {0}<>0 ", ConstantesAplicacion.FieldName_Id))
+                        sbSQL.Append(String.Format(" {0}<>0 ", CLS_DatabaseConnectionInfo.FieldName.Id))
 
                         sSQL = String.Format("SELECT * FROM {0} WHERE {1}", sLib, sbSQL.ToString)
 
@@ -367,7 +367,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                         If oDT IsNot Nothing AndAlso oDT.Rows.Count > 0 Then
                             oList = New List(Of CLS_DatabaseConnectionInfo)
 
-                            For Each oRow As Data.DataRow In oDT.Rows
+                            For Each oRow As DataRow In oDT.Rows
 
                                 oList.Add(GetEntityObject(oRow))
 

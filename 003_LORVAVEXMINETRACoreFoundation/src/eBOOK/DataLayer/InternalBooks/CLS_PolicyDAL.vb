@@ -93,7 +93,7 @@ Public Class CLS_PolicyDAL
             Dim tableName As String = Functions.GetHeaderTableName(BookName, Me.ConnectionString)
             ' A Nothing code is searched as an empty string, and each single quote is doubled so
             ' the value stays inside the SQL literal; for example, O'Brien is sent as 'O''Brien'.
-            Dim sql As String = String.Format("Select * from {0} where {1} = '{2}'", tableName, FIELD_CODE, If(Code, String.Empty).Replace("'", "''"))
+            Dim sql As String = String.Format("Select * from {0} where {1} = '{2}'", tableName, eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.Code, If(Code, String.Empty).Replace("'", "''"))
             Dim table As DataTable = DataAccess.SqlHelper.ExecuteDatatable(sql, Me.ConnectionString)
             If table IsNot Nothing AndAlso table.Rows.Count > 0 Then
                 Return GetConfigFromDatarow(table.Rows(0))
@@ -116,35 +116,35 @@ Public Class CLS_PolicyDAL
                 Dim configInfo As New eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo()
 
                 ' Null columns are skipped, so those properties keep the defaults of a new object.
-                If Not IsDBNull(row(FIELD_ACTUAL_FOLIO)) Then
-                    configInfo.ActualFolio = CLng(row(FIELD_ACTUAL_FOLIO))
+                If Not IsDBNull(row(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.ActualFolio)) Then
+                    configInfo.ActualFolio = CLng(row(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.ActualFolio))
                 End If
 
-                If Not IsDBNull(row(FIELD_BOOKID)) Then
-                    configInfo.BookId = row(FIELD_BOOKID)
+                If Not IsDBNull(row(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.BookId)) Then
+                    configInfo.BookId = row(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.BookId)
                 End If
 
-                If Not IsDBNull(row(FIELD_ID)) Then
-                    configInfo.Id = row(FIELD_ID)
+                If Not IsDBNull(row(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.Id)) Then
+                    configInfo.Id = row(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.Id)
                 End If
 
                 ' Code and Name are read without a null check because DBNull.ToString gives an
                 ' empty string.
-                configInfo.Code = row(FIELD_CODE).ToString()
-                configInfo.Name = row(FIELD_NAME).ToString()
+                configInfo.Code = row(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.Code).ToString()
+                configInfo.Name = row(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.Name).ToString()
 
                 ' Status is set only when the stored text matches the Active name, ignoring case;
                 ' any other text leaves Status as the constructor set it.
-                If String.Compare(row(FIELD_STATUS), eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.eStatus.Active.ToString(), True) = 0 Then
-                    configInfo.Status = eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.eStatus.Active
+                If String.Compare(row(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.Status), eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.eStatus.Activo.ToString(), True) = 0 Then
+                    configInfo.Status = eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.eStatus.Activo
                 End If
 
-                If Not IsDBNull(row(FIELD_TEMPLATEID)) Then
-                    configInfo.TemplateId = row(FIELD_TEMPLATEID)
+                If Not IsDBNull(row(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.TemplateId)) Then
+                    configInfo.TemplateId = row(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.TemplateId)
                 End If
 
-                If Not IsDBNull(row(FIELD_ACCSYSTEMID)) Then
-                    configInfo.AccountingSystemId = row(FIELD_ACCSYSTEMID)
+                If Not IsDBNull(row(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.AccountingSystemId)) Then
+                    configInfo.AccountingSystemId = row(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.AccountingSystemId)
                 End If
 
                 Return configInfo
@@ -165,7 +165,7 @@ Public Class CLS_PolicyDAL
         Try
             Dim tableName As String = Functions.GetHeaderTableName(BookName, Me.ConnectionString)
             ' Returns only Id and Name, sorted by name, for use as a lookup table.
-            Dim sql As String = String.Format("Select {0},{1} from {2} where {1} Not In ('BONOS','ARRENDAMIENTO FINANCIERO') order by {1} Asc", FIELD_ID, FIELD_NAME, tableName)
+            Dim sql As String = String.Format("Select {0},{1} from {2} where {1} Not In ('BONOS','ARRENDAMIENTO FINANCIERO') order by {1} Asc", eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.Id, eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.Name, tableName)
             Dim table As DataTable = DataAccess.SqlHelper.ExecuteDatatable(sql, Me.ConnectionString)
             Return table
         Catch ex As Exception
@@ -184,8 +184,8 @@ Public Class CLS_PolicyDAL
             Dim tableName As String = Functions.GetHeaderTableName(BookName, Me.ConnectionString)
             Dim sql As New StringBuilder("Select Max(")
             sql.AppendLine()
-            sql.AppendLine(String.Format("{0}) as MajorFolio from {1} where IDCONFIG = {2}", FIELD_ACTUAL_FOLIO, tableName, ConfigurationId))
-            sql.AppendLine(String.Format("Select count({1}) as GroupFolio from {0} where {1} = {2} group by {1}", tableName, FIELD_ACTUAL_FOLIO, ConfigurationId))
+            sql.AppendLine(String.Format("{0}) as MajorFolio from {1} where IDCONFIG = {2}", eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.ActualFolio, tableName, ConfigurationId))
+            sql.AppendLine(String.Format("Select count({1}) as GroupFolio from {0} where {1} = {2} group by {1}", tableName, eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.ActualFolio, ConfigurationId))
             sql.AppendLine("order by GroupFolio Desc")
 
             Return DataAccess.SqlHelper.ExecuteScalar(sql.ToString, Me.ConnectionString)
@@ -206,13 +206,13 @@ Public Class CLS_PolicyDAL
         ' InsertinBook reach the caller unwrapped.
         Dim valuesFolder As New List(Of CLS_FieldValues)
         With PolicyConfigInfo
-            valuesFolder.Add(New CLS_FieldValues(FIELD_ACTUAL_FOLIO, .ActualFolio, FieldType.Texto))
-            valuesFolder.Add(New CLS_FieldValues(FIELD_BOOKID, .BookId, FieldType.Texto))
-            valuesFolder.Add(New CLS_FieldValues(FIELD_CODE, .Code, FieldType.Clave))
-            valuesFolder.Add(New CLS_FieldValues(FIELD_NAME, .Name, FieldType.Texto))
-            valuesFolder.Add(New CLS_FieldValues(FIELD_STATUS, .Status, FieldType.Texto))
-            valuesFolder.Add(New CLS_FieldValues(FIELD_TEMPLATEID, .TemplateId, FieldType.Texto))
-            valuesFolder.Add(New CLS_FieldValues(FIELD_ACCSYSTEMID, .AccountingSystemId, FieldType.Numero))
+            valuesFolder.Add(New CLS_FieldValues(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.ActualFolio, .ActualFolio, FieldType.Texto))
+            valuesFolder.Add(New CLS_FieldValues(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.BookId, .BookId, FieldType.Texto))
+            valuesFolder.Add(New CLS_FieldValues(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.Code, .Code, FieldType.Clave))
+            valuesFolder.Add(New CLS_FieldValues(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.Name, .Name, FieldType.Texto))
+            valuesFolder.Add(New CLS_FieldValues(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.Status, .Status, FieldType.Texto))
+            valuesFolder.Add(New CLS_FieldValues(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.TemplateId, .TemplateId, FieldType.Texto))
+            valuesFolder.Add(New CLS_FieldValues(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.AccountingSystemId, .AccountingSystemId, FieldType.Numero))
         End With
 
         Return Functions.InsertinBook(BookName, valuesFolder, Nothing)
@@ -225,14 +225,14 @@ Public Class CLS_PolicyDAL
     Public Function Update(PolicyConfigInfo As CLS_PolicyConfigInfo) As Long
         Dim values As New List(Of CLS_FieldValues)
         With PolicyConfigInfo
-            values.Add(New CLS_FieldValues(FIELD_ACTUAL_FOLIO, .ActualFolio, FieldType.Texto))
-            values.Add(New CLS_FieldValues(FIELD_BOOKID, .BookId, FieldType.Texto))
-            values.Add(New CLS_FieldValues(FIELD_CODE, .Code, FieldType.Clave))
-            values.Add(New CLS_FieldValues(FIELD_NAME, .Name, FieldType.Texto))
-            values.Add(New CLS_FieldValues(FIELD_STATUS, .Status, FieldType.Texto))
-            values.Add(New CLS_FieldValues(FIELD_TEMPLATEID, .TemplateId, FieldType.Texto))
-            values.Add(New CLS_FieldValues(FIELD_ID, .Id, FieldType.Numero))
-            values.Add(New CLS_FieldValues(FIELD_ACCSYSTEMID, .AccountingSystemId, FieldType.Numero))
+            values.Add(New CLS_FieldValues(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.ActualFolio, .ActualFolio, FieldType.Texto))
+            values.Add(New CLS_FieldValues(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.BookId, .BookId, FieldType.Texto))
+            values.Add(New CLS_FieldValues(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.Code, .Code, FieldType.Clave))
+            values.Add(New CLS_FieldValues(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.Name, .Name, FieldType.Texto))
+            values.Add(New CLS_FieldValues(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.Status, .Status, FieldType.Texto))
+            values.Add(New CLS_FieldValues(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.TemplateId, .TemplateId, FieldType.Texto))
+            values.Add(New CLS_FieldValues(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.Id, .Id, FieldType.Numero))
+            values.Add(New CLS_FieldValues(eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.AccountingSystemId, .AccountingSystemId, FieldType.Numero))
         End With
 
         ' The row to update is chosen by the absolute value of Id, so an Id of -7 updates row 7,

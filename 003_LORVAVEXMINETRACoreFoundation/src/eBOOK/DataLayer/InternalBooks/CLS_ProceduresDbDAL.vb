@@ -76,7 +76,7 @@ Namespace eBook.DataLayer.InternalBooks
             Try
                 If Not String.IsNullOrEmpty(BaseTable) Then
                     Dim Str As String
-                    Str = String.Format("Select * from {0} Where {1} = '{2}'", BaseTable, CLS_ProceduresDbInfo.F_Code, Funciones.sqlEscape(Code))
+                    Str = String.Format("Select * from {0} Where {1} = '{2}'", BaseTable, CLS_ProceduresDbInfo.DataBaseFieldNames.Code, Funciones.sqlEscape(Code))
                     Dim dt As DataTable
                     dt = SqlHelper.ExecuteDatatable(Str, ConnectionString)
                     If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
@@ -95,7 +95,7 @@ Namespace eBook.DataLayer.InternalBooks
             Try
                 If Not String.IsNullOrEmpty(BaseTable) Then
                     Dim Str As String
-                    Str = String.Format("Select * from {0} Where {1} = '{2}'", BaseTable, CLS_ProceduresDbInfo.F_Code, Funciones.sqlEscape(Code))
+                    Str = String.Format("Select * from {0} Where {1} = '{2}'", BaseTable, CLS_ProceduresDbInfo.DataBaseFieldNames.Code, Funciones.sqlEscape(Code))
                     Dim dt As DataTable
                     dt = SqlHelper.ExecuteDatatable(Str, ConnectionString)
                     Dim dicts As New List(Of CLS_ProceduresDbInfo)
@@ -139,10 +139,10 @@ Namespace eBook.DataLayer.InternalBooks
             Try
                 If ProceduresDbInfo Is Nothing OrElse Not IsValidForInsert(ProceduresDbInfo) Then Return 0
                 Dim LstFields As New List(Of CLS_FieldValues)
-                LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.F_Code, ProceduresDbInfo.Code, ModEnums.FieldType.Texto))
-                LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.F_Description, ProceduresDbInfo.Description, ModEnums.FieldType.Texto))
-                LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.F_Name, ProceduresDbInfo.Name, ModEnums.FieldType.Texto))
-                LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.F_StoredProcedure, ProceduresDbInfo.StoredProcedure, ModEnums.FieldType.Texto))
+                LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.DataBaseFieldNames.Code, ProceduresDbInfo.Code, ModEnums.FieldType.Texto))
+                LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.DataBaseFieldNames.Description, ProceduresDbInfo.Description, ModEnums.FieldType.Texto))
+                LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.DataBaseFieldNames.Name, ProceduresDbInfo.Name, ModEnums.FieldType.Texto))
+                LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.DataBaseFieldNames.StoredProcedure, ProceduresDbInfo.StoredProcedure, ModEnums.FieldType.Texto))
 
                 Dim id As Integer = Functions.InsertinBook(BookName, LstFields, Nothing)
                 Return id
@@ -159,11 +159,11 @@ Namespace eBook.DataLayer.InternalBooks
                     Dim LstFields As New List(Of CLS_FieldValues)
 
                     With ProceduresDbInfo
-                        LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.F_Id, .Id, ModEnums.FieldType.Numero))
-                        LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.F_Code, .Code, ModEnums.FieldType.Texto))
-                        LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.F_Description, .Description, ModEnums.FieldType.Texto))
-                        LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.F_Name, .Name, ModEnums.FieldType.Texto))
-                        LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.F_StoredProcedure, .StoredProcedure, ModEnums.FieldType.Texto))
+                        LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.DataBaseFieldNames.Id, .Id, ModEnums.FieldType.Numero))
+                        LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.DataBaseFieldNames.Code, .Code, ModEnums.FieldType.Texto))
+                        LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.DataBaseFieldNames.Description, .Description, ModEnums.FieldType.Texto))
+                        LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.DataBaseFieldNames.Name, .Name, ModEnums.FieldType.Texto))
+                        LstFields.Add(New CLS_FieldValues(CLS_ProceduresDbInfo.DataBaseFieldNames.StoredProcedure, .StoredProcedure, ModEnums.FieldType.Texto))
                     End With
                     Dim id As Integer = Functions.UpdateinBook(BookName, LstFields, Nothing, ProceduresDbInfo.Id)
                     Return id

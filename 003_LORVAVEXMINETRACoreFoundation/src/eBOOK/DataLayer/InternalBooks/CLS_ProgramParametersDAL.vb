@@ -321,7 +321,7 @@ Public Class CLS_ProgramParametersDAL
         Dim Result As DataTable = Nothing
         Try
             If Not String.IsNullOrEmpty(_bookName_Header) Then
-                Dim SQL As String = String.Format(GET_SQL_SIMPLEENTITIES)
+                Dim SQL As String = String.Format(GET_SQL_SIMPLEENTITIES, _bookName_Header)
                 Result = SqlHelper.ExecuteDatatable(SQL, ConnectionString)
             End If
         Catch

@@ -50,20 +50,20 @@ Public Class CLS_ProjectVariableDAL
                 ' so both methods write identical columns.
                 Dim Obj As CLS_ProjectVariableInfo = ProjectVariableInfo
                 '-- 2 x Resumen
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.ProgramName, Obj.ProgramName, ModEnums.FieldType.Texto))
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.SectionName, Obj.SectionName, ModEnums.FieldType.Texto))
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.VariableName, Obj.VariableName, ModEnums.FieldType.Texto))
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.VariableType, Obj.VariableType, ModEnums.FieldType.Texto))
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.ValueType, Obj.ValueType, ModEnums.FieldType.Texto))
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.ClaveValue, Obj.ClaveValue, ModEnums.FieldType.Clave))
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.TextoValue, Obj.TextoValue, ModEnums.FieldType.Texto))
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.NumeroValue, Obj.NumeroValue, ModEnums.FieldType.Numero))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.ProgramName, Obj.ProgramName, ModEnums.FieldType.Texto))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.SectionName, Obj.SectionName, ModEnums.FieldType.Texto))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.VariableName, Obj.VariableName, ModEnums.FieldType.Texto))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.VariableType, Obj.VariableType, ModEnums.FieldType.Texto))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.ValueType, Obj.ValueType, ModEnums.FieldType.Texto))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.ClaveValue, Obj.ClaveValue, ModEnums.FieldType.Clave))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.TextoValue, Obj.TextoValue, ModEnums.FieldType.Texto))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.NumeroValue, Obj.NumeroValue, ModEnums.FieldType.Numero))
                 ' A date on or before 1 Jan 1990 is not added to the list, so no date is sent for
                 ' this field. This includes an unset Date, which is 1 Jan 0001.
                 If Obj.FechaValue > New Date(1990, 1, 1) Then
-                    ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.FechaValue, Obj.FechaValue, ModEnums.FieldType.Fecha))
+                    ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.FechaValue, Obj.FechaValue, ModEnums.FieldType.Fecha))
                 End If
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.FileValue, Obj.FileValue, ModEnums.FieldType.Texto))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.FileValue, Obj.FileValue, ModEnums.FieldType.Texto))
 
 
 
@@ -84,21 +84,21 @@ Public Class CLS_ProjectVariableDAL
                 Dim ListFieldValues As New List(Of Common.DataLayer.CLS_FieldValues)
                 Dim Obj As CLS_ProjectVariableInfo = ProjectVariableInfo
                 '-- 2 x Resumen
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.ProgramName, Obj.ProgramName, ModEnums.FieldType.Texto))
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.SectionName, Obj.SectionName, ModEnums.FieldType.Texto))
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.VariableName, Obj.VariableName, ModEnums.FieldType.Texto))
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.VariableType, Obj.VariableType, ModEnums.FieldType.Texto))
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.ValueType, Obj.ValueType, ModEnums.FieldType.Texto))
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.ClaveValue, Obj.ClaveValue, ModEnums.FieldType.Clave))
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.TextoValue, Obj.TextoValue, ModEnums.FieldType.Texto))
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.NumeroValue, Obj.NumeroValue, ModEnums.FieldType.Numero))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.ProgramName, Obj.ProgramName, ModEnums.FieldType.Texto))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.SectionName, Obj.SectionName, ModEnums.FieldType.Texto))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.VariableName, Obj.VariableName, ModEnums.FieldType.Texto))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.VariableType, Obj.VariableType, ModEnums.FieldType.Texto))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.ValueType, Obj.ValueType, ModEnums.FieldType.Texto))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.ClaveValue, Obj.ClaveValue, ModEnums.FieldType.Clave))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.TextoValue, Obj.TextoValue, ModEnums.FieldType.Texto))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.NumeroValue, Obj.NumeroValue, ModEnums.FieldType.Numero))
                 ' Same rule as Insert: a date on or before 1 Jan 1990 is left out of the field
                 ' list, so this call never writes such a date.
                 If Obj.FechaValue > New Date(1990, 1, 1) Then
-                    ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.FechaValue, Obj.FechaValue, ModEnums.FieldType.Fecha))
+                    ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.FechaValue, Obj.FechaValue, ModEnums.FieldType.Fecha))
                 End If
 
-                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(Data.Fields.FileValue, Obj.FileValue, ModEnums.FieldType.Texto))
+                ListFieldValues.Add(New Common.DataLayer.CLS_FieldValues(CLS_ProjectVariableInfo.DBFieldName.FileValue, Obj.FileValue, ModEnums.FieldType.Texto))
 
                 ' The row is chosen by the absolute value of Id, so an Id of -12 updates row 12.
                 Return DataLayer.Functions.UpdateinBook(BookName, ListFieldValues, Nothing, System.Math.Abs(Obj.Id), ConnectionString)
@@ -123,26 +123,26 @@ Public Class CLS_ProjectVariableDAL
                             Dim Obj As New CLS_ProjectVariableInfo
                         '-- Identificadores
                             With Obj
-                                If (Not IsDBNull(Row(Data.Fields.ID))) Then
-                                    .Id = Row(Data.Fields.ID)
+                                If (Not IsDBNull(Row(CLS_ProjectVariableInfo.DBFieldName.Id))) Then
+                                    .Id = Row(CLS_ProjectVariableInfo.DBFieldName.Id)
                                 End If
 
                             ' DBNull.ToString() returns an empty string, so null text columns come
                             ' back as "" rather than Nothing.
-                            .ProgramName = (Row(Data.Fields.ProgramName)).ToString().Trim()
-                            .SectionName = Row(Data.Fields.SectionName).ToString().Trim()
-                            .VariableName = Row(Data.Fields.VariableName).ToString().Trim()
-                            .VariableType = Row(Data.Fields.VariableType).ToString().Trim()
-                            .ValueType = Row(Data.Fields.ValueType).ToString().Trim()
-                            .ClaveValue = Row(Data.Fields.ClaveValue).ToString().Trim()
-                            .TextoValue = Row(Data.Fields.TextoValue).ToString().Trim()
-                            If (Not IsDBNull(Row(Data.Fields.NumeroValue))) Then
-                                .NumeroValue = Row(Data.Fields.NumeroValue)
+                            .ProgramName = (Row(CLS_ProjectVariableInfo.DBFieldName.ProgramName)).ToString().Trim()
+                            .SectionName = Row(CLS_ProjectVariableInfo.DBFieldName.SectionName).ToString().Trim()
+                            .VariableName = Row(CLS_ProjectVariableInfo.DBFieldName.VariableName).ToString().Trim()
+                            .VariableType = Row(CLS_ProjectVariableInfo.DBFieldName.VariableType).ToString().Trim()
+                            .ValueType = Row(CLS_ProjectVariableInfo.DBFieldName.ValueType).ToString().Trim()
+                            .ClaveValue = Row(CLS_ProjectVariableInfo.DBFieldName.ClaveValue).ToString().Trim()
+                            .TextoValue = Row(CLS_ProjectVariableInfo.DBFieldName.TextoValue).ToString().Trim()
+                            If (Not IsDBNull(Row(CLS_ProjectVariableInfo.DBFieldName.NumeroValue))) Then
+                                .NumeroValue = Row(CLS_ProjectVariableInfo.DBFieldName.NumeroValue)
                             End If
-                            If (Not IsDBNull(Row(Data.Fields.FechaValue))) Then
-                                .FechaValue = Row(Data.Fields.FechaValue)
+                            If (Not IsDBNull(Row(CLS_ProjectVariableInfo.DBFieldName.FechaValue))) Then
+                                .FechaValue = Row(CLS_ProjectVariableInfo.DBFieldName.FechaValue)
                             End If
-                            .FileValue = Row(Data.Fields.FileValue).ToString().Trim()
+                            .FileValue = Row(CLS_ProjectVariableInfo.DBFieldName.FileValue).ToString().Trim()
 
                             End With
 
@@ -205,7 +205,7 @@ Public Class CLS_ProjectVariableDAL
                 Dim TS_ProjectVariables As DataTable
                 Dim TableName As String = DataLayer.Functions.GetHeaderTableName(BookName, [GLOBAL].CONFIG.SystemConnectionString)
                 ' Id is a Short, so it is formatted into the SQL as a bare number with no quotes.
-                Dim SQL As String = String.Format("SELECT * FROM {0} Where {1} = {2}", TableName, Data.Fields.ID, Id)
+                Dim SQL As String = String.Format("SELECT * FROM {0} Where {1} = {2}", TableName, CLS_ProjectVariableInfo.DBFieldName.Id, Id)
                 TS_ProjectVariables = SqlHelper.ExecuteDatatable(SQL, [GLOBAL].CONFIG.SystemConnectionString)
 
                 If (TS_ProjectVariables IsNot Nothing AndAlso TS_ProjectVariables.Rows.Count > 0) Then
@@ -236,9 +236,9 @@ Public Class CLS_ProjectVariableDAL
                 ' so the value stays inside its SQL literal, for example O'Brien becomes
                 ' 'O''Brien'.
                 Dim SQL As String = String.Format("SELECT * FROM {0} Where {1} = '{2}' AND {3} = '{4}' AND {5} = '{6}'", TableName,
-                                                                                                            Data.Fields.ProgramName, If(ProgramName, String.Empty).Replace("'", "''"),
-                                                                                                            Data.Fields.SectionName, If(SectionName, String.Empty).Replace("'", "''"),
-                                                                                                            Data.Fields.VariableName, If(VariableName, String.Empty).Replace("'", "''")
+                                                                                                            CLS_ProjectVariableInfo.DBFieldName.ProgramName, If(ProgramName, String.Empty).Replace("'", "''"),
+                                                                                                            CLS_ProjectVariableInfo.DBFieldName.SectionName, If(SectionName, String.Empty).Replace("'", "''"),
+                                                                                                            CLS_ProjectVariableInfo.DBFieldName.VariableName, If(VariableName, String.Empty).Replace("'", "''")
                                                   )
                 TS_ProjectVariables = SqlHelper.ExecuteDatatable(SQL, ConnectionString)
 
@@ -272,7 +272,7 @@ Public Class CLS_ProjectVariableDAL
                 Dim TableName As String = DataLayer.Functions.GetHeaderTableName(BookName, [GLOBAL].CONFIG.SystemConnectionString)
                 ' Id is an Integer here but a Short in GetProjectVariable. It is formatted as a
                 ' bare number.
-                Dim SQL As String = String.Format("DELETE {0} Where {1} = {2}", TableName, Data.Fields.ID, Id)
+                Dim SQL As String = String.Format("DELETE {0} Where {1} = {2}", TableName, CLS_ProjectVariableInfo.DBFieldName.Id, Id)
                 SqlHelper.ExecuteDatatable(SQL, [GLOBAL].CONFIG.SystemConnectionString)
                 ' Returns True whenever no exception is raised, even if no row had this Id. Any
                 ' error is rethrown, so this method never returns False.

@@ -210,8 +210,8 @@ Namespace eBook.BusinessLayer.InternalBooks
                     tObj.Status = CLS_TabEstInfo.eStatus.Active
                     tObj.TableName = newBook.HeaderTableName
 
-                    ' The Id returned by Insert becomes the HelpId of the parent field.
-                    Return CType(t, CLS_TAB_EST).Insert(tObj)
+                    ' The Id returned by Save (an insert, Id being 0) becomes the HelpId of the parent field.
+                    Return t.Save(tObj)
 
                 End If
 

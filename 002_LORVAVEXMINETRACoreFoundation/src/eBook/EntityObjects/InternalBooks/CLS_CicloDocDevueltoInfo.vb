@@ -1,0 +1,4 @@
+Namespace eBook.EntityObjects.InternalBooks
+Public Class CLS_CicloDocDevueltoInfo
+End Class
+End Namespace

@@ -1,0 +1,4 @@
+Namespace eBook.EntityObjects.InternalBooks
+Public Class CLS_iCicloFirmaDocNotasInfo
+End Class
+End Namespace

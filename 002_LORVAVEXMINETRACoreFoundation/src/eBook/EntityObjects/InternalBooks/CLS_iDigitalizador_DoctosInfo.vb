@@ -1,0 +1,4 @@
+Namespace eBook.EntityObjects.InternalBooks
+Public Class CLS_iDigitalizador_DoctosInfo
+End Class
+End Namespace
