@@ -17,6 +17,8 @@ Namespace Common.EntityObjects
             LoginYSusSubordinados
             MesProcesoSinf
             AnioProcesoSinf
+            ContadorBloqueRemision
+            ContadorBloqueTransmittal
         End Enum
 
         ''' <summary>

@@ -63,17 +63,17 @@ Namespace eBook.DataLayer.InternalBooks
             Dim Info As New EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo
             If Not Row Is Nothing Then
                 With Info
-                    If Not IsDBNull(Row(FIELD_ID)) Then
-                        .Id = Row(FIELD_ID)
+                    If Not IsDBNull(Row(EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Id)) Then
+                        .Id = Row(EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Id)
                     End If
 
-                    .Clave = Row(FIELD_CLAVE).ToString().Trim()
+                    .Clave = Row(EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Clave).ToString().Trim()
 
-                    If Not IsDBNull(Row(FIELD_BOOKID)) Then
-                        .BookId = Row(FIELD_BOOKID)
+                    If Not IsDBNull(Row(EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.BookId)) Then
+                        .BookId = Row(EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.BookId)
                     End If
 
-                    .Descripcion = Row(FIELD_DESCRIPCION).ToString().Trim()
+                    .Descripcion = Row(EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Descripcion).ToString().Trim()
                     .Nombre = Row("NOMBRE").ToString().Trim()
 
                     If Not IsDBNull(Row("TIPODECICLO")) Then
@@ -140,7 +140,7 @@ Namespace eBook.DataLayer.InternalBooks
 
             ' A Nothing key is treated as an empty string. Single quotes are doubled so the key
             ' stays inside the SQL literal; for example, O'Neil becomes O''Neil.
-            Dim Query As String = String.Format("SELECT * FROM {0} WHERE {1} = '{2}'", hTableName, LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.FIELD_CLAVE, If(Clave, String.Empty).Replace("'", "''"))
+            Dim Query As String = String.Format("SELECT * FROM {0} WHERE {1} = '{2}'", hTableName, EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Clave, If(Clave, String.Empty).Replace("'", "''"))
             Dim DT As DataTable = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(Query, ConnectionString)
             ' Returns Nothing when no row matches. If several rows share the key, only the first
             ' is used.
@@ -150,7 +150,7 @@ Namespace eBook.DataLayer.InternalBooks
 
         Public Function GetEntityObject(ByVal Id As Integer) As EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo
             ' Id is an Integer, so only its numeric text is placed in the query.
-            Dim Query As String = String.Format("SELECT * FROM {0} WHERE " & LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.FIELD_ID & " = {1}", hTableName, Id)
+            Dim Query As String = String.Format("SELECT * FROM {0} WHERE " & EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Id & " = {1}", hTableName, Id)
             Dim DT As DataTable = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(Query, ConnectionString)
             Dim Info As EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo = GetEntityObject(DT.Rows(0))
 
@@ -162,9 +162,9 @@ Namespace eBook.DataLayer.InternalBooks
             If Not CicloDeFirmasInfo Is Nothing Then
                 With CicloDeFirmasInfo
                     Dim Parametros As New List(Of CLS_FieldValues)
-                    Parametros.Add(New CLS_FieldValues(FIELD_CLAVE, .Clave, FieldType.Clave))
-                    Parametros.Add(New CLS_FieldValues(FIELD_BOOKID, .BookId, FieldType.Numero))
-                    Parametros.Add(New CLS_FieldValues(FIELD_DESCRIPCION, .Descripcion, FieldType.Texto))
+                    Parametros.Add(New CLS_FieldValues(EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Clave, .Clave, FieldType.Clave))
+                    Parametros.Add(New CLS_FieldValues(EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.BookId, .BookId, FieldType.Numero))
+                    Parametros.Add(New CLS_FieldValues(EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Descripcion, .Descripcion, FieldType.Texto))
                     Parametros.Add(New CLS_FieldValues("NOMBRE", .Nombre, FieldType.Texto))
                     Parametros.Add(New CLS_FieldValues("TIPODECICLO", .TipodeCiclo, FieldType.Texto))
                     Parametros.Add(New CLS_FieldValues("PERMITIRCANCELAR", .PermitirCancelar, FieldType.SiNo))
@@ -190,12 +190,12 @@ Namespace eBook.DataLayer.InternalBooks
             If Not CicloDeFirmasInfo Is Nothing Then
                 With CicloDeFirmasInfo
                     Dim Parametros As New List(Of CLS_FieldValues)
-                    Parametros.Add(New CLS_FieldValues(FIELD_CLAVE, .Clave, FieldType.Clave))
-                    Parametros.Add(New CLS_FieldValues(FIELD_BOOKID, .BookId, FieldType.Numero))
-                    Parametros.Add(New CLS_FieldValues(FIELD_DESCRIPCION, .Descripcion, FieldType.Texto))
+                    Parametros.Add(New CLS_FieldValues(EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Clave, .Clave, FieldType.Clave))
+                    Parametros.Add(New CLS_FieldValues(EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.BookId, .BookId, FieldType.Numero))
+                    Parametros.Add(New CLS_FieldValues(EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Descripcion, .Descripcion, FieldType.Texto))
                     ' Unlike Insert, the Id is sent as a field and also passed as the key of the
                     ' row to update.
-                    Parametros.Add(New CLS_FieldValues(FIELD_ID, .Id, FieldType.Numero))
+                    Parametros.Add(New CLS_FieldValues(EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Id, .Id, FieldType.Numero))
                     Parametros.Add(New CLS_FieldValues("NOMBRE", .Nombre, FieldType.Texto))
                     Parametros.Add(New CLS_FieldValues("TIPODECICLO", .TipodeCiclo, FieldType.Texto))
                     Parametros.Add(New CLS_FieldValues("PERMITIRCANCELAR", .PermitirCancelar, FieldType.SiNo))
@@ -216,7 +216,7 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function Delete(ByVal Id As Integer) As Integer
-            Dim Query As String = String.Format("DELETE FROM {0} WHERE " & LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.FIELD_ID & " = {1}", hTableName, Id)
+            Dim Query As String = String.Format("DELETE FROM {0} WHERE " & EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Id & " = {1}", hTableName, Id)
             Return SqlHelper.ExecuteScalar(Query, ConnectionString)
         End Function
 
@@ -224,7 +224,7 @@ Namespace eBook.DataLayer.InternalBooks
         ''' Returns every cycle row that belongs to the given book, with all columns.
         ''' </summary>
         Public Function getEntityObjectByBookId(ByVal BookId As Integer) As DataTable
-            Dim Query As String = String.Format("SELECT * FROM {0} WHERE {1}= {2}", hTableName, LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.FIELD_BOOKID, BookId)
+            Dim Query As String = String.Format("SELECT * FROM {0} WHERE {1}= {2}", hTableName, EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.BookId, BookId)
             Return PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(Query, ConnectionString)
         End Function
 
@@ -242,7 +242,7 @@ Namespace eBook.DataLayer.InternalBooks
             ' When the lookup yields no table name, no query runs and Nothing is returned.
             If Not String.IsNullOrEmpty(hTableName) Then
                 ' Returns only Id, Clave and Nombre, ordered by Clave.
-                Dim Query As String = String.Format("SELECT {0},{1},{2} FROM {3} ORDER BY {1}", FIELD_ID, FIELD_CLAVE, "NOMBRE", hTableName)
+                Dim Query As String = String.Format("SELECT {0},{1},{2} FROM {3} ORDER BY {1}", EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Id, EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Clave, "NOMBRE", hTableName)
                 Table = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(Query, ConnectionString)
             End If
             Return Table
@@ -256,7 +256,7 @@ Namespace eBook.DataLayer.InternalBooks
             ' object's own header table name.
             Dim ProcessBookName As String = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.GetHeaderTableName(CLS_CicloDeFirmasDAL.BookName2)
             If Not String.IsNullOrEmpty(hTableName) Then 'en este obeto utilizo el nombre del maestro 
-                Dim Query As String = String.Format("SELECT {0},{1},{2} FROM {3} ORDER BY {1}", FIELD_ID, LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.FIELD_NOMBRE, LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.FIELD_TITULO, ProcessBookName)
+                Dim Query As String = String.Format("SELECT {0},{1},{2} FROM {3} ORDER BY {1}", EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Id, EntityObjects.InternalBooks.CLS_ProceduresDbInfo.DataBaseFieldNames.Name, EntityObjects.InternalBooks.CLS_ProceduresDbInfo.DataBaseFieldNames.Description, ProcessBookName)
                 Table = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(Query, ConnectionString)
             End If
             Return Table
@@ -268,7 +268,7 @@ Namespace eBook.DataLayer.InternalBooks
             ' is returned.
             Try
                 Dim ProcessBookName As String = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.GetHeaderTableName(CLS_CicloDeFirmasDAL.BookName2, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
-                Dim Query As String = String.Format("SELECT {0},{1},{2} FROM {5}  where {3} = {6}", FIELD_ID, LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.FIELD_NOMBRE, LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.FIELD_TITULO, "PROCESOTERMINALCICLO", hTableName, ProcessBookName, CicloId)
+                Dim Query As String = String.Format("SELECT {0},{1},{2} FROM {5}  where {3} = {6}", EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Id, EntityObjects.InternalBooks.CLS_ProceduresDbInfo.DataBaseFieldNames.Name, EntityObjects.InternalBooks.CLS_ProceduresDbInfo.DataBaseFieldNames.Description, "PROCESOTERMINALCICLO", hTableName, ProcessBookName, CicloId)
                 Table = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(Query, ConnectionString)
             Catch
             End Try

@@ -235,7 +235,7 @@ Namespace eBook.DataLayer.InternalBooks
 
                     ' The first row of the admin query supplies LOGIN, written to baja of the
                     ' control, and USUARIO, written to baja of each relation row.
-                    Dim query As String = PROCNASA.Constantes.KEY_SQL_ADMIN
+                    Dim query As String = KEY_SQL_ADMIN
                     Dim dt As DataTable = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(query, Me.ConnectionString)
                     Dim sUsuario As String
                     Dim sLogin As String
@@ -379,7 +379,7 @@ Namespace eBook.DataLayer.InternalBooks
 
                 If Not String.IsNullOrEmpty(ConnectionString) Then
 
-                    Dim query As String = PROCNASA.Constantes.KEY_SQL_ADMIN
+                    Dim query As String = KEY_SQL_ADMIN
                     Dim dt As DataTable = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(query, Me.ConnectionString)
                     Dim sLogin As String
                     Dim sUsuarioIni As String

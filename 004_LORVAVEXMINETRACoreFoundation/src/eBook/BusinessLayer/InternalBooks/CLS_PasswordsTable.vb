@@ -37,12 +37,12 @@ Public Class CLS_PasswordsTable
             Return bTabPassBook
         End Get
     End Property
-    Private _ConnectionStringObject As CLS_Config99
-    Public Property ConnectionStringObject As CLS_Config99
+    Private _ConnectionStringObject As LORVAVEX.EVRERA.BusinessLayer.CLS_Config99
+    Public Property ConnectionStringObject As LORVAVEX.EVRERA.BusinessLayer.CLS_Config99
         Get
             Return _ConnectionStringObject
         End Get
-        Set(value As CLS_Config99)
+        Set(value As LORVAVEX.EVRERA.BusinessLayer.CLS_Config99)
             _ConnectionStringObject = value
             ' The setter also pushes the system connection string into TabPass, so TabPass always
             ' uses the last object assigned; assigning Nothing throws here.
@@ -132,7 +132,7 @@ Public Class CLS_PasswordsTable
                         .Header2 = cnDescripcion
                         .TableName = TableName
                     End With
-                    Return ObjHelp.Insert(TabEstConsult)
+                    Return ObjHelp.Save(TabEstConsult)
                 End If
             End If
         Catch ex As Exception
@@ -166,7 +166,7 @@ Public Class CLS_PasswordsTable
                     .Header1 = cnDescripcion
                     .TableName = TableName
                 End With
-                Return ObjHelp.Insert(TabEstConsult)
+                Return ObjHelp.Save(TabEstConsult)
             End If
         End If
     End Function
@@ -194,7 +194,7 @@ Public Class CLS_PasswordsTable
                     .Header2 = cnDescripcion
                     .TableName = TableName
                 End With
-                Return ObjHelp.Insert(TabEstConsult)
+                Return ObjHelp.Save(TabEstConsult)
             End If
         End If
     End Function

@@ -179,7 +179,7 @@ Public Class CLS_ScheduleActivityTypes
                 ' No separator is added, so the description reads "Campo de la Plantilla del
                 ' LibroTiposAct_Sistema".
                 .Description = "Campo de la Plantilla del Libro" + m_BookName
-                .FieldName = "@NombreTipoAct"
+                .FieldName = CLS_ScheduleActivityTypeInfo.FieldName.Name
                 .FieldType = "TEXTO"
                 .isMandatory = True
                 .Length = 1000

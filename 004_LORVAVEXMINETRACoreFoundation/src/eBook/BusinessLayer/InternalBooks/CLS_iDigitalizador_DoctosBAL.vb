@@ -274,17 +274,9 @@ Namespace eBook.BusinessLayer.InternalBooks
 
                 Dim sbQuery As New StringBuilder
 
-                sbQuery.AppendLine(String.Format("ALTER TABLE [{0}] ADD [Eliminado] Bit CONSTRAINT [DF_{0}_Eliminado] DEFAULT(0) NULL", HeaderTable, c_iDigitalizador_DoctosId))
-                sbQuery.AppendLine("UPDATE [{0}] SET [Eliminado]=0")
-                sbQuery.AppendLine(String.Format("", HeaderTable, c_iDigitalizador_DoctosId))
-                sbQuery.AppendLine("")
-                sbQuery.AppendLine("")
-                sbQuery.AppendLine(String.Format("", HeaderTable, c_iDigitalizador_DoctosId))
-                sbQuery.AppendLine("")
-                sbQuery.AppendLine(String.Format("ALTER TABLE [{0}] ADD [Eliminado] Bit CONSTRAINT [DF_{0}_Eliminado] DEFAULT(0) NULL", HeaderTable, ""))
-                sbQuery.AppendLine("UPDATE [{0}] SET [Eliminado]=0")
-                sbQuery.AppendLine(String.Format("", HeaderTable, ""))
-                sbQuery.AppendLine("")
+                ' The delete mark is added once: a later run finds the column and leaves the table as it is.
+                sbQuery.AppendLine(String.Format("IF NOT EXISTS (SELECT 1 FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = '{0}' AND COLUMN_NAME = '{1}')", HeaderTable, CLS_iDigitalizador_DoctosInfo.FieldNames.Eliminado))
+                sbQuery.AppendLine(String.Format("ALTER TABLE [{0}] ADD [{1}] Bit CONSTRAINT [DF_{0}_{1}] DEFAULT(0) NOT NULL", HeaderTable, CLS_iDigitalizador_DoctosInfo.FieldNames.Eliminado))
 
                 ' This runs on CONFIG.SystemConnectionString, not on this instance's
                 ' ConnectionString.

@@ -1,0 +1,4 @@
+Namespace eBook.DataLayer.DefaultBooks
+Public Class CLS_DepartamentoDAL
+End Class
+End Namespace

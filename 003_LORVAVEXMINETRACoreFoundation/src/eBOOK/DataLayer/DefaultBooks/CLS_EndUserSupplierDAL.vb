@@ -1,0 +1,4 @@
+Namespace eBook.DataLayer.DefaultBooks
+Public Class CLS_EndUserSupplierDAL
+End Class
+End Namespace

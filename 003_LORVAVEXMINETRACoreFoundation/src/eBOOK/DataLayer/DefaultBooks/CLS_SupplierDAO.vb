@@ -1,0 +1,4 @@
+Namespace eBook.DataLayer.DefaultBooks
+Public Class CLS_SupplierDAO
+End Class
+End Namespace

@@ -1,0 +1,4 @@
+Namespace eBook.DataLayer.InternalBooks
+Public Class CLS_DashboardDAL
+End Class
+End Namespace

@@ -1,0 +1,4 @@
+Namespace eBook.DataLayer.InternalBooks
+Public Class CLS_DashboardQuestionDAL
+End Class
+End Namespace
