@@ -121,7 +121,12 @@ Partial Public Class Engine
                 inner.Vars(d.Name) = New Variable With {.Name = d.Name, .Type = d.Type, .Value = d.Type.Coerce(v)}
             Next
             Dim eng As New Engine(S, inner)
-            eng.RunInScope(stmt)
+            Dim saved = S.SaveOptions()
+            Try
+                eng.RunInScope(stmt)
+            Finally
+                S.RestoreOptions(saved)
+            End Try
             For Each p In params.Skip(2).Where(Function(x) x.IsOutput)
                 Dim v = inner.Vars(p.Name)
                 outputs.Add((p.Name, p.Type, v.Value))
@@ -171,9 +176,28 @@ Partial Public Class Engine
 
     Public Sub ExecList(stmts As IEnumerable(Of TSqlStatement))
         For Each st In stmts
-            ExecStmt(st)
+            If S.TryDepth > 0 Then
+                ExecStmt(st)
+                Continue For
+            End If
+            Try
+                ExecStmt(st)
+            Catch ex As Exception When IsStatementError(ex)
+                ' As on SQL Server, a statement-level error is reported and the batch goes on.
+                S.WriteError(ex, Sc.ProcName)
+                S.BatchFailed = True
+            End Try
         Next
     End Sub
+
+    Private Shared ReadOnly StatementErrors As New HashSet(Of Integer) From {2627, 2601, 547, 515, 8152, 3701, 245, 8134, 1754, 4924, 3728, 2714, 1801, 50000}
+
+    Private Shared Function IsStatementError(ex As Exception) As Boolean
+        If TypeOf ex Is ReturnSignal OrElse TypeOf ex Is BreakSignal OrElse TypeOf ex Is ContinueSignal Then Return False
+        If Not (TypeOf ex Is TSqlError OrElse TypeOf ex Is MySqlException) Then Return False
+        Dim e = ToTSqlError(ex)
+        Return e.Severity <= 16 AndAlso StatementErrors.Contains(e.Number)
+    End Function
 
     Public Sub ExecStmt(st As TSqlStatement)
         If S.FmtOnly AndAlso Not (TypeOf st Is SelectStatement OrElse TypeOf st Is SetCommandStatement OrElse TypeOf st Is PredicateSetStatement OrElse
@@ -223,7 +247,12 @@ Partial Public Class Engine
             Case TypeOf st Is TryCatchStatement
                 Dim tc = DirectCast(st, TryCatchStatement)
                 Try
-                    ExecList(tc.TryStatements.Statements)
+                    S.TryDepth += 1
+                    Try
+                        ExecList(tc.TryStatements.Statements)
+                    Finally
+                        S.TryDepth -= 1
+                    End Try
                 Catch ex As Exception When Not (TypeOf ex Is ReturnSignal OrElse TypeOf ex Is BreakSignal OrElse TypeOf ex Is ContinueSignal)
                     Sc.ErrorInfo = ToTSqlError(ex)
                     S.LastError = Sc.ErrorInfo.Number
@@ -279,11 +308,15 @@ Partial Public Class Engine
             Case TypeOf st Is CloseCursorStatement, TypeOf st Is DeallocateCursorStatement
                 Dim name = DirectCast(st, CursorStatement).Cursor.Name.Value
                 If TypeOf st Is DeallocateCursorStatement Then Sc.Cursors.Remove(name) Else If Sc.Cursors.ContainsKey(name) Then Sc.Cursors(name).Rows = Nothing
+            Case TypeOf st Is WaitForStatement
+                Dim wf = DirectCast(st, WaitForStatement)
+                Dim span As TimeSpan
+                If wf.WaitForOption = WaitForOption.Delay AndAlso TimeSpan.TryParse(TdsType.ToText(Eval(wf.Parameter)), span) Then Threading.Thread.Sleep(span)
             Case TypeOf st Is DbccStatement, TypeOf st Is CheckpointStatement, TypeOf st Is BackupTransactionLogStatement, TypeOf st Is AlterDatabaseStatement,
                  TypeOf st Is SetIdentityInsertStatement, TypeOf st Is GrantStatement, TypeOf st Is RevokeStatement, TypeOf st Is DenyStatement,
                  TypeOf st Is CreateUserStatement, TypeOf st Is CreateLoginStatement, TypeOf st Is AlterTableConstraintModificationStatement,
                  TypeOf st Is AlterTableSetStatement, TypeOf st Is AlterTableTriggerModificationStatement, TypeOf st Is AlterTableRebuildStatement,
-                 TypeOf st Is UpdateStatisticsStatement, TypeOf st Is KillStatement, TypeOf st Is WaitForStatement, TypeOf st Is GoToStatement,
+                 TypeOf st Is UpdateStatisticsStatement, TypeOf st Is KillStatement, TypeOf st Is GoToStatement,
                  TypeOf st Is LabelStatement, TypeOf st Is ReconfigureStatement, TypeOf st Is AlterIndexStatement
                 ' nothing to do on MariaDB
             Case Else
@@ -393,6 +426,7 @@ Partial Public Class Engine
                 Dim l As Long
                 If Long.TryParse(DirectCast(x, IntegerLiteral).Value, l) Then Return l
             Case TypeOf x Is NullLiteral : Return DBNull.Value
+            Case TypeOf x Is IdentifierLiteral : Return DirectCast(x, IdentifierLiteral).Value
             Case TypeOf x Is VariableReference : Return GetVar(DirectCast(x, VariableReference).Name)
             Case TypeOf x Is UnaryExpression AndAlso TypeOf DirectCast(x, UnaryExpression).Expression Is IntegerLiteral AndAlso
                  DirectCast(x, UnaryExpression).UnaryExpressionType = UnaryExpressionType.Negative
@@ -412,7 +446,7 @@ Partial Public Class Engine
 
     Public Function Test(p As BooleanExpression) As Boolean
         Dim em As New Emitter(Me)
-        Using cmd = Command(em, "SELECT CASE WHEN " & em.F(p) & " THEN 1 ELSE 0 END")
+        Using cmd = Command(em, "SELECT CASE WHEN " & em.Pred(p) & " THEN 1 ELSE 0 END")
             Return Convert.ToInt32(cmd.ExecuteScalar()) = 1
         End Using
     End Function
@@ -693,6 +727,10 @@ Partial Public Class Engine
                     InsertExec(em, spec, exec)
                     Return
                 End If
+                If spec.OutputClause IsNot Nothing OrElse spec.OutputIntoClause IsNot Nothing Then
+                    InsertOutput(em, prefix, spec)
+                    Return
+                End If
                 RunNonQuery(em, prefix & InsertText(em, spec), &HC3, True)
             Case TypeOf st Is UpdateStatement
                 RunNonQuery(em, prefix & UpdateText(em, DirectCast(st, UpdateStatement).UpdateSpecification), &HC5, True)
@@ -751,6 +789,27 @@ Partial Public Class Engine
         End If
         Return sb.ToString()
     End Function
+
+    ''' <summary>INSERT ... OUTPUT INSERTED.x: the new rows are read back by their IDENTITY values.</summary>
+    Private Sub InsertOutput(em As Emitter, prefix As String, spec As InsertSpecification)
+        If spec.OutputIntoClause IsNot Nothing Then Throw New TSqlError(50000, "OUTPUT ... INTO is not supported by the stand-in.")
+        Dim target = TargetRef(em, spec.Target)
+        Dim n As Long, first As Long
+        Using cmd = Command(em, prefix & InsertText(em, spec))
+            n = cmd.ExecuteNonQuery()
+            first = cmd.LastInsertedId
+        End Using
+        If first > 0 AndAlso n > 0 Then
+            S.Identity = first + n - 1 : Sc.ScopeIdentity = first + n - 1
+        End If
+        S.RowCount = n
+        Dim sel As New Emitter(Me)
+        Dim idCol = Catalog.Columns(S.Db, target.Db, target.Table).Values.FirstOrDefault(Function(c) c.IsIdentity)
+        If idCol Is Nothing OrElse first <= 0 Then Throw New TSqlError(50000, "OUTPUT INSERTED needs an IDENTITY column on the stand-in.")
+        Dim tname = If(target.Table.StartsWith("#"), Catalog.Q(target.Table), Catalog.Q(target.Db) & "." & Catalog.Q(target.Table))
+        Dim cols = String.Join(", ", spec.OutputClause.SelectColumns.Select(Function(c) sel.F(c)))
+        RunQuery(sel, $"SELECT {cols} FROM {tname} AS `INSERTED` WHERE {Catalog.Q(idCol.Name)} BETWEEN {first} AND {first + n - 1} ORDER BY {Catalog.Q(idCol.Name)}")
+    End Sub
 
     Private Sub InsertExec(em As Emitter, spec As InsertSpecification, exec As ExecuteInsertSource)
         ' INSERT ... EXEC: the procedure's rows are collected into a temporary table first.

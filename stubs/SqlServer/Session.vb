@@ -34,6 +34,7 @@ Public Class Session
         End Get
     End Property
     Public Database As String = "master"
+    Public LoginDatabase As String = "master"
     Public LoginName As String = ""
     Public NoCount As Boolean
     Public FmtOnly As Boolean
@@ -45,6 +46,8 @@ Public Class Session
     Public LastError As Integer
     Public DateFormat As String = "mdy"
     Public HasTempTables As Boolean
+    Public TryDepth As Integer
+    Public BatchFailed As Boolean
     Public ReadOnly Spid As Integer
     Private Shared _nextSpid As Integer = 51
     Private Shared _nextDescriptor As Long = 1
@@ -70,6 +73,7 @@ Public Class Session
             Dim type As Byte
             Dim msg = Channel.ReadMessage(type)
             If msg Is Nothing Then Exit Do
+            If Channel.ResetRequested AndAlso type <> TdsChannel.PktLogin7 AndAlso type <> TdsChannel.PktPreLogin Then ResetConnection()
             Select Case type
                 Case TdsChannel.PktPreLogin : PreLogin()
                 Case TdsChannel.PktLogin7 : If Not Login(msg) Then Exit Do
@@ -132,6 +136,7 @@ Public Class Session
             End If
             Db.ChangeDatabase(Catalog.MariaName(real))
             Me.Database = real
+            LoginDatabase = real
         Catch ex As Exception
             W.Message(True, 4060, 1, 11, "The stand-in could not reach MariaDB: " & ex.Message, "", 1)
             W.Done(&HFD, 2, 0, 0)
@@ -150,8 +155,14 @@ Public Class Session
     End Function
 
     ''' <summary>Writes an error token; the message keeps the client's SqlException informative.</summary>
-    Public Sub WriteError(ex As Exception, procName As String)
+    Public Sub WriteError(ex As Exception, procName As String, Optional text As String = Nothing)
         Dim e = Engine.ToTSqlError(ex)
+        ' MariaDB names objects in lower case; the message takes the spelling of the statement text.
+        Dim m = RegularExpressions.Regex.Match(e.Message, "'([^']+)'")
+        If text IsNot Nothing AndAlso m.Success Then
+            Dim at = text.IndexOf(m.Groups(1).Value, StringComparison.OrdinalIgnoreCase)
+            If at >= 0 Then e = New TSqlError(e.Number, e.Message.Replace("'" & m.Groups(1).Value & "'", "'" & text.Substring(at, m.Groups(1).Value.Length) & "'"), e.Severity, e.State)
+        End If
         LastError = e.Number
         W.Message(True, e.Number, e.State, e.Severity, e.Message, procName, 1)
     End Sub
@@ -162,15 +173,16 @@ Public Class Session
         Dim text = Encoding.Unicode.GetString(msg, r.Pos, msg.Length - r.Pos)
         If Program.Verbose Then Console.WriteLine($"[{Spid}] batch: {text}")
         Dim failed = False
+        BatchFailed = False : TryDepth = 0
         Try
             Dim eng As New Engine(Me, New Scope())
             eng.RunBatchText(text)
         Catch ex As Exception
             If Program.Verbose Then Console.WriteLine($"[{Spid}] error: {ex.Message}")
-            WriteError(ex, "")
+            WriteError(ex, "", text)
             failed = True
         End Try
-        W.Done(&HFD, If(failed, 2, 0) Or If(TranCount > 0, 4, 0), 0, 0)
+        W.Done(&HFD, If(failed OrElse BatchFailed, 2, 0) Or If(TranCount > 0, 4, 0), 0, 0)
         Channel.EndMessage()
     End Sub
 
@@ -198,6 +210,7 @@ Public Class Session
             End While
             If Program.Verbose Then Console.WriteLine($"[{Spid}] rpc {procName}: " & String.Join(", ", params.Select(Function(x) $"{x.Name}={x.Value}")))
             Dim status1 = 0
+            BatchFailed = False : TryDepth = 0
             Try
                 Dim eng As New Engine(Me, New Scope() With {.InProc = True})
                 eng.RunRpc(procName, params)
@@ -208,7 +221,7 @@ Public Class Session
             End Try
             Dim more = Not r.AtEnd
             If more Then r.B()
-            W.Done(&HFE, status1 Or If(more, 1, 0) Or If(TranCount > 0, 4, 0), 0, 0)
+            W.Done(&HFE, status1 Or If(BatchFailed, 2, 0) Or If(more, 1, 0) Or If(TranCount > 0, 4, 0), 0, 0)
         End While
         Channel.EndMessage()
     End Sub
@@ -258,6 +271,35 @@ Public Class Session
             Case Else : Return Nothing
         End Select
     End Function
+
+    ''' <summary>What sp_reset_connection does: back to the login's database and options, no open transaction or temp tables.</summary>
+    Private Sub ResetConnection()
+        Try
+            If TranCount > 0 Then Exec("ROLLBACK")
+            TranCount = 0 : TranDescriptor = 0
+            NoCount = False : FmtOnly = False : Browse = False : DateFormat = "mdy"
+            Identity = DBNull.Value : RowCount = 0 : LastError = 0
+            If HasTempTables Then
+                Db.Close()
+                Db.Open()
+                Catalog.PrepareConnection(Db)
+                HasTempTables = False
+            End If
+            Db.ChangeDatabase(Catalog.MariaName(LoginDatabase))
+            Database = LoginDatabase
+        Catch ex As Exception
+            If Program.Verbose Then Console.WriteLine($"[{Spid}] reset failed: {ex.Message}")
+        End Try
+    End Sub
+
+    ''' <summary>SET options made inside a procedure or dynamic SQL end with it, as on SQL Server.</summary>
+    Public Function SaveOptions() As (NoCount As Boolean, FmtOnly As Boolean, Browse As Boolean)
+        Return (NoCount, FmtOnly, Browse)
+    End Function
+
+    Public Sub RestoreOptions(o As (NoCount As Boolean, FmtOnly As Boolean, Browse As Boolean))
+        NoCount = o.NoCount : FmtOnly = o.FmtOnly : Browse = o.Browse
+    End Sub
 
     Public Sub Exec(sql As String)
         Using cmd As New MySqlCommand(sql, Db)
