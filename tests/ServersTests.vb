@@ -103,6 +103,43 @@ Public Class ServersTests
     End Sub
 
     <Fact>
+    Public Sub AbcpMessageSendByMailReachesTheRecipientsWithTheAttachment()
+        Dim address As String = Unique("direccion") & "@minetra.test"
+        Dim subject As String = Unique("Aviso interno ")
+        Dim attached As String = Attachment("minuta")
+
+        Dim messages As New LORVAVEX.MINETRA.CoreFoundation.ABCP.BusinessLayer.CLS_Message()
+        messages.SendByMail(Host, Setting("SMTP_PORT"), "", "", "avisos@minetra.test", "Avisos Minetra", New List(Of String) From {address},
+                            subject, "Favor de revisar", True, True, New List(Of String) From {attached}, False)
+
+        Dim mail As String = MailsTo(address).Single()
+        Assert.Contains("Subject: " & subject, mail)
+        Assert.Contains("Priority: urgent", mail)
+        Assert.Contains("filename=" & Path.GetFileName(attached), mail)
+    End Sub
+
+    <Fact>
+    Public Sub HotelReplicationSendsTheCompanyRecordsToTheHotelServer()
+        Dim hotel As New LORVAVEX.MINETRA.CoreFoundation.CRM.EntityObjects.CLS_HotelInfo With {.Name = "Hotel Centro", .Server = Host, .Port = CInt(Setting("HOTEL_PORT"))}
+        Dim name As String = Unique("VIAJES NORTE ").ToUpper()
+        Dim company As New LORVAVEX.MINETRA.CoreFoundation.CRM.EntityObjects.CLS_HotelCompanyInfo With {.CveCia = "C1", .NomCia = name, .RFC = "VNO010101AB1", .Ciudad = "Monterrey"}
+
+        LORVAVEX.MINETRA.CoreFoundation.CRM.BusinessLayer.CLS_HotelBAL.VerifyConnection(hotel)
+        Assert.Equal("Verificacion Correcta", hotel.ConnectionStatus)
+        Assert.True(LORVAVEX.MINETRA.CoreFoundation.CRM.BusinessLayer.CLS_HotelBAL.ReplicateCompany(hotel, company))
+
+        ' The stand-in numbers the frames as they arrive: TabEst first, then TabCia, each ended by Chr(20).
+        Dim frames = Directory.GetFiles(Received("hotel")).OrderBy(Function(f) f).Select(Function(f) File.ReadAllText(f, System.Text.Encoding.ASCII)).
+            Where(Function(f) f.Contains(name)).ToList()
+        Assert.Equal(2, frames.Count)
+        Assert.Contains("TabEst~", frames(0))
+        Assert.Contains("TabCia~", frames(1))
+        Assert.Contains("VNO010101AB1", frames(1))
+        Assert.Contains("MONTERREY", frames(1))
+        Assert.EndsWith(Chr(20), frames(1))
+    End Sub
+
+    <Fact>
     Public Sub FtpUploadRenamesATakenNameAndTheFileCanBeFoundFetchedAndDeleted()
         Dim user As String = Setting("FTP_USER"), pass As String = Setting("FTP_PASSWORD")
         Dim root As String = String.Format("ftp://{0}:{1}/{2}/", Host, Setting("FTP_PORT"), Setting("FTP_FOLDER"))
