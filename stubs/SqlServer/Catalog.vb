@@ -13,12 +13,13 @@ Public Module Catalog
     Public Const Registry As String = "_tds_objects"
     Private ReadOnly _registryReady As New ConcurrentDictionary(Of String, Boolean)
     Private ReadOnly _columns As New ConcurrentDictionary(Of String, Dictionary(Of String, ColumnInfo))
-    Public SqlMode As String = "ANSI_QUOTES,NO_ENGINE_SUBSTITUTION,PIPES_AS_CONCAT"
+    Public SqlMode As String = "ANSI_QUOTES,NO_ENGINE_SUBSTITUTION,PIPES_AS_CONCAT,NO_AUTO_VALUE_ON_ZERO"
 
     Public Class ColumnInfo
         Public Name As String
         Public Type As SqlType
         Public IsIdentity As Boolean
+        Public IsComputed As Boolean
     End Class
 
     Public Function MariaName(name As String) As String
@@ -196,7 +197,8 @@ Public Module Catalog
                 While r.Read()
                     Dim comment = r.GetString("Comment")
                     Dim t = If(comment.StartsWith("tsql:"), SqlType.Parse(comment.Substring(5)), FromMariaType(r.GetString("Type")))
-                    result(r.GetString("Field")) = New ColumnInfo With {.Name = r.GetString("Field"), .Type = t, .IsIdentity = r.GetString("Extra").Contains("auto_increment")}
+                    result(r.GetString("Field")) = New ColumnInfo With {.Name = r.GetString("Field"), .Type = t, .IsIdentity = r.GetString("Extra").Contains("auto_increment"),
+                        .IsComputed = r.GetString("Extra").Contains("VIRTUAL") OrElse r.GetString("Extra").Contains("STORED")}
                 End While
             End Using
         End Using

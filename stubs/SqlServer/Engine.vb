@@ -190,7 +190,7 @@ Partial Public Class Engine
         Next
     End Sub
 
-    Private Shared ReadOnly StatementErrors As New HashSet(Of Integer) From {2627, 2601, 547, 515, 8152, 3701, 245, 8134, 1754, 4924, 3728, 2714, 1801, 50000}
+    Private Shared ReadOnly StatementErrors As New HashSet(Of Integer) From {2627, 2601, 547, 515, 544, 545, 8101, 8152, 3701, 245, 8134, 1754, 4924, 3728, 2714, 1801, 50000}
 
     Private Shared Function IsStatementError(ex As Exception) As Boolean
         If TypeOf ex Is ReturnSignal OrElse TypeOf ex Is BreakSignal OrElse TypeOf ex Is ContinueSignal Then Return False
@@ -284,6 +284,7 @@ Partial Public Class Engine
                 Dim lvl = DirectCast(st, SetTransactionIsolationLevelStatement).Level
                 Dim name = If(lvl = IsolationLevel.ReadUncommitted, "READ UNCOMMITTED", If(lvl = IsolationLevel.RepeatableRead, "REPEATABLE READ", If(lvl = IsolationLevel.Serializable, "SERIALIZABLE", "READ COMMITTED")))
                 S.Exec("SET SESSION TRANSACTION ISOLATION LEVEL " & name)
+            Case TypeOf st Is SetIdentityInsertStatement : SetIdentityInsert(DirectCast(st, SetIdentityInsertStatement))
             Case TypeOf st Is SetOnOffStatement, TypeOf st Is SetRowCountStatement, TypeOf st Is SetTextSizeStatement
             Case TypeOf st Is UseStatement : S.UseDatabase(DirectCast(st, UseStatement).DatabaseName.Value)
             Case TypeOf st Is BeginTransactionStatement : S.BeginTran()
@@ -313,7 +314,7 @@ Partial Public Class Engine
                 Dim span As TimeSpan
                 If wf.WaitForOption = WaitForOption.Delay AndAlso TimeSpan.TryParse(TdsType.ToText(Eval(wf.Parameter)), span) Then Threading.Thread.Sleep(span)
             Case TypeOf st Is DbccStatement, TypeOf st Is CheckpointStatement, TypeOf st Is BackupTransactionLogStatement, TypeOf st Is AlterDatabaseStatement,
-                 TypeOf st Is SetIdentityInsertStatement, TypeOf st Is GrantStatement, TypeOf st Is RevokeStatement, TypeOf st Is DenyStatement,
+                 TypeOf st Is GrantStatement, TypeOf st Is RevokeStatement, TypeOf st Is DenyStatement,
                  TypeOf st Is CreateUserStatement, TypeOf st Is CreateLoginStatement, TypeOf st Is AlterTableConstraintModificationStatement,
                  TypeOf st Is AlterTableSetStatement, TypeOf st Is AlterTableTriggerModificationStatement, TypeOf st Is AlterTableRebuildStatement,
                  TypeOf st Is UpdateStatisticsStatement, TypeOf st Is KillStatement, TypeOf st Is GoToStatement,
@@ -761,18 +762,35 @@ Partial Public Class Engine
         End If
         Dim sb As New StringBuilder("INSERT INTO " & tname)
         Dim colNames = spec.Columns.Select(Function(c) c.MultiPartIdentifier.Identifiers.Last().Value).ToList()
-        If colNames.Count > 0 Then sb.Append(" (" & String.Join(", ", colNames.Select(Function(c) Catalog.Q(c))) & ")")
         Dim values = TryCast(spec.InsertSource, ValuesInsertSource)
+        If values IsNot Nothing AndAlso values.IsDefaultValues Then Return sb.ToString() & " () VALUES ()"
+        Dim cols As Dictionary(Of String, Catalog.ColumnInfo) = Nothing
+        If target IsNot Nothing Then
+            Try
+                cols = Catalog.Columns(S.Db, target.Db, target.Table)
+            Catch ex As MySqlException
+            End Try
+        End If
+        If cols IsNot Nothing Then
+            Dim shown = If(TypeOf spec.Target Is NamedTableReference, DirectCast(spec.Target, NamedTableReference).SchemaObject.BaseIdentifier.Value, target.Alias)
+            Dim idCol = cols.Values.FirstOrDefault(Function(c) c.IsIdentity)
+            Dim explicitOn = idCol IsNot Nothing AndAlso S.IdentityInsert = IdentityKey(target)
+            If colNames.Count = 0 Then
+                If explicitOn Then Throw New TSqlError(8101, $"An explicit value for the identity column in table '{shown}' can only be specified when a column list is used and IDENTITY_INSERT is ON.")
+                ' Without a column list the values go to the columns other than the IDENTITY and computed ones, in order.
+                If cols.Values.Any(Function(c) c.IsIdentity OrElse c.IsComputed) Then colNames = cols.Values.Where(Function(c) Not c.IsIdentity AndAlso Not c.IsComputed).Select(Function(c) c.Name).ToList()
+            ElseIf idCol IsNot Nothing AndAlso colNames.Contains(idCol.Name, StringComparer.OrdinalIgnoreCase) Then
+                If Not explicitOn Then Throw New TSqlError(544, $"Cannot insert explicit value for identity column in table '{shown}' when IDENTITY_INSERT is set to OFF.")
+            ElseIf explicitOn Then
+                Throw New TSqlError(545, $"Explicit value must be specified for identity column in table '{shown}' either when IDENTITY_INSERT is set to ON or when a replication user is inserting into a NOT FOR REPLICATION identity column.")
+            End If
+        End If
+        If colNames.Count > 0 Then sb.Append(" (" & String.Join(", ", colNames.Select(Function(c) Catalog.Q(c))) & ")")
         If values IsNot Nothing Then
-            If values.IsDefaultValues Then Return sb.ToString() & " () VALUES ()"
             Dim types As List(Of SqlType) = Nothing
-            If target IsNot Nothing Then
-                Try
-                    Dim cols = Catalog.Columns(S.Db, target.Db, target.Table)
-                    Dim names = If(colNames.Count > 0, colNames, cols.Keys.ToList())
-                    types = names.Select(Function(n) If(cols.ContainsKey(n), cols(n).Type, Nothing)).ToList()
-                Catch ex As MySqlException
-                End Try
+            If cols IsNot Nothing Then
+                Dim names = If(colNames.Count > 0, colNames, cols.Keys.ToList())
+                types = names.Select(Function(n) If(cols.ContainsKey(n), cols(n).Type, Nothing)).ToList()
             End If
             Dim rows As New List(Of String)
             For Each rv In values.RowValues
@@ -809,6 +827,27 @@ Partial Public Class Engine
         Dim tname = If(target.Table.StartsWith("#"), Catalog.Q(target.Table), Catalog.Q(target.Db) & "." & Catalog.Q(target.Table))
         Dim cols = String.Join(", ", spec.OutputClause.SelectColumns.Select(Function(c) sel.F(c)))
         RunQuery(sel, $"SELECT {cols} FROM {tname} AS `INSERTED` WHERE {Catalog.Q(idCol.Name)} BETWEEN {first} AND {first + n - 1} ORDER BY {Catalog.Q(idCol.Name)}")
+    End Sub
+
+    ''' <summary>The key of a table in Session.IdentityInsert: MariaDB database and table, in lower case.</summary>
+    Private Shared Function IdentityKey(t As Emitter.TableRef) As String
+        Return If(t.Table.StartsWith("#"), t.Table, t.Db & "." & t.Table).ToLowerInvariant()
+    End Function
+
+    ''' <summary>SET IDENTITY_INSERT: one table of the session at a time takes explicit IDENTITY values.</summary>
+    Private Sub SetIdentityInsert(st As SetIdentityInsertStatement)
+        Dim t = New Emitter(Me).RefOf(st.Table, Nothing)
+        Dim name = $"{If(st.Table.DatabaseIdentifier?.Value, S.Database)}.{If(st.Table.SchemaIdentifier?.Value, "dbo")}.{st.Table.BaseIdentifier.Value}"
+        If Not Catalog.Columns(S.Db, t.Db, t.Table).Values.Any(Function(c) c.IsIdentity) Then
+            Throw New TSqlError(8106, $"Table '{name}' does not have the identity property. Cannot perform SET operation.")
+        End If
+        If Not st.IsOn Then
+            If S.IdentityInsert = IdentityKey(t) Then S.IdentityInsert = Nothing
+        ElseIf S.IdentityInsert IsNot Nothing AndAlso S.IdentityInsert <> IdentityKey(t) Then
+            Throw New TSqlError(8107, $"IDENTITY_INSERT is already ON for table '{S.IdentityInsertName}'. Cannot perform SET operation for table '{name}'.")
+        Else
+            S.IdentityInsert = IdentityKey(t) : S.IdentityInsertName = name
+        End If
     End Sub
 
     Private Sub InsertExec(em As Emitter, spec As InsertSpecification, exec As ExecuteInsertSource)
@@ -917,6 +956,7 @@ Partial Public Class Engine
             Case 1062 : Return New TSqlError(2627, $"Violation of PRIMARY KEY or UNIQUE KEY constraint. Cannot insert duplicate key. The duplicate key value is ({q1}). ({msg})", 14)
             Case 1451, 1452 : Return New TSqlError(547, $"The statement conflicted with the REFERENCE constraint. ({msg})")
             Case 1048 : Return New TSqlError(515, $"Cannot insert the value NULL into column '{q1}'; column does not allow nulls. ({msg})")
+            Case 1136 : Return New TSqlError(213, "Column name or number of supplied values does not match table definition.")
             Case 1364 : Return New TSqlError(515, $"Cannot insert the value NULL into column '{q1}'; column does not allow nulls. INSERT fails.")
             Case 1406 : Return New TSqlError(8152, $"String or binary data would be truncated. ({msg})")
             Case 1064 : Return New TSqlError(102, $"Incorrect syntax ({msg})", 15)

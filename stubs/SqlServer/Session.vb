@@ -45,6 +45,9 @@ Public Class Session
     Public TranDescriptor As Long
     Public LastError As Integer
     Public DateFormat As String = "mdy"
+    ''' <summary>The table with SET IDENTITY_INSERT ON (Engine.IdentityKey), and its name for messages.</summary>
+    Public IdentityInsert As String
+    Public IdentityInsertName As String
     Public HasTempTables As Boolean
     Public TryDepth As Integer
     Public BatchFailed As Boolean
@@ -277,7 +280,7 @@ Public Class Session
         Try
             If TranCount > 0 Then Exec("ROLLBACK")
             TranCount = 0 : TranDescriptor = 0
-            NoCount = False : FmtOnly = False : Browse = False : DateFormat = "mdy"
+            NoCount = False : FmtOnly = False : Browse = False : DateFormat = "mdy" : IdentityInsert = Nothing
             Identity = DBNull.Value : RowCount = 0 : LastError = 0
             If HasTempTables Then
                 Db.Close()
@@ -293,12 +296,12 @@ Public Class Session
     End Sub
 
     ''' <summary>SET options made inside a procedure or dynamic SQL end with it, as on SQL Server.</summary>
-    Public Function SaveOptions() As (NoCount As Boolean, FmtOnly As Boolean, Browse As Boolean)
-        Return (NoCount, FmtOnly, Browse)
+    Public Function SaveOptions() As (NoCount As Boolean, FmtOnly As Boolean, Browse As Boolean, IdentityInsert As String, IdentityInsertName As String)
+        Return (NoCount, FmtOnly, Browse, IdentityInsert, IdentityInsertName)
     End Function
 
-    Public Sub RestoreOptions(o As (NoCount As Boolean, FmtOnly As Boolean, Browse As Boolean))
-        NoCount = o.NoCount : FmtOnly = o.FmtOnly : Browse = o.Browse
+    Public Sub RestoreOptions(o As (NoCount As Boolean, FmtOnly As Boolean, Browse As Boolean, IdentityInsert As String, IdentityInsertName As String))
+        NoCount = o.NoCount : FmtOnly = o.FmtOnly : Browse = o.Browse : IdentityInsert = o.IdentityInsert : IdentityInsertName = o.IdentityInsertName
     End Sub
 
     Public Sub Exec(sql As String)
