@@ -159,8 +159,7 @@ Public Class EbookCoreTests
     <Fact>
     Public Sub BookTablesAreCreatedWithFixedAndTemplateColumns()
         Dim ConnectionString As String = NewEbookDatabase()
-        ' Only the column CLS_MAESTRA writes (the stand-in does not skip an identity column in INSERT ... VALUES without a column list).
-        Execute(ConnectionString, "CREATE TABLE eBOOK_AREAS (area nvarchar(128))")
+        Execute(ConnectionString, "CREATE TABLE eBOOK_AREAS (id_nombres int IDENTITY(1,1) PRIMARY KEY, area nvarchar(128) NOT NULL)")
         Execute(ConnectionString, "IF DB_ID('catalogos') IS NULL CREATE DATABASE catalogos")
         Execute(ConnectionString, "IF OBJECT_ID('catalogos.dbo.dic_datos') IS NULL CREATE TABLE catalogos.dbo.dic_datos (nom_col nvarchar(128), tipo_col char(1), tamano int, id_ref int, nom_tabla nvarchar(128))")
         Dim TemplateId As Integer = New Random().Next(1000, 100000)
