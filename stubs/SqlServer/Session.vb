@@ -167,6 +167,7 @@ Public Class Session
             If at >= 0 Then e = New TSqlError(e.Number, e.Message.Replace("'" & m.Groups(1).Value & "'", "'" & text.Substring(at, m.Groups(1).Value.Length) & "'"), e.Severity, e.State)
         End If
         LastError = e.Number
+        If Program.Verbose Then Console.WriteLine($"[{Spid}] error {e.Number}: {e.Message}")
         W.Message(True, e.Number, e.State, e.Severity, e.Message, procName, 1)
     End Sub
 
@@ -181,7 +182,6 @@ Public Class Session
             Dim eng As New Engine(Me, New Scope())
             eng.RunBatchText(text)
         Catch ex As Exception
-            If Program.Verbose Then Console.WriteLine($"[{Spid}] error: {ex.Message}")
             WriteError(ex, "", text)
             failed = True
         End Try
@@ -218,8 +218,7 @@ Public Class Session
                 Dim eng As New Engine(Me, New Scope() With {.InProc = True})
                 eng.RunRpc(procName, params)
             Catch ex As Exception
-                If Program.Verbose Then Console.WriteLine($"[{Spid}] error: {ex.Message}")
-                WriteError(ex, procName)
+                    WriteError(ex, procName)
                 status1 = 2
             End Try
             Dim more = Not r.AtEnd
