@@ -19,6 +19,7 @@ Namespace Common.EntityObjects
             AnioProcesoSinf
             ContadorBloqueRemision
             ContadorBloqueTransmittal
+            Subset
         End Enum
 
         ''' <summary>

@@ -277,6 +277,7 @@ Public Class CLS_GeneralConfigInfo
         FacturaInteligente = 5
         FactureHoy = 6
         InvoiceOne = 7
+        FvF = 8
     End Enum
 #End Region
 

@@ -4,7 +4,7 @@ Namespace eBook.EntityObjects.InternalBooks
 ''' </summary>
 Public Class CLS_GruposFirmantesInfo
     Public Class FieldName
-        Public Const Id As String = "NUM_DOC"
+        Public Const Id As String = "CVE_ENC"
         Public Const Clave As String = "Clave"
         Public Const Iniciales As String = "Iniciales"
         Public Const Descripcion As String = "Descripcion"

@@ -365,6 +365,8 @@ Namespace eBook.EntityObjects.InternalBooks
             InCurse
             Finished
             Cancelled
+            ''' <summary>Passed on to another user; it can still change, like a new one.</summary>
+            Reasignada
         End Enum
     End Class
 End Namespace

@@ -4,7 +4,7 @@ Namespace eBook.EntityObjects.InternalBooks
 ''' </summary>
 Public Class CLS_iCicloFirmaDocNotasInfo
     Public Class FieldNames
-        Public Const Id As String = "NUM_DOC"
+        Public Const Id As String = "CVE_ENC"
         Public Const Observaciones As String = "Observaciones"
         Public Const Fecha As String = "Fecha"
         Public Const CicloId As String = "CicloFirmaCuentaId"

@@ -4,7 +4,7 @@ Namespace eBook.EntityObjects.InternalBooks
 ''' </summary>
 Public Class CLS_iDigitalizador_DoctosInfo
     Public Class FieldNames
-        Public Const Id As String = "NUM_DOC"
+        Public Const Id As String = "CVE_ENC"
         Public Const CicloId As String = "iCicloFirmaId"
         Public Const GrupoFirmanteId As String = "GrupoFirmanteId"
         ''' <summary>Id of the signed document.</summary>

@@ -25,8 +25,8 @@ Namespace eBook.DataLayer.InternalBooks
             Return Name
         End Function
 
-        Private Function Query(ByVal Sql As String) As DataTable
-            Return SqlHelper.ExecuteDatatable(Sql, ConnectionString)
+        Private Function Query(ByVal Sql As String, ByVal ParamArray Values() As Object) As DataTable
+            Return ModBookQuery.QueryTable(Sql, ConnectionString, Values)
         End Function
 
 
@@ -41,7 +41,7 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function GetEntityObject(ByVal Id As Integer) As CLS_CicloDocDescartadoInfo
-            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = {2}", TableName(), CLS_CicloDocDescartadoInfo.FieldName.Id, Id))
+            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0", TableName(), CLS_CicloDocDescartadoInfo.FieldName.Id), Id)
             If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return Nothing
             Return GetEntityObject(dt.Rows(0))
         End Function
@@ -51,7 +51,7 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function GetEntityObject(ByVal Code As String) As CLS_CicloDocDescartadoInfo
-            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = '{2}'", TableName(), CLS_CicloDocDescartadoInfo.FieldName.IdDocumento, Funciones.sqlEscape(If(Code, String.Empty))))
+            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0", TableName(), CLS_CicloDocDescartadoInfo.FieldName.IdDocumento), If(Code, String.Empty))
             If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return Nothing
             Return GetEntityObject(dt.Rows(0))
         End Function
@@ -72,7 +72,7 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function Delete(ByVal Id As Integer) As Integer
-            Return SqlHelper.ExecuteNonQuery(String.Format("DELETE FROM {0} WHERE {1} = {2}", TableName(), CLS_CicloDocDescartadoInfo.FieldName.Id, Id), ConnectionString)
+            Return ModBookQuery.Execute(String.Format("DELETE FROM {0} WHERE {1} = @p0", TableName(), CLS_CicloDocDescartadoInfo.FieldName.Id), ConnectionString, Id)
         End Function
 
     End Class

@@ -25,8 +25,8 @@ Namespace eBook.DataLayer.InternalBooks
             Return Name
         End Function
 
-        Private Function Query(ByVal Sql As String) As DataTable
-            Return SqlHelper.ExecuteDatatable(Sql, ConnectionString)
+        Private Function Query(ByVal Sql As String, ByVal ParamArray Values() As Object) As DataTable
+            Return ModBookQuery.QueryTable(Sql, ConnectionString, Values)
         End Function
 
 
@@ -52,7 +52,7 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function GetEntityObject(ByVal Id As Integer) As CLS_CicloDocDevueltoInfo
-            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = {2}", TableName(), CLS_CicloDocDevueltoInfo.FieldNames.Id, Id))
+            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0", TableName(), CLS_CicloDocDevueltoInfo.FieldNames.Id), Id)
             If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return Nothing
             Return GetEntityObject(dt.Rows(0))
         End Function
@@ -84,7 +84,7 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function Delete(ByVal Id As Integer) As Integer
-            Return SqlHelper.ExecuteNonQuery(String.Format("DELETE FROM {0} WHERE {1} = {2}", TableName(), CLS_CicloDocDevueltoInfo.FieldNames.Id, Id), ConnectionString)
+            Return ModBookQuery.Execute(String.Format("DELETE FROM {0} WHERE {1} = @p0", TableName(), CLS_CicloDocDevueltoInfo.FieldNames.Id), ConnectionString, Id)
         End Function
 
         ''' <summary>Code of this book's trigger in the iTriggersSQL book.</summary>
@@ -104,7 +104,7 @@ Namespace eBook.DataLayer.InternalBooks
 
         ''' <summary>True when the detail table already has a trigger in the database.</summary>
         Public Function ExistsBookTrigger() As Boolean
-            Dim Result As Object = SqlHelper.ExecuteScalar(String.Format("SELECT COUNT(*) FROM sys.triggers WHERE parent_id = OBJECT_ID('{0}')", DetailTableName), ConnectionString)
+            Dim Result As Object = ModBookQuery.Scalar("SELECT COUNT(*) FROM sys.triggers WHERE parent_id = OBJECT_ID(@p0)", ConnectionString, DetailTableName)
             Return Result IsNot Nothing AndAlso Not IsDBNull(Result) AndAlso CInt(Result) > 0
         End Function
 
@@ -116,7 +116,7 @@ Namespace eBook.DataLayer.InternalBooks
         ''' <summary>Text of the trigger the database has on the detail table of the book.</summary>
         Public Function getTriggerData(ByVal BookName As String) As String
             Dim Table As String = Functions.GetDetailTableName(BookName, ConnectionString)
-            Dim Result As Object = SqlHelper.ExecuteScalar(String.Format("SELECT TOP 1 OBJECT_DEFINITION(object_id) FROM sys.triggers WHERE parent_id = OBJECT_ID('{0}')", Table), ConnectionString)
+            Dim Result As Object = ModBookQuery.Scalar("SELECT TOP 1 OBJECT_DEFINITION(object_id) FROM sys.triggers WHERE parent_id = OBJECT_ID(@p0)", ConnectionString, Table)
             If Result Is Nothing OrElse IsDBNull(Result) Then Return String.Empty
             Return Result.ToString
         End Function

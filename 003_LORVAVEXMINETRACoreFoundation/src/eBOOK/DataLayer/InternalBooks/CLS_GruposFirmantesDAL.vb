@@ -25,8 +25,8 @@ Namespace eBook.DataLayer.InternalBooks
             Return Name
         End Function
 
-        Private Function Query(ByVal Sql As String) As DataTable
-            Return SqlHelper.ExecuteDatatable(Sql, ConnectionString)
+        Private Function Query(ByVal Sql As String, ByVal ParamArray Values() As Object) As DataTable
+            Return ModBookQuery.QueryTable(Sql, ConnectionString, Values)
         End Function
 
 
@@ -46,7 +46,7 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function GetEntityObject(ByVal Id As Integer) As CLS_GruposFirmantesInfo
-            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = {2}", TableName(), CLS_GruposFirmantesInfo.FieldName.Id, Id))
+            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0", TableName(), CLS_GruposFirmantesInfo.FieldName.Id), Id)
             If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return Nothing
             Return GetEntityObject(dt.Rows(0))
         End Function
@@ -56,7 +56,7 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function GetEntityObject(ByVal Code As String) As CLS_GruposFirmantesInfo
-            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = '{2}'", TableName(), CLS_GruposFirmantesInfo.FieldName.Clave, Funciones.sqlEscape(If(Code, String.Empty))))
+            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0", TableName(), CLS_GruposFirmantesInfo.FieldName.Clave), If(Code, String.Empty))
             If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return Nothing
             Return GetEntityObject(dt.Rows(0))
         End Function
@@ -82,18 +82,18 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function Delete(ByVal Id As Integer) As Integer
-            Return SqlHelper.ExecuteNonQuery(String.Format("DELETE FROM {0} WHERE {1} = {2}", TableName(), CLS_GruposFirmantesInfo.FieldName.Id, Id), ConnectionString)
+            Return ModBookQuery.Execute(String.Format("DELETE FROM {0} WHERE {1} = @p0", TableName(), CLS_GruposFirmantesInfo.FieldName.Id), ConnectionString, Id)
         End Function
 
         ''' <summary>The groups of one cycle.</summary>
         Public Function GetEntityOjects(ByVal CicloId As Integer) As DataTable
-            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = {2} ORDER BY {3}", TableName(), CLS_GruposFirmantesInfo.FieldName.CicloId, CicloId, CLS_GruposFirmantesInfo.FieldName.PasoFlujoTrabajo))
+            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0 ORDER BY {2}", TableName(), CLS_GruposFirmantesInfo.FieldName.CicloId, CLS_GruposFirmantesInfo.FieldName.PasoFlujoTrabajo), CicloId)
         End Function
 
         ''' <summary>The groups of one cycle that a user (by initials) belongs to.</summary>
         Public Function GetEntityObjects(ByVal CicloId As Integer, ByVal Iniciales As String) As DataTable
-            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = {2} AND {3} = '{4}' ORDER BY {5}", TableName(), CLS_GruposFirmantesInfo.FieldName.CicloId, CicloId,
-                                       CLS_GruposFirmantesInfo.FieldName.Iniciales, Funciones.sqlEscape(If(Iniciales, String.Empty)), CLS_GruposFirmantesInfo.FieldName.PasoFlujoTrabajo))
+            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0 AND {2} = @p1 ORDER BY {3}", TableName(), CLS_GruposFirmantesInfo.FieldName.CicloId, CLS_GruposFirmantesInfo.FieldName.Iniciales, CLS_GruposFirmantesInfo.FieldName.PasoFlujoTrabajo),
+                         CicloId, If(Iniciales, String.Empty))
         End Function
 
     End Class

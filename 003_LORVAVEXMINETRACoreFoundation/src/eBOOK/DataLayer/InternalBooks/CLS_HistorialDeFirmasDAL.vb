@@ -25,8 +25,8 @@ Namespace eBook.DataLayer.InternalBooks
             Return Name
         End Function
 
-        Private Function Query(ByVal Sql As String) As DataTable
-            Return SqlHelper.ExecuteDatatable(Sql, ConnectionString)
+        Private Function Query(ByVal Sql As String, ByVal ParamArray Values() As Object) As DataTable
+            Return ModBookQuery.QueryTable(Sql, ConnectionString, Values)
         End Function
 
 
@@ -51,7 +51,7 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function GetEntityObject(ByVal Id As Integer) As CLS_HistorialDeFirmasInfo
-            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = {2}", TableName(), CLS_HistorialDeFirmasInfo.FieldName.Id, Id))
+            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0", TableName(), CLS_HistorialDeFirmasInfo.FieldName.Id), Id)
             If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return Nothing
             Return GetEntityObject(dt.Rows(0))
         End Function
@@ -61,7 +61,7 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function GetEntityObject(ByVal Code As String) As CLS_HistorialDeFirmasInfo
-            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = '{2}'", TableName(), CLS_HistorialDeFirmasInfo.FieldName.Iniciales, Funciones.sqlEscape(If(Code, String.Empty))))
+            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0", TableName(), CLS_HistorialDeFirmasInfo.FieldName.Iniciales), If(Code, String.Empty))
             If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return Nothing
             Return GetEntityObject(dt.Rows(0))
         End Function
@@ -92,23 +92,23 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function Delete(ByVal Id As Integer) As Integer
-            Return SqlHelper.ExecuteNonQuery(String.Format("DELETE FROM {0} WHERE {1} = {2}", TableName(), CLS_HistorialDeFirmasInfo.FieldName.Id, Id), ConnectionString)
+            Return ModBookQuery.Execute(String.Format("DELETE FROM {0} WHERE {1} = @p0", TableName(), CLS_HistorialDeFirmasInfo.FieldName.Id), ConnectionString, Id)
         End Function
 
         ''' <summary>The signatures of one signer group.</summary>
         Public Function GetEntityObjectByGrupo(ByVal GrupoId As Integer) As DataTable
-            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = {2} ORDER BY {3}", TableName(), CLS_HistorialDeFirmasInfo.FieldName.GrupoFirmante, GrupoId, CLS_HistorialDeFirmasInfo.FieldName.FechaVisto))
+            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0 ORDER BY {2}", TableName(), CLS_HistorialDeFirmasInfo.FieldName.GrupoFirmante, CLS_HistorialDeFirmasInfo.FieldName.FechaVisto), GrupoId)
         End Function
 
         ''' <summary>The signatures of one document in one cycle by one user and group.</summary>
         Public Function getEntityObjectByCicloDocumentoDataTable(ByVal CicloId As Integer, ByVal DocId As Integer, ByVal Iniciales As String, ByVal IdGrupo As Integer) As DataTable
-            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = {2} AND {3} = {4} AND {5} = '{6}' AND {7} = {8}", TableName(), CLS_HistorialDeFirmasInfo.FieldName.Ciclo, CicloId, CLS_HistorialDeFirmasInfo.FieldName.docId, DocId,
-                                       CLS_HistorialDeFirmasInfo.FieldName.Iniciales, Funciones.sqlEscape(If(Iniciales, String.Empty)), CLS_HistorialDeFirmasInfo.FieldName.GrupoFirmante, IdGrupo))
+            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0 AND {2} = @p1 AND {3} = @p2 AND {4} = @p3", TableName(), CLS_HistorialDeFirmasInfo.FieldName.Ciclo, CLS_HistorialDeFirmasInfo.FieldName.docId, CLS_HistorialDeFirmasInfo.FieldName.Iniciales, CLS_HistorialDeFirmasInfo.FieldName.GrupoFirmante),
+                         CicloId, DocId, If(Iniciales, String.Empty), IdGrupo)
         End Function
 
         ''' <summary>The signatures of one group in one cycle.</summary>
         Public Function getEntityObjectsbyCicloGrupo(ByVal CicloId As Integer, ByVal GrupoId As Integer) As DataTable
-            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = {2} AND {3} = {4}", TableName(), CLS_HistorialDeFirmasInfo.FieldName.Ciclo, CicloId, CLS_HistorialDeFirmasInfo.FieldName.GrupoFirmante, GrupoId))
+            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0 AND {2} = @p1", TableName(), CLS_HistorialDeFirmasInfo.FieldName.Ciclo, CLS_HistorialDeFirmasInfo.FieldName.GrupoFirmante), CicloId, GrupoId)
         End Function
 
     End Class

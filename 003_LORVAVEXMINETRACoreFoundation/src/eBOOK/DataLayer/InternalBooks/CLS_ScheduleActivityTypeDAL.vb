@@ -35,8 +35,8 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function GetActivityType(ByVal Id As Integer) As CLS_ScheduleActivityTypeInfo
-            Dim Sql As String = String.Format("SELECT * FROM {0} WHERE {1} = {2}", TableName(), CLS_ScheduleActivityTypeInfo.FieldName.Id, Id)
-            Dim dt As DataTable = SqlHelper.ExecuteDatatable(Sql, ConnectionString)
+            Dim Sql As String = String.Format("SELECT * FROM {0} WHERE {1} = @p0", TableName(), CLS_ScheduleActivityTypeInfo.FieldName.Id)
+            Dim dt As DataTable = ModBookQuery.QueryTable(Sql, ConnectionString, Id)
             If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return Nothing
             Return GetActivityType(dt.Rows(0))
         End Function
@@ -52,12 +52,13 @@ Namespace eBook.DataLayer.InternalBooks
         ''' The types whose name equals the given one (all of them when it is empty).
         ''' </summary>
         Public Function FindBy(ByVal ActivityTypeInfo As CLS_ScheduleActivityTypeInfo) As List(Of CLS_ScheduleActivityTypeInfo)
-            Dim Sql As String = String.Format("SELECT * FROM {0}", TableName())
+            Dim dt As DataTable
             If ActivityTypeInfo IsNot Nothing AndAlso Not String.IsNullOrEmpty(ActivityTypeInfo.Name) Then
-                Sql &= String.Format(" WHERE {0} = '{1}'", CLS_ScheduleActivityTypeInfo.FieldName.Name, Funciones.sqlEscape(ActivityTypeInfo.Name))
+                dt = ModBookQuery.QueryTable(String.Format("SELECT * FROM {0} WHERE {1} = @p0", TableName(), CLS_ScheduleActivityTypeInfo.FieldName.Name), ConnectionString, ActivityTypeInfo.Name)
+            Else
+                dt = ModBookQuery.QueryTable(String.Format("SELECT * FROM {0}", TableName()), ConnectionString)
             End If
             Dim Result As New List(Of CLS_ScheduleActivityTypeInfo)
-            Dim dt As DataTable = SqlHelper.ExecuteDatatable(Sql, ConnectionString)
             If dt IsNot Nothing Then
                 For Each Row As DataRow In dt.Rows
                     Result.Add(GetActivityType(Row))

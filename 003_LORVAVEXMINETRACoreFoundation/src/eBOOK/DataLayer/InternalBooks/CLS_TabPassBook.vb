@@ -41,12 +41,13 @@ Namespace eBook.DataLayer.InternalBooks
         ''' The users whose TabPass_Id (login) equals the given one; all users when it is empty.
         ''' </summary>
         Public Function FindBy(ByVal TabPassInfo As CLS_TabPassInfo) As List(Of CLS_TabPassInfo)
-            Dim Sql As String = String.Format("SELECT * FROM {0}", TableName())
+            Dim dt As DataTable
             If TabPassInfo IsNot Nothing AndAlso Not String.IsNullOrEmpty(TabPassInfo.TabPass_Id) Then
-                Sql &= String.Format(" WHERE {0} = '{1}'", CLS_TabPassInfo.FieldNames.TabPass_Id, Funciones.sqlEscape(TabPassInfo.TabPass_Id))
+                dt = ModBookQuery.QueryTable(String.Format("SELECT * FROM {0} WHERE {1} = @p0", TableName(), CLS_TabPassInfo.FieldNames.TabPass_Id), ConnectionString, TabPassInfo.TabPass_Id)
+            Else
+                dt = ModBookQuery.QueryTable(String.Format("SELECT * FROM {0}", TableName()), ConnectionString)
             End If
             Dim Result As New List(Of CLS_TabPassInfo)
-            Dim dt As DataTable = SqlHelper.ExecuteDatatable(Sql, ConnectionString)
             If dt IsNot Nothing Then
                 For Each Row As DataRow In dt.Rows
                     Result.Add(GetEntityObject(Row))

@@ -25,8 +25,8 @@ Namespace eBook.DataLayer.InternalBooks
             Return Name
         End Function
 
-        Private Function Query(ByVal Sql As String) As DataTable
-            Return SqlHelper.ExecuteDatatable(Sql, ConnectionString)
+        Private Function Query(ByVal Sql As String, ByVal ParamArray Values() As Object) As DataTable
+            Return ModBookQuery.QueryTable(Sql, ConnectionString, Values)
         End Function
 
 
@@ -43,7 +43,7 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function GetEntityObject(ByVal Id As Integer) As CLS_UsuariosFirmantesInfo
-            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = {2}", TableName(), CLS_UsuariosFirmantesInfo.FieldName.Id, Id))
+            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0", TableName(), CLS_UsuariosFirmantesInfo.FieldName.Id), Id)
             If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return Nothing
             Return GetEntityObject(dt.Rows(0))
         End Function
@@ -53,7 +53,7 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function GetEntityObject(ByVal Code As String) As CLS_UsuariosFirmantesInfo
-            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = '{2}'", TableName(), CLS_UsuariosFirmantesInfo.FieldName.Iniciales, Funciones.sqlEscape(If(Code, String.Empty))))
+            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0", TableName(), CLS_UsuariosFirmantesInfo.FieldName.Iniciales), If(Code, String.Empty))
             If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return Nothing
             Return GetEntityObject(dt.Rows(0))
         End Function
@@ -76,26 +76,23 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function Delete(ByVal Id As Integer) As Integer
-            Return SqlHelper.ExecuteNonQuery(String.Format("DELETE FROM {0} WHERE {1} = {2}", TableName(), CLS_UsuariosFirmantesInfo.FieldName.Id, Id), ConnectionString)
+            Return ModBookQuery.Execute(String.Format("DELETE FROM {0} WHERE {1} = @p0", TableName(), CLS_UsuariosFirmantesInfo.FieldName.Id), ConnectionString, Id)
         End Function
 
         ''' <summary>The users of one group.</summary>
         Public Function GetEntityObjects(ByVal GrupoId As Integer) As DataTable
-            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = {2} ORDER BY {3}", TableName(), CLS_UsuariosFirmantesInfo.FieldName.IdGrupo, GrupoId, CLS_UsuariosFirmantesInfo.FieldName.Id))
+            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0 ORDER BY {2}", TableName(), CLS_UsuariosFirmantesInfo.FieldName.IdGrupo, CLS_UsuariosFirmantesInfo.FieldName.Id), GrupoId)
         End Function
 
         ''' <summary>
-        ''' The user of the level ClaveNivel (a group key) of the cycle that signs after the user
-        ''' with these initials in the hierarchy: the last member of that group; Nothing when
-        ''' there is none.
+        ''' The member of the group with key ClaveNivel in the cycle that signs after the user with
+        ''' these initials in the hierarchy: the last one added to that group; Nothing when there is none.
         ''' </summary>
         Public Function GetLastUserOfSignJerarquico(ByVal CicloId As Integer, ByVal Iniciales As String, ByVal ClaveNivel As String) As CLS_UsuariosFirmantesInfo
             Dim Grupos As String = Functions.GetHeaderTableName("iGruposFirmantes", ConnectionString)
-            Dim Sql As String = String.Format("SELECT u.* FROM {0} u INNER JOIN {1} g ON g.{2} = u.{3} WHERE g.{4} = {5} AND g.{6} = '{7}' AND u.{8} <> '{9}' ORDER BY u.{10} DESC",
-                                              TableName(), Grupos, CLS_GruposFirmantesInfo.FieldName.Id, CLS_UsuariosFirmantesInfo.FieldName.IdGrupo,
-                                              CLS_GruposFirmantesInfo.FieldName.CicloId, CicloId, CLS_GruposFirmantesInfo.FieldName.Clave, Funciones.sqlEscape(If(ClaveNivel, String.Empty)),
-                                              CLS_UsuariosFirmantesInfo.FieldName.Iniciales, Funciones.sqlEscape(If(Iniciales, String.Empty)), CLS_UsuariosFirmantesInfo.FieldName.Id)
-            Dim dt As DataTable = Query(Sql)
+            Dim Sql As String = String.Format("SELECT u.* FROM {0} u INNER JOIN {1} g ON g.{2} = u.{3} WHERE g.{4} = @p0 AND g.{5} = @p1 AND u.{6} <> @p2 ORDER BY u.{7} DESC",
+                                              TableName(), Grupos, CLS_GruposFirmantesInfo.FieldName.Id, CLS_UsuariosFirmantesInfo.FieldName.IdGrupo, CLS_GruposFirmantesInfo.FieldName.CicloId, CLS_GruposFirmantesInfo.FieldName.Clave, CLS_UsuariosFirmantesInfo.FieldName.Iniciales, CLS_UsuariosFirmantesInfo.FieldName.Id)
+            Dim dt As DataTable = Query(Sql, CicloId, If(ClaveNivel, String.Empty), If(Iniciales, String.Empty))
             If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return Nothing
             Return GetEntityObject(dt.Rows(0))
         End Function

@@ -25,8 +25,8 @@ Namespace eBook.DataLayer.InternalBooks
             Return Name
         End Function
 
-        Private Function Query(ByVal Sql As String) As DataTable
-            Return SqlHelper.ExecuteDatatable(Sql, ConnectionString)
+        Private Function Query(ByVal Sql As String, ByVal ParamArray Values() As Object) As DataTable
+            Return ModBookQuery.QueryTable(Sql, ConnectionString, Values)
         End Function
 
 
@@ -45,7 +45,7 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function GetEntityObject(ByVal Id As Integer) As CLS_iCicloFirmaDocNotasInfo
-            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = {2}", TableName(), CLS_iCicloFirmaDocNotasInfo.FieldNames.Id, Id))
+            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0", TableName(), CLS_iCicloFirmaDocNotasInfo.FieldNames.Id), Id)
             If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return Nothing
             Return GetEntityObject(dt.Rows(0))
         End Function
@@ -70,18 +70,18 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function Delete(ByVal Id As Integer) As Integer
-            Return SqlHelper.ExecuteNonQuery(String.Format("DELETE FROM {0} WHERE {1} = {2}", TableName(), CLS_iCicloFirmaDocNotasInfo.FieldNames.Id, Id), ConnectionString)
+            Return ModBookQuery.Execute(String.Format("DELETE FROM {0} WHERE {1} = @p0", TableName(), CLS_iCicloFirmaDocNotasInfo.FieldNames.Id), ConnectionString, Id)
         End Function
 
-        ''' <summary>Marks the note as cancelled (deleted mark); it stays in the book.</summary>
+        ''' <summary>Marks the note as cancelled (delete mark); it stays in the book.</summary>
         Public Function CancelarNota(ByVal Id As Integer) As Integer
-            Return SqlHelper.ExecuteNonQuery(String.Format("UPDATE {0} SET {1} = 1 WHERE {2} = {3}", TableName(), CLS_iCicloFirmaDocNotasInfo.FieldNames.Cancelada, CLS_iCicloFirmaDocNotasInfo.FieldNames.Id, Id), ConnectionString)
+            Return ModBookQuery.Execute(String.Format("UPDATE {0} SET {1} = 1 WHERE {2} = @p0", TableName(), CLS_iCicloFirmaDocNotasInfo.FieldNames.Cancelada, CLS_iCicloFirmaDocNotasInfo.FieldNames.Id), ConnectionString, Id)
         End Function
 
         ''' <summary>The notes of one document in one cycle that are not cancelled.</summary>
         Public Function GetNotasByIdDoc(ByVal IdCiclo As Integer, ByVal IdDocumento As Integer) As DataTable
-            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = {2} AND {3} = {4} AND ISNULL({5}, 0) = 0 ORDER BY {6}", TableName(), CLS_iCicloFirmaDocNotasInfo.FieldNames.CicloId, IdCiclo,
-                                       CLS_iCicloFirmaDocNotasInfo.FieldNames.DocId, IdDocumento, CLS_iCicloFirmaDocNotasInfo.FieldNames.Cancelada, CLS_iCicloFirmaDocNotasInfo.FieldNames.Id))
+            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0 AND {2} = @p1 AND ISNULL({3}, 0) = 0 ORDER BY {4}", TableName(), CLS_iCicloFirmaDocNotasInfo.FieldNames.CicloId, CLS_iCicloFirmaDocNotasInfo.FieldNames.DocId, CLS_iCicloFirmaDocNotasInfo.FieldNames.Cancelada, CLS_iCicloFirmaDocNotasInfo.FieldNames.Id),
+                         IdCiclo, IdDocumento)
         End Function
 
     End Class

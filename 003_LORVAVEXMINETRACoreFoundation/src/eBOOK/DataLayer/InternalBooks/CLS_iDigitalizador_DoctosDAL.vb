@@ -25,8 +25,8 @@ Namespace eBook.DataLayer.InternalBooks
             Return Name
         End Function
 
-        Private Function Query(ByVal Sql As String) As DataTable
-            Return SqlHelper.ExecuteDatatable(Sql, ConnectionString)
+        Private Function Query(ByVal Sql As String, ByVal ParamArray Values() As Object) As DataTable
+            Return ModBookQuery.QueryTable(Sql, ConnectionString, Values)
         End Function
 
 
@@ -48,7 +48,7 @@ Namespace eBook.DataLayer.InternalBooks
         End Function
 
         Public Function GetEntityObject(ByVal Id As Integer) As CLS_iDigitalizador_DoctosInfo
-            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = {2}", TableName(), CLS_iDigitalizador_DoctosInfo.FieldNames.Id, Id))
+            Dim dt As DataTable = Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0", TableName(), CLS_iDigitalizador_DoctosInfo.FieldNames.Id), Id)
             If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return Nothing
             Return GetEntityObject(dt.Rows(0))
         End Function
@@ -77,17 +77,17 @@ Namespace eBook.DataLayer.InternalBooks
 
         ''' <summary>Removes one scanned document of a cycle and signer group.</summary>
         Public Function Delete(ByVal Id As Integer, ByVal CicloId As Integer, ByVal GrupoFirmanteId As Integer) As Integer
-            Return SqlHelper.ExecuteNonQuery(String.Format("DELETE FROM {0} WHERE {1} = {2} AND {3} = {4} AND {5} = {6}", TableName(), CLS_iDigitalizador_DoctosInfo.FieldNames.Id, Id, CLS_iDigitalizador_DoctosInfo.FieldNames.CicloId, CicloId,
-                                                           CLS_iDigitalizador_DoctosInfo.FieldNames.GrupoFirmanteId, GrupoFirmanteId), ConnectionString)
+            Return ModBookQuery.Execute(String.Format("DELETE FROM {0} WHERE {1} = @p0 AND {2} = @p1 AND {3} = @p2", TableName(), CLS_iDigitalizador_DoctosInfo.FieldNames.Id, CLS_iDigitalizador_DoctosInfo.FieldNames.CicloId, CLS_iDigitalizador_DoctosInfo.FieldNames.GrupoFirmanteId),
+                                        ConnectionString, Id, CicloId, GrupoFirmanteId)
         End Function
 
         Public Function DeleteByNumDoc(ByVal Id As Integer) As Integer
-            Return SqlHelper.ExecuteNonQuery(String.Format("DELETE FROM {0} WHERE {1} = {2}", TableName(), CLS_iDigitalizador_DoctosInfo.FieldNames.Id, Id), ConnectionString)
+            Return ModBookQuery.Execute(String.Format("DELETE FROM {0} WHERE {1} = @p0", TableName(), CLS_iDigitalizador_DoctosInfo.FieldNames.Id), ConnectionString, Id)
         End Function
 
         ''' <summary>Marks the scanned document as deleted; it stays in the book.</summary>
         Public Function DeletedIndicatorByNumDoc(ByVal Id As Integer) As Integer
-            Return SqlHelper.ExecuteNonQuery(String.Format("UPDATE {0} SET {1} = 1 WHERE {2} = {3}", TableName(), CLS_iDigitalizador_DoctosInfo.FieldNames.Eliminado, CLS_iDigitalizador_DoctosInfo.FieldNames.Id, Id), ConnectionString)
+            Return ModBookQuery.Execute(String.Format("UPDATE {0} SET {1} = 1 WHERE {2} = @p0", TableName(), CLS_iDigitalizador_DoctosInfo.FieldNames.Eliminado, CLS_iDigitalizador_DoctosInfo.FieldNames.Id), ConnectionString, Id)
         End Function
 
         ''' <summary>
@@ -95,26 +95,26 @@ Namespace eBook.DataLayer.InternalBooks
         ''' (some of them already are), False when they are removed.
         ''' </summary>
         Public Function GetDeleteRule(ByVal CicloId As Integer, ByVal GrupoFirmanteId As Integer) As Boolean
-            Dim Result As Object = SqlHelper.ExecuteScalar(String.Format("SELECT COUNT(*) FROM {0} WHERE {1} = {2} AND {3} = {4} AND {5} = 1", TableName(), CLS_iDigitalizador_DoctosInfo.FieldNames.CicloId, CicloId,
-                                                                         CLS_iDigitalizador_DoctosInfo.FieldNames.GrupoFirmanteId, GrupoFirmanteId, CLS_iDigitalizador_DoctosInfo.FieldNames.Eliminado), ConnectionString)
+            Dim Result As Object = ModBookQuery.Scalar(String.Format("SELECT COUNT(*) FROM {0} WHERE {1} = @p0 AND {2} = @p1 AND {3} = 1", TableName(), CLS_iDigitalizador_DoctosInfo.FieldNames.CicloId, CLS_iDigitalizador_DoctosInfo.FieldNames.GrupoFirmanteId, CLS_iDigitalizador_DoctosInfo.FieldNames.Eliminado),
+                                                       ConnectionString, CicloId, GrupoFirmanteId)
             Return Result IsNot Nothing AndAlso Not IsDBNull(Result) AndAlso CInt(Result) > 0
         End Function
 
         ''' <summary>The scanned documents (not deleted) of a document in a cycle for a signer group.</summary>
         Public Function GetDigitalDocumentsByDocId(ByVal CicloId As Integer, ByVal DocId As Integer, ByVal GrupoFirmanteId As Integer) As DataTable
-            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = {2} AND {3} = {4} AND {5} = {6} AND ISNULL({7}, 0) = 0", TableName(), CLS_iDigitalizador_DoctosInfo.FieldNames.CicloId, CicloId, CLS_iDigitalizador_DoctosInfo.FieldNames.DocId, DocId,
-                                       CLS_iDigitalizador_DoctosInfo.FieldNames.GrupoFirmanteId, GrupoFirmanteId, CLS_iDigitalizador_DoctosInfo.FieldNames.Eliminado))
+            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0 AND {2} = @p1 AND {3} = @p2 AND ISNULL({4}, 0) = 0", TableName(), CLS_iDigitalizador_DoctosInfo.FieldNames.CicloId, CLS_iDigitalizador_DoctosInfo.FieldNames.DocId, CLS_iDigitalizador_DoctosInfo.FieldNames.GrupoFirmanteId, CLS_iDigitalizador_DoctosInfo.FieldNames.Eliminado),
+                         CicloId, DocId, GrupoFirmanteId)
         End Function
 
         ''' <summary>The same by the book of the document instead of the cycle.</summary>
         Public Function GetDigitalDocuments69ByDocId(ByVal BookId As Integer, ByVal DocId As Integer, ByVal GrupoFirmanteId As Integer) As DataTable
-            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = {2} AND {3} = {4} AND {5} = {6} AND ISNULL({7}, 0) = 0", TableName(), CLS_iDigitalizador_DoctosInfo.FieldNames.BookId, BookId, CLS_iDigitalizador_DoctosInfo.FieldNames.DocId, DocId,
-                                       CLS_iDigitalizador_DoctosInfo.FieldNames.GrupoFirmanteId, GrupoFirmanteId, CLS_iDigitalizador_DoctosInfo.FieldNames.Eliminado))
+            Return Query(String.Format("SELECT * FROM {0} WHERE {1} = @p0 AND {2} = @p1 AND {3} = @p2 AND ISNULL({4}, 0) = 0", TableName(), CLS_iDigitalizador_DoctosInfo.FieldNames.BookId, CLS_iDigitalizador_DoctosInfo.FieldNames.DocId, CLS_iDigitalizador_DoctosInfo.FieldNames.GrupoFirmanteId, CLS_iDigitalizador_DoctosInfo.FieldNames.Eliminado),
+                         BookId, DocId, GrupoFirmanteId)
         End Function
 
         ''' <summary>Contents of a stored file (FileAttach) by its id.</summary>
         Public Function GetDocumentFileFromDb(ByVal Folio As Integer) As Byte()
-            Dim Result As Object = SqlHelper.ExecuteScalar(String.Format("SELECT FileData FROM FileAttach WHERE Id = {0}", Folio), ConnectionString)
+            Dim Result As Object = ModBookQuery.Scalar("SELECT FileData FROM FileAttach WHERE Id = @p0", ConnectionString, Folio)
             If Result Is Nothing OrElse IsDBNull(Result) Then Return Nothing
             Return CType(Result, Byte())
         End Function

@@ -394,7 +394,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
             With nfo
                 .Name = ReportName
                 .Description = p.a(1344451773)
-                .ReportType = CLS_ReportInfo.eReportType.SQLQuery
+                .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
                 .SQLStatement = lScript
             End With
 
@@ -412,7 +412,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 .Obligatorio = True
                 ' Month and year are required and bound to environment variables here. The
                 ' department variant uses date defaults instead.
-                .EnvironmentVariable = CLS_ReportQuestionInfo.eEnvironmentVariable.Mes
+                .EnvironmentVariable = LORVAVEX.MINETRA.CoreFoundation.Common.EntityObjects.CLS_EnvironmentVariables.eVariable.MesProcesoSinf
             End With
             questions.Add(nq)
 
@@ -425,7 +425,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 .CompareOperator = p.a(1344424432)
                 .HelpId = CLS_AniosBAL.GetHelp_Anios()
                 .Obligatorio = True
-                .EnvironmentVariable = CLS_ReportQuestionInfo.eEnvironmentVariable.Año
+                .EnvironmentVariable = LORVAVEX.MINETRA.CoreFoundation.Common.EntityObjects.CLS_EnvironmentVariables.eVariable.AnioProcesoSinf
             End With
             questions.Add(nq)
 
@@ -510,7 +510,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
             With nfo
                 .Name = ReportName
                 .Description = p.a(1344451609)
-                .ReportType = CLS_ReportInfo.eReportType.SQLQuery
+                .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
                 .SQLStatement = lScript
             End With
 

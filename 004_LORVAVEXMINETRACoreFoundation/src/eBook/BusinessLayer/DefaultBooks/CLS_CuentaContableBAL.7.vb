@@ -34,7 +34,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 .Description = "Reporte Auxiliar de Cuentas Mensual seleccionando Depto Nivel"
                 ' Every report built here is stored as Up_ReportSP, with SQLStatement holding the
                 ' script after its placeholders are filled in.
-                .ReportType = CLS_ReportInfo.eReportType.Up_ReportSP
+                .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
                 .SQLStatement = ReportScript
 
                 Dim ReportQuestions As New List(Of CLS_ReportQuestionInfo)
@@ -161,7 +161,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
             With ReportObject
                 .Name = ReportName
                 .Description = "Reporte anual de Auxiliar de Cuentas"
-                .ReportType = CLS_ReportInfo.eReportType.Up_ReportSP
+                .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
                 .SQLStatement = ReportScript
 
                 Dim ReportQuestions As New List(Of CLS_ReportQuestionInfo)
@@ -246,7 +246,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
             With ReportObject
                 .Name = ReportName
                 .Description = "Reporte Anual de Auxiliar de Cuentas seleccionando Depto Nivel"
-                .ReportType = CLS_ReportInfo.eReportType.Up_ReportSP
+                .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
                 .SQLStatement = ReportScript
 
                 Dim ReportQuestions As New List(Of CLS_ReportQuestionInfo)
@@ -352,7 +352,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
             With ReportObject
                 .Name = ReportName
                 .Description = "Reporte de Auxiliar de Cuentas entre 2 Anios"
-                .ReportType = CLS_ReportInfo.eReportType.Up_ReportSP
+                .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
                 .SQLStatement = ReportScript
 
                 Dim ReportQuestions As New List(Of CLS_ReportQuestionInfo)

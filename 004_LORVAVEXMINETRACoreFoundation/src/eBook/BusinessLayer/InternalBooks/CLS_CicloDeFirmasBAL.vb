@@ -224,7 +224,7 @@ Namespace eBook.BusinessLayer.InternalBooks
             With reportInfo
                 .Name = _reportName
                 .Description = String.Format(p.a(1344479570), CicloInfo.Nombre)
-                .ReportType = CLS_ReportInfo.eReportType.SlaveManagement
+                .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
                 .SQLStatement = _reportSQL
                 ' Save runs inside the With block. Its return value is used only when the object's
                 ' Id is still zero or less afterwards.
@@ -470,7 +470,7 @@ Namespace eBook.BusinessLayer.InternalBooks
             With reportInfo
                 .Name = _reportName
                 .Description = String.Format(p.a(1344479570), CicloInfo.Nombre)
-                .ReportType = CLS_ReportInfo.eReportType.SlaveManagement
+                .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
                 .SQLStatement = _repSQL
             End With
 
@@ -491,7 +491,7 @@ Namespace eBook.BusinessLayer.InternalBooks
                     .FilterPrompt = p.a(1344486681)
                     .FieldType = p.a(1344424361)
                     .CompareOperator = p.a(1344424432)
-                    .EnvironmentVariable = CLS_Filter.eEnvironmentVariable.Subset
+                    .EnvironmentVariable = LORVAVEX.MINETRA.CoreFoundation.Common.EntityObjects.CLS_EnvironmentVariables.eVariable.Subset
                     .SoloLectura = True
                 End With
 

@@ -99,7 +99,7 @@ Public Class CLS_SubConjuntosIntegradorBAL : Inherits CLS_InternalBook : Impleme
             ' also yields True.
             Return True
         Catch ex As Exception
-            Dim message As String = String.Format("", ex.Message)
+            Dim message As String = String.Format("El SubConjunto del Integrador no es válido: {0}", ex.Message)
             Console.WriteLine(message)
             ' Because Save calls this inside its own Try, a validation failure is wrapped a second
             ' time by Save's handler.
@@ -161,7 +161,7 @@ Public Class CLS_SubConjuntosIntegradorBAL : Inherits CLS_InternalBook : Impleme
                 .Coord_X = 5
                 .Coord_Y = 5
                 .Description = "Codigo del integrador"
-                .FieldName = "integrador_config_id"
+                .FieldName = CLS_SubConjuntosIntegradorInfo.FieldName.IntegradorId
                 .FieldType = C_FIELD_NUMERIC
                 .isMandatory = False
                 .SectionType = "E"c
@@ -176,7 +176,7 @@ Public Class CLS_SubConjuntosIntegradorBAL : Inherits CLS_InternalBook : Impleme
                 .Coord_X = 5
                 .Coord_Y = 25
                 .Description = "Codigo del subconjunto del integrador"
-                .FieldName = "subconjunto_config_id"
+                .FieldName = CLS_SubConjuntosIntegradorInfo.FieldName.SubconjuntoId
                 .FieldType = C_FIELD_NUMERIC
                 .isMandatory = False
                 .SectionType = "E"c
@@ -190,7 +190,7 @@ Public Class CLS_SubConjuntosIntegradorBAL : Inherits CLS_InternalBook : Impleme
                 .Coord_X = 5
                 .Coord_Y = 45
                 .Description = "Descripcion del subconjunto"
-                .FieldName = "subconjunto_config_description"
+                .FieldName = CLS_SubConjuntosIntegradorInfo.FieldName.SubconjuntoName
                 .FieldType = C_FIELD_STRING
                 .isMandatory = False
                 ' Only the description is read-only; the two numeric identifiers remain editable.

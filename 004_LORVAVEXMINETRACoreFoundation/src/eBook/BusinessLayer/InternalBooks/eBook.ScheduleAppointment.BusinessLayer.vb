@@ -98,9 +98,9 @@ Partial Public Class CLS_ScheduleAppointment
                         Dim _ScheduleAppointment As CLS_ScheduleAppointmentInfo = GetEntityObject(ScheduleAppointmentInfo.Id)
                         'Verificación si es válido realizar update
                         Select Case _ScheduleAppointment.StatusId
-                            ' Only records stored as Pendiente or Reasignada may change. Any other
+                            ' Only records stored as New (pending) or Reasignada may change. Any other
                             ' stored status reaches Case Else and throws.
-                            Case CLS_ScheduleAppointmentInfo.eStatus.Pendiente,
+                            Case CLS_ScheduleAppointmentInfo.eStatus.[New],
                                  CLS_ScheduleAppointmentInfo.eStatus.Reasignada
 
                                 'Asignar Fecha de Modificación
@@ -109,11 +109,11 @@ Partial Public Class CLS_ScheduleAppointment
                                 ' Status dates are stamped from the incoming status before the
                                 ' reschedule check. They reach the live row whether or not a
                                 ' history row is written.
-                                If ScheduleAppointmentInfo.StatusId = CLS_ScheduleAppointmentInfo.eStatus.Cumplida Then
+                                If ScheduleAppointmentInfo.StatusId = CLS_ScheduleAppointmentInfo.eStatus.Finished Then
                                     ScheduleAppointmentInfo.EndDate = Now
                                 End If
 
-                                If ScheduleAppointmentInfo.StatusId = CLS_ScheduleAppointmentInfo.eStatus.Cancelada Then
+                                If ScheduleAppointmentInfo.StatusId = CLS_ScheduleAppointmentInfo.eStatus.Cancelled Then
                                     ScheduleAppointmentInfo.CancelationDate = Now
                                 End If
 
@@ -146,7 +146,7 @@ Partial Public Class CLS_ScheduleAppointment
                                     _historical.ReprogDate = Now
                                     ' The history row is always written as Cancelada, whatever the
                                     ' stored record's status was.
-                                    _historical.StatusId = CLS_ScheduleAppointmentInfo.eStatus.Cancelada
+                                    _historical.StatusId = CLS_ScheduleAppointmentInfo.eStatus.Cancelled
 
                                     ' The rescheduled appointment keeps its existing Id. EndDate
                                     ' takes the previous start and EstimatedDate takes the new
@@ -261,9 +261,9 @@ Partial Public Class CLS_ScheduleAppointment
                         .FinalDate = ScheduleAppointmentInfo.StartDate.AddMinutes(30)
                         .InitialDate = ScheduleAppointmentInfo.StartDate
                         .Message = Mid(ScheduleAppointmentInfo.Comment, 1, 500)
-                        .MessageType = CLS_MessageInfo.eMessageType.Recordatorio
+                        .MessageType = CLS_MessageInfo.eMessageType.Flag
                         .ScheduleCode = ScheduleAppointmentInfo.ScheduleConfigCode
-                        .Status = CLS_MessageInfo.eStatus.Active
+                        .Status = CLS_MessageInfo.eStatus.[New]
 
                         ' Without a logged-in global user, the sender falls back to Id 1 and the
                         ' name "Administrador".
@@ -276,18 +276,18 @@ Partial Public Class CLS_ScheduleAppointment
                         End If
 
                         'Si se cancela o se cumple, marcar mensaje como expirado
-                        If ScheduleAppointmentInfo.StatusId = CLS_ScheduleAppointmentInfo.eStatus.Cancelada OrElse _
-                           ScheduleAppointmentInfo.StatusId = CLS_ScheduleAppointmentInfo.eStatus.Cumplida Then
+                        If ScheduleAppointmentInfo.StatusId = CLS_ScheduleAppointmentInfo.eStatus.Cancelled OrElse _
+                           ScheduleAppointmentInfo.StatusId = CLS_ScheduleAppointmentInfo.eStatus.Finished Then
                             ' A cancelled or completed appointment still saves its message, but
                             ' marked Expired. That also keeps the email below from being sent.
-                            .Status = CLS_MessageInfo.eStatus.Expired
+                            .Status = CLS_MessageInfo.eStatus.Read
                         End If
 
                         'Guardar Mensajes
                         _Message_BAL.Save(_MessageInfo)
 
                         'Enviar email sólo en caso de que sea un mensaje nuevo
-                        If _MessageInfo.Id = 0 And _MessageInfo.Status = CLS_MessageInfo.eStatus.Active Then
+                        If _MessageInfo.Id = 0 And _MessageInfo.Status = CLS_MessageInfo.eStatus.[New] Then
                             ' The email is sent only when the message Id is 0 at this point and
                             ' the status is Active.
                             _Message_BAL.SendNotificationEmail(_MessageInfo, WelraviaCfg)
