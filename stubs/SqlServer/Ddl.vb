@@ -162,7 +162,7 @@ Partial Public Class Engine
                     hasKey = True
                     If u.IsPrimaryKey AndAlso u.ConstraintIdentifier IsNot Nothing Then _pkName = u.ConstraintIdentifier.Value
                 Case TypeOf c Is CheckConstraintDefinition
-                    sb.Append(" CHECK (" & em.F(DirectCast(c, CheckConstraintDefinition).CheckCondition) & ")")
+                    sb.Append(" CHECK (" & em.Pred(DirectCast(c, CheckConstraintDefinition).CheckCondition) & ")")
                 Case TypeOf c Is ForeignKeyConstraintDefinition
                     Dim fk = DirectCast(c, ForeignKeyConstraintDefinition)
                     extra.Add(ForeignKey(em, fk, {cd.ColumnIdentifier.Value}))
@@ -228,7 +228,7 @@ Partial Public Class Engine
                 Return ForeignKey(em, fk, fk.Columns.Select(Function(x) x.Value))
             Case TypeOf c Is CheckConstraintDefinition
                 Dim ck = DirectCast(c, CheckConstraintDefinition)
-                Return named(ck.ConstraintIdentifier) & "CHECK (" & em.F(ck.CheckCondition) & ")"
+                Return named(ck.ConstraintIdentifier) & "CHECK (" & em.Pred(ck.CheckCondition) & ")"
             Case Else
                 Throw New TSqlError(50000, "This constraint is not supported by the stand-in: " & c.GetType().Name)
         End Select
@@ -301,6 +301,10 @@ Partial Public Class Engine
         For Each c In st.Definition.TableConstraints
             If TypeOf c Is DefaultConstraintDefinition Then
                 Dim d = DirectCast(c, DefaultConstraintDefinition)
+                Dim ident = ReadRows(New Emitter(Me), $"SELECT COUNT(*) FROM information_schema.columns WHERE table_schema = {Catalog.Lit(DbOf(n))} AND table_name = {Catalog.Lit(MName(n))} AND column_name = {Catalog.Lit(d.Column.Value)} AND extra LIKE '%auto_increment%'")
+                If Convert.ToInt32(ident(0)(0)) > 0 Then
+                    Throw New TSqlError(1754, $"Defaults cannot be created on columns with an IDENTITY attribute. Table '{n.BaseIdentifier.Value}', column '{d.Column.Value}'.")
+                End If
                 parts.Add($"ALTER COLUMN {Catalog.Q(d.Column.Value)} SET DEFAULT ({em.F(d.Expression)})")
                 If d.ConstraintIdentifier IsNot Nothing Then defaults.Add((d.ConstraintIdentifier.Value, d.Column.Value))
             Else
@@ -469,12 +473,12 @@ Partial Public Class Engine
                     sb.Append(sql & " LIMIT 1; ")
                 Case TypeOf st Is IfStatement
                     Dim i = DirectCast(st, IfStatement)
-                    sb.Append($"IF {em.F(i.Predicate)} THEN {RoutineBody(em, {i.ThenStatement}, decls)}")
+                    sb.Append($"IF {em.Pred(i.Predicate)} THEN {RoutineBody(em, {i.ThenStatement}, decls)}")
                     If i.ElseStatement IsNot Nothing Then sb.Append($" ELSE {RoutineBody(em, {i.ElseStatement}, decls)}")
                     sb.Append(" END IF; ")
                 Case TypeOf st Is WhileStatement
                     Dim w = DirectCast(st, WhileStatement)
-                    sb.Append($"WHILE {em.F(w.Predicate)} DO {RoutineBody(em, {w.Statement}, decls)} END WHILE; ")
+                    sb.Append($"WHILE {em.Pred(w.Predicate)} DO {RoutineBody(em, {w.Statement}, decls)} END WHILE; ")
                 Case TypeOf st Is BeginEndBlockStatement
                     sb.Append(RoutineBody(em, DirectCast(st, BeginEndBlockStatement).StatementList.Statements, decls))
                 Case TypeOf st Is ReturnStatement
@@ -590,11 +594,13 @@ Partial Public Class Engine
             inner.Vars(pname) = New Variable With {.Name = pname, .Type = t, .Value = t.Coerce(v)}
         Next
         Dim status = 0
+        Dim saved = S.SaveOptions()
         Try
             eng.ExecList(body.StatementList.Statements)
         Catch r As ReturnSignal
             status = r.Value
         Finally
+            S.RestoreOptions(saved)
             For Each tt In inner.TempTables
                 Try
                     S.Exec("DROP TEMPORARY TABLE IF EXISTS " & Catalog.Q(tt))
@@ -643,7 +649,12 @@ Partial Public Class Engine
         If TypeOf spec.ExecutableEntity Is ExecutableStringList Then
             Dim text = String.Concat(DirectCast(spec.ExecutableEntity, ExecutableStringList).Strings.Select(Function(s) TdsType.ToText(Eval(s))))
             Dim eng As New Engine(S, New Scope With {.InProc = Sc.InProc, .Depth = Sc.Depth + 1, .ProcName = Sc.ProcName})
-            eng.RunInScope(text)
+            Dim saved = S.SaveOptions()
+            Try
+                eng.RunInScope(text)
+            Finally
+                S.RestoreOptions(saved)
+            End Try
             Return
         End If
         Dim pr = DirectCast(spec.ExecutableEntity, ExecutableProcedureReference)
@@ -710,7 +721,12 @@ Partial Public Class Engine
                     inner.Vars(d.Name) = New Variable With {.Name = d.Name, .Type = d.Type, .Value = d.Type.Coerce(If(a Is Nothing, DBNull.Value, a.Value))}
                 Next
                 Dim eng As New Engine(S, inner)
-                eng.RunInScope(Str(map, "@stmt"))
+                Dim saved = S.SaveOptions()
+                Try
+                    eng.RunInScope(Str(map, "@stmt"))
+                Finally
+                    S.RestoreOptions(saved)
+                End Try
                 For Each a In rest.Where(Function(x) x.IsOutput AndAlso x.BoundName IsNot Nothing)
                     a.Value = inner.Vars(a.BoundName).Value
                 Next
