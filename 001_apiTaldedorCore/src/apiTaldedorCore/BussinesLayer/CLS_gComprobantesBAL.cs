@@ -389,7 +389,8 @@ namespace apiTaldedorCore.BussinesLayer
             {
                 if (getLoproDataConut > 0)
                     setLoproConnection(loproId);
-                throw new Exception(string.Format(StringTable.a(-1128269889), loproId));
+                else
+                    throw new Exception(string.Format(StringTable.a(-1128269889), loproId));
             }
         }
 
@@ -443,12 +444,17 @@ namespace apiTaldedorCore.BussinesLayer
                                     stringBuilder.Append("\"" + dataSet.Tables[0].Columns[index2].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[index1][index2].ToString() + "\",");
                             }
                             else if (index2 == dataSet.Tables[0].Columns.Count - 1)
-                                stringBuilder.Append("\"" + dataSet.Tables[0].Columns[index2].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[index1][index2].ToString() + "\"");
+                            {
+                                if (dataSet.Tables[0].Columns[index2].ColumnName.ToString() == "sComplemento" || dataSet.Tables[0].Columns[index2].ColumnName.ToString() == "ProjectInfo")
+                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[index2].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[index1][index2].ToString().Replace('"', '\'') + "\"");
+                                else
+                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[index2].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[index1][index2].ToString() + "\"");
+                            }
                         }
                         if (index1 == dataSet.Tables[0].Rows.Count - 1)
                             stringBuilder.Append('}');
                         else
-                            stringBuilder.Append(",");
+                            stringBuilder.Append("},");
                     }
                     stringBuilder.Append(']');
                     stringBuilder.Append('}');

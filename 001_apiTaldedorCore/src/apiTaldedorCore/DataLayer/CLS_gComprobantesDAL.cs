@@ -5,7 +5,6 @@ using System.Data.SqlClient;
 using System.Text;
 using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
 using apiTaldedorCore.EntityObjects;
-using LORVAVEX.MINETRA.CoreFoundation.eBOOK.LogicLayer;
 using LORVAVEX.EVRERA.DataAccess;
 using apiTaldedorCore.Utils;
 

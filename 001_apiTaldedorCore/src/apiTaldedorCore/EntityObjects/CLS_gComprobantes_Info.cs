@@ -1,4 +1,4 @@
-using LORVAVEX.MINETRA.CoreFoundation.eBOOK.EntityObjects;
+using LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects;
 using System;
 using apiTaldedorCore.Utils;
 
