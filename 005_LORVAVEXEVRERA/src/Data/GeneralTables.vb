@@ -27,6 +27,8 @@ Namespace Data
                 Me.Columns.Add("AllowNull", GetType(Boolean)).DefaultValue = True
                 Me.Columns.Add("IsIdentity", GetType(Boolean)).DefaultValue = False
                 Me.Columns.Add("InitializeQuery", GetType(String)).DefaultValue = String.Empty
+                ' Set by name (row("activeRecord")) on the rows that carry only an InitializeQuery.
+                Me.Columns.Add("activeRecord", GetType(Boolean)).DefaultValue = True
             End Sub
 
             Protected Overrides Function NewRowFromBuilder(ByVal builder As DataRowBuilder) As DataRow

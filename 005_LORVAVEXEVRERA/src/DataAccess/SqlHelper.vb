@@ -983,9 +983,6 @@ Namespace DataAccess
                     If Not String.IsNullOrEmpty(oRow.FieldName.ToString()) Then
                         Dim strSql As String = vbTab & oRow.FieldName & " " & oRow.SQLTypeName & " " & IIf(oRow.IsIdentity, "Identity(1,1)", String.Empty) & IIf(oRow.AllowNull = False, "Not Null", "Null")
                         strSQLFieldsSchema = strSQLFieldsSchema & IIf(strSQLFieldsSchema.Trim() <> String.Empty, "," & vbCrLf & strSql, strSql)
-                        ' SQLCustomField holds a single statement, so with several identity rows
-                        ' only the last one's statement is kept.
-                        If oRow.IsIdentity Then SQLCustomField = "ALTER TABLE " & dtSchema.TableName & " ADD CONSTRAINT DF_" & dtSchema.TableName & " DEFAULT NEWID() FOR [" & oRow.FieldName.ToString().Trim & "]"
 
                     Else
                         ' No separator is added between InitializeQuery texts or after

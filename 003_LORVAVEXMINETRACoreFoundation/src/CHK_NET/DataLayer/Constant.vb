@@ -1,21 +1,20 @@
 Namespace CHK_NET.DataLayer
 ''' <summary>
-''' Upgrade scripts that CLS_Project runs on an existing project database (each one T-SQL batch),
-''' and the attachment section of the program image. The scripts' text belongs to the database
-''' schema work; while one is empty, the verification that runs it stops with "Invalid arguments".
+''' Upgrade scripts that CLS_Project runs on an existing project database (each one T-SQL batch,
+''' kept as My.Resources text files, Scripts\*.sql), and the attachment section of the program image.
 ''' </summary>
 Public Class Constant
     'eBook
-    Public Const BDCurrentVersion As String = ""
-    Public Const InitialScriptSecuritySeg As String = ""
-    Public Const InitialScriptUserManagement As String = ""
-    Public Const InitialScriptSecuritysegCharge As String = ""
-    Public Const SqlUpdateTableFileAttachment As String = ""
-    Public Const SqlUpdateTableAppSettings As String = ""
+    Public Shared ReadOnly BDCurrentVersion As String = My.Resources.BDCurrentVersion
+    Public Shared ReadOnly InitialScriptSecuritySeg As String = My.Resources.InitialScriptSecuritySeg
+    Public Shared ReadOnly InitialScriptUserManagement As String = My.Resources.InitialScriptUserManagement
+    Public Shared ReadOnly InitialScriptSecuritysegCharge As String = My.Resources.InitialScriptSecuritysegCharge
+    Public Shared ReadOnly SqlUpdateTableFileAttachment As String = My.Resources.SqlUpdateTableFileAttachment
+    Public Shared ReadOnly SqlUpdateTableAppSettings As String = My.Resources.SqlUpdateTableAppSettings
     'Welravia
-    Public Const SqlUpdateTableWelraviaConfig As String = ""
+    Public Shared ReadOnly SqlUpdateTableWelraviaConfig As String = My.Resources.SqlUpdateTableWelraviaConfig
     'Pass
-    Public Const SqlCreateTablePassComment As String = ""
+    Public Shared ReadOnly SqlCreateTablePassComment As String = My.Resources.SqlCreateTablePassComment
 
     ''' <summary>
     ''' ProgramSec of the program image in the file attachments (IdSec 1).

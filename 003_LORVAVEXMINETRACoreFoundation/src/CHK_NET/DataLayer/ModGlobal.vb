@@ -16,6 +16,10 @@ Public Module ModGlobal
     Public SplitFunctionCreateScript As String = My.Resources.SplitFunctionCreateScript
     Public MinetraCreateDatabaseScript As String = My.Resources.MinetraCreateDatabaseScript
     Public MinetraUpgradeScript As String = My.Resources.MinetraUpgradeScript
+    ' The licence server's database and the field catalogue (catalogos) that every project's eBook
+    ' database reads; no project creates them, so their scripts are run as they are given.
+    Public LicenseCreateDatabaseScript As String = My.Resources.LicenseCreateDatabaseScript
+    Public CatalogosCreateDatabaseScript As String = My.Resources.CatalogosCreateDatabaseScript
 
     ''' <summary>
     ''' Message format of the CHK_NET data layer errors ({0}: the original message), and the text

@@ -1610,3 +1610,72 @@ Namespace Front.My.Resources
         End Property
     End Module
 End Namespace
+
+''' <summary>
+''' Database scripts kept as text files (Scripts\*.sql) and read as strings.
+''' </summary>
+Namespace My.Resources
+
+    Partial Friend Module Resources
+        
+        Friend ReadOnly Property LicenseCreateDatabaseScript() As String
+            Get
+                Return ResourceManager.GetString("LicenseCreateDatabaseScript", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CatalogosCreateDatabaseScript() As String
+            Get
+                Return ResourceManager.GetString("CatalogosCreateDatabaseScript", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property BDCurrentVersion() As String
+            Get
+                Return ResourceManager.GetString("BDCurrentVersion", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property InitialScriptSecuritySeg() As String
+            Get
+                Return ResourceManager.GetString("InitialScriptSecuritySeg", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property InitialScriptUserManagement() As String
+            Get
+                Return ResourceManager.GetString("InitialScriptUserManagement", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property InitialScriptSecuritysegCharge() As String
+            Get
+                Return ResourceManager.GetString("InitialScriptSecuritysegCharge", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property SqlUpdateTableFileAttachment() As String
+            Get
+                Return ResourceManager.GetString("SqlUpdateTableFileAttachment", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property SqlUpdateTableAppSettings() As String
+            Get
+                Return ResourceManager.GetString("SqlUpdateTableAppSettings", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property SqlUpdateTableWelraviaConfig() As String
+            Get
+                Return ResourceManager.GetString("SqlUpdateTableWelraviaConfig", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property SqlCreateTablePassComment() As String
+            Get
+                Return ResourceManager.GetString("SqlCreateTablePassComment", resourceCulture)
+            End Get
+        End Property
+    End Module
+End Namespace
