@@ -773,7 +773,7 @@ Namespace Classes
         Dim Data As DataTable
         Dim FieldsList As List(Of String)
 
-        Sql = String.Format("SELECT COLUMN_NAME FROM sys.all_columns WHERE object_id=(SELECT Object_id FROM sys.objects WHERE Name='USUARIO' AND type='U')")
+        Sql = String.Format("SELECT name AS COLUMN_NAME FROM sys.all_columns WHERE object_id=(SELECT Object_id FROM sys.objects WHERE Name='USUARIO' AND type='U')")
         Data = SqlHelper.ExecuteDatatable(Sql, PassConnectionString)
         FieldsList = New List(Of String)
         If Data IsNot Nothing AndAlso Data.Rows.Count > 0 Then

@@ -67,10 +67,10 @@ Partial Public Class CLS_Template
                     ' matched here.
                     If GetType(CLS_TemplateFieldInfo).Equals(objField.GetType) Then
                         With CType(objField, CLS_TemplateFieldInfo)
-                            ' Only the "CVE" field type (case and padding ignored) produces SQL;
-                            ' other types are skipped. A null FieldType throws at Trim.
+                            ' Only the key field type (eFieldTypes.Clave, case and padding ignored)
+                            ' produces SQL; other types are skipped. A null FieldType throws at Trim.
                             Select Case .FieldType.Trim.ToUpper
-                                Case "CVE"
+                                Case "CLAVE"
                                     Dim newCVE As New CLS_DOC_CVE02
                                     newCVE.ConnectionString = ConnString
                                     sqlScript.AppendLine(String.Format("-- Campos de la Plantilla Num[{0}], Tipo de Secciones[{1}], Nombre de Campo[{2}] --", .TemplateId, .SectionType, .FieldName))
@@ -136,7 +136,7 @@ Partial Public Class CLS_Template
                     If GetType(CLS_TemplateFieldInfo).Equals(objField.GetType) Then
                         With CType(objField, CLS_TemplateFieldInfo)
                             Select Case .FieldType.Trim.ToUpper
-                                Case "CVE"
+                                Case "CLAVE"
                                     Dim newCVE As New CLS_DOC_CVE02
                                     newCVE.ConnectionString = ConnString
                                     sqlScript.AppendLine(String.Format("-- Campos de la Plantilla Num[{0}], Tipo de Secciones[{1}], Nombre de Campo[{2}] --", .TemplateId, .SectionType, .FieldName))

@@ -1,3 +1,5 @@
+' FieldType is kept upper-cased and compared with the names of eFieldTypes (Texto, Clave, ...).
+Option Compare Text
 Imports LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
 Imports LORVAVEX.MINETRA.CoreFoundation.Common.EntityObjects
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects
