@@ -59,6 +59,8 @@ Public Class CLS_ReportInfo
         ReportesDeLosModulos = 1
         ReportesInternos = 2
         WorkSpace = 3
+        ''' <summary>Report run from its own SQL statement.</summary>
+        SQLQuery = 4
     End Enum
 #End Region
 End Class

@@ -1610,3 +1610,582 @@ Namespace Front.My.Resources
         End Property
     End Module
 End Namespace
+
+'eBook books: internal and default books
+Namespace My.Resources
+    Partial Friend Module Resources
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_RAZON_SOCIAL_PATRON() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_RAZON_SOCIAL_PATRON", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_RFC_PATRON() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_RFC_PATRON", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_CURP() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_CURP", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_EMP_ID() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_EMP_ID", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_EMP_NAME() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_EMP_NAME", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_CURP_EMP_NAME_DOC() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_CURP_EMP_NAME_DOC", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_EMP_LNAME_1() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_EMP_LNAME_1", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_EMP_LNAME_2() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_EMP_LNAME_2", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property FE_GEN_TEMPLATE_FIELDS_ISSTOCKOWNER_DESCR() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("FE_GEN_TEMPLATE_FIELDS_ISSTOCKOWNER_DESCR", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_JOB_TFF() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_JOB_TFF", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_JOB_TT() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_JOB_TT", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_BANK() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_BANK", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_BRANCH_DEPOSIT() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_BRANCH_DEPOSIT", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_BANK_ACCOUNT() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_BANK_ACCOUNT", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_EMP_TEMPLATE_FIELDS_DESCR_PAYMENT() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_EMP_TEMPLATE_FIELDS_DESCR_PAYMENT", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_SDI() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_SDI", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_SD() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_SD", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_CONTR_DATE() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_CONTR_DATE", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_PROM_DATE() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_PROM_DATE", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_JOB_OUTCOME_DATE() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_JOB_OUTCOME_DATE", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_SOC_SECURITY() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_SOC_SECURITY", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_TIME_JOURNEY() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_TIME_JOURNEY", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property SE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_REGION() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("SE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_REGION", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_REGIS_LOC() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_REGIS_LOC", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_ENTIDAD_FEDERATIVA() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_ENTIDAD_FEDERATIVA", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_PAIS() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_PAIS", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_NO_EMPLEADO() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_NO_EMPLEADO", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_NO_EMPLEADO_DOCS() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_NO_EMPLEADO_DOCS", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_SER_DOB_GEN() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_SER_DOB_GEN", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_SER_JOB_GEN() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_SER_JOB_GEN", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_PLACE_TYPE() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_PLACE_TYPE", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_ZIP_CODE() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_ZIP_CODE", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_MAIN_ACT() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_DESCR_MAIN_ACT", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_TYPE_ALFANUM() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_TYPE_ALFANUM", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_TYPE_ALFANUMNUM() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_TYPE_ALFANUMNUM", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_TYPE_ALFANUM_EXPR() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_TYPE_ALFANUM_EXPR", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_SMALLINT() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_SMALLINT", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_TYPE_DATE() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_TYPE_DATE", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property FE_TEMPLATE_FIELDS_TYPE_RECEPTION_DATE() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("FE_TEMPLATE_FIELDS_TYPE_RECEPTION_DATE", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_ERR() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_ERR", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_GET_EMPLOYEE_BOOK_STRUCTURE() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_GET_EMPLOYEE_BOOK_STRUCTURE", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_SAVE_EMPLOYEE() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_SAVE_EMPLOYEE", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property NE_SAVE_EMPLOYEE_NOT_SPECIFIED() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("NE_SAVE_EMPLOYEE_NOT_SPECIFIED", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property SE_GEN_DEFAULT_INTEGRADORES_NAME() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("SE_GEN_DEFAULT_INTEGRADORES_NAME", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property SE_GEN_EMPLOYEE_INTEGRADOR_DESCR() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("SE_GEN_EMPLOYEE_INTEGRADOR_DESCR", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property SE_GEN_EMPLOYEE_SUBCONJUNTO_TITLE() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("SE_GEN_EMPLOYEE_SUBCONJUNTO_TITLE", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ERROR_MSG_12() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("ERROR_MSG_12", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ERROR_MSG_116() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("ERROR_MSG_116", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ERROR_MSG_117() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("ERROR_MSG_117", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ERROR_MSG_55() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("ERROR_MSG_55", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ERROR_MSG_40() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("ERROR_MSG_40", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ScheduleConfig() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("ScheduleConfig", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ExceptionInformation() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("ExceptionInformation", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ConfigSchedulerInfoNully() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("ConfigSchedulerInfoNully", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property SemaphoreBookNotNull() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("SemaphoreBookNotNull", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property UpdateEventException() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("UpdateEventException", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property DoctosPorFirmar() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("DoctosPorFirmar", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property CLS_iCicloDocDevuelto_SQL() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CLS_iCicloDocDevuelto_SQL", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property CLS_iCicloDocDevuelto_SQL_TRIGGER() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("CLS_iCicloDocDevuelto_SQL_TRIGGER", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property SqlReporteConfiguracionCicloFirmas1() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("SqlReporteConfiguracionCicloFirmas1", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property SqlReporteSolicitaIncorporacion() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("SqlReporteSolicitaIncorporacion", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property SqlReporteSolicitaModificacion() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("SqlReporteSolicitaModificacion", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property SqlReporteSolicitaHistorial() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("SqlReporteSolicitaHistorial", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property SqlReporteSolicitaFirmas() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("SqlReporteSolicitaFirmas", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property EntidadFed() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("EntidadFed", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Municipio() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("Municipio", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Scriptscolonias() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("Scriptscolonias", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property rpt_DefaultBooks_AuxMensual_DeptoNivel() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("rpt_DefaultBooks_AuxMensual_DeptoNivel", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property rpt_DefaultBooks_AuxAnual_Depto() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("rpt_DefaultBooks_AuxAnual_Depto", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property rpt_DefaultBooks_AuxAnual_DeptoNivel() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("rpt_DefaultBooks_AuxAnual_DeptoNivel", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property rpt_DefaultBooks_AuxiliarDeCuentasAnios() As String
+            Get
+                Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("rpt_DefaultBooks_AuxiliarDeCuentasAnios", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property reporte_auxiliar_mensual_depto_nivel() As Byte()
+            Get
+                Return CType(Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetObject("reporte_auxiliar_mensual_depto_nivel", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture), Byte())
+            End Get
+        End Property
+
+        Friend ReadOnly Property reporte_auxiliar_anual_depto() As Byte()
+            Get
+                Return CType(Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetObject("reporte_auxiliar_anual_depto", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture), Byte())
+            End Get
+        End Property
+
+        Friend ReadOnly Property reporte_auxiliar_anual_depto_nivel() As Byte()
+            Get
+                Return CType(Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetObject("reporte_auxiliar_anual_depto_nivel", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture), Byte())
+            End Get
+        End Property
+
+        Friend ReadOnly Property reporte_auxiliar_rango_anios() As Byte()
+            Get
+                Return CType(Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetObject("reporte_auxiliar_rango_anios", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture), Byte())
+            End Get
+        End Property
+
+        Friend NotInheritable Class UIModule
+
+            Friend Shared ReadOnly Property Img_ClaveGenerica() As System.Drawing.Bitmap
+                Get
+                    Return CType(Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetObject("UIModule_Img_ClaveGenerica", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture), System.Drawing.Bitmap)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property Img_ClaveSAT() As System.Drawing.Bitmap
+                Get
+                    Return CType(Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetObject("UIModule_Img_ClaveSAT", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture), System.Drawing.Bitmap)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property Img_Comprobante() As System.Drawing.Bitmap
+                Get
+                    Return CType(Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetObject("UIModule_Img_Comprobante", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture), System.Drawing.Bitmap)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property MINETRA_ACTUALIZA_NIVELES() As String
+                Get
+                    Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("UIModule_MINETRA_ACTUALIZA_NIVELES", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+                End Get
+            End Property
+
+        End Class
+
+        Friend NotInheritable Class iCatalogoConfig
+
+            Friend Shared ReadOnly Property FieldName_1() As String
+                Get
+                    Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("iCatalogoConfig_FieldName_1", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property FieldName_2() As String
+                Get
+                    Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("iCatalogoConfig_FieldName_2", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property FieldName_3() As String
+                Get
+                    Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("iCatalogoConfig_FieldName_3", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property FieldName_4() As String
+                Get
+                    Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("iCatalogoConfig_FieldName_4", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property FieldName_5() As String
+                Get
+                    Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("iCatalogoConfig_FieldName_5", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property FieldDescription_1() As String
+                Get
+                    Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("iCatalogoConfig_FieldDescription_1", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property FieldDescription_2() As String
+                Get
+                    Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("iCatalogoConfig_FieldDescription_2", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property FieldDescription_3() As String
+                Get
+                    Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("iCatalogoConfig_FieldDescription_3", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property FieldDescription_4() As String
+                Get
+                    Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("iCatalogoConfig_FieldDescription_4", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property FieldDescription_5() As String
+                Get
+                    Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("iCatalogoConfig_FieldDescription_5", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property DevExpress_TextBox() As String
+                Get
+                    Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("iCatalogoConfig_DevExpress_TextBox", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property DevExpress_DropDown() As String
+                Get
+                    Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("iCatalogoConfig_DevExpress_DropDown", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property DevExpress_DropDownCode() As String
+                Get
+                    Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("iCatalogoConfig_DevExpress_DropDownCode", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property FieldLetter() As String
+                Get
+                    Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("iCatalogoConfig_FieldLetter", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+                End Get
+            End Property
+
+            Friend Shared ReadOnly Property FieldLetterSub() As String
+                Get
+                    Return Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.ResourceManager.GetString("iCatalogoConfig_FieldLetterSub", Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.Resources.Culture)
+                End Get
+            End Property
+
+        End Class
+
+    End Module
+End Namespace

@@ -937,7 +937,8 @@ Public Class CLS_ClientDAL
 
     End Function
     Public Function ClientExists(ByVal RFC As String) As Boolean
-        Dim Resultado As Object = SqlHelper.ExecuteScalar(StrErrorClientExists, Me.ConnectionString)
+        ' Counts the clients with this RFC (the RFC used to be left out of the statement).
+        Dim Resultado As Object = InternalBooks.ModBookQuery.Scalar(String.Format(QRY_CLIENT_EXISTS, Functions.GetHeaderTableName(BookName, Me.ConnectionString), COL_RFC), Me.ConnectionString, If(RFC, String.Empty))
 
         ' True only when the scalar is numeric and exactly 1. Nothing, DBNull, 0 and any count
         ' above 1 (for example 2) all return False.
@@ -1179,7 +1180,7 @@ Public Class CLS_ClientDAL
 
             ' The date filter is built as yyyy-MM-dd text compared against convert(Date,RSFEC), so
             ' the time part of RSFEC is ignored.
-            SQLFiltroHotel.Append(String.Format(" And convert(Date,RSFEC) BETWEEN '{0}' AND  '{1}'", Format(InitialDate, "yyyy-MM-dd"), Format(InitialDate, "yyyy-MM-dd")))
+            SQLFiltroHotel.Append(String.Format(" And convert(Date,RSFEC) BETWEEN '{0}' AND  '{1}'", Format(InitialDate, "yyyy-MM-dd"), Format(FinalDate, "yyyy-MM-dd")))
 
             Config = New CLS_MAESTRA()
             Config.ConnectionString = Me.ConnectionString

@@ -12,6 +12,11 @@ Namespace eBOOK.DataLayer.DefaultBooks
 
     Public Class CLS_EndUserEmployeeDAL
         Public Const BookName As String = "eEmployeeUser"
+        ' GetReport joins the contacts with the book keyed by ClaveProveedor and reads the state
+        ' and country names of the state and country books.
+        Private Const BookName4HierarchyTreeByDepto As String = CLS_SupplierDAO.BookName
+        Private Const BookName4Divisions As String = State.BookName
+        Private Const BookName4Deptos As String = Country.BookName
 
 #Region "Propiedades internas"
 

@@ -129,7 +129,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .LastUser = gUsuario.Login
                     .Name = "eFact_CompanyInfo"
                     .Description = "Información de la Compañía"
-                    .Status = CLS_BookInfo.eStatus.Open
+                    .Status = CLS_BookInfo.eStatus.Active
                 End With
                 Dim _Template_Fields_Collection As New CLS_Template_Field_Collection
                 Dim _Template_Fields As CLS_Template_Fields

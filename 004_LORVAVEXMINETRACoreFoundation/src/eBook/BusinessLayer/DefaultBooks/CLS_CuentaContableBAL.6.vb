@@ -394,7 +394,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
             With nfo
                 .Name = ReportName
                 .Description = p.a(1344451773)
-                .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
+                .ReportType = CLS_ReportInfo.eReportType.SQLQuery
                 .SQLStatement = lScript
             End With
 
@@ -510,7 +510,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
             With nfo
                 .Name = ReportName
                 .Description = p.a(1344451609)
-                .ReportType = CLS_ReportInfo.eReportType.ReportesDeLosModulos
+                .ReportType = CLS_ReportInfo.eReportType.SQLQuery
                 .SQLStatement = lScript
             End With
 

@@ -131,7 +131,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                         .Name = BookName, _
                         .Description = BookName, _
                         .HeaderTableName = BookName, _
-                        .Status = CLS_BookInfo.eStatus.Disabled _
+                        .Status = CLS_BookInfo.eStatus.Inactive _
                     }
 
                 ' The template gets its field layout from EmployeeFieldCollection, so both the

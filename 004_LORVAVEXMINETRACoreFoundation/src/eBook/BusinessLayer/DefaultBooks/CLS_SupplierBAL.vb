@@ -208,9 +208,9 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 Const Version As String = "4.1.5.9"
                 Dim Book As New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.CLS_BookInfo With _
                 {.ActualFolio = 1, .InitialFolio = 1, .LastUser = LORVAVEX.EVRERA.GLOBAL.gUsuario.Login, .Name = CLS_SupplierBAL.BookName _
-                , .Description = "Catálogo de Proveedores eSupplier", .Status = LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.CLS_BookInfo.eStatus.Draft _
+                , .Description = "Catálogo de Proveedores eSupplier", .Status = LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.CLS_BookInfo.eStatus.Inactive _
                 }
-                Dim Template As New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.CLS_Template With _
+                Dim Template As New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.CLS_Template With _
                 {.Description = .Name, .Fields = Client.ClientsFieldCollection(), .Version = Version}
                 Return New CLS_BookStructure(AssemblyName, Book, Version, Template)
             Catch ex As Exception
@@ -239,9 +239,9 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 Const Version As String = "1.1.1.6"
                 Dim Book As New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.CLS_BookInfo With _
                 {.ActualFolio = 1, .InitialFolio = 1, .LastUser = LORVAVEX.EVRERA.GLOBAL.gUsuario.Login, .Name = "eSupplierUsers" _
-                , .Description = "Catálogo de Proveedores eSupplierUsers", .Status = LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.CLS_BookInfo.eStatus.Draft _
+                , .Description = "Catálogo de Proveedores eSupplierUsers", .Status = LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.CLS_BookInfo.eStatus.Inactive _
                 }
-                Dim Template As New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.CLS_Template With _
+                Dim Template As New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.CLS_Template With _
                 {.Description = .Name, .Fields = EndUser.EndUserFieldCollection(), .Version = Version}
                 Return New CLS_BookStructure(AssemblyName, Book, Version, Template)
             Catch ex As Exception

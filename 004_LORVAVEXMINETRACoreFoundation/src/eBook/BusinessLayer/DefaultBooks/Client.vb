@@ -156,8 +156,8 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     Info.Header1 = "eRazonSocial"
                     Info.TableName = HeaderTable
 
-                    ' Insert returns the id of the new help, which callers store as a HelpId.
-                    Return H.Insert(Info)
+                    ' Save returns the id of the new help, which callers store as a HelpId.
+                    Return H.Save(Info)
                 End If
             End If
 
@@ -193,7 +193,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                         Info.Header2 = "eRazonSocial"
                         Info.TableName = HeaderTable
 
-                        Return H.Insert(Info)
+                        Return H.Save(Info)
                     End If
                 End If
             Catch ex As Exception
@@ -249,7 +249,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
         End Function
 
         Public Function GetBindingTable(ByVal FieldName As String) As Integer
-            Dim DALh As New CLS_TAB_EST
+            Dim DALh As New eBOOK.DataLayer.CLS_TAB_EST
             ' The same FieldName is passed for both name arguments of the binding lookup.
             GetBindingTable = DALh.GetBindingId("eClient", FieldName, FieldName)
         End Function
@@ -1335,7 +1335,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
 
         ''' <summary>
         ''' Builds the book definition used to register eClient: folios start at 1, Status is
-        ''' ForXml, and the mandatory process is eSystemInfoUserItems. It is paired with the default
+        ''' Active, and the mandatory process is eSystemInfoUserItems. It is paired with the default
         ''' integrador code and the template from ClientsFieldCollection.
         ''' </summary>
         Public Function GetClientsBookStructure(ByVal AssemblyName As String) As CLS_BookStructure
@@ -1350,7 +1350,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Name = "eClient"
                     .Description = "Clientes de Hotel"
                     .HeaderTableName = "eClient"
-                    .Status = CLS_BookInfo.eStatus.ForXml
+                    .Status = CLS_BookInfo.eStatus.Active
                     .MandatoryProcess = "eSystemInfoUserItems"
                     .MandatoryParameters = "AppName=eClient"
                 End With
@@ -1556,9 +1556,9 @@ Namespace eBook.BusinessLayer.DefaultBooks
                                 .PageDescription = "Contactos de clientes"
                                 .PageName = "Contactos"
                                 ' Contact rows are related to the client when their "Clave" field
-                                ' equals the source value (SourceToDest_Equal).
+                                ' equals the source value (one client, many contacts).
                                 .RelationFieldName = "Clave"
-                                .RelationType = CLS_IntegradorPestanasInfo.eRelationType.SourceToDest_Equal
+                                .RelationType = CLS_IntegradorPestanasInfo.eRelationType.OneToMany
                             End With
 
                             BalIntegradorPestañas.Save(Pestaña)
@@ -1618,7 +1618,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
         Public Function GetOrCreateDefaultSubset() As CLS_SubsetInfo
             Dim returndefault As CLS_SubsetInfo = Nothing
             Dim Subset As CLS_SubsetInfo = Nothing
-            Dim Bal As New CLS_SubSet
+            Dim Bal As New InternalBooks.CLS_SubSet
 
             Subset = Bal.GetSubSetConfiguration(m_DefaultSubsetCode)
             If Subset IsNot Nothing Then

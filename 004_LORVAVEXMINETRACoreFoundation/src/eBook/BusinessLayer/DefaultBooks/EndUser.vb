@@ -601,7 +601,7 @@ Public Class EndUser : Inherits CLS_BaseDefaultBook
                 .HeaderTableName = p.a(1344503546)
                 .DetailTableName = p.a(1344473599)
                 .Description = p.a(1344503295)
-                .Status = CLS_BookInfo.eStatus.Published
+                .Status = CLS_BookInfo.eStatus.Active
                 .IsInternalBook = True
             End With
             ProcessTemplate = New CLS_Template
@@ -711,14 +711,14 @@ Public Class EndUser : Inherits CLS_BaseDefaultBook
     Public Shared Function GetOrCreateHelp() As Integer
         Try
             Dim cBook As New CLS_Book
-            Dim cHelp As DataLayer.CLS_HELP
+            Dim cHelp As CLS_HELP
             Dim cTab As CLS_TabEstInfo
             Dim ListTab As List(Of CLS_TabEstInfo)
             Dim BookId As Integer = cBook.GetId(p.a(1344503546))
-            Dim BookTable As String = DataLayer.Functions.GetHeaderTableName(p.a(1344503546))
+            Dim BookTable As String = eBOOK.DataLayer.Functions.GetHeaderTableName(p.a(1344503546))
             Dim HelpId As Integer
             If BookId > 0 Then
-                cHelp = New DataLayer.CLS_HELP
+                cHelp = New CLS_HELP
                 cTab = New CLS_TabEstInfo
                 cTab.Description = p.a(1344488873)
                 ListTab = cHelp.FindBy(cTab)
@@ -729,7 +729,7 @@ Public Class EndUser : Inherits CLS_BaseDefaultBook
                     cTab.Code = String.Format(p.a(1344428577), BookId.ToString)
                     cTab.Header1 = p.a(1344488882)
                     cTab.TableName = BookTable
-                    HelpId = cHelp.Insert(cTab)
+                    HelpId = cHelp.Save(cTab)
                 End If
             End If
             Return HelpId

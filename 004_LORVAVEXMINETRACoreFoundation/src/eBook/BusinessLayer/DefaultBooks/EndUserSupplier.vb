@@ -792,7 +792,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 oField.FieldName = "UserName"
                 oField.SectionType = CLS_Template_Fields.eSectionType.E_CONTACT
                 oField.TemplateId = Book.TemplateId
-                Dim Fields As List(Of CLS_Template_Fields) = CLS_Template_Fields.FindBy(oField)
+                Dim Fields As CLS_Template_Field_Collection = CLS_Template_Fields.FindBy(oField)
                 If Fields IsNot Nothing AndAlso Fields.Count > 0 Then
                     oField = Fields(0)
                     If oField.HelpId = 0 Then
