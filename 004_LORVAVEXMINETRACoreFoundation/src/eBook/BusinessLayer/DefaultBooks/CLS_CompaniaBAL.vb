@@ -418,7 +418,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 Dim _hasField As Boolean = Not _Template_Fields_Collection Is Nothing AndAlso _Template_Fields_Collection.Count > 0
                 If _hasField Then
                     _Template_Fields = _Template_Fields_Collection(0)
-                    _Template_Fields.HelpId = New BookDeAyudas.ccePais().GetorCreateHelp()
+                    _Template_Fields.HelpId = eBOOK.DataLayer.DefaultBooks.Country.GetOrCreateHelp()
                     _Template_Fields.Save()
                 End If
             Catch ex As Exception
@@ -449,7 +449,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
             End Try
         End Sub
         ''' <summary>
-        ''' Same pattern, here for the "Municipio" field and the cceMunicipio catalog.
+        ''' Same pattern, here for the "Municipio" field and the municipalities catalog (cceLocalidades, help AyuMunicipios).
         ''' </summary>
         Public Sub VerifyMunicipioHelpInField()
             Dim _bookBC As New CLS_Book
@@ -463,7 +463,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 Dim _hasField As Boolean = Not _Template_Fields_Collection Is Nothing AndAlso _Template_Fields_Collection.Count > 0
                 If _hasField Then
                     _Template_Fields = _Template_Fields_Collection(0)
-                    _Template_Fields.HelpId = New BookDeAyudas.cceMunicipio().GetorCreateHelp()
+                    _Template_Fields.HelpId = New BookDeAyudas.cceLocalidades().GetorCreateHelp()
                     _Template_Fields.Save()
                 End If
             Catch ex As Exception

@@ -211,7 +211,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 , .Description = "Catálogo de Proveedores eSupplier", .Status = LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.CLS_BookInfo.eStatus.Inactive _
                 }
                 Dim Template As New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.CLS_Template With _
-                {.Description = .Name, .Fields = Client.ClientsFieldCollection(), .Version = Version}
+                {.Description = Book.Name, .Fields = Client.ClientsFieldCollection(), .Version = Version}
                 Return New CLS_BookStructure(AssemblyName, Book, Version, Template)
             Catch ex As Exception
                 ' Callers get a new Exception that carries only this message text. The original
@@ -242,7 +242,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 , .Description = "Catálogo de Proveedores eSupplierUsers", .Status = LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.CLS_BookInfo.eStatus.Inactive _
                 }
                 Dim Template As New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.CLS_Template With _
-                {.Description = .Name, .Fields = EndUser.EndUserFieldCollection(), .Version = Version}
+                {.Description = Book.Name, .Fields = EndUser.EndUserFieldCollection(), .Version = Version}
                 Return New CLS_BookStructure(AssemblyName, Book, Version, Template)
             Catch ex As Exception
                 Dim Message As String = String.Format("No se pudo crear la estructura del libro. Error: {0}", ex.Message)
