@@ -54,6 +54,9 @@ Public Class CLS_ReportInfo
     ''' <summary>
     ''' The values are explicit, so reordering members keeps 0 to 2 fixed.
     ''' </summary>
+    ''' <summary>Program key (ProgramSec) of the files attached to a report, such as its preview.</summary>
+    Public Const EntitySecName As String = "CONF_REPORTES"
+
     Public Enum eReportType
         ReportesDeUsuario = 0
         ReportesDeLosModulos = 1

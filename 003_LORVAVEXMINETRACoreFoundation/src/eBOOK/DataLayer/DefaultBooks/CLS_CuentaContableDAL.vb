@@ -41,40 +41,7 @@ Public Class CLS_CuentaContableDAL
         Try
             If Cuenta Is Nothing Then Throw New Exception("No se recibió ningun Objeto de tipo CLS_CuentaContableInfo")
 
-            Dim CamposValores As New List(Of CLS_FieldValues)
-            With Cuenta
-                CamposValores.Add(New CLS_FieldValues("CveCtaContable", .CveCtaContable, FieldType.Clave)) 'primer campo clave
-                CamposValores.Add(New CLS_FieldValues("Descripcion", .Descripcion, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("TipoCuenta", .TipoCuenta, FieldType.Numero))
-                CamposValores.Add(New CLS_FieldValues("NivelSum", .NivelSum, FieldType.Numero))
-                CamposValores.Add(New CLS_FieldValues("CategoriaCuenta", .CategoriaCuenta, FieldType.Clave))
-                CamposValores.Add(New CLS_FieldValues("CveCtaEquivalencia", .CveCtaEquivalencia, FieldType.Clave))
-
-                CamposValores.Add(New CLS_FieldValues("CodAgrupacionSAT", .CodAgrupacionSAT, FieldType.Clave))
-                CamposValores.Add(New CLS_FieldValues("CodigoBancoSAT", .CodigoBancoSAT, FieldType.Clave))
-
-                CamposValores.Add(New CLS_FieldValues("CtaBeneficiario", .CtaBeneficiario, FieldType.Clave))
-                CamposValores.Add(New CLS_FieldValues("IdCuentaPadre", .IdCuentaPadre, FieldType.Numero))
-                CamposValores.Add(New CLS_FieldValues("Nivel1", .Nivel1, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("Nivel2", .Nivel2, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("Nivel3", .Nivel3, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("Nivel4", .Nivel4, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("Nivel5", .Nivel5, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("Nivel6", .Nivel6, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("Nivel7", .Nivel7, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("Nivel8", .Nivel8, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("TextoNivel1", .TextoNivel1, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("TextoNivel2", .TextoNivel2, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("TextoNivel3", .TextoNivel3, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("TextoNivel4", .TextoNivel4, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("TextoNivel5", .TextoNivel5, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("TextoNivel6", .TextoNivel6, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("TextoNivel7", .TextoNivel7, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("TextoNivel8", .TextoNivel8, FieldType.Texto))
-                CamposValores.Add(New CLS_FieldValues("EsMonedaExtranjera", .EsDolares, FieldType.SiNo))
-                CamposValores.Add(New CLS_FieldValues("CveCtaComplementaria", .CveCtaComplementaria, FieldType.Texto))
-
-            End With
+            Dim CamposValores As List(Of CLS_FieldValues) = CamposCuenta(Cuenta)
 
             Dim ValueReturned As Integer = Functions.DInsert(IIf(BookId > 0, BookId, BookName), CamposValores, Nothing, Me.ConnectionString)
             If ValueReturned <= 0 Then Throw New Exception("No se insertó la cuenta")
@@ -82,6 +49,55 @@ Public Class CLS_CuentaContableDAL
 
         Catch ex As Exception
             Dim msg As String = $"Error al tratar de insertar una Cuenta: {ex.Message}"
+            Console.WriteLine(msg)
+            Throw New Exception(msg)
+        End Try
+    End Function
+    Private Function CamposCuenta(ByVal Cuenta As CLS_CuentaContableInfo) As List(Of CLS_FieldValues)
+        Dim CamposValores As New List(Of CLS_FieldValues)
+        With Cuenta
+            CamposValores.Add(New CLS_FieldValues("CveCtaContable", .CveCtaContable, FieldType.Clave)) 'primer campo clave
+            CamposValores.Add(New CLS_FieldValues("Descripcion", .Descripcion, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("TipoCuenta", .TipoCuenta, FieldType.Numero))
+            CamposValores.Add(New CLS_FieldValues("NivelSum", .NivelSum, FieldType.Numero))
+            CamposValores.Add(New CLS_FieldValues("CategoriaCuenta", .CategoriaCuenta, FieldType.Clave))
+            CamposValores.Add(New CLS_FieldValues("CveCtaEquivalencia", .CveCtaEquivalencia, FieldType.Clave))
+
+            CamposValores.Add(New CLS_FieldValues("CodAgrupacionSAT", .CodAgrupacionSAT, FieldType.Clave))
+            CamposValores.Add(New CLS_FieldValues("CodigoBancoSAT", .CodigoBancoSAT, FieldType.Clave))
+
+            CamposValores.Add(New CLS_FieldValues("CtaBeneficiario", .CtaBeneficiario, FieldType.Clave))
+            CamposValores.Add(New CLS_FieldValues("IdCuentaPadre", .IdCuentaPadre, FieldType.Numero))
+            CamposValores.Add(New CLS_FieldValues("Nivel1", .Nivel1, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("Nivel2", .Nivel2, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("Nivel3", .Nivel3, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("Nivel4", .Nivel4, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("Nivel5", .Nivel5, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("Nivel6", .Nivel6, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("Nivel7", .Nivel7, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("Nivel8", .Nivel8, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("TextoNivel1", .TextoNivel1, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("TextoNivel2", .TextoNivel2, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("TextoNivel3", .TextoNivel3, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("TextoNivel4", .TextoNivel4, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("TextoNivel5", .TextoNivel5, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("TextoNivel6", .TextoNivel6, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("TextoNivel7", .TextoNivel7, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("TextoNivel8", .TextoNivel8, FieldType.Texto))
+            CamposValores.Add(New CLS_FieldValues("EsMonedaExtranjera", .EsDolares, FieldType.SiNo))
+            CamposValores.Add(New CLS_FieldValues("CveCtaComplementaria", .CveCtaComplementaria, FieldType.Texto))
+
+        End With
+        Return CamposValores
+    End Function
+
+    ''' <summary>Writes every column of the account over the row of its Id.</summary>
+    Public Function Update(ByVal Cuenta As CLS_CuentaContableInfo) As Integer
+        Try
+            If Cuenta Is Nothing Then Throw New Exception("No se recibió ningun Objeto de tipo CLS_CuentaContableInfo")
+            Return Functions.UpdateinBook(BookName, CamposCuenta(Cuenta), Nothing, Cuenta.Id, Me.ConnectionString)
+        Catch ex As Exception
+            Dim msg As String = $"Error al tratar de actualizar una Cuenta: {ex.Message}"
             Console.WriteLine(msg)
             Throw New Exception(msg)
         End Try

@@ -136,10 +136,10 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     ' Insert. Any other Id is updated in place and returned unchanged.
                     If oCuenta.Id = 0 Then
                         ''cuenta Nueva
-                        result = _oCuentaContableDal.Insert(Cuenta)
+                        result = DAL.Insert(Cuenta)
 
                     Else
-                        _oCuentaContableDal.Update(Cuenta)
+                        DAL.Update(Cuenta)
                         result = oCuenta.Id
                     End If
                 Else
@@ -166,7 +166,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
         ''' <param name="CveCtaContable">Clave de la Cuenta Contable</param>
         Public Function GetCuentaInfo(ByVal CveCtaContable As String) As LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CuentaContableInfo
             Dim oCuentaInfo As LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CuentaContableInfo
-            oCuentaInfo = _oCuentaContableDal.GetCuentaInfo(CveCtaContable)
+            oCuentaInfo = DAL.GetCuentaInfo(CveCtaContable)
             Return oCuentaInfo
         End Function
 
@@ -176,7 +176,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
         ''' <param name="Id">ID de la Cuenta Contable</param>
         Public Function GetCuentaInfo(ByVal Id As Integer) As LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CuentaContableInfo
             Dim oCuentaInfo As LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CuentaContableInfo
-            oCuentaInfo = _oCuentaContableDal.GetCuentaInfo(Id)
+            oCuentaInfo = DAL.GetCuentaInfo(Id)
             Return oCuentaInfo
         End Function
 
@@ -187,34 +187,34 @@ Namespace eBook.BusinessLayer.DefaultBooks
         ''' <param name="Nivel">Nivel que se desea obtener</param>
         Public Function GetCuentaPadre(ByVal CveCtaContable As String, ByVal Nivel As Integer) As String
             Dim result As String
-            result = _oCuentaContableDal.GetCuentaPadre(CveCtaContable, Nivel)
+            result = DAL.GetCuentaPadre(CveCtaContable, Nivel)
             Return result
         End Function
 
 
         Public Function GetSimpleHelpTable() As DataTable
             Dim result As DataTable
-            result = _oCuentaContableDal.GetSimpleHelpTable
+            result = DAL.GetSimpleHelpTable
             Return result
         End Function
 
         Public Function GetCuentasNivelX(ByVal Nivel As Integer) As DataTable
             Dim result As DataTable
-            result = _oCuentaContableDal.GetCuentasNivelX(Nivel)
+            result = DAL.GetCuentasNivelX(Nivel)
             Return result
         End Function
 
         Public Function GetCuentasNivel8(ByVal BookId As Integer) As DataTable
-            Return _oCuentaContableDal.GetCuentasNivel8(BookId)
+            Return DAL.GetCuentasNivel8(BookId)
 
         End Function
 
         Public Function GetRelacionCuentaDepto(ByVal BookRelacionCuentaDepto As Integer) As DataTable
-            Return _oCuentaContableDal.GetRelacionCuentaDepto(BookRelacionCuentaDepto)
+            Return DAL.GetRelacionCuentaDepto(BookRelacionCuentaDepto)
         End Function
 
         Public Function SaveRelacionCuentaDepto(ByVal Rows() As DataRow, ByVal BookRelacionCuentaDepto As Integer) As Boolean
-            Return _oCuentaContableDal.SaveRelacionCuentaDepto(Rows, BookRelacionCuentaDepto)
+            Return DAL.SaveRelacionCuentaDepto(Rows, BookRelacionCuentaDepto)
         End Function
 
         Public Function GetSimpleHelpTableCatalogoSAT() As DataTable
@@ -299,7 +299,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
         ''' applies it to the database. Returns the procedure record's Id.
         ''' </summary>
         Public Function GetOrCreateActualizaNivelesProcess() As Integer
-            _oCuentaContableDal.CreateActualizaNivelesCuenta()
+            DAL.CreateActualizaNivelesCuenta()
 
             Dim strProcedureScript As String = Global.LORVAVEX.MINETRA.CoreFoundation.My.Resources.UIModule.MINETRA_ACTUALIZA_NIVELES
             Dim procedureName As String = MINETRA_EBOOK_DEFAULTBOOK_BOOK_ActualizaNivelCuentaContable

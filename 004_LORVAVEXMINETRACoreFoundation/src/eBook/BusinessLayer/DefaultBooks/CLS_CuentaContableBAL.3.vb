@@ -91,7 +91,7 @@ Partial Public Class CLS_CuentaContableBAL
             Dim CveCuentaNoExistente = obtieneSiguienteCtaDeMayor(CveCtaMayor)
             ' The next free code is computed first and is passed to the data layer along with the
             ' main account code.
-            Return mDAL.ObtenerSubCuentasDeUnaCtaMayor(CveCtaMayor, CveCuentaNoExistente)
+            Return DAL.ObtenerSubCuentasDeUnaCtaMayor(CveCtaMayor, CveCuentaNoExistente)
         Catch ex As Exception
             Dim msgErr As String = String.Format("Error al obtener listado de cuentas de mayor: {0} ", ex.Message)
             Console.WriteLine(msgErr)
@@ -112,7 +112,7 @@ Partial Public Class CLS_CuentaContableBAL
             Dim CuentaMayor As New CLS_CuentaContableInfo
             CuentaMayor = GetCuentaInfo(CveCtaMayor)
             NumNivel = CuentaMayor.NivelSum
-            Siguiente = mDAL.obtieneSiguienteCtaDeMayor(CveCtaMayor, NumNivel)
+            Siguiente = DAL.obtieneSiguienteCtaDeMayor(CveCtaMayor, NumNivel)
             Return Siguiente
         Catch ex As Exception
             Dim msgErr As String = String.Format("Error al Obtener Siguiente Cuenta: {0} ", ex.Message)
@@ -478,7 +478,7 @@ Partial Public Class CLS_CuentaContableBAL
     Public Function AltaCuentaBySCR(FoliosClientes As String, CuentaMayor As String) As Boolean
         Try
             Dim res As Boolean
-            res = mDAL.AltaCuentaBySCR(FoliosClientes, CuentaMayor)
+            res = DAL.AltaCuentaBySCR(FoliosClientes, CuentaMayor)
 
             Return res
         Catch ex As Exception
@@ -492,7 +492,7 @@ Partial Public Class CLS_CuentaContableBAL
     ''' </summary>
     Public Function GetCuentasContablesExt(Fields As String, Optional Filters As String = "") As DataTable
         Try
-            Dim tbl As DataTable = mDAL.GetCuentasContablesExt(Fields, Filters)
+            Dim tbl As DataTable = DAL.GetCuentasContablesExt(Fields, Filters)
             Return tbl
         Catch ex As Exception
             Throw New Exception(String.Format("Error al obtener la lista de cuentas contables . {0}", ex.Message))

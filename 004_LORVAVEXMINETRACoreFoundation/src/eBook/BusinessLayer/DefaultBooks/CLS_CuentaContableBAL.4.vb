@@ -50,7 +50,7 @@ Partial Public Class CLS_CuentaContableBAL
                     ' The code ties the lookup to its book, e.g. a book Id of 42 gives "BOOK_42".
                     oEstInfo.Code = "BOOK_" & bookInfoList.Id.ToString
                     ' New lookups are always saved as active.
-                    oEstInfo.Status = CLS_TabEstInfo.eStatus.Activo
+                    oEstInfo.Status = CLS_TabEstInfo.eStatus.Active
 
                     ' The filter is resolved before Save because the lookup must carry its
                     ' FilterId when it is stored. If a filter with this description already
@@ -184,7 +184,7 @@ Partial Public Class CLS_CuentaContableBAL
 
                     oEstInfo.TableName = bookInfoList.HeaderTableName
                     oEstInfo.Code = "BOOK_" & bookInfoList.Id.ToString
-                    oEstInfo.Status = CLS_TabEstInfo.eStatus.Activo
+                    oEstInfo.Status = CLS_TabEstInfo.eStatus.Active
 
                     oEstInfo.FilterId = GetFilter_CuentaContablesClientes()
                     Return objHelp.Save(oEstInfo)
@@ -298,7 +298,7 @@ Partial Public Class CLS_CuentaContableBAL
 
                     oEstInfo.TableName = bookInfoList.HeaderTableName
                     oEstInfo.Code = "BOOK_" & bookInfoList.Id.ToString
-                    oEstInfo.Status = CLS_TabEstInfo.eStatus.Activo
+                    oEstInfo.Status = CLS_TabEstInfo.eStatus.Active
 
                     oEstInfo.FilterId = GetFilter_CuentaNivel8()
                     Return objHelp.Save(oEstInfo)
@@ -386,7 +386,7 @@ Partial Public Class CLS_CuentaContableBAL
 
                     oEstInfo.TableName = bookInfoList.HeaderTableName
                     oEstInfo.Code = "BOOK_" & bookInfoList.Id.ToString
-                    oEstInfo.Status = CLS_TabEstInfo.eStatus.Activo
+                    oEstInfo.Status = CLS_TabEstInfo.eStatus.Active
 
                     ' This calls the instance overload with the same book name, so a new filter
                     ' takes that book's TemplateId.
@@ -485,7 +485,7 @@ Partial Public Class CLS_CuentaContableBAL
 
                     oEstInfo.TableName = bookInfoList.HeaderTableName
                     oEstInfo.Code = "BOOK_" & bookInfoList.Id.ToString
-                    oEstInfo.Status = CLS_TabEstInfo.eStatus.Activo
+                    oEstInfo.Status = CLS_TabEstInfo.eStatus.Active
 
                     oEstInfo.FilterId = GetFilter_CuentasCapitalNivel8()
                     Return objHelp.Save(oEstInfo)

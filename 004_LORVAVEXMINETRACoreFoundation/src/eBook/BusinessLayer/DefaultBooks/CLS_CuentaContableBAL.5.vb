@@ -355,7 +355,7 @@ Partial Public Class CLS_CuentaContableBAL
 
             If HayCtaBan Then
                 Dim dr As DataRow = oDataTable.Rows(0)
-                Cta_Banco = GetCtaContable(dr.Item("Cve_Cta_Contable"))
+                Cta_Banco = GetCuentaInfo(CStr(dr.Item(CLS_CuentaContableInfo.FieldNames.CveCtaContable)))
             End If
 
             ' Cta_Banco may be Nothing or have no code when no bank account is found, and then
@@ -367,7 +367,7 @@ Partial Public Class CLS_CuentaContableBAL
                 If CtasComplementarias IsNot Nothing AndAlso CtasComplementarias.Rows.Count > 0 Then
                     For Each dr As DataRow In CtasComplementarias.Rows
                         Dim CtaCtbleComplemento As New CLS_CuentaContableInfo
-                        CtaCtbleComplemento = GetCtaContable(dr.Item("Cve_Cta_Contable"))
+                        CtaCtbleComplemento = GetCuentaInfo(CStr(dr.Item(CLS_CuentaContableInfo.FieldNames.CveCtaContable)))
 
                         If String.Compare(CtaCtbleComplemento.Descripcion, "Cheques de Terceros", True) = 0 Then
                             CveCtaBanco = CtaCtbleComplemento.CveCtaContable
