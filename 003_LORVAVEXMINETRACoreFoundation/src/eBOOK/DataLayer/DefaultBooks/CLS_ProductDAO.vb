@@ -204,7 +204,7 @@ Namespace eBOOK.DataLayer.DefaultBooks
                     Fields.Add(New CoreFoundation.Common.DataLayer.CLS_FieldValues(Constants.Fields.Descuento, .Descuento, ModEnums.FieldType.Texto))
                     Fields.Add(New CoreFoundation.Common.DataLayer.CLS_FieldValues(Constants.Fields.ValidaCtaContable, .ValidaCtaContable, ModEnums.FieldType.SiNo))
                 End With
-                Return CoreFoundation.Common.DataLayer.Functions.InsertinBook(BookName, Fields, Nothing, Me.ConnectionString)
+                Return CoreFoundation.eBOOK.DataLayer.Functions.InsertinBook(BookName, Fields, Nothing, Me.ConnectionString)
             Else
                 Throw New Exception("Couldn't create an Entity Object(CLS_ProductInfo)!")
             End If
@@ -257,7 +257,7 @@ Namespace eBOOK.DataLayer.DefaultBooks
 
                 ' Math.Abs means a negative Id still updates the row with the positive key. For
                 ' example, Id = -42 updates the row whose key is 42.
-                Return CoreFoundation.Common.DataLayer.Functions.UpdateinBook(BookName, Fields, Nothing, Math.Abs(Product.Id), Me.ConnectionString)
+                Return CoreFoundation.eBOOK.DataLayer.Functions.UpdateinBook(BookName, Fields, Nothing, Math.Abs(Product.Id), Me.ConnectionString)
 
             Catch ex As Exception
                 ' Every failure is rethrown as a plain Exception carrying only the formatted
@@ -684,9 +684,9 @@ Namespace eBOOK.DataLayer.DefaultBooks
                         ' Each code is escaped and then wrapped by myFileFilterPattern before
                         ' joining.
                         Item = String.Format(myFileFilterPattern, PROCNASA.Funciones.sqlEscape(Item))
-                        ' TextSearchIN is used here as the separator between list items as well as
-                        ' between conditions.
-                        TextCodes &= If(String.IsNullOrEmpty(TextCodes), Item, TextSearchIN & Item)
+                        ' The codes of the IN list are separated by commas (TextSearchIN joins
+                        ' conditions).
+                        TextCodes &= If(String.IsNullOrEmpty(TextCodes), Item, ", " & Item)
                     Next
 
                     ' With an empty CodeList no code condition is added. Only CodeMyBehaviorFilter
@@ -735,7 +735,7 @@ Namespace eBOOK.DataLayer.DefaultBooks
 
             Try
 
-                Dim DAO As LORVAVEX.MINETRA.CoreFoundation.Common.BussinessLayer.CLS_MAESTRA = New CoreFoundation.Common.BussinessLayer.CLS_MAESTRA()
+                Dim DAO As LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.CLS_MAESTRA = New CoreFoundation.eBOOK.DataLayer.CLS_MAESTRA()
                 DAO.ConnectionString = ConnectionString
                 ' The table name is resolved without the ConnectionString passed in, while the
                 ' index batch runs on it.
