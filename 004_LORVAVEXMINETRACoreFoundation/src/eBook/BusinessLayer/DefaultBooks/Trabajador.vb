@@ -162,7 +162,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     ' reads.
                     _Criteria.TableName = _GroupsTable
 
-                    Return _Help.Insert(_Criteria)
+                    Return _Help.Save(_Criteria)
                 End If
             End If
         End Function
@@ -198,7 +198,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                         _Criteria.Header2 = "CP"
                         _Criteria.TableName = _GroupsTable
 
-                        Return _Help.Insert(_Criteria)
+                        Return _Help.Save(_Criteria)
                     End If
                 End If
             Catch ex As Exception
@@ -257,7 +257,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Coord_Y = 0
                     .Description = ClientCodeDescriptionField
                     .FieldName = Country.ForeignKeyField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = False
                     .Length = 255
                     .Letter = String.Empty
@@ -276,7 +276,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Coord_Y = 0
                     .Description = Functions.StateFieldName
                     .FieldName = Functions.StateFieldName
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = False
                     .Length = 255
                     .Letter = String.Empty
@@ -294,7 +294,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Coord_Y = 0
                     .Description = TownDescriptionField
                     .FieldName = TownField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = False
                     .Length = 255
                     .Letter = String.Empty
@@ -315,7 +315,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = Functions.ClientCodeField
                     .Documentation = "Clave del trabajador."
                     .FieldName = Functions.ClientCodeField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     ' Mandatory and limited to 20 characters. GetNextClientCode produces
                     ' four-digit values for this field.
                     .isMandatory = True
@@ -338,7 +338,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = Functions.ClientComercialNameField
                     .Documentation = "Nombre del Trabajador"
                     .FieldName = Functions.ClientNameField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = True
                     .Length = 100
                     .Letter = String.Empty
@@ -358,7 +358,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = TitleComercialNameField
                     .Documentation = "Apellido paterno del trabajador."
                     .FieldName = TitleNameField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = True
                     .Length = 100
                     .Letter = String.Empty
@@ -377,7 +377,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientRFCDescriptionField
                     .Documentation = ClientRFCDescriptionField
                     .FieldName = ClientRFCDescriptionField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = True
                     .Length = 80
                     .Letter = String.Empty
@@ -396,7 +396,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientZIPDescriptionField
                     .Documentation = ClientZIPDescriptionField
                     .FieldName = ClientZipField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = True
                     .Length = 30
                     .Letter = String.Empty
@@ -415,7 +415,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientPhoneDescriptionField
                     .Documentation = ClientPhoneDescriptionField
                     .FieldName = ClientPhoneField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = False
                     .Length = 30
                     .Letter = String.Empty
@@ -434,7 +434,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientAddressDescriptionField
                     .Documentation = ClientAddressDescriptionField
                     .FieldName = ClientAddressLine1Field
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = False
                     .Length = 60
                     .Letter = String.Empty
@@ -453,7 +453,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientPostalAreaDescriptionField
                     .Documentation = ClientPostalAreaDescriptionField
                     .FieldName = ClientPostalAreaField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = True
                     .Length = 80
                     .Letter = String.Empty
@@ -472,7 +472,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientCityDescriptionField
                     .Documentation = ClientCityDescriptionField
                     .FieldName = ClientCityField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = False
                     .Length = 60
                     .Letter = String.Empty
@@ -491,7 +491,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientCoverDelegationDescriptionField
                     .Documentation = ClientCoverDelegationDescriptionField
                     .FieldName = ClientCoverDelegationField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = True
                     .Length = 60
                     .Letter = String.Empty
@@ -510,7 +510,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientStateDescriptionField
                     .Documentation = ClientStateDescriptionField
                     .FieldName = ClientStateField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = True
                     .Length = 60
                     .Letter = String.Empty
@@ -529,7 +529,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientCountryDescriptionField
                     .Documentation = ClientCountryDescriptionField
                     .FieldName = ClientCountryField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = True
                     .Length = 60
                     .Letter = String.Empty
@@ -548,7 +548,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientNoInteriorDescriptionField
                     .Documentation = ClientNoInteriorDescriptionField
                     .FieldName = ClientNoInteriorField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = True
                     .Length = 10
                     .Letter = String.Empty
@@ -567,7 +567,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientoExtNoDescriptionField
                     .Documentation = ClientoExtNoDescriptionField
                     .FieldName = ClientoExtNoField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = False
                     .Length = 20
                     .Letter = String.Empty
@@ -586,7 +586,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientExternalInvoiceNoDescriptionField
                     .Documentation = ClientExternalInvoiceNoDescriptionField
                     .FieldName = ClientExternalInvoiceNoField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = False
                     .Length = 20
                     .Letter = String.Empty
@@ -606,7 +606,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientObservationDescriptionField
                     .Documentation = ClientObservationDescriptionField
                     .FieldName = ClientObservationField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = True
                     .Length = 500
 
@@ -630,7 +630,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientCodeAltDescriptionField
                     .Documentation = ClientCodeAltDescriptionField
                     .FieldName = ClientCodeAltField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = False
 
                     .Length = 100
@@ -650,7 +650,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientNameAlfaNumDescriptionField
                     .Documentation = ClientNameAlfaNumDescriptionField
                     .FieldName = ClientNameAlfaNumField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = False
                     .Hide = True
                     .Length = 250
@@ -675,7 +675,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientNameAlfa2DescriptionField
                     .Documentation = "Nombre del Trabajador"
                     .FieldName = ClientNameAlfa2Field
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = False
                     .Length = 50
                     .Letter = String.Empty
@@ -694,7 +694,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientNameAdditionalDescriptionField
                     .Documentation = "Nombre del Trabajador"
                     .FieldName = ClientNameAdditionalField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = False
                     .Length = 50
                     .Letter = String.Empty
@@ -713,7 +713,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientCreationDateField
                     .Documentation = ClientCreationDateDescriptionField
                     .FieldName = ClientCreationDateField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = False
                     .Hide = True
                     .Length = 4
@@ -735,7 +735,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Documentation = ClientInnactiveDescriptionField
                     .DefaultValue = 0
                     .FieldName = ClientInnactiveField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.CheckBox
+                    .FieldType = FieldTypes.CheckBox
                     .isMandatory = False 'obligatorio
                     .Hide = True
                     .Length = 50
@@ -754,7 +754,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientTrasladoDescriptionField
                     .Documentation = ClientTrasladoDescriptionField
                     .FieldName = ClientTrasladoField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.CheckBox
+                    .FieldType = FieldTypes.CheckBox
                     .isMandatory = False
                     .Hide = True
                     .Length = 50
@@ -777,7 +777,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
 
                     .FieldName = ClientImporteField
 
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.CheckBox
+                    .FieldType = FieldTypes.CheckBox
                     .isMandatory = False
                     .Hide = True
                     .Length = 50
@@ -800,7 +800,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
 
                     .FieldName = ClientPorcentajeField
 
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.CheckBox
+                    .FieldType = FieldTypes.CheckBox
                     .isMandatory = False
                     .Hide = True
                     .Length = 50
@@ -822,7 +822,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
 
                     .FieldName = ClientObservationAddField
 
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.CheckBox
+                    .FieldType = FieldTypes.CheckBox
                     .isMandatory = False
                     .Hide = True
                     .Length = 50
@@ -845,7 +845,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
 
                     .FieldName = ClientPromedioField
 
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.CheckBox
+                    .FieldType = FieldTypes.CheckBox
                     .isMandatory = False
                     .Hide = True
                     .Length = 50
@@ -869,7 +869,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     ' help. Keep FieldName and SectionType in step with that search.
                     .FieldName = Country.TablePrimaryKey
 
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.CheckBox
+                    .FieldType = FieldTypes.CheckBox
                     .isMandatory = False
                     .Hide = True
                     .Length = 0
@@ -891,7 +891,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     ' country. The same naming rule as the country field applies.
                     .FieldName = Functions.StateIdField
 
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.CheckBox
+                    .FieldType = FieldTypes.CheckBox
                     .isMandatory = False
                     .Hide = True
                     .Length = 0
@@ -912,7 +912,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
 
                     .FieldName = ClientSMGField
 
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.TextBox
+                    .FieldType = FieldTypes.TextBox
                     .isMandatory = False
                     .Hide = True
                     .Length = 50
@@ -933,7 +933,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
 
                     .FieldName = ClientGratificacionField
 
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.CheckBox
+                    .FieldType = FieldTypes.CheckBox
                     .isMandatory = False
                     .Hide = True
                     .Length = 50
@@ -953,7 +953,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
 
                     .FieldName = ClientCorreoEnviarField
 
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.DateTimePicker
+                    .FieldType = FieldTypes.DateTimePicker
                     .isMandatory = False
                     .Hide = True
                     .Length = 50
@@ -972,7 +972,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientFechaBajaDescriptionField
                     .Documentation = ClientFechaBajaDescriptionField
                     .FieldName = ClientFechaBajaField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.DateTimePicker
+                    .FieldType = FieldTypes.DateTimePicker
                     .isMandatory = False
                     .Hide = True
                     .Length = 50
@@ -991,7 +991,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = ClientSueldoDiarioDescriptionField
                     .Documentation = ClientSueldoDiarioDescriptionField
                     .FieldName = ClientSueldoDiarioField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.DateTimePicker
+                    .FieldType = FieldTypes.DateTimePicker
                     .isMandatory = False
                     .Hide = True
                     .Length = 50
@@ -1010,7 +1010,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .Description = UmaDescriptionField
                     .Documentation = UmaDescriptionField
                     .FieldName = UmaField
-                    .FieldType = CLS_Template_Field_Collection.FieldTypes.CheckBox
+                    .FieldType = FieldTypes.CheckBox
                     .isMandatory = False
                     .Hide = True
                     .Length = 50
@@ -1047,7 +1047,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .LastUser = gUsuario.Login
                     .Name = BookName
                     .Description = "Permite el registro de proveedores."
-                    .Status = CLS_BookInfo.eStatus.Activo
+                    .Status = CLS_BookInfo.eStatus.Active
                 End With
 
                 _Template = New CLS_Template
@@ -1224,7 +1224,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                                 .PageDescription = "Tabulador predeterminado del Libro Proveedor."
                                 .PageName = "Por Trabajador"
                                 .RelationFieldName = Country.ForeignKeyName
-                                .RelationType = CLS_IntegradorPestanasInfo.eRelationType.Relacionado
+                                .RelationType = CLS_IntegradorPestanasInfo.eRelationType.OneToMany
                             End With
                             _IntegradorPestanasBal.Save(_IntegradorPestanasInfo)
                         End If
@@ -1288,7 +1288,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
             Dim _subconjunto As CLS_SubsetInfo = Nothing
 
             ' Revisar si existe el sub conjunto
-            Dim _subconjuntoBal As New CLS_SubSet
+            Dim _subconjuntoBal As New InternalBooks.CLS_SubSet
             Dim _currentSubconjunto As CLS_SubsetInfo = _subconjuntoBal.GetSubSetConfiguration(m_DefaultSubsetCode)
 
             If Not _currentSubconjunto Is Nothing Then
