@@ -125,10 +125,10 @@ Public Class CLS_CRM : Inherits CLS_AssemblyStructure
 
             ' Countries are verified before states, keeping the same order the books are listed in
             ' GetDefaultBookStruct.
-            CoreFoundation.eBook.BusinessLayer.DefaultBooks.Country.VerifyCountryData()
-            CoreFoundation.eBook.BusinessLayer.DefaultBooks.State.VerifyStateData()
-            With New CLS_ScheduleBAL
-                .VerifyDefaultSchedule()
+            CoreFoundation.eBOOK.DataLayer.DefaultBooks.Country.VerifyCountryData()
+            CoreFoundation.eBOOK.DataLayer.DefaultBooks.State.VerifyStateData()
+            With New InternalBooks.CLS_ScheduleConfigBAL
+                .GetOrInstallDefaultSchedule()
             End With
             CLS_BasicReportsBAL.VerifyBaseReports()
 
@@ -169,7 +169,7 @@ Public Class CLS_CRM : Inherits CLS_AssemblyStructure
                 'Menu Principal  y Books Principales
                 'Modulo CRM ---------------------------------------
                 Dim w_ParentId As Integer = w_MenuData.CreateMenuItem(0, CRM.My.Resources.CLS_CRM, String.Empty, CRM.My.Resources.CLS_CRM)
-                Dim w_bookData As New CLS_Book
+                Dim w_bookData As New eBook.BusinessLayer.CLS_Book
                 'Master
                 Dim w_MasterId As Integer = w_MenuData.CreateMenuItem(w_ParentId, CRM.My.Resources.Common.CaptMenu_Maestro, String.Empty, CRM.My.Resources.CLS_CRM)
                 'Libro de Tablas

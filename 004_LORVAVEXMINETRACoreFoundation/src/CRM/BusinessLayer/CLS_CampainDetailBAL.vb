@@ -10,8 +10,8 @@ Namespace CRM.BusinessLayer
 
         Public Shared Function GetBookStructure(ByVal AssemblyName As String) As CLS_BookStructure
             Return NewBookStructure(AssemblyName, BookName, "Empresas de las campañas",
-                                    NewField(CLS_CampainDetailInfo.FieldName.Campain, "Campaña", "Integer", 4),
-                                    NewField(CLS_CampainDetailInfo.FieldName.Company, "Empresa", "Integer", 4))
+                                    NewField(CLS_CampainDetailInfo.FieldName.Campain, "Campaña", "NUMERO", 4),
+                                    NewField(CLS_CampainDetailInfo.FieldName.Company, "Empresa", "NUMERO", 4))
         End Function
     End Class
 End Namespace

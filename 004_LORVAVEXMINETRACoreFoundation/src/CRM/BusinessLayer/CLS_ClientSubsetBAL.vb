@@ -8,9 +8,9 @@ Namespace CRM.BusinessLayer
     Public Class CLS_ClientSubsetBAL
         Public Shared Function GetBookStructure(ByVal AssemblyName As String) As CLS_BookStructure
             Return NewBookStructure(AssemblyName, DataLayer.CLS_ClientSubsetDAL.BookName, "Grupos de clientes",
-                                    NewField(CLS_ClientSubsetInfo.FieldName.Nombre, "Nombre", "String", 100),
-                                    NewField(CLS_ClientSubsetInfo.FieldName.Descripcion, "Descripción", "String", 255),
-                                    NewField(CLS_ClientSubsetInfo.FieldName.Sentencia, "Sentencia", "String", 4000))
+                                    NewField(CLS_ClientSubsetInfo.FieldName.Nombre, "Nombre", "TEXTO", 100),
+                                    NewField(CLS_ClientSubsetInfo.FieldName.Descripcion, "Descripción", "TEXTO", 255),
+                                    NewField(CLS_ClientSubsetInfo.FieldName.Sentencia, "Sentencia", "TEXTO", 4000))
         End Function
 
         ''' <summary>

@@ -10,7 +10,7 @@ Namespace CRM.BusinessLayer
 
         Public Shared Function GetBookStructure(ByVal AssemblyName As String) As CLS_BookStructure
             Return NewBookStructure(AssemblyName, BookName, "Giros",
-                                    NewField(CLS_CoreBusiness_Info.Field_CoreBusiness, "Giro", "String", 100))
+                                    NewField(CLS_CoreBusiness_Info.Field_CoreBusiness, "Giro", "TEXTO", 100))
         End Function
 
         ''' <summary>

@@ -8,8 +8,8 @@ Namespace CRM.BusinessLayer
     Public Class CLS_GeneralConfigBAL
         Public Shared Function GetBookStructure(ByVal AssemblyName As String) As CLS_BookStructure
             Return NewBookStructure(AssemblyName, DataLayer.CLS_GeneralConfigDAL.BookName, "Configuración general del CRM",
-                                    NewField(DataLayer.CLS_CodeConfigDAL.FieldClientNextCode, "Siguiente código de cliente", "String", 20),
-                                    NewField(DataLayer.CLS_CodeConfigDAL.FieldAllowFrontReplicate, "Replicar al Front", "Integer", 4))
+                                    NewField(DataLayer.CLS_CodeConfigDAL.FieldClientNextCode, "Siguiente código de cliente", "TEXTO", 20),
+                                    NewField(DataLayer.CLS_CodeConfigDAL.FieldAllowFrontReplicate, "Replicar al Front", "NUMERO", 4))
         End Function
     End Class
 End Namespace

@@ -10,9 +10,9 @@ Namespace CRM.BusinessLayer
 
         Public Shared Function GetBookStructure(ByVal AssemblyName As String) As CLS_BookStructure
             Return NewBookStructure(AssemblyName, BookName, "Segmentos de mercado",
-                                    NewField(CLS_MarketSegmentInfo.FieldName.Code, "Código", "String", 20),
-                                    NewField(CLS_MarketSegmentInfo.FieldName.Name, "Nombre", "String", 100),
-                                    NewField(CLS_MarketSegmentInfo.FieldName.Description, "Descripción", "String", 255))
+                                    NewField(CLS_MarketSegmentInfo.FieldName.Code, "Código", "TEXTO", 20),
+                                    NewField(CLS_MarketSegmentInfo.FieldName.Name, "Nombre", "TEXTO", 100),
+                                    NewField(CLS_MarketSegmentInfo.FieldName.Description, "Descripción", "TEXTO", 255))
         End Function
     End Class
 End Namespace

@@ -8,10 +8,10 @@ Namespace CRM.BusinessLayer
     Public Class CLS_ReplicationReportBAL
         Public Shared Function GetBookStructure(ByVal AssemblyName As String) As CLS_BookStructure
             Return NewBookStructure(AssemblyName, DataLayer.CLS_ReplicationReportDAL.BookName, "Reporte de replicación a hoteles",
-                                    NewField(CLS_ReplicationReportInfo.Field_ProcessDate, "Fecha de proceso", "DateTime", 8),
-                                    NewField(CLS_ReplicationReportInfo.Field_HotelId, "Hotel", "Integer", 4),
-                                    NewField(CLS_ReplicationReportInfo.Field_Comment, "Comentario", "String", 500),
-                                    NewField(CLS_ReplicationReportInfo.Field_HasError, "Con error", "Integer", 4))
+                                    NewField(CLS_ReplicationReportInfo.Field_ProcessDate, "Fecha de proceso", "FECHA", 8),
+                                    NewField(CLS_ReplicationReportInfo.Field_HotelId, "Hotel", "NUMERO", 4),
+                                    NewField(CLS_ReplicationReportInfo.Field_Comment, "Comentario", "TEXTO", 500),
+                                    NewField(CLS_ReplicationReportInfo.Field_HasError, "Con error", "NUMERO", 4))
         End Function
     End Class
 End Namespace

@@ -10,8 +10,8 @@ Namespace CRM.BusinessLayer
 
         Public Shared Function GetBookStructure(ByVal AssemblyName As String) As CLS_BookStructure
             Return NewBookStructure(AssemblyName, BookName, "Oficinas de venta",
-                                    NewField(CLS_SalesOfficeInfo.FieldName.Name, "Nombre", "String", 100),
-                                    NewField(CLS_SalesOfficeInfo.FieldName.Description, "Descripción", "String", 255))
+                                    NewField(CLS_SalesOfficeInfo.FieldName.Name, "Nombre", "TEXTO", 100),
+                                    NewField(CLS_SalesOfficeInfo.FieldName.Description, "Descripción", "TEXTO", 255))
         End Function
     End Class
 End Namespace

@@ -10,8 +10,8 @@ Namespace CRM.BusinessLayer
 
         Public Shared Function GetBookStructure(ByVal AssemblyName As String) As CLS_BookStructure
             Return NewBookStructure(AssemblyName, BookName, "Ejecutivos de venta",
-                                    NewField(CLS_SalesOffice_ExecutiveInfo.FieldName.SalesOfficeId, "Oficina de venta", "Integer", 4),
-                                    NewField(CLS_SalesOffice_ExecutiveInfo.FieldName.ExecutiveId, "Ejecutivo", "Integer", 4))
+                                    NewField(CLS_SalesOffice_ExecutiveInfo.FieldName.SalesOfficeId, "Oficina de venta", "NUMERO", 4),
+                                    NewField(CLS_SalesOffice_ExecutiveInfo.FieldName.ExecutiveId, "Ejecutivo", "NUMERO", 4))
         End Function
     End Class
 End Namespace

@@ -9,14 +9,14 @@ Namespace Front.BusinessLayer
     Public Class CLS_GeneralConfigBAL
         Public Shared Function GetBookStructure(ByVal AssemblyName As String) As CLS_BookStructure
             Return NewBookStructure(AssemblyName, Front.EntityObjects.CLS_GeneralConfigInfo.BookName, "Configuración general del Front",
-                                    NewField(CLS_GeneralConfigInfo.Field_Tab_EstBookId, "Tab_EstBookId", "Integer", 4),
-                                    NewField(CLS_GeneralConfigInfo.Field_Tabcia73BookId, "Tabcia73BookId", "Integer", 4),
-                                    NewField(CLS_GeneralConfigInfo.Field_Db_DatosBookId, "Db_DatosBookId", "Integer", 4),
-                                    NewField(CLS_GeneralConfigInfo.Field_Db_CapctBookId, "Db_CapctBookId", "Integer", 4),
-                                    NewField(CLS_GeneralConfigInfo.Field_Tab_tcBookId, "Tab_tcBookId", "Integer", 4),
-                                    NewField(CLS_GeneralConfigInfo.Field_Tab_htBookId, "Tab_htBookId", "Integer", 4),
-                                    NewField(CLS_GeneralConfigInfo.Field_TabConfBookId, "TabConfBookId", "Integer", 4),
-                                    NewField(CLS_GeneralConfigInfo.Field_FR240010BookId, "FR240010BookId", "Integer", 4))
+                                    NewField(CLS_GeneralConfigInfo.Field_Tab_EstBookId, "Tab_EstBookId", "NUMERO", 4),
+                                    NewField(CLS_GeneralConfigInfo.Field_Tabcia73BookId, "Tabcia73BookId", "NUMERO", 4),
+                                    NewField(CLS_GeneralConfigInfo.Field_Db_DatosBookId, "Db_DatosBookId", "NUMERO", 4),
+                                    NewField(CLS_GeneralConfigInfo.Field_Db_CapctBookId, "Db_CapctBookId", "NUMERO", 4),
+                                    NewField(CLS_GeneralConfigInfo.Field_Tab_tcBookId, "Tab_tcBookId", "NUMERO", 4),
+                                    NewField(CLS_GeneralConfigInfo.Field_Tab_htBookId, "Tab_htBookId", "NUMERO", 4),
+                                    NewField(CLS_GeneralConfigInfo.Field_TabConfBookId, "TabConfBookId", "NUMERO", 4),
+                                    NewField(CLS_GeneralConfigInfo.Field_FR240010BookId, "FR240010BookId", "NUMERO", 4))
         End Function
     End Class
 End Namespace
