@@ -81,6 +81,26 @@ Public Class CoreOtherTests
         Assert.Null(Satellite.Version)
     End Sub
 
+    <Fact>
+    Public Sub ProjectConfigurationTakesEachDatabaseOfTheProject()
+        Dim Previous = [GLOBAL].gUsuario
+        Try
+            [GLOBAL].gUsuario = New Classes.CLS_USUARIO With {.Login = "alopez"}
+            Dim Project As New CLS_ProjectInfo With {.Id = 7, .ProjectKey = "P07", .ConfigurationName = "Hotel Centro", .IdSerial = 3, .LicenseSerial = "SERIE",
+                .EbookServer = "127.0.0.1", .EbookUser = "sa", .EbookPassword = "x", .EbookDatabase = "eBook_P07",
+                .PasswordServer = "127.0.0.1", .PasswordUser = "sa", .PasswordPassword = "x", .PasswordDatabase = "Pass_P07",
+                .WelraviaServer = "127.0.0.1", .WelraviaUser = "sa", .WelraviaPassword = "x", .WelraviaDatabase = "Welravia_P07"}
+            Dim Config As CLS_Config99 = New Chk_Net.BusinessLayer.CLS_Project().GetConnectionStringsObject(Project)
+            Assert.Equal("eBook_P07", New SqlClient.SqlConnectionStringBuilder(Config.CONN_STRING_BOOK).InitialCatalog)
+            Assert.Equal("Pass_P07", New SqlClient.SqlConnectionStringBuilder(Config.CONN_STRING_PASS).InitialCatalog)
+            Assert.Equal("Welravia_P07", New SqlClient.SqlConnectionStringBuilder(Config.CONN_STRING_SIST).InitialCatalog)
+            Assert.Equal("7", Config.ProjectCode)
+            Assert.Equal("3", Config.LicenseCode)
+        Finally
+            [GLOBAL].gUsuario = Previous
+        End Try
+    End Sub
+
 End Class
 
 ''' <summary>
