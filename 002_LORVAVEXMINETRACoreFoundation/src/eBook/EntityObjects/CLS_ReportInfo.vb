@@ -54,11 +54,16 @@ Public Class CLS_ReportInfo
     ''' <summary>
     ''' The values are explicit, so reordering members keeps 0 to 2 fixed.
     ''' </summary>
+    ''' <summary>Program key (ProgramSec) of the files attached to a report, such as its preview.</summary>
+    Public Const EntitySecName As String = "CONF_REPORTES"
+
     Public Enum eReportType
         ReportesDeUsuario = 0
         ReportesDeLosModulos = 1
         ReportesInternos = 2
         WorkSpace = 3
+        ''' <summary>Report run from its own SQL statement.</summary>
+        SQLQuery = 4
     End Enum
 #End Region
 End Class
