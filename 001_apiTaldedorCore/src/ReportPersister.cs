@@ -52,7 +52,7 @@ internal sealed class ReportPersister
 		// description always follow the embedded resource.
 		report.Name = reportName;
 		report.Description = StringTable.a(-1128270939);
-		report.ReportType = CLS_ReportInfo.eReportType.clstSQL;
+		report.ReportType = CLS_ReportInfo.eReportType.SQLQuery;
 		report.SQLStatement = sqlStatement;
 		// The question list is rebuilt in full on every call; its order is the order in which the
 		// prompts are defined.
@@ -148,7 +148,7 @@ internal sealed class ReportPersister
 		}
 		report.Name = reportName;
 		report.Description = StringTable.a(-1128271285);
-		report.ReportType = CLS_ReportInfo.eReportType.clstSQL;
+		report.ReportType = CLS_ReportInfo.eReportType.SQLQuery;
 		report.SQLStatement = sqlStatement;
 		List<CLS_ReportQuestionInfo> questions = new List<CLS_ReportQuestionInfo>();
 		questions.Add(new CLS_ReportQuestionInfo
