@@ -196,6 +196,70 @@ Public Class EbookCoreTests
         Assert.Null(Files.GetFileAttach(Id, False).FileData)
     End Sub
 
+    ' Every text, image and file read through the Designer properties of CoreFoundation's My.Resources modules
+    ' (My.Resources, My.Resources.Imagenes, CRM.My.Resources, Front.My.Resources and their nested classes) has a value.
+    ' Left out by name: the resource names the code itself hides, and the database scripts of the schema.
+    <Fact>
+    Public Sub EveryResourceTheCodeReadsHasAValue()
+        Dim Hidden As String() = {"_Bg59msVwqpHhIRufawNvdb", "_Bjmq4XVmogqlWniEkixGep", "_IFzmNLa7YmU5TVQoOKoD58", "_Bk5U4fjouffH2bjTsCj6bo"}
+        Dim Schema As String() = {"CreateDatabaseScript", "PassCreateDatabaseScript", "WelraviaCreateDatabaseScript", "UpgradeScript", "PassUpgradeScript",
+                                  "WelraviaUpgradeScript", "SPUpdateRelationalCreateScript", "SPSaveRelationalCreateScript", "SplitFunctionCreateScript",
+                                  "MinetraCreateDatabaseScript", "MinetraUpgradeScript"}
+        Dim Missing As New List(Of String)
+        Dim Read As Integer = 0
+        For Each ResourceType As Type In GetType(CLS_EBOOKSTRUCT).Assembly.GetTypes()
+            Dim Outer As Type = ResourceType
+            While Outer.DeclaringType IsNot Nothing
+                Outer = Outer.DeclaringType
+            End While
+            If Outer.Namespace Is Nothing OrElse Not Outer.Namespace.EndsWith(".My.Resources") Then Continue For
+            For Each Resource As System.Reflection.PropertyInfo In ResourceType.GetProperties(System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.DeclaredOnly)
+                If Resource.Name = "ResourceManager" OrElse Resource.Name = "Culture" OrElse Hidden.Contains(Resource.Name) OrElse Schema.Contains(Resource.Name) Then Continue For
+                Read += 1
+                Try
+                    If Resource.GetValue(Nothing) Is Nothing Then Missing.Add(ResourceType.FullName & "." & Resource.Name)
+                Catch ex As System.Reflection.TargetInvocationException
+                    Missing.Add(ResourceType.FullName & "." & Resource.Name & ": " & ex.InnerException.Message)
+                End Try
+            Next
+        Next
+        Assert.True(Read > 300, "resources read: " & Read)
+        Assert.True(Missing.Count = 0, String.Join(Environment.NewLine, Missing))
+    End Sub
+
+    ' Every form and user control of CoreFoundation can be created (their designers read their .resx).
+    <Fact>
+    Public Sub EveryCoreFormAndControlCanBeCreated()
+        Dim Failures As New List(Of String)
+        Dim Tried As Integer = 0
+        For Each FormType As Type In GetType(CLS_EBOOKSTRUCT).Assembly.GetTypes()
+            If FormType.IsAbstract OrElse Not (GetType(System.Windows.Forms.Form).IsAssignableFrom(FormType) OrElse GetType(System.Windows.Forms.UserControl).IsAssignableFrom(FormType)) Then Continue For
+            Dim Constructor = FormType.GetConstructors().OrderBy(Function(c) c.GetParameters().Length).FirstOrDefault()
+            If Constructor Is Nothing Then Continue For
+            Tried += 1
+            Try
+                Dim Args = Constructor.GetParameters().Select(Function(p) CoreArgumentFor(p.ParameterType)).ToArray()
+                Using Created As System.Windows.Forms.Control = CType(Constructor.Invoke(Args), System.Windows.Forms.Control)
+                End Using
+            Catch ex As Exception
+                Failures.Add(FormType.Name & ": " & If(ex.InnerException, ex).ToString())
+            End Try
+        Next
+        Assert.True(Tried >= 15, "forms found: " & Tried)
+        Assert.True(Failures.Count = 0, String.Join(Environment.NewLine, Failures))
+    End Sub
+
+    Private Shared Function CoreArgumentFor(ByVal ParameterType As Type) As Object
+        If ParameterType Is GetType(String) Then Return String.Empty
+        If ParameterType Is GetType(DataTable) Then Return New DataTable("Variables")
+        If ParameterType.IsAssignableFrom(GetType(System.Windows.Forms.Panel)) Then Return New System.Windows.Forms.Panel()
+        If ParameterType.IsValueType OrElse ParameterType.GetConstructor(Type.EmptyTypes) IsNot Nothing Then Return Activator.CreateInstance(ParameterType)
+        ' A control that takes another control (CTRL_SELFILTRO takes its CTRL_FILTRO): that one is made the same way.
+        Dim Constructor = ParameterType.GetConstructors().OrderBy(Function(c) c.GetParameters().Length).FirstOrDefault()
+        If Constructor Is Nothing OrElse Not GetType(System.Windows.Forms.Control).IsAssignableFrom(ParameterType) Then Return Nothing
+        Return Constructor.Invoke(Constructor.GetParameters().Select(Function(p) CoreArgumentFor(p.ParameterType)).ToArray())
+    End Function
+
     Private Class BookInsertScript
         Inherits CLS_Conf_Bloq
         Public Function Script(ByVal Book As CLS_BookInfo) As String
