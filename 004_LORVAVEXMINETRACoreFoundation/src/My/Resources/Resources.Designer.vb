@@ -2187,6 +2187,10 @@ Namespace My.Resources
 
         End Class
 
+
+    End Module
+End Namespace
+
 ''' <summary>
 ''' Database scripts kept as text files (Scripts\*.sql) and read as strings.
 ''' </summary>
