@@ -10,7 +10,7 @@ Public Class FRM_Principal
     Inherits Form
 
     Public ReadOnly Herramientas As CTRL_TOOLHERRAMIENTAS
-    Public ReadOnly Menu As New MenuStrip()
+    Public ReadOnly MenuPrincipal As New MenuStrip()
 
     Public Sub New(ByVal Usuario As CLS_USUARIO)
         Me.Text = String.Format("LORVAVEX MINETRA - {0} ({1})", Usuario.Nombre, [GLOBAL].CONFIG.Ambiente)
@@ -24,10 +24,10 @@ Public Class FRM_Principal
         For Each Fila As DataRow In New CLS_MENU([GLOBAL].CONFIG.WelraviaConnectionString).GetMenuForUser(Usuario).Rows
             Opciones.DropDownItems.Add(New ToolStripMenuItem(Fila("mendes").ToString().Trim()) With {.Tag = Fila("id")})
         Next
-        Menu.Items.Add(Opciones)
-        Me.MainMenuStrip = Menu
+        MenuPrincipal.Items.Add(Opciones)
+        Me.MainMenuStrip = MenuPrincipal
 
         Me.Controls.Add(Herramientas)
-        Me.Controls.Add(Menu)
+        Me.Controls.Add(MenuPrincipal)
     End Sub
 End Class

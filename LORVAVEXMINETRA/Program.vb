@@ -1,6 +1,7 @@
 Imports LORVAVEX.EVRERA
 Imports LORVAVEX.EVRERA.BusinessLayer
 Imports LORVAVEX.EVRERA.Classes
+Imports LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
 
 ''' <summary>
 ''' The program's start: reads the configuration into [GLOBAL].CONFIG, runs the licence check and
@@ -37,12 +38,18 @@ Public Module Program
     End Sub
 
     ''' <summary>
-    ''' What runs behind the licence check: the login (which fills [GLOBAL].gUsuario) and the main
-    ''' window with the tool bar and the user's menu. Returns Nothing when the user cancels.
+    ''' What runs behind the licence check: the login (which fills [GLOBAL].gUsuario), the verification
+    ''' of the project's databases, and the main window with the tool bar and the user's menu. Returns
+    ''' Nothing when the user cancels.
     ''' </summary>
     Public Function Iniciar() As Form
         [GLOBAL].gUsuario = New CLS_USUARIO()
         If Not Funciones.login_([GLOBAL].gUsuario) OrElse Not [GLOBAL].gUsuario.Existe Then Return Nothing
+
+        Dim Proyecto As New CLS_Project()
+        Proyecto.VerifyEbookDatabaseSchema([GLOBAL].CONFIG)
+        Proyecto.VerifyPasswordsDatabaseSchema([GLOBAL].CONFIG)
+        Proyecto.VerifyWelraviaDatabaseSchema([GLOBAL].CONFIG)
 
         Return New FRM_Principal([GLOBAL].gUsuario)
     End Function
