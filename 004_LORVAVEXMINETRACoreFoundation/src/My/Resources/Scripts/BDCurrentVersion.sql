@@ -209,6 +209,26 @@ BEGIN
     UPDATE ID_RELACIONAL_eBook SET CVE_ENC = @CVE_ENC WHERE CVE_BLOQ = @CVE_ID_REL AND NUM_DOC = @NUM_DOC;
 END');
 
+-- ---------------------------------------------------------------- accounts (DefaultBooks CLS_CuentaContableBAL.VerifyCuentasContables, CLS_DB)
+-- The accounts of the accounting catalogue (book eCuentaContable) whose code is @MatchName or starts with it, down to
+-- level @ConsultaNivel, as Cve_Cta_Contable; @FilterName, @FilterValue and @MatchValue are the column, value and level
+-- the caller filters by, kept as it passes them.
+IF OBJECT_ID(N'spActCtasBan') IS NOT NULL DROP PROCEDURE spActCtasBan;
+EXEC(N'CREATE PROCEDURE spActCtasBan @FilterName nvarchar(128), @FilterValue int, @MatchName nvarchar(50), @MatchValue int, @ConsultaNivel int
+AS
+BEGIN
+    SET NOCOUNT ON;
+    DECLARE @Table nvarchar(128) = (SELECT TOP 1 nombre FROM ebook_documentos_capturados_enc WHERE nom_tabla = N''eCuentaContable'');
+    IF @Table IS NULL OR OBJECT_ID(@Table) IS NULL
+    BEGIN
+        SELECT CAST(NULL AS nvarchar(50)) AS Cve_Cta_Contable WHERE 1 = 0;
+        RETURN;
+    END
+    DECLARE @Sql nvarchar(max) = N''SELECT CveCtaContable AS Cve_Cta_Contable FROM '' + QUOTENAME(@Table)
+        + N'' WHERE LEFT(CveCtaContable, LEN(@Match)) = @Match AND ISNULL(NivelSum, 0) <= @Nivel AND ISNULL(ELIMINADO, 0) = 0 ORDER BY CveCtaContable'';
+    EXEC sp_executesql @Sql, N''@Match nvarchar(50), @Nivel int'', @Match = @MatchName, @Nivel = @ConsultaNivel;
+END');
+
 -- ---------------------------------------------------------------- functions
 -- CLS_INTERNALBOOKSTRUCT: 'COLUMN|type|size,COLUMN|type|size' as rows (CVE_CAM, NOM_PRO, TAM_PRO).
 IF OBJECT_ID(N'dbo.DEFINICTAL') IS NOT NULL DROP FUNCTION dbo.DEFINICTAL;

@@ -607,6 +607,33 @@ CREATE TABLE TR_BOOK_CATALOG (Id int IDENTITY(1,1) PRIMARY KEY, ListId int NULL,
 CREATE TABLE BLP005 (Cve_Titul int NOT NULL PRIMARY KEY, Titulo nvarchar(255) NULL);
 CREATE TABLE CPROJECT7 (Cve_Doc int NOT NULL PRIMARY KEY, Bookid int NULL);
 
+-- ============================================================ complementary template controls (InternalBooks CLS_ComplementaryTemplateControls)
+CREATE TABLE coen_compcontrols_bd (
+    id           int IDENTITY(1,1) PRIMARY KEY,
+    name         nvarchar(128) NULL,
+    caption      nvarchar(255) NULL,
+    control_type int NULL,
+    coord_x      int NULL,
+    coord_y      int NULL,
+    template_id  int NULL,
+    page_index   int NULL,
+    height       int NULL,
+    width        int NULL,
+    source_type  int NULL,
+    source_id    int NULL,
+    tabindex     int NULL,
+    baja         nvarchar(50) NULL
+);
+CREATE TABLE coen_compcontrolrelations (
+    id               int IDENTITY(1,1) PRIMARY KEY,
+    control_id       int NULL,
+    book_sourcefield nvarchar(128) NULL,
+    target_prompt    nvarchar(255) NULL,
+    fch_alta         datetime NULL,
+    autor_alta       nvarchar(50) NULL,
+    baja             nvarchar(50) NULL
+);
+
 -- ============================================================ first-generation books (eBook CLS_BLOQUE, CLS_PLANTILLA,
 -- CLS_GridColumnBase, CLS_INTERNALBOOKSTRUCT, CLS_Reportes, CLS_SESS_VARS, CLS_SESS_WS, CLS_TAB_EST, CLS_TEMPLATEFILTERS,
 -- CLS_CONFIGIMPORTEXCEL, CTRL_PNLBOOKPROMPTS). CLS_BLOQUE inserts into BLOQUE without a column list, in this order.
