@@ -45,7 +45,7 @@ Public Class SchemaTests
         AssertAll(StructTables(LORVAVEX.MINETRA.CoreFoundation.eBook.CLS_EBOOKSTRUCT.getTableStruct()), EbookTables, Info.EbookDatabase)
         AssertAll({"CL_LIBROS", "TB_CONF_DOC", "DOC_CVE02", "DOC_GRL01", "Doc_Num03", "dtic_sch_doc", "dtic_sec_tpl", "eBOOK_AREAS",
                    "ebook_documentos_capturados_enc", "ebook_documentos_capturados_details", "CNF_REPORTES", "cfg_tab_est",
-                   "VW_PROCNASA", "FileAttach", "Bitacora", "CONF20", "BLOQUE", "TEMPLATECONF"}, EbookTables, Info.EbookDatabase)
+                   "VW_PROCNASA", "FileAttach", "Bitacora", "CONF20", "BLOQUE", "TEMPLATECONF", "PROCNASALOCALLICENSE"}, EbookTables, Info.EbookDatabase)
         AssertAll({"MINETRA_CORE_CFG_DOCS_GRL01_INSERT", "MINETRA_CORE_CFG_DOCS_GRL01_UPDATE", "MINETRA_CORE_CFG_DOCS_GRL01_DELETE",
                    "MINETRA_CORE_CFG_DOCS_GRL01_BY_PK", "MINETRA_CORE_CFG_DOCS_GRL01_FINDBY", "MINETRA_CORE_CFG_DOCS_GRL01_HELP_FINDBY",
                    "SP_TB_CONF_REL_DS_doc_delete_record", "SP_TB_CONF_REL_DS_doc_delete_record_logic", "usp_Change_BookId",

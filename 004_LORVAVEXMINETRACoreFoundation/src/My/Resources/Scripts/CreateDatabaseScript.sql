@@ -634,6 +634,33 @@ CREATE TABLE coen_compcontrolrelations (
     baja             nvarchar(50) NULL
 );
 
+-- ============================================================ local licence and satellites (CHK_NET DataLayer CLS_LocalLicense,
+-- CLS_SatelliteDAL): one row of encrypted text (base64) per value.
+CREATE TABLE PROCNASALOCALLICENSE (
+    LICNID    nvarchar(max) NULL,
+    PROJID    nvarchar(max) NULL,
+    CLNID     nvarchar(max) NULL,
+    CLTYPE    nvarchar(max) NULL,
+    XPRDT     nvarchar(max) NULL,
+    LSTVRFDT  nvarchar(max) NULL,
+    ISLIBRARY nvarchar(max) NULL,
+    LICCD     nvarchar(max) NULL,
+    LICSTA    nvarchar(max) NULL,
+    LICTYP    nvarchar(max) NULL,
+    MXPJT     nvarchar(max) NULL,
+    MXUSRS    nvarchar(max) NULL,
+    PDTCN     nvarchar(max) NULL,
+    PRJNM     nvarchar(max) NULL
+);
+CREATE TABLE Satellite (
+    ProgramCode    nvarchar(50) NOT NULL,
+    SerialKey      nvarchar(max) NULL,
+    CreationDate   datetime NULL,
+    IsActive       bit NULL,
+    ExpirationDate nvarchar(max) NULL,
+    Version        nvarchar(50) NULL
+);
+
 -- ============================================================ first-generation books (eBook CLS_BLOQUE, CLS_PLANTILLA,
 -- CLS_GridColumnBase, CLS_INTERNALBOOKSTRUCT, CLS_Reportes, CLS_SESS_VARS, CLS_SESS_WS, CLS_TAB_EST, CLS_TEMPLATEFILTERS,
 -- CLS_CONFIGIMPORTEXCEL, CTRL_PNLBOOKPROMPTS). CLS_BLOQUE inserts into BLOQUE without a column list, in this order.
