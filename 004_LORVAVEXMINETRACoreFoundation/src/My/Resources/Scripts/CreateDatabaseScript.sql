@@ -607,6 +607,60 @@ CREATE TABLE TR_BOOK_CATALOG (Id int IDENTITY(1,1) PRIMARY KEY, ListId int NULL,
 CREATE TABLE BLP005 (Cve_Titul int NOT NULL PRIMARY KEY, Titulo nvarchar(255) NULL);
 CREATE TABLE CPROJECT7 (Cve_Doc int NOT NULL PRIMARY KEY, Bookid int NULL);
 
+-- ============================================================ complementary template controls (InternalBooks CLS_ComplementaryTemplateControls)
+CREATE TABLE coen_compcontrols_bd (
+    id           int IDENTITY(1,1) PRIMARY KEY,
+    name         nvarchar(128) NULL,
+    caption      nvarchar(255) NULL,
+    control_type int NULL,
+    coord_x      int NULL,
+    coord_y      int NULL,
+    template_id  int NULL,
+    page_index   int NULL,
+    height       int NULL,
+    width        int NULL,
+    source_type  int NULL,
+    source_id    int NULL,
+    tabindex     int NULL,
+    baja         nvarchar(50) NULL
+);
+CREATE TABLE coen_compcontrolrelations (
+    id               int IDENTITY(1,1) PRIMARY KEY,
+    control_id       int NULL,
+    book_sourcefield nvarchar(128) NULL,
+    target_prompt    nvarchar(255) NULL,
+    fch_alta         datetime NULL,
+    autor_alta       nvarchar(50) NULL,
+    baja             nvarchar(50) NULL
+);
+
+-- ============================================================ local licence and satellites (CHK_NET DataLayer CLS_LocalLicense,
+-- CLS_SatelliteDAL): one row of encrypted text (base64) per value.
+CREATE TABLE PROCNASALOCALLICENSE (
+    LICNID    nvarchar(max) NULL,
+    PROJID    nvarchar(max) NULL,
+    CLNID     nvarchar(max) NULL,
+    CLTYPE    nvarchar(max) NULL,
+    XPRDT     nvarchar(max) NULL,
+    LSTVRFDT  nvarchar(max) NULL,
+    ISLIBRARY nvarchar(max) NULL,
+    LICCD     nvarchar(max) NULL,
+    LICSTA    nvarchar(max) NULL,
+    LICTYP    nvarchar(max) NULL,
+    MXPJT     nvarchar(max) NULL,
+    MXUSRS    nvarchar(max) NULL,
+    PDTCN     nvarchar(max) NULL,
+    PRJNM     nvarchar(max) NULL
+);
+CREATE TABLE Satellite (
+    ProgramCode    nvarchar(50) NOT NULL,
+    SerialKey      nvarchar(max) NULL,
+    CreationDate   datetime NULL,
+    IsActive       bit NULL,
+    ExpirationDate nvarchar(max) NULL,
+    Version        nvarchar(50) NULL
+);
+
 -- ============================================================ first-generation books (eBook CLS_BLOQUE, CLS_PLANTILLA,
 -- CLS_GridColumnBase, CLS_INTERNALBOOKSTRUCT, CLS_Reportes, CLS_SESS_VARS, CLS_SESS_WS, CLS_TAB_EST, CLS_TEMPLATEFILTERS,
 -- CLS_CONFIGIMPORTEXCEL, CTRL_PNLBOOKPROMPTS). CLS_BLOQUE inserts into BLOQUE without a column list, in this order.
