@@ -61,46 +61,46 @@ Public Class CLS_DOC_GRL01
     Protected Friend Overridable Function GetInsertScript() As String
         Try
 
-            Dim sSQL As String = "[MINETRA_CORE_CFG_DOCS_GRL01_INSERT] " &
+            Dim sSQL As String = "EXEC [MINETRA_CORE_CFG_DOCS_GRL01_INSERT] " &
             Cve_Doc & ", " &
-            sqlEscape(Dato_Gen) & ", " &
-            F_Obs & ", " &
+            "N'" & sqlEscape(Dato_Gen) & "', " &
+            "'" & F_Obs & "', " &
             C_Dato & ", " &
-            O_Dato & ", " &
+            "'" & O_Dato & "', " &
             Coord_X & ", " &
             Coord_Y & ", " &
-            Tipo_Sec & ", " &
+            "'" & Tipo_Sec & "', " &
             Longitud & ", " &
             Idx_Tab & ", " &
             Width & ", " &
-            sqlEscape(Nom_Col) & ", " &
-            sqlEscape(Cmp_Padre) & ", " &
-            sqlEscape(Cmp_Filtro) & ", " &
+            "N'" & sqlEscape(Nom_Col) & "', " &
+            "N'" & sqlEscape(Cmp_Padre) & "', " &
+            "N'" & sqlEscape(Cmp_Filtro) & "', " &
             Plantilla & ", " &
-            sqlEscape(Cmp_Binding) & ", " &
-            Llave & ", " &
+            "N'" & sqlEscape(Cmp_Binding) & "', " &
+            "'" & Llave & "', " &
             Tab_Bng & ", " &
-            Oculto & ", " &
-            Unico & ", " &
-            Multiple & ", " &
-            SoloLectura & ", " &
-            CmpBase & ", " &
-            Rel_Def & ", " &
-            sqlEscape(Nombre) & ", " &
-            sqlEscape(Documentacion) & ", " &
-            sqlEscape(ValidacionEsp) & ", " &
-            sqlEscape(FuncionEsp) & ", " &
-            FuncionAutomatica & ", " &
-            sqlEscape(DefValue) & ", " &
+            "'" & Oculto & "', " &
+            "'" & Unico & "', " &
+            "'" & Multiple & "', " &
+            "'" & SoloLectura & "', " &
+            "'" & CmpBase & "', " &
+            "'" & Rel_Def & "', " &
+            "N'" & sqlEscape(Nombre) & "', " &
+            "N'" & sqlEscape(Documentacion) & "', " &
+            "N'" & sqlEscape(ValidacionEsp) & "', " &
+            "N'" & sqlEscape(FuncionEsp) & "', " &
+            "'" & FuncionAutomatica & "', " &
+            "N'" & sqlEscape(DefValue) & "', " &
             IIf(HourType, 1, 0) & ", " &
             IIf(Multilinea, 1, 0) & ", " &
             Field_is_Email & ", " &
             Page_Index & ", " &
             m_EnvironmentVariable & ", " &
-            sqlEscape(DisplayFormat) & ", " &
-            ActualizaChecka & ", " &
-            sqlEscape(FunctionInParameters) & ", " &
-            sqlEscape(FunctionOutParameters) & ""
+            "N'" & sqlEscape(DisplayFormat) & "', " &
+            "'" & ActualizaChecka & "', " &
+            "N'" & sqlEscape(FunctionInParameters) & "', " &
+            "N'" & sqlEscape(FunctionOutParameters) & "'"
             Return sSQL
 
         Catch ex As Exception
@@ -135,70 +135,46 @@ Public Class CLS_DOC_GRL01
     Public Function GetUpdateScript() As String
 
         Try
-            Dim sSQL As String = "[MINETRA_CORE_CFG_DOCS_GRL01_UPDATE] " &
+            Dim sSQL As String = "EXEC [MINETRA_CORE_CFG_DOCS_GRL01_UPDATE] " &
             Cve_Doc & ", " &
-            sqlEscape(Dato_Gen) & ", " &
-            F_Obs & ", " &
+            "N'" & sqlEscape(Dato_Gen) & "', " &
+            "'" & F_Obs & "', " &
             C_Dato & ", " &
-            O_Dato & ", " &
+            "'" & O_Dato & "', " &
             Coord_X & ", " &
             Coord_Y & ", " &
-            Tipo_Sec & ", " &
+            "'" & Tipo_Sec & "', " &
             Longitud & ", " &
             Idx_Tab & ", " &
             Width & ", " &
-            sqlEscape(Nom_Col) & ", " &
-            sqlEscape(Cmp_Padre) & ", " &
-            sqlEscape(Cmp_Filtro) & ", " &
+            "N'" & sqlEscape(Nom_Col) & "', " &
+            "N'" & sqlEscape(Cmp_Padre) & "', " &
+            "N'" & sqlEscape(Cmp_Filtro) & "', " &
             Plantilla & ", " &
-            sqlEscape(Cmp_Binding) & ", " &
-            Llave & ", " &
+            "N'" & sqlEscape(Cmp_Binding) & "', " &
+            "'" & Llave & "', " &
             Tab_Bng & ", " &
-            Oculto & ", " &
-            Unico & ", " &
-            Multiple & ", " &
-            SoloLectura & ", " &
-            CmpBase & ", " &
-            Rel_Def & ", " &
-            sqlEscape(Nombre) & ", " &
-            sqlEscape(Documentacion) & ", " &
-            sqlEscape(ValidacionEsp) & ", " &
-            sqlEscape(FuncionEsp) & ", " &
-            FuncionAutomatica & ", " &
-            sqlEscape(DefValue) & ", " &
+            "'" & Oculto & "', " &
+            "'" & Unico & "', " &
+            "'" & Multiple & "', " &
+            "'" & SoloLectura & "', " &
+            "'" & CmpBase & "', " &
+            "'" & Rel_Def & "', " &
+            "N'" & sqlEscape(Nombre) & "', " &
+            "N'" & sqlEscape(Documentacion) & "', " &
+            "N'" & sqlEscape(ValidacionEsp) & "', " &
+            "N'" & sqlEscape(FuncionEsp) & "', " &
+            "'" & FuncionAutomatica & "', " &
+            "N'" & sqlEscape(DefValue) & "', " &
             IIf(HourType, 1, 0) & ", " &
             IIf(Multilinea, 1, 0) & ", " &
             Field_is_Email & ", " &
             Page_Index & ", " &
             m_EnvironmentVariable & ", " &
-            sqlEscape(DisplayFormat) & ", " &
-            sqlEscape(FunctionInParameters) & ", " &
-            sqlEscape(FunctionOutParameters) & ", " &
-            Id_Dato01 & "" & "" & "" &
-            sqlEscape(Dato_Gen) & "" &
-            Longitud & "" &
-            O_Dato & "" &
-            C_Dato & "" &
-            sqlEscape(Cmp_Padre) & "" &
-            sqlEscape(Cmp_Filtro) & "" &
-            sqlEscape(Cmp_Binding) & "" &
-            Llave & "" &
-            Tab_Bng & "" &
-            Unico & "" &
-            Multiple & "" &
-            Rel_Def & "" &
-            sqlEscape(Documentacion) & "" &
-            sqlEscape(ValidacionEsp) & "" &
-            sqlEscape(FuncionEsp) & "" &
-            FuncionAutomatica & "" &
-            IIf(HourType, 1, 0) & ", " &
-            IIf(Multilinea, 1, 0) & ", " &
-            Field_is_Email & "" &
-            sqlEscape(FunctionInParameters) & ", " &
-            sqlEscape(FunctionOutParameters) & "" &
-            sqlEscape(Nombre) & "" &
-            Tipo_Sec & "" &
-            Id_Dato01 & "" & ""
+            "N'" & sqlEscape(DisplayFormat) & "', " &
+            "N'" & sqlEscape(FunctionInParameters) & "', " &
+            "N'" & sqlEscape(FunctionOutParameters) & "', " &
+            Id_Dato01
             Return sSQL
 
         Catch ex As Exception
@@ -212,74 +188,48 @@ Public Class CLS_DOC_GRL01
     Public Function GetUpdateScript(ByVal TemplateId As Integer, ByVal SectionType As String, ByVal FieldName As String) As String
 
         Try
-            Dim sSQL As String = "[MINETRA_CORE_CFG_DOCS_GRL01_UPDATE] " &
+            Dim sSQL As String = "EXEC [MINETRA_CORE_CFG_DOCS_GRL01_UPDATE] " &
             Cve_Doc & ", " &
-            sqlEscape(Dato_Gen) & ", " &
-            F_Obs & ", " &
+            "N'" & sqlEscape(Dato_Gen) & "', " &
+            "'" & F_Obs & "', " &
             C_Dato & ", " &
-            O_Dato & ", " &
+            "'" & O_Dato & "', " &
             Coord_X & ", " &
             Coord_Y & ", " &
-            Tipo_Sec & ", " &
+            "'" & Tipo_Sec & "', " &
             Longitud & ", " &
             Idx_Tab & ", " &
             Width & ", " &
-            sqlEscape(Nom_Col) & ", " &
-            sqlEscape(Cmp_Padre) & ", " &
-            sqlEscape(Cmp_Filtro) & ", " &
+            "N'" & sqlEscape(Nom_Col) & "', " &
+            "N'" & sqlEscape(Cmp_Padre) & "', " &
+            "N'" & sqlEscape(Cmp_Filtro) & "', " &
             Plantilla & ", " &
-            sqlEscape(Cmp_Binding) & ", " &
-            Llave & ", " &
+            "N'" & sqlEscape(Cmp_Binding) & "', " &
+            "'" & Llave & "', " &
             Tab_Bng & ", " &
-            Oculto & ", " &
-            Unico & ", " &
-            Multiple & ", " &
-            SoloLectura & ", " &
-            CmpBase & ", " &
-            Rel_Def & ", " &
-            sqlEscape(Nombre) & ", " &
-            sqlEscape(Documentacion) & ", " &
-            sqlEscape(ValidacionEsp) & ", " &
-            sqlEscape(FuncionEsp) & ", " &
-            FuncionAutomatica & ", " &
-            sqlEscape(DefValue) & ", " &
+            "'" & Oculto & "', " &
+            "'" & Unico & "', " &
+            "'" & Multiple & "', " &
+            "'" & SoloLectura & "', " &
+            "'" & CmpBase & "', " &
+            "'" & Rel_Def & "', " &
+            "N'" & sqlEscape(Nombre) & "', " &
+            "N'" & sqlEscape(Documentacion) & "', " &
+            "N'" & sqlEscape(ValidacionEsp) & "', " &
+            "N'" & sqlEscape(FuncionEsp) & "', " &
+            "'" & FuncionAutomatica & "', " &
+            "N'" & sqlEscape(DefValue) & "', " &
             IIf(HourType, 1, 0) & ", " &
             IIf(Multilinea, 1, 0) & ", " &
             Field_is_Email & ", " &
             Page_Index & ", " &
-            sqlEscape(DisplayFormat) & ", " &
-            sqlEscape(FunctionInParameters) & ", " &
-            sqlEscape(FunctionOutParameters) & ", " &
+            m_EnvironmentVariable & ", " &
+            "N'" & sqlEscape(DisplayFormat) & "', " &
+            "N'" & sqlEscape(FunctionInParameters) & "', " &
+            "N'" & sqlEscape(FunctionOutParameters) & "', " &
             TemplateId & ", " &
-            sqlEscape(SectionType) & ", " &
-            sqlEscape(FieldName) & "" & "" & "" &
-            sqlEscape(Dato_Gen) & "" &
-            Longitud & "" &
-            O_Dato & "" &
-            C_Dato & "" &
-            sqlEscape(Cmp_Padre) & "" &
-            sqlEscape(Cmp_Filtro) & "" &
-            sqlEscape(Cmp_Binding) & "" &
-            Llave & "" &
-            Tab_Bng & "" &
-            Unico & "" &
-            Multiple & "" &
-            Rel_Def & "" &
-            sqlEscape(Documentacion) & "" &
-            sqlEscape(ValidacionEsp) & "" &
-            sqlEscape(FuncionEsp) & "" &
-            FuncionAutomatica & "" &
-            sqlEscape(DefValue) & "" &
-            IIf(HourType, 1, 0) & ", " &
-            IIf(Multilinea, 1, 0) & ", " &
-            Field_is_Email & "" &
-            sqlEscape(FunctionInParameters) & ", " &
-            sqlEscape(FunctionOutParameters) & "" &
-            sqlEscape(Nombre) & "" &
-            Tipo_Sec & "" &
-            TemplateId & ", " &
-            sqlEscape(SectionType) & ", " &
-            sqlEscape(FieldName) & "" & ""
+            "N'" & sqlEscape(SectionType) & "', " &
+            "N'" & sqlEscape(FieldName) & "'"
 
             Return sSQL
 
@@ -294,74 +244,48 @@ Public Class CLS_DOC_GRL01
     Public Function GetUpdateScript(ByVal TemplateId As Integer, ByVal SectionType As String, ByVal FieldName As String, ByVal byCheckaModule As Boolean) As String
 
         Try
-            Dim sSQL As String = "[MINETRA_CORE_CFG_DOCS_GRL01_UPDATE] " &
+            Dim sSQL As String = "EXEC [MINETRA_CORE_CFG_DOCS_GRL01_UPDATE] " &
             Cve_Doc & ", " &
-            sqlEscape(Dato_Gen) & ", " &
-            F_Obs & ", " &
+            "N'" & sqlEscape(Dato_Gen) & "', " &
+            "'" & F_Obs & "', " &
             C_Dato & ", " &
-            O_Dato & ", " &
+            "'" & O_Dato & "', " &
             Coord_X & ", " &
             Coord_Y & ", " &
-            Tipo_Sec & ", " &
+            "'" & Tipo_Sec & "', " &
             Longitud & ", " &
             Idx_Tab & ", " &
             Width & ", " &
-            sqlEscape(Nom_Col) & ", " &
-            sqlEscape(Cmp_Padre) & ", " &
-            sqlEscape(Cmp_Filtro) & ", " &
+            "N'" & sqlEscape(Nom_Col) & "', " &
+            "N'" & sqlEscape(Cmp_Padre) & "', " &
+            "N'" & sqlEscape(Cmp_Filtro) & "', " &
             Plantilla & ", " &
-            sqlEscape(Cmp_Binding) & ", " &
-            Llave & ", " &
+            "N'" & sqlEscape(Cmp_Binding) & "', " &
+            "'" & Llave & "', " &
             Tab_Bng & ", " &
-            Oculto & ", " &
-            Unico & ", " &
-            Multiple & ", " &
-            SoloLectura & ", " &
-            CmpBase & ", " &
-            Rel_Def & ", " &
-            sqlEscape(Nombre) & ", " &
-            sqlEscape(Documentacion) & ", " &
-            sqlEscape(ValidacionEsp) & ", " &
-            sqlEscape(FuncionEsp) & ", " &
-            FuncionAutomatica & ", " &
-            sqlEscape(DefValue) & ", " &
+            "'" & Oculto & "', " &
+            "'" & Unico & "', " &
+            "'" & Multiple & "', " &
+            "'" & SoloLectura & "', " &
+            "'" & CmpBase & "', " &
+            "'" & Rel_Def & "', " &
+            "N'" & sqlEscape(Nombre) & "', " &
+            "N'" & sqlEscape(Documentacion) & "', " &
+            "N'" & sqlEscape(ValidacionEsp) & "', " &
+            "N'" & sqlEscape(FuncionEsp) & "', " &
+            "'" & FuncionAutomatica & "', " &
+            "N'" & sqlEscape(DefValue) & "', " &
             IIf(HourType, 1, 0) & ", " &
             IIf(Multilinea, 1, 0) & ", " &
             Field_is_Email & ", " &
             Page_Index & ", " &
-            sqlEscape(DisplayFormat) & ", " &
-            sqlEscape(FunctionInParameters) & ", " &
-            sqlEscape(FunctionOutParameters) & ", " &
+            m_EnvironmentVariable & ", " &
+            "N'" & sqlEscape(DisplayFormat) & "', " &
+            "N'" & sqlEscape(FunctionInParameters) & "', " &
+            "N'" & sqlEscape(FunctionOutParameters) & "', " &
             TemplateId & ", " &
-            sqlEscape(SectionType) & ", " &
-            sqlEscape(FieldName) & "' " & "" & "" & "" & "" &
-            sqlEscape(Dato_Gen) & "" &
-            Longitud & "" &
-            O_Dato & "" &
-            C_Dato & "" &
-            sqlEscape(Cmp_Padre) & "" &
-            sqlEscape(Cmp_Filtro) & "" &
-            sqlEscape(Cmp_Binding) & "" &
-            Llave & "" &
-            Tab_Bng & "" &
-            Unico & "" &
-            Multiple & "" &
-            Rel_Def & "" &
-            sqlEscape(Documentacion) & "" &
-            sqlEscape(ValidacionEsp) & "" &
-            sqlEscape(FuncionEsp) & "" &
-            FuncionAutomatica & "" &
-            sqlEscape(DefValue) & "" &
-            IIf(HourType, 1, 0) & ", " &
-            IIf(Multilinea, 1, 0) & ", " &
-            Field_is_Email & "" &
-            sqlEscape(FunctionInParameters) & ", " &
-            sqlEscape(FunctionOutParameters) & "" &
-            sqlEscape(Nombre) & "" &
-            Tipo_Sec & "" &
-            TemplateId & ", " &
-            sqlEscape(SectionType) & ", " &
-            sqlEscape(FieldName) & "' " & "" & "" & ""
+            "N'" & sqlEscape(SectionType) & "', " &
+            "N'" & sqlEscape(FieldName) & "'"
 
             Return sSQL
 

@@ -77,11 +77,11 @@ Partial Public Class CLS_Doc_Num03
                         [Plantilla],[Cmp_Binding],[Llave],[Tab_Bng],[Oculto],[Formula],[Letra],[OrdenCalculo],[Nom_SoloL],[CmpBase],[Rel_Def]
                         ,[Nombre],[Documentacion],[ValidacionEsp],[FuncionEsp],[FuncionAutomatica]
                         ,LinkBook,LinkVista,DefValue,Page_Index,Totalizable,EnvironmentVariable,DisplayFormat,Actualiza,FunctionInParameters,FunctionOutParameters)
-                        VALUES(" & m_Cve_Doc & "," & sqlEscape(Dato_Num) & "," & C_Num & "," & O_Num & "," & Coord_X & "," & Coord_Y & "," & m_Tipo_Sec & "," &
-                    Idx_Tab & "," & Width & "," & sqlEscape(Nom_Col) & "," & sqlEscape(Valida) & "," & sqlEscape(Cmp_Padre) & "," & sqlEscape(Cmp_Filtro) & "," &
-                    Plantilla & "," & sqlEscape(Cmp_Binding) & "," & sqlEscape(Llave) & "," & Tab_Bng & "," & sqlEscape(Oculto) & "," & sqlEscape(Formula) & "," & sqlEscape(Letra) & "," & OrdenCalculo & "," & sqlEscape(SoloLectura) & "," & CmpBase & "," & Rel_Def & "," &
-                    sqlEscape(m_Nombre) & "," & sqlEscape(Documentacion) & "," & sqlEscape(ValidacionEsp) & "," & sqlEscape(FuncionEsp) & "," & sqlEscape(FuncionAutomatica) & "," &
-                    LinkBook & "," & LinkVista & "," & sqlEscape(CStr(m_DefValue)) & "," & Page_Index & "," & IIf(Totalizable, 1, 0) & "," & EnvironmentVariable & "," & sqlEscape(m_DisplayFormat) & "," & IIf(Me.ActualizaChecka, "1", "0") & "," & sqlEscape(FunctionInParameters) & "," & sqlEscape(FunctionOutParameters) & ");select cast(SCOPE_IDENTITY() as int);"
+                        VALUES(" & m_Cve_Doc & ",N'" & sqlEscape(Dato_Num) & "'," & C_Num & ",'" & O_Num & "'," & Coord_X & "," & Coord_Y & ",'" & m_Tipo_Sec & "'," &
+                    Idx_Tab & "," & Width & ",N'" & sqlEscape(Nom_Col) & "',N'" & sqlEscape(Valida) & "',N'" & sqlEscape(Cmp_Padre) & "',N'" & sqlEscape(Cmp_Filtro) & "'," &
+                    Plantilla & ",N'" & sqlEscape(Cmp_Binding) & "',N'" & sqlEscape(Llave) & "'," & Tab_Bng & ",N'" & sqlEscape(Oculto) & "',N'" & sqlEscape(Formula) & "',N'" & sqlEscape(Letra) & "'," & OrdenCalculo & ",N'" & sqlEscape(SoloLectura) & "','" & CmpBase & "','" & Rel_Def & "'," &
+                    "N'" & sqlEscape(m_Nombre) & "',N'" & sqlEscape(Documentacion) & "',N'" & sqlEscape(ValidacionEsp) & "',N'" & sqlEscape(FuncionEsp) & "',N'" & sqlEscape(FuncionAutomatica) & "'," &
+                    LinkBook & "," & LinkVista & ",N'" & sqlEscape(CStr(m_DefValue)) & "'," & Page_Index & "," & IIf(Totalizable, 1, 0) & "," & EnvironmentVariable & ",N'" & sqlEscape(m_DisplayFormat) & "'," & IIf(Me.ActualizaChecka, "1", "0") & ",N'" & sqlEscape(FunctionInParameters) & "',N'" & sqlEscape(FunctionOutParameters) & "'" & ");select cast(SCOPE_IDENTITY() as int);"
         Catch ex As Exception
             Dim msg As String = String.Format("An error ocurred while creating the insert script. {0}", ex.Message)
             Console.WriteLine(msg)
@@ -105,18 +105,15 @@ Partial Public Class CLS_Doc_Num03
 
     Public Function GetUpdateScript() As String
         Try
-        Return "UPDATE [Doc_Num03] SET[Cve_Doc] = " & m_Cve_Doc & ",[Dato_Num] = " & sqlEscape(Me.Dato_Num) & ",[C_Num] = " &
-                          Me.C_Num & ",[O_Num] = " & Me.O_Num & ",[Coord_X] = " & Me.Coord_X & ",[Coord_Y] = " & Me.Coord_Y & ",[Tipo_Sec] = " & m_Tipo_Sec & ",[Idx_Tab] = " & Me.Idx_Tab & ",[Width] = " & Me.Width & "," &
-                          "[Nom_Col] = " & sqlEscape(Me.Nom_Col) & ",[Valida] = " & sqlEscape(Me.Valida) & ",[Cmp_Padre] = " & sqlEscape(Me.Cmp_Padre) & ",[Cmp_Filtro] = " &
-                          sqlEscape(Me.Cmp_Filtro) & ",[Plantilla] = " & Me.Plantilla & ",[Cmp_Binding] = " & sqlEscape(Me.Cmp_Binding) & ",[Llave] = " & sqlEscape(Me.Llave) & "," &
-                          "[Tab_Bng] = " & Me.Tab_Bng & ",[Oculto] = " & sqlEscape(Me.Oculto) & ",[Formula] = " & sqlEscape(Me.Formula) & ",[Letra] = " & sqlEscape(Me.Letra) & ",[OrdenCalculo] = " & Me.OrdenCalculo & "," &
-                          "[Nom_SoloL] = " & sqlEscape(Me.SoloLectura) & ",[CmpBase] = " & Me.CmpBase & ",[Rel_Def] = " & Me.Rel_Def & ",[Nombre] = " & sqlEscape(m_Nombre) & ",[Documentacion] = " &
-                          sqlEscape(Me.Documentacion) & ",[ValidacionEsp] = " & sqlEscape(Me.ValidacionEsp) & ",[FuncionEsp] = " & sqlEscape(Me.FuncionEsp) & ",[FuncionAutomatica] = " & sqlEscape(Me.FuncionAutomatica) & "," &
-                          "[LinkBook] = " & LinkBook & ",[LinkVista] = " & LinkVista & ",[DefValue] = " & sqlEscape(CStr(m_DefValue)) & ",[Page_Index] = " & Page_Index & "," &
-                          "[Totalizable] = " & IIf(Totalizable, 1, 0) & ",[EnvironmentVariable]=" & m_EnvironmentVariable & ",[DisplayFormat]=" & sqlEscape(m_DisplayFormat) & ",FunctionInParameters = " & sqlEscape(FunctionInParameters) & ",FunctionOutParameters = " & sqlEscape(FunctionOutParameters) & " WHERE [Id_Num] = " & Me.Id_Num &
-                          "" & "" & "" & sqlEscape(Me.Dato_Num) & "" & Me.C_Num & "" & sqlEscape(Me.Valida) & "" & sqlEscape(Me.Cmp_Padre) & "" & sqlEscape(Me.Cmp_Filtro) & "" & sqlEscape(Me.Cmp_Binding) & "" & sqlEscape(Me.Llave) & "" & Me.Tab_Bng & "" &
-                          sqlEscape(Me.Formula) & "" & Me.OrdenCalculo & "" & Me.Rel_Def & "" & sqlEscape(Me.Documentacion) & "" & sqlEscape(Me.ValidacionEsp) & "" & sqlEscape(Me.FuncionEsp) & "" & sqlEscape(Me.FuncionAutomatica) & "" & LinkBook & "" & LinkVista & "" &
-                          sqlEscape(FunctionInParameters) & ",FunctionOutParameters = " & sqlEscape(FunctionOutParameters) & "" & sqlEscape(m_Nombre) & "" & m_Tipo_Sec & "" & Me.Id_Num & "" & ""
+        Return "UPDATE [Doc_Num03] SET[Cve_Doc] = " & m_Cve_Doc & ",[Dato_Num] = N'" & sqlEscape(Me.Dato_Num) & "',[C_Num] = " &
+                          Me.C_Num & ",[O_Num] = '" & Me.O_Num & "',[Coord_X] = " & Me.Coord_X & ",[Coord_Y] = " & Me.Coord_Y & ",[Tipo_Sec] = '" & m_Tipo_Sec & "',[Idx_Tab] = " & Me.Idx_Tab & ",[Width] = " & Me.Width & "," &
+                          "[Nom_Col] = N'" & sqlEscape(Me.Nom_Col) & "',[Valida] = N'" & sqlEscape(Me.Valida) & "',[Cmp_Padre] = N'" & sqlEscape(Me.Cmp_Padre) & "',[Cmp_Filtro] = " &
+                          "N'" & sqlEscape(Me.Cmp_Filtro) & "',[Plantilla] = " & Me.Plantilla & ",[Cmp_Binding] = N'" & sqlEscape(Me.Cmp_Binding) & "',[Llave] = N'" & sqlEscape(Me.Llave) & "'," &
+                          "[Tab_Bng] = " & Me.Tab_Bng & ",[Oculto] = N'" & sqlEscape(Me.Oculto) & "',[Formula] = N'" & sqlEscape(Me.Formula) & "',[Letra] = N'" & sqlEscape(Me.Letra) & "',[OrdenCalculo] = " & Me.OrdenCalculo & "," &
+                          "[Nom_SoloL] = N'" & sqlEscape(Me.SoloLectura) & "',[CmpBase] = '" & Me.CmpBase & "',[Rel_Def] = '" & Me.Rel_Def & "',[Nombre] = N'" & sqlEscape(m_Nombre) & "',[Documentacion] = " &
+                          "N'" & sqlEscape(Me.Documentacion) & "',[ValidacionEsp] = N'" & sqlEscape(Me.ValidacionEsp) & "',[FuncionEsp] = N'" & sqlEscape(Me.FuncionEsp) & "',[FuncionAutomatica] = N'" & sqlEscape(Me.FuncionAutomatica) & "'," &
+                          "[LinkBook] = " & LinkBook & ",[LinkVista] = " & LinkVista & ",[DefValue] = N'" & sqlEscape(CStr(m_DefValue)) & "',[Page_Index] = " & Page_Index & "," &
+                          "[Totalizable] = " & IIf(Totalizable, 1, 0) & ",[EnvironmentVariable]=" & m_EnvironmentVariable & ",[DisplayFormat]=N'" & sqlEscape(m_DisplayFormat) & "',FunctionInParameters = N'" & sqlEscape(FunctionInParameters) & "',FunctionOutParameters = N'" & sqlEscape(FunctionOutParameters) & "' WHERE [Id_Num] = " & Me.Id_Num
 
         Catch ex As Exception
             Dim msg As String = String.Format("An error ocurred while creating the update script. {0}", ex.Message)
@@ -127,20 +124,16 @@ Partial Public Class CLS_Doc_Num03
     Public Function GetUpdateScript(TemplateId As Integer, SectionType As String, FieldName As String) As String
         Try
             If Not String.IsNullOrEmpty(SectionType) AndAlso Not String.IsNullOrEmpty(FieldName) Then
-                Return "UPDATE [Doc_Num03] SET[Cve_Doc] = " & m_Cve_Doc & ",[Dato_Num] = " & sqlEscape(Me.Dato_Num) & ",[C_Num] = " &
-                          Me.C_Num & ",[O_Num] = " & Me.O_Num & ",[Coord_X] = " & Me.Coord_X & ",[Coord_Y] = " & Me.Coord_Y & ",[Tipo_Sec] = " & m_Tipo_Sec & ",[Idx_Tab] = " & Me.Idx_Tab & ",[Width] = " & Me.Width & "," &
-                          "[Nom_Col] = " & sqlEscape(Me.Nom_Col) & ",[Valida] = " & sqlEscape(Me.Valida) & ",[Cmp_Padre] = " & sqlEscape(Me.Cmp_Padre) & ",[Cmp_Filtro] = " &
-                          sqlEscape(Me.Cmp_Filtro) & ",[Plantilla] = " & Me.Plantilla & ",[Cmp_Binding] = " & sqlEscape(Me.Cmp_Binding) & ",[Llave] = " & sqlEscape(Me.Llave) & "," &
-                          "[Tab_Bng] = " & Me.Tab_Bng & ",[Oculto] = " & sqlEscape(Me.Oculto) & ",[Formula] = " & sqlEscape(Me.Formula) & ",[Letra] = " & sqlEscape(Me.Letra) & ",[OrdenCalculo] = " & Me.OrdenCalculo & "," &
-                          "[Nom_SoloL] = " & sqlEscape(Me.SoloLectura) & ",[CmpBase] = " & Me.CmpBase & ",[Rel_Def] = " & Me.Rel_Def & ",[Nombre] = " & sqlEscape(m_Nombre) & ",[Documentacion] = " &
-                          sqlEscape(Me.Documentacion) & ",[ValidacionEsp] = " & sqlEscape(Me.ValidacionEsp) & ",[FuncionEsp] = " & sqlEscape(Me.FuncionEsp) & ",[FuncionAutomatica] = " & sqlEscape(Me.FuncionAutomatica) & "," &
-                          "[LinkBook] = " & LinkBook & ",[LinkVista] = " & LinkVista & ",[DefValue] = " & sqlEscape(CStr(m_DefValue)) & ",[Page_Index] = " & Page_Index & "," &
-                          "[Totalizable] = " & IIf(Totalizable, 1, 0) & ",[EnvironmentVariable]=" & m_EnvironmentVariable & ",[DisplayFormat]=" & sqlEscape(m_DisplayFormat) & ",FunctionInParameters = " & sqlEscape(FunctionInParameters) & ",FunctionOutParameters = " & sqlEscape(FunctionOutParameters) &
-                          " WHERE [Cve_Doc]=" & TemplateId & " and Tipo_Sec = '" & Replace(SectionType, "'", "''") & "' and Nombre='" & Replace(FieldName, "'", "''") & "'" &
-                          "" & "" & sqlEscape(Me.Dato_Num) & "" & Me.C_Num & "" & sqlEscape(Me.Valida) & "" & sqlEscape(Me.Cmp_Padre) & "" & sqlEscape(Me.Cmp_Filtro) & "" & sqlEscape(Me.Cmp_Binding) & "" & sqlEscape(Me.Llave) & "" & Me.Tab_Bng & "" &
-                          sqlEscape(Me.Formula) & "" & Me.OrdenCalculo & "" & Me.Rel_Def & "" & sqlEscape(Me.Documentacion) & "" & sqlEscape(Me.ValidacionEsp) & "" & sqlEscape(Me.FuncionEsp) & "" & sqlEscape(Me.FuncionAutomatica) & "" & LinkBook & "" & LinkVista & "" &
-                          sqlEscape(m_DisplayFormat) & "" & sqlEscape(FunctionInParameters) & ",FunctionOutParameters = " & sqlEscape(FunctionOutParameters) & "" & sqlEscape(m_Nombre) & "" & m_Tipo_Sec & "" &
-                          TemplateId & " and Tipo_Sec = '" & Replace(SectionType, "'", "''") & "' and Nombre='" & Replace(FieldName, "'", "''") & "" & ""
+                Return "UPDATE [Doc_Num03] SET[Cve_Doc] = " & m_Cve_Doc & ",[Dato_Num] = N'" & sqlEscape(Me.Dato_Num) & "',[C_Num] = " &
+                          Me.C_Num & ",[O_Num] = '" & Me.O_Num & "',[Coord_X] = " & Me.Coord_X & ",[Coord_Y] = " & Me.Coord_Y & ",[Tipo_Sec] = '" & m_Tipo_Sec & "',[Idx_Tab] = " & Me.Idx_Tab & ",[Width] = " & Me.Width & "," &
+                          "[Nom_Col] = N'" & sqlEscape(Me.Nom_Col) & "',[Valida] = N'" & sqlEscape(Me.Valida) & "',[Cmp_Padre] = N'" & sqlEscape(Me.Cmp_Padre) & "',[Cmp_Filtro] = " &
+                          "N'" & sqlEscape(Me.Cmp_Filtro) & "',[Plantilla] = " & Me.Plantilla & ",[Cmp_Binding] = N'" & sqlEscape(Me.Cmp_Binding) & "',[Llave] = N'" & sqlEscape(Me.Llave) & "'," &
+                          "[Tab_Bng] = " & Me.Tab_Bng & ",[Oculto] = N'" & sqlEscape(Me.Oculto) & "',[Formula] = N'" & sqlEscape(Me.Formula) & "',[Letra] = N'" & sqlEscape(Me.Letra) & "',[OrdenCalculo] = " & Me.OrdenCalculo & "," &
+                          "[Nom_SoloL] = N'" & sqlEscape(Me.SoloLectura) & "',[CmpBase] = '" & Me.CmpBase & "',[Rel_Def] = '" & Me.Rel_Def & "',[Nombre] = N'" & sqlEscape(m_Nombre) & "',[Documentacion] = " &
+                          "N'" & sqlEscape(Me.Documentacion) & "',[ValidacionEsp] = N'" & sqlEscape(Me.ValidacionEsp) & "',[FuncionEsp] = N'" & sqlEscape(Me.FuncionEsp) & "',[FuncionAutomatica] = N'" & sqlEscape(Me.FuncionAutomatica) & "'," &
+                          "[LinkBook] = " & LinkBook & ",[LinkVista] = " & LinkVista & ",[DefValue] = N'" & sqlEscape(CStr(m_DefValue)) & "',[Page_Index] = " & Page_Index & "," &
+                          "[Totalizable] = " & IIf(Totalizable, 1, 0) & ",[EnvironmentVariable]=" & m_EnvironmentVariable & ",[DisplayFormat]=N'" & sqlEscape(m_DisplayFormat) & "',FunctionInParameters = N'" & sqlEscape(FunctionInParameters) & "',FunctionOutParameters = N'" & sqlEscape(FunctionOutParameters) & "'" &
+                          " WHERE [Cve_Doc]=" & TemplateId & " and Tipo_Sec = '" & Replace(SectionType, "'", "''") & "' and Nombre='" & Replace(FieldName, "'", "''") & "'"
             End If
             Throw New Exception("Not valid data to perform the update.")
 
@@ -153,20 +146,16 @@ Partial Public Class CLS_Doc_Num03
     Public Function GetUpdateScript(TemplateId As Integer, SectionType As String, FieldName As String, byCheckaModule As Boolean) As String
         Try
             If Not String.IsNullOrEmpty(SectionType) AndAlso Not String.IsNullOrEmpty(FieldName) Then
-                Return "UPDATE [Doc_Num03] SET[Cve_Doc] = " & m_Cve_Doc & ",[Dato_Num] = " & sqlEscape(Me.Dato_Num) & ",[C_Num] = " &
-                          Me.C_Num & ",[O_Num] = " & Me.O_Num & ",[Coord_X] = " & Me.Coord_X & ",[Coord_Y] = " & Me.Coord_Y & ",[Tipo_Sec] = " & m_Tipo_Sec & ",[Idx_Tab] = " & Me.Idx_Tab & ",[Width] = " & Me.Width & "," &
-                          "[Nom_Col] = " & sqlEscape(Me.Nom_Col) & ",[Valida] = " & sqlEscape(Me.Valida) & ",[Cmp_Padre] = " & sqlEscape(Me.Cmp_Padre) & ",[Cmp_Filtro] = " &
-                          sqlEscape(Me.Cmp_Filtro) & ",[Plantilla] = " & Me.Plantilla & ",[Cmp_Binding] = " & sqlEscape(Me.Cmp_Binding) & ",[Llave] = " & sqlEscape(Me.Llave) & "," &
-                          "[Tab_Bng] = " & Me.Tab_Bng & ",[Oculto] = " & sqlEscape(Me.Oculto) & ",[Formula] = " & sqlEscape(Me.Formula) & ",[Letra] = " & sqlEscape(Me.Letra) & ",[OrdenCalculo] = " & Me.OrdenCalculo & "," &
-                          "[Nom_SoloL] = " & sqlEscape(Me.SoloLectura) & ",[CmpBase] = " & Me.CmpBase & ",[Rel_Def] = " & Me.Rel_Def & ",[Nombre] = " & sqlEscape(m_Nombre) & ",[Documentacion] = " &
-                          sqlEscape(Me.Documentacion) & ",[ValidacionEsp] = " & sqlEscape(Me.ValidacionEsp) & ",[FuncionEsp] = " & sqlEscape(Me.FuncionEsp) & ",[FuncionAutomatica] = " & sqlEscape(Me.FuncionAutomatica) & "," &
-                          "[LinkBook] = " & LinkBook & ",[LinkVista] = " & LinkVista & ",[DefValue] = " & sqlEscape(CStr(m_DefValue)) & ",[Page_Index] = " & Page_Index & "," &
-                          "[Totalizable] = " & IIf(Totalizable, 1, 0) & ",[EnvironmentVariable]=" & m_EnvironmentVariable & ",[DisplayFormat]=" & sqlEscape(m_DisplayFormat) & ",FunctionInParameters = " & sqlEscape(FunctionInParameters) & ",FunctionOutParameters = " & sqlEscape(FunctionOutParameters) &
-                          " WHERE [Cve_Doc]=" & TemplateId & " and Tipo_Sec = '" & Replace(SectionType, "'", "''") & "' and Nombre='" & Replace(FieldName, "'", "''") & "'" &
-                          "" & "" & "" & "" & sqlEscape(Me.Dato_Num) & "" & Me.C_Num & "" & sqlEscape(Me.Valida) & "" & sqlEscape(Me.Cmp_Padre) & "" & sqlEscape(Me.Cmp_Filtro) & "" & sqlEscape(Me.Cmp_Binding) & "" & sqlEscape(Me.Llave) & "" & Me.Tab_Bng & "" &
-                          sqlEscape(Me.Formula) & "" & Me.OrdenCalculo & "" & Me.Rel_Def & "" & sqlEscape(Me.Documentacion) & "" & sqlEscape(Me.ValidacionEsp) & "" & sqlEscape(Me.FuncionEsp) & "" & sqlEscape(Me.FuncionAutomatica) & "" & LinkBook & "" & LinkVista & "" &
-                          sqlEscape(m_DisplayFormat) & "" & sqlEscape(FunctionInParameters) & ",FunctionOutParameters = " & sqlEscape(FunctionOutParameters) & "" & sqlEscape(m_Nombre) & "" & m_Tipo_Sec & "" &
-                          TemplateId & " and Tipo_Sec = '" & Replace(SectionType, "'", "''") & "' and Nombre='" & Replace(FieldName, "'", "''") & "'" & "" & "" & ""
+                Return "UPDATE [Doc_Num03] SET[Cve_Doc] = " & m_Cve_Doc & ",[Dato_Num] = N'" & sqlEscape(Me.Dato_Num) & "',[C_Num] = " &
+                          Me.C_Num & ",[O_Num] = '" & Me.O_Num & "',[Coord_X] = " & Me.Coord_X & ",[Coord_Y] = " & Me.Coord_Y & ",[Tipo_Sec] = '" & m_Tipo_Sec & "',[Idx_Tab] = " & Me.Idx_Tab & ",[Width] = " & Me.Width & "," &
+                          "[Nom_Col] = N'" & sqlEscape(Me.Nom_Col) & "',[Valida] = N'" & sqlEscape(Me.Valida) & "',[Cmp_Padre] = N'" & sqlEscape(Me.Cmp_Padre) & "',[Cmp_Filtro] = " &
+                          "N'" & sqlEscape(Me.Cmp_Filtro) & "',[Plantilla] = " & Me.Plantilla & ",[Cmp_Binding] = N'" & sqlEscape(Me.Cmp_Binding) & "',[Llave] = N'" & sqlEscape(Me.Llave) & "'," &
+                          "[Tab_Bng] = " & Me.Tab_Bng & ",[Oculto] = N'" & sqlEscape(Me.Oculto) & "',[Formula] = N'" & sqlEscape(Me.Formula) & "',[Letra] = N'" & sqlEscape(Me.Letra) & "',[OrdenCalculo] = " & Me.OrdenCalculo & "," &
+                          "[Nom_SoloL] = N'" & sqlEscape(Me.SoloLectura) & "',[CmpBase] = '" & Me.CmpBase & "',[Rel_Def] = '" & Me.Rel_Def & "',[Nombre] = N'" & sqlEscape(m_Nombre) & "',[Documentacion] = " &
+                          "N'" & sqlEscape(Me.Documentacion) & "',[ValidacionEsp] = N'" & sqlEscape(Me.ValidacionEsp) & "',[FuncionEsp] = N'" & sqlEscape(Me.FuncionEsp) & "',[FuncionAutomatica] = N'" & sqlEscape(Me.FuncionAutomatica) & "'," &
+                          "[LinkBook] = " & LinkBook & ",[LinkVista] = " & LinkVista & ",[DefValue] = N'" & sqlEscape(CStr(m_DefValue)) & "',[Page_Index] = " & Page_Index & "," &
+                          "[Totalizable] = " & IIf(Totalizable, 1, 0) & ",[EnvironmentVariable]=" & m_EnvironmentVariable & ",[DisplayFormat]=N'" & sqlEscape(m_DisplayFormat) & "',FunctionInParameters = N'" & sqlEscape(FunctionInParameters) & "',FunctionOutParameters = N'" & sqlEscape(FunctionOutParameters) & "'" &
+                          " WHERE [Cve_Doc]=" & TemplateId & " and Tipo_Sec = '" & Replace(SectionType, "'", "''") & "' and Nombre='" & Replace(FieldName, "'", "''") & "'"
             End If
             Throw New Exception("Not valid data to perform the update.")
 

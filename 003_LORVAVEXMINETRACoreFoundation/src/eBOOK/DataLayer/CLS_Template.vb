@@ -75,9 +75,8 @@ Partial Public Class CLS_Template
                                     newCVE.ConnectionString = ConnString
                                     sqlScript.AppendLine(String.Format("-- Campos de la Plantilla Num[{0}], Tipo de Secciones[{1}], Nombre de Campo[{2}] --", .TemplateId, .SectionType, .FieldName))
                                     sqlScript.AppendLine(newCVE.GetInsertScript(CType(objField, CLS_TemplateFieldInfo)))
-                                    ' Each field contributes its insert, then GO, then its update,
-                                    ' so the update follows the insert of the same field.
-                                    sqlScript.AppendLine("GO")
+                                    ' Each field contributes its insert, then its update, in one
+                                    ' batch: GO is no T-SQL, SQL Server rejects it from SqlClient.
                                     sqlScript.AppendLine(newCVE.GetUpdateScript(CType(objField, CLS_TemplateFieldInfo)))
                                 Case Else
                             End Select
@@ -97,12 +96,10 @@ Partial Public Class CLS_Template
                             If (GetType(CLS_DOC_GRL01).Equals(objField.GetType)) Then
                                 sqlScript.AppendLine(String.Format("-- Campo GEN con C_doc:{0}, Tipo de sec:{1}, Nombre:{2} --", classGRL.Cve_Doc, classGRL.Tipo_Sec, classGRL.Nombre))
                                 sqlScript.AppendLine(CType(objField, CLS_DOC_GRL01).GetInsertScript())
-                                sqlScript.AppendLine("GO")
                                 sqlScript.AppendLine(CType(objField, CLS_DOC_GRL01).GetUpdateScript(classGRL.Cve_Doc, classGRL.Tipo_Sec, classGRL.Nombre))
                             ElseIf (GetType(CLS_Doc_Num03).Equals(objField.GetType)) Then
                                 sqlScript.AppendLine(String.Format("-- Campo CHK con C_doc:{0}, Tipo de sec:{1}, Nombre:{2} --", classGRL.Cve_Doc, classGRL.Tipo_Sec, classGRL.Nombre))
                                 sqlScript.AppendLine(CType(objField, CLS_Doc_Num03).GetInsertScript)
-                                sqlScript.AppendLine("GO")
                                 sqlScript.AppendLine(CType(objField, CLS_Doc_Num03).GetUpdateScript(classGRL.Cve_Doc, classGRL.Tipo_Sec, classGRL.Nombre))
                             End If
                         End If
@@ -141,7 +138,6 @@ Partial Public Class CLS_Template
                                     newCVE.ConnectionString = ConnString
                                     sqlScript.AppendLine(String.Format("-- Campos de la Plantilla Num[{0}], Tipo de Secciones[{1}], Nombre de Campo[{2}] --", .TemplateId, .SectionType, .FieldName))
                                     sqlScript.AppendLine(newCVE.GetInsertScript(CType(objField, CLS_TemplateFieldInfo)))
-                                    sqlScript.AppendLine("GO")
                                     sqlScript.AppendLine(newCVE.GetUpdateScript(CType(objField, CLS_TemplateFieldInfo), byCheckaModule))
                                 Case Else
                             End Select
@@ -154,12 +150,10 @@ Partial Public Class CLS_Template
                             If (GetType(CLS_DOC_GRL01).Equals(objField.GetType)) Then
                                 sqlScript.AppendLine(String.Format("-- Campo GEN con C_doc:{0}, Tipo de sec:{1}, Nombre:{2} --", classGRL.Cve_Doc, classGRL.Tipo_Sec, classGRL.Nombre))
                                 sqlScript.AppendLine(CType(objField, CLS_DOC_GRL01).GetInsertScript())
-                                sqlScript.AppendLine("GO")
                                 sqlScript.AppendLine(CType(objField, CLS_DOC_GRL01).GetUpdateScript(classGRL.Cve_Doc, classGRL.Tipo_Sec, classGRL.Nombre, byCheckaModule))
                             ElseIf (GetType(CLS_Doc_Num03).Equals(objField.GetType)) Then
                                 sqlScript.AppendLine(String.Format("-- Campo CHK con C_doc:{0}, Tipo de sec:{1}, Nombre:{2} --", classGRL.Cve_Doc, classGRL.Tipo_Sec, classGRL.Nombre))
                                 sqlScript.AppendLine(CType(objField, CLS_Doc_Num03).GetInsertScript)
-                                sqlScript.AppendLine("GO")
                                 sqlScript.AppendLine(CType(objField, CLS_Doc_Num03).GetUpdateScript(classGRL.Cve_Doc, classGRL.Tipo_Sec, classGRL.Nombre, byCheckaModule))
                             End If
                         End If

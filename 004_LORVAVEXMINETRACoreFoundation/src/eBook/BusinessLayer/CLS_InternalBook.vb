@@ -14,25 +14,32 @@ Namespace eBook.BusinessLayer
         Public Sub New()
         End Sub
 
+        ''' <summary>
+        ''' The text before a bar: template-only books give "Name|Description" (their m_BookName is the name).
+        ''' </summary>
         Public Overridable ReadOnly Property BookName As String Implements IInternalBook.BookName
             Get
-                Dim Found As Boolean
-                Dim Value As Object = GetDerivedMember("BookName", Found)
-                If Not Found Then Value = GetDerivedMember("getBookName", Found)
-                If Not Found Then
-                    Dim fi As FieldInfo = Me.GetType.GetField("m_BookName", BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance Or BindingFlags.FlattenHierarchy)
-                    If fi IsNot Nothing Then Value = fi.GetValue(Me)
-                End If
-                If Value Is Nothing Then Return String.Empty
-                Return CStr(Value)
+                Return NameAndDescription()(0)
             End Get
         End Property
+
+        Private Function NameAndDescription() As String()
+            Dim Found As Boolean
+            Dim Value As Object = GetDerivedMember("BookName", Found)
+            If Not Found Then Value = GetDerivedMember("getBookName", Found)
+            If Not Found Then
+                Dim fi As FieldInfo = Me.GetType.GetField("m_BookName", BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance Or BindingFlags.FlattenHierarchy)
+                If fi IsNot Nothing Then Value = fi.GetValue(Me)
+            End If
+            If Value Is Nothing Then Return New String() {String.Empty}
+            Return CStr(Value).Split("|"c)
+        End Function
 
         Public Overridable ReadOnly Property BookDescription As String Implements IInternalBook.BookDescription
             Get
                 Dim Found As Boolean
                 Dim Value As Object = GetDerivedMember("BookDescription", Found)
-                If Not Found Then Return BookName
+                If Not Found Then Return NameAndDescription().Last()
                 Return CStr(Value)
             End Get
         End Property

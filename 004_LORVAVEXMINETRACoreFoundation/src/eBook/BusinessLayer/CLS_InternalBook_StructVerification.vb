@@ -31,7 +31,6 @@ Namespace eBook.BusinessLayer
         End Property
         Public Function ExecuteBookVerification() As Integer
             Dim InternalBooks() As Type = Nothing
-            Try
                 ' Only public types are seen. A book class must be a public class implementing
                 ' IInternalBook, and it is created through its parameterless constructor.
                 InternalBooks = System.Reflection.Assembly.GetExecutingAssembly.GetExportedTypes
@@ -68,6 +67,7 @@ Namespace eBook.BusinessLayer
                     Dim IsCreated As Boolean
                     Dim tmp As String
                     For Each ib In Books
+                      Try
                         ProgressRow.Message = String.Format("Validando {0}", ib.BookName)
                         ' The structure is verified first, so the book's tables are in place
                         ' before any default-data step below runs for that book.
@@ -119,13 +119,13 @@ Namespace eBook.BusinessLayer
                         ' Progress advances once per book, whichever branch ran.
                         ProgressRow.Value += Paso
                         Application.DoEvents()
+                      Catch ex As Exception
+                        ' A book that fails is written to the console and left behind, not
+                        ' counted in the progress; the remaining books are still verified.
+                        Console.WriteLine(String.Format("BookInstallation: {0}", ex.Message))
+                      End Try
                     Next
                 End If
-            Catch ex As Exception
-                Console.WriteLine(String.Format("BookInstallation: {0}", ex.Message))
-                ' Rethrowing stops the loop, so the remaining books are not verified.
-                Throw ex
-            End Try
         End Function
         ''' <summary>
         ''' Does nothing when the name is blank or the field list is empty. For an existing book it

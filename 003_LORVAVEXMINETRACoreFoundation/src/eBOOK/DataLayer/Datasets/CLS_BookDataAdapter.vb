@@ -10,18 +10,16 @@ Namespace eBook.DataLayer.Datasets
     Public Class CLS_BookDataAdapter
 
         ''' <summary>
-        ''' The new text wraps the base text line by line. For example, a base text of "X" gives
-        ''' "INSERT INTO", "X", "(", ");", each on its own line.
+        ''' The new text is the base insert followed by a select of the new header key (CVE_ENC),
+        ''' which the adapter writes back into the inserted row.
         ''' </summary>
         Public Shared Function GetBookInsertCommand(ByVal BaseInsertCommand As SqlCommand) As SqlCommand
             Try
                 With BaseInsertCommand
-                    Dim _InsertCommandAsText As New StringBuilder("INSERT INTO")
+                    Dim _InsertCommandAsText As New StringBuilder(.CommandText)
 
-                    _InsertCommandAsText.AppendLine()
-                    _InsertCommandAsText.AppendLine(.CommandText)
-                    _InsertCommandAsText.AppendLine("(")
-                    _InsertCommandAsText.AppendLine(");")
+                    _InsertCommandAsText.AppendLine(";")
+                    _InsertCommandAsText.AppendLine("SELECT CAST(SCOPE_IDENTITY() AS numeric(9)) AS CVE_ENC;")
 
                     Dim NewInsertCommand As New SqlCommand
                     With NewInsertCommand
@@ -71,12 +69,10 @@ Namespace eBook.DataLayer.Datasets
         Public Shared Function GetBookInsertCommand(ByVal BaseInsertCommand As SqlCommand, ByVal Transaction As PROCNASA.DataAccess.CLS_SqlCommandWithTransaction) As SqlCommand
             Try
                 With BaseInsertCommand
-                    Dim _InsertCommandAsText As New StringBuilder("INSERT INTO")
+                    Dim _InsertCommandAsText As New StringBuilder(.CommandText)
 
-                    _InsertCommandAsText.AppendLine()
-                    _InsertCommandAsText.AppendLine(.CommandText)
-                    _InsertCommandAsText.AppendLine("(")
-                    _InsertCommandAsText.AppendLine(");")
+                    _InsertCommandAsText.AppendLine(";")
+                    _InsertCommandAsText.AppendLine("SELECT CAST(SCOPE_IDENTITY() AS numeric(9)) AS CVE_ENC;")
 
                     Dim NewInsertCommand As New SqlCommand
                     With NewInsertCommand
@@ -112,11 +108,11 @@ Namespace eBook.DataLayer.Datasets
             Try
                 Dim NewDeleteCommand As New SqlCommand
                 With NewDeleteCommand
-                    ' TableName is placed into the text as given. The row is matched on id through
-                    ' @Id, read from the row's "Id" column as BigInt.
-                    .CommandText = String.Format("DELETE FROM {0} WHERE id=@Id;", TableName)
+                    ' TableName is placed into the text as given. The row is matched on its key
+                    ' CVE_ENC through @Id, read from the row's CVE_ENC column as BigInt.
+                    .CommandText = String.Format("DELETE FROM {0} WHERE CVE_ENC=@Id;", TableName)
                     .Connection = BaseDeleteCommand.Connection
-                    .Parameters.Add(New SqlParameter("@Id", SqlDbType.BigInt, 0, "Id"))
+                    .Parameters.Add(New SqlParameter("@Id", SqlDbType.BigInt, 0, "CVE_ENC"))
                 End With
 
                 Return NewDeleteCommand
@@ -133,9 +129,9 @@ Namespace eBook.DataLayer.Datasets
             Try
                 Dim NewDeleteCommand As New SqlCommand
                 With NewDeleteCommand
-                    .CommandText = String.Format("DELETE FROM {0} WHERE id=@Id;", TableName)
+                    .CommandText = String.Format("DELETE FROM {0} WHERE CVE_ENC=@Id;", TableName)
                     .Transaction = Transaction.Transaction
-                    .Parameters.Add(New SqlParameter("@Id", SqlDbType.BigInt, 0, "Id"))
+                    .Parameters.Add(New SqlParameter("@Id", SqlDbType.BigInt, 0, "CVE_ENC"))
                 End With
 
                 Return NewDeleteCommand

@@ -186,8 +186,8 @@ Namespace eBOOK.DataLayer.Datasets
                 TableName = Functions.GetHeaderTableName(BookId, ConnectionString)
                 Dim sb As New StringBuilder()
                 sb.AppendFormat("SELECT * FROM {0}", TableName)
-                sb.AppendFormat("{0}", IIf(Not String.IsNullOrEmpty(DesiredFilter), String.Format(" WHERE {0}", DesiredFilter), String.Empty))
                 sb.Append(" WHERE Eliminado = 0")
+                sb.AppendFormat("{0}", IIf(Not String.IsNullOrEmpty(DesiredFilter), String.Format(" AND ({0})", DesiredFilter), String.Empty))
 
 
                 If Not String.IsNullOrEmpty(OrderString) Then sb.Append(String.Format(" ORDER BY {0}", OrderString))
@@ -219,11 +219,11 @@ Namespace eBOOK.DataLayer.Datasets
                     _HeaderTable = New DataTable("HeaderTable")
                     _DataAdapter.Fill(_HeaderTable)
 
-                    _HeaderTable.Columns("BookId").DefaultValue = BookId
+                    _HeaderTable.Columns("CVE_BLOQ").DefaultValue = BookId
                     _HeaderTable.Columns("Eliminado").DefaultValue = 0
 
-                    _HeaderTable.Columns("Activo").DefaultValue = 0
-                    _HeaderTable.Columns("Existe").DefaultValue = 1
+                    If _HeaderTable.Columns.Contains("Activo") Then _HeaderTable.Columns("Activo").DefaultValue = 0
+                    If _HeaderTable.Columns.Contains("Existe") Then _HeaderTable.Columns("Existe").DefaultValue = 1
 
 
                     If _HeaderTable.Columns.Contains("BookGuid") Then
@@ -251,8 +251,8 @@ Namespace eBOOK.DataLayer.Datasets
                 TableName = Functions.GetHeaderTableName(CStr(BookId), Transaction)
                 Dim sb As New StringBuilder()
                 sb.AppendFormat("SELECT * FROM {0}", TableName)
-                sb.AppendFormat("{0}", IIf(Not String.IsNullOrEmpty(DesiredFilter), String.Format(" WHERE {0}", DesiredFilter), String.Empty))
                 sb.Append(" WHERE Eliminado = 0")
+                sb.AppendFormat("{0}", IIf(Not String.IsNullOrEmpty(DesiredFilter), String.Format(" AND ({0})", DesiredFilter), String.Empty))
 
                 If Not String.IsNullOrEmpty(OrderString) Then sb.Append(String.Format(" ORDER BY {0}", OrderString))
                 Debug.Print(sb.ToString)
@@ -281,11 +281,11 @@ Namespace eBOOK.DataLayer.Datasets
                     HeaderTable = New DataTable("HeaderTable")
                     _DataAdapter.Fill(HeaderTable)
 
-                    HeaderTable.Columns("BookId").DefaultValue = BookId
+                    HeaderTable.Columns("CVE_BLOQ").DefaultValue = BookId
                     HeaderTable.Columns("Eliminado").DefaultValue = 0
 
-                    HeaderTable.Columns("Activo").DefaultValue = 0
-                    HeaderTable.Columns("Existe").DefaultValue = 1
+                    If HeaderTable.Columns.Contains("Activo") Then HeaderTable.Columns("Activo").DefaultValue = 0
+                    If HeaderTable.Columns.Contains("Existe") Then HeaderTable.Columns("Existe").DefaultValue = 1
 
 
                     If HeaderTable.Columns.Contains("BookGuid") Then
@@ -328,8 +328,8 @@ Namespace eBOOK.DataLayer.Datasets
                 RowsAdded = HeaderTable.Select(String.Empty, String.Empty, DataViewRowState.Added)
                 If RowsAdded.Length > 0 Then
                     For Each row As DataRow In RowsAdded
-                        row("FechaModifico") = Now
-                        row("UsuarioCreo") = [GLOBAL].gUsuario.Login
+                        row("FHA_CAMBIO") = Now
+                        row("USUARIO") = [GLOBAL].gUsuario.Login
                         If HeaderTable.Columns.Contains("BookGuid") Then
                             row("BookGuid") = Guid.NewGuid()
                         End If
@@ -340,8 +340,8 @@ Namespace eBOOK.DataLayer.Datasets
                 RowsAdded = HeaderTable.Select(String.Empty, String.Empty, DataViewRowState.ModifiedCurrent)
                 If RowsAdded.Length > 0 Then
                     For Each row As DataRow In RowsAdded
-                        row("FechaModifico") = Now
-                        row("UsuarioModifico") = [GLOBAL].gUsuario.Login
+                        row("FHA_CAMBIO") = Now
+                        row("ULTIMOUSR") = [GLOBAL].gUsuario.Login
                     Next
                 End If
 
@@ -409,8 +409,8 @@ Namespace eBOOK.DataLayer.Datasets
                 RowsAdded = HeaderTable.Select(String.Empty, String.Empty, DataViewRowState.Added)
                 If RowsAdded.Length > 0 Then
                     For Each row As DataRow In RowsAdded
-                        row("FechaModifico") = Now
-                        row("UsuarioCreo") = [GLOBAL].gUsuario.Login
+                        row("FHA_CAMBIO") = Now
+                        row("USUARIO") = [GLOBAL].gUsuario.Login
                         If HeaderTable.Columns.Contains("BookGuid") Then
                             row("BookGuid") = Guid.NewGuid()
                         End If
@@ -421,8 +421,8 @@ Namespace eBOOK.DataLayer.Datasets
                 RowsAdded = HeaderTable.Select(String.Empty, String.Empty, DataViewRowState.ModifiedCurrent)
                 If RowsAdded.Length > 0 Then
                     For Each row As DataRow In RowsAdded
-                        row("FechaModifico") = Now
-                        row("UsuarioModifico") = [GLOBAL].gUsuario.Login
+                        row("FHA_CAMBIO") = Now
+                        row("ULTIMOUSR") = [GLOBAL].gUsuario.Login
                     Next
                 End If
 
