@@ -71,4 +71,20 @@ Public Class EbookBooksTests
         Assert.StartsWith("Validando", Installer.ProgressTable.Rows(0)("Message").ToString())
     End Sub
 
+    ' Job 2: a module's default book is verified through CLS_Book: the first time it is created (template, CL_LIBROS
+    ' row, tables) and its default book verifies its helps; the second time the existing book is found.
+    <Fact>
+    Public Sub DefaultBookIsCreatedOnceThroughTheBookStructure()
+        ProjectDatabases.Prepare("defbook")
+        [GLOBAL].gUsuario = New CLS_USUARIO With {.Login = "admin", .Iniciales = "ADM"}
+        Dim Books As New CLS_Book
+        Dim Created As Boolean
+        Dim Id As Integer = Books.VerifyBookStruct(New DefaultBooks.CLS_PresupuestoBAL().GetBookStructure("Sinf"), Created)
+        Assert.True(Id > 0)
+        Assert.True(Created)
+        Assert.True(SqlHelper.TableExists("ePresupuesto", [GLOBAL].CONFIG.SystemConnectionString))
+        Assert.Equal(Id, Books.VerifyBookStruct(New DefaultBooks.CLS_PresupuestoBAL().GetBookStructure("Sinf"), Created))
+        Assert.False(Created)
+    End Sub
+
 End Class

@@ -672,7 +672,7 @@ Public Class CLS_DOC_GRL01
                 End If
 
                 If (CondSQL.Trim() <> String.Empty) Then CondSQL = " WHERE " & CondSQL
-                Dim Sql As String = "MINETRA_CORE_CFG_DOCS_GRL01_FINDBY " & CondSQL
+                Dim Sql As String = "MINETRA_CORE_CFG_DOCS_GRL01_FINDBY N'" & SqlText(CondSQL) & "'"
                 Dim dt As DataTable = SqlHelper.ExecuteDatatable(Sql, CONFIG.SystemConnectionString)
                 If (dt IsNot Nothing AndAlso dt.Rows.Count > 0) Then
                     Dim Salida(-1) As CLS_DOC_GRL01
@@ -950,7 +950,7 @@ Public Class CLS_DOC_GRL01
                 End If
 
                 If (CondSQL.Trim() <> String.Empty) Then CondSQL = " WHERE " & CondSQL
-                Dim Sql As String = "MINETRA_CORE_CFG_DOCS_GRL01_HELP_FINDBY " & CondSQL
+                Dim Sql As String = "MINETRA_CORE_CFG_DOCS_GRL01_HELP_FINDBY N'" & SqlText(CondSQL) & "'"
                 Dim dt As DataTable = SqlHelper.ExecuteDatatable(Sql, CONFIG.SystemConnectionString)
                 If (dt IsNot Nothing AndAlso dt.Rows.Count > 0) Then
                     Dim Salida(-1) As CLS_DOC_GRL01

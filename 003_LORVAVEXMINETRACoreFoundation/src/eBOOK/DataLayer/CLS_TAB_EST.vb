@@ -22,10 +22,11 @@ Namespace eBook.DataLayer
             If Not TabEstInfo Is Nothing Then
                 With TabEstInfo
 
-                    Dim sql As String = "select top 1 contador insert_value from Contador" & _
+                    ' The new help's Id (Tab_Est_Id) is returned.
+                    Dim sql As String = _
                         String.Format("Insert into Tab_Est (Cod_Tab_Est, Tab_Est_Des, Tab_Nom, Valor1, Valor2, Valor3, Valor4, Valor5, Valor6, Marco1, Marco2, Marco3" & _
                                       ", Marco4, Marco5, Marco6, Libro_Id, Status, Filtro_Id) " & _
-                                      "values ({0}, {1}, {2}, {3}, {4}, {5}, {6}, {7}, {8}, {9}, {10}, {11}, {12}, {13}, {14}, {15}, '{16}', {17})", _
+                                      "values (N'{0}', N'{1}', N'{2}', N'{3}', N'{4}', N'{5}', N'{6}', N'{7}', N'{8}', N'{9}', N'{10}', N'{11}', N'{12}', N'{13}', N'{14}', {15}, '{16}', {17}); SELECT CAST(SCOPE_IDENTITY() AS int)", _
                         sqlEscape(.Code),
                         sqlEscape(.Description),
                         sqlEscape(.TableName),
@@ -52,21 +53,21 @@ Namespace eBook.DataLayer
             If Not TabEstInfo Is Nothing Then
                 With TabEstInfo
                     Dim sql As String = "Update Tab_Est set " & _
-                         "Cod_Tab_Est = " & sqlEscape(.Code) &
-                         ", Tab_Est_Des = " & sqlEscape(.Description) &
-                         ", Tab_Nom = " & sqlEscape(.TableName) &
-                         ", Valor1 = " & sqlEscape(.Field1) &
-                         ", Valor2 = " & sqlEscape(.Field2) &
-                         ", Valor3 = " & sqlEscape(.Field3) &
-                         ", Valor4 = " & sqlEscape(.Field4) &
-                         ", Valor5 = " & sqlEscape(.Field5) &
-                         ", Valor6 = " & sqlEscape(.Field6) &
-                         ", Marco1 = " & sqlEscape(.Header1) &
-                         ", Marco2 = " & sqlEscape(.Header2) &
-                         ", Marco3 = " & sqlEscape(.Header3) &
-                         ", Marco4 = " & sqlEscape(.Header4) &
-                         ", Marco5 = " & sqlEscape(.Header5) &
-                         ", Marco6 = " & sqlEscape(.Header6) &
+                         "Cod_Tab_Est = N'" & sqlEscape(.Code) & "'" &
+                         ", Tab_Est_Des = N'" & sqlEscape(.Description) & "'" &
+                         ", Tab_Nom = N'" & sqlEscape(.TableName) & "'" &
+                         ", Valor1 = N'" & sqlEscape(.Field1) & "'" &
+                         ", Valor2 = N'" & sqlEscape(.Field2) & "'" &
+                         ", Valor3 = N'" & sqlEscape(.Field3) & "'" &
+                         ", Valor4 = N'" & sqlEscape(.Field4) & "'" &
+                         ", Valor5 = N'" & sqlEscape(.Field5) & "'" &
+                         ", Valor6 = N'" & sqlEscape(.Field6) & "'" &
+                         ", Marco1 = N'" & sqlEscape(.Header1) & "'" &
+                         ", Marco2 = N'" & sqlEscape(.Header2) & "'" &
+                         ", Marco3 = N'" & sqlEscape(.Header3) & "'" &
+                         ", Marco4 = N'" & sqlEscape(.Header4) & "'" &
+                         ", Marco5 = N'" & sqlEscape(.Header5) & "'" &
+                         ", Marco6 = N'" & sqlEscape(.Header6) & "'" &
                          ", Libro_Id = " & .MultipleBookId &
                          ", Status = '" & IIf(.Status = CLS_TabEstInfo.eStatus.Active, "A", "I") &
                          "', Filtro_Id = " & .FilterId &

@@ -426,7 +426,7 @@ Namespace eBook.BusinessLayer
                         BookCreated = True
                         ' A missing book goes through the full creation path, which covers
                         ' template, row, tables and default helps.
-                        Return CreateBook(New CLS_BookStructure("", Book, "", Template))
+                        Return CreateBook(New CLS_BookStructure(Book.Name, Book, "", Template))
                     End If
                 Else
                     Throw New Exception("Estructura Inválida. Imposible Verificar el Libro.")
