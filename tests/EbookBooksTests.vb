@@ -3,6 +3,7 @@ Imports LORVAVEX.EVRERA.Classes
 Imports LORVAVEX.EVRERA.DataAccess
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks
+Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects
 
 Public Class EbookBooksTests
 
@@ -85,6 +86,64 @@ Public Class EbookBooksTests
         Assert.True(SqlHelper.TableExists("ePresupuesto", [GLOBAL].CONFIG.SystemConnectionString))
         Assert.Equal(Id, Books.VerifyBookStruct(New DefaultBooks.CLS_PresupuestoBAL().GetBookStructure("Sinf"), Created))
         Assert.False(Created)
+    End Sub
+
+    ''' <summary>A book "CONTRATOS" with its own header and detail tables, created through CLS_Book.</summary>
+    Private Shared Function NewContractsBook() As Integer
+        ProjectDatabases.Prepare("record")
+        [GLOBAL].gUsuario = New CLS_USUARIO With {.Login = "admin", .Iniciales = "ADM"}
+        Dim Fields As New CLS_Template_Field_Collection
+        Fields.Add(New CLS_Template_Fields With {.FieldName = "Contrato", .Description = "Contrato", .FieldType = "TEXTO", .SectionType = "E"c, .Length = 50})
+        Dim Template As New CLS_Template With {.Description = "CONTRATOS", .Version = "1.0", .TemplateType = CLS_TemplateInfo.eType.classic, .Fields = Fields}
+        Dim Book As New CLS_BookInfo With {.Name = "CONTRATOS", .Description = "Contratos", .HeaderTableName = "CONTRATOS", .DetailTableName = "CONTRATOS_Detalle",
+                                           .InitialFolio = 1, .ActualFolio = 1, .LastUser = "admin"}
+        Return New CLS_Book().CreateBook(New CLS_BookStructure("CONTRATOS", Book, String.Empty, Template))
+    End Function
+
+    ' Job 3: a document (header and two detail lines) is saved through CLS_Book_Document; its number is the header's key,
+    ' and the document is read back by that number with its lines tied to the header.
+    <Fact>
+    Public Sub DocumentIsSavedAndReadBackByItsNumber()
+        Dim BookId As Integer = NewContractsBook()
+        Dim User As New CLS_USUARIO With {.Iniciales = "ADM", .Nombre = "Administrador", .Login = "admin", .Password = "Clave#1"}
+        User.InsertUser()
+        Dim Doc As New CLS_Book_Document(New CLS_Book().GetBook(BookId))
+        Doc.dtEnc.Rows.Add(Doc.dtEnc.NewRow())
+        Doc.dtDet.Rows.Add(Doc.dtDet.NewRow())
+        Doc.dtDet.Rows.Add(Doc.dtDet.NewRow())
+        Dim Number As Integer = Doc.Save()
+        Assert.True(Number > 0)
+        Assert.Equal(Number, Doc.HDRId)
+
+        Dim Read As New CLS_Book_Document(New CLS_Book().GetBook(BookId))
+        Read.SetNumDocto(Number)
+        Assert.Equal(1, Read.dtEnc.Rows.Count)
+        Assert.Equal(BookId, CInt(Read.dtEnc.Rows(0)("CVE_BLOQ")))
+        Assert.Equal("admin", Read.dtEnc.Rows(0)("USUARIO").ToString().Trim())
+        Assert.Equal(2, Read.dtDet.Rows.Count)
+        For Each Line As DataRow In Read.dtDet.Rows
+            Assert.Equal(Read.dtEnc.Rows(0)("CVE_ENC"), Line("CVE_ENC"))
+        Next
+    End Sub
+
+    ' Job 3: rows added to a book's dataset are stored with the book's key and the user, and a dataset opened with a
+    ' filter reads only the rows that are not deleted and meet it.
+    <Fact>
+    Public Sub BookDatasetStoresRowsAndReadsThemWithAFilter()
+        Dim BookId As Integer = NewContractsBook()
+        Dim Data As New CLS_BookDataset("CONTRATOS")
+        For Each Parent As Integer In {7, 8}
+            Dim Row As DataRow = Data.HeaderTable.NewRow()
+            Row("NUMDOCPADRE") = Parent
+            Data.HeaderTable.Rows.Add(Row)
+        Next
+        Data.Update()
+
+        Dim Read As New CLS_BookDataset("CONTRATOS", "NUMDOCPADRE = 8")
+        Assert.Equal(1, Read.HeaderTable.Rows.Count)
+        Assert.Equal(BookId, CInt(Read.HeaderTable.Rows(0)("CVE_BLOQ")))
+        Assert.Equal("admin", Read.HeaderTable.Rows(0)("USUARIO").ToString().Trim())
+        Assert.Equal(2, New CLS_BookDataset("CONTRATOS").HeaderTable.Rows.Count)
     End Sub
 
 End Class

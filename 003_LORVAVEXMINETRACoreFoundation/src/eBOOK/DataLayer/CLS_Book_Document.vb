@@ -121,16 +121,16 @@ Public Class CLS_Book_Document
                 For Each oParam As SqlParameter In _Data.DataAdapter.InsertCommand.Parameters
                     If oParam.SourceColumn.Trim.ToUpper = "NUM_DOC" Then
                         AsFisicalName_Header = oParam.ParameterName
-                    ElseIf oParam.SourceColumn.Trim.ToUpper = "ID_DOC" Then
-                        AsfisicalName_Detail = oParam.ParameterName
                     End If
                 Next
+                ' The header key CVE_ENC is an identity: the new document takes it as its number.
+                AsfisicalName_Detail = "[" & _nameTabla.Replace("]", "]]") & "]"
                 If (AsFisicalName_Header.Trim <> String.Empty) AndAlso (AsfisicalName_Detail.Trim <> String.Empty) Then
                     Dim sIns As SqlCommand
                     Dim modifiedSqlInsert As String
                     Dim cmdModifySqlInsert As SqlCommand
                     sIns = _Data.DataAdapter.InsertCommand
-                    modifiedSqlInsert = "Select @" & AsFisicalName_Header & " = ident_current('" & AsfisicalName_Detail & "')" & vbCrLf & _Data.DataAdapter.InsertCommand.CommandText & "; Select @" & AsfisicalName_Detail & ";"
+                    modifiedSqlInsert = _Data.DataAdapter.InsertCommand.CommandText & "; Select " & AsFisicalName_Header & " = ISNULL(" & AsFisicalName_Header & ", SCOPE_IDENTITY())" & vbCrLf & "UPDATE " & AsfisicalName_Detail & " SET NUM_DOC = " & AsFisicalName_Header & " WHERE CVE_ENC = SCOPE_IDENTITY();"
                     cmdModifySqlInsert = New SqlCommand
                     cmdModifySqlInsert.CommandText = modifiedSqlInsert
                     cmdModifySqlInsert.CommandTimeout = sIns.CommandTimeout
@@ -162,10 +162,10 @@ Public Class CLS_Book_Document
     Public Function GetCve_Enc() As Integer
         Dim msg As String
         Try
-            If (_dtDoc IsNot Nothing) AndAlso (_dtDoc.Columns.Contains("doc_id")) AndAlso (_dtDoc.Rows.Count > 0) AndAlso ( _
+            If (_dtDoc IsNot Nothing) AndAlso (_dtDoc.Columns.Contains("CVE_ENC")) AndAlso (_dtDoc.Rows.Count > 0) AndAlso ( _
             Not IsDBNull(_dtDoc.Rows(0).Item("num_doc"))) Then
                 Dim sql As String
-                sql = String.Format("SELECT id_doc FROM {0} WHERE num_doc = {1}", _nameTabla, _dtDoc.Rows(0).Item("num_doc"))
+                sql = String.Format("SELECT CVE_ENC FROM {0} WHERE num_doc = {1}", _nameTabla, _dtDoc.Rows(0).Item("num_doc"))
                 Return SqlHelper.ExecuteScalar(sql, _connectionString)
             End If
         Catch ex As Exception
