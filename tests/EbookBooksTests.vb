@@ -146,4 +146,21 @@ Public Class EbookBooksTests
         Assert.Equal(2, New CLS_BookDataset("CONTRATOS").HeaderTable.Rows.Count)
     End Sub
 
+    ' Job 4: a help over a book's table is saved, found by its Id, lists the table's values and tells which exist.
+    <Fact>
+    Public Sub HelpIsSavedAndListsItsTable()
+        NewContractsBook()
+        Dim Helps As New CLS_HELP
+        Dim Id As Integer = Helps.Save(New CLS_TabEstInfo With {.Code = "LIBROS", .Description = "Libros del proyecto", .TableName = "CL_LIBROS",
+                                                              .Field1 = "Nombre", .Field2 = "Descripcion", .Header1 = "Libro", .Header2 = "Descripción"})
+        Assert.True(Id > 0)
+        Dim Help As CLS_TabEstInfo = Helps.GetHelp(Id)
+        Assert.Equal("CL_LIBROS", Help.TableName)
+        Assert.Equal(Id, Helps.GetHelpId("LIBROS"))
+        Dim Table As DataTable = Helps.GetHelpTable(Help, Nothing)
+        Assert.Equal("CONTRATOS", Table.Rows(0)("Nombre").ToString())
+        Assert.True(Helps.ChkifExistsinHelp(Help, "CONTRATOS"))
+        Assert.False(Helps.ChkifExistsinHelp(Help, "VENTAS"))
+    End Sub
+
 End Class

@@ -36,7 +36,7 @@ Partial Public Class CLS_HELP
                 End If
 
                 'construir el string de consulta
-                Dim SQL As String = "SELECT count(" & .Field1 & ") FROM " & .TableName & " WHERE (" & .Field1 & " = " & Funciones.sqlEscape(sOption) & ") " & IIf(Filter.Trim <> String.Empty, " AND " & Filter, String.Empty)
+                Dim SQL As String = "SELECT count(" & .Field1 & ") FROM " & .TableName & " WHERE (" & .Field1 & " = N'" & Funciones.sqlEscape(sOption) & "') " & IIf(Filter.Trim <> String.Empty, " AND " & Filter, String.Empty)
                 SQL &= ";"
 
 
