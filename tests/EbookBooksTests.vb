@@ -163,4 +163,22 @@ Public Class EbookBooksTests
         Assert.False(Helps.ChkifExistsinHelp(Help, "VENTAS"))
     End Sub
 
+    ' Job 4: a note on a book's document is saved, read back by table and number, and changed.
+    <Fact>
+    Public Sub NoteIsSavedReadBackAndChanged()
+        ProjectDatabases.Prepare("note")
+        Dim Note As New CLS_Notes("CONTRATOS", 5)
+        Assert.Equal(String.Empty, Note.Note)
+        Note.TableName = "CONTRATOS"
+        Note.Num_Doc = 5
+        Note.Note = "Revisar la firma de O'Brien"
+        Note.Save()
+        Dim Read As New CLS_Notes("CONTRATOS", 5)
+        Assert.Equal("Revisar la firma de O'Brien", Read.Note)
+        Read.Note = "Firmado"
+        Read.Save()
+        Assert.Equal("Firmado", New CLS_Notes("CONTRATOS", 5).Note)
+        Assert.Equal(String.Empty, New CLS_Notes("CONTRATOS", 6).Note)
+    End Sub
+
 End Class

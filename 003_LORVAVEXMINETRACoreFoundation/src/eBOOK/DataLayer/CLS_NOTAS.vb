@@ -38,7 +38,7 @@ Public Class CLS_NOTAS
     Public Function Insert() As Integer
 
         Try
-            Dim Sql As String = "Insert into Notas (TabName, Num_Doc , Nota ) Values('" & Replace(_TabName, "'", "''") & "', " & _Num_Doc & ", " & ModFunciones.sqlEscape(_Nota) & ")"
+            Dim Sql As String = "Insert into Notas (TabName, Num_Doc , Nota ) Values('" & Replace(_TabName, "'", "''") & "', " & _Num_Doc & ", N'" & ModFunciones.sqlEscape(_Nota) & "')"
             Dim Res As Integer
             Res = DataAccess.SqlHelper.ExecuteScalar(Sql, [GLOBAL].CONFIG.SystemConnectionString)
             Return Res
@@ -58,7 +58,7 @@ Public Class CLS_NOTAS
     Public Function Update() As Integer
 
         Try
-            Dim Sql As String = "Update Notas set Nota=" & ModFunciones.sqlEscape(_Nota) & " Where TabName = '" & Replace(_TabName, "'", "''") & "' and Num_doc=" & _Num_Doc & ""
+            Dim Sql As String = "Update Notas set Nota=N'" & ModFunciones.sqlEscape(_Nota) & "' Where TabName = '" & Replace(_TabName, "'", "''") & "' and Num_doc=" & _Num_Doc & ""
             Dim res As Integer
             res = DataAccess.SqlHelper.ExecuteScalar(Sql, [GLOBAL].CONFIG.SystemConnectionString)
             Return res
