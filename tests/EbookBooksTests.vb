@@ -181,4 +181,22 @@ Public Class EbookBooksTests
         Assert.Equal(String.Empty, New CLS_Notes("CONTRATOS", 6).Note)
     End Sub
 
+    ' Job 4: session variables are stored under the session, read back by name in any case, overwritten, and gone once
+    ' the session is closed.
+    <Fact>
+    Public Sub SessionVariablesLiveUntilTheSessionCloses()
+        ProjectDatabases.Prepare("sess")
+        Dim Session As New LORVAVEX.MINETRA.CoreFoundation.eBook.CLS_SESS_VARS("41")
+        Dim Found As Boolean
+        Session.putVar("total", " 150 ")
+        Assert.Equal("150", Session.getVar(" TOTAL ", Found))
+        Assert.True(Found)
+        Session.putVar("Total", "O'Brien")
+        Assert.Equal("O'Brien", Session.getVar("total", Found))
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM VARS WHERE IdSession = '41'")))
+        Session.closeSession()
+        Assert.Equal(String.Empty, Session.getVar("total", Found))
+        Assert.False(Found)
+    End Sub
+
 End Class
