@@ -199,4 +199,23 @@ Public Class EbookBooksTests
         Assert.False(Found)
     End Sub
 
+    ' Job 4: a user's workspace session (prompts, filter, query) is saved, found by report and user, loaded by its Id
+    ' and changed.
+    <Fact>
+    Public Sub WorkspaceSessionIsSavedFoundAndChanged()
+        ProjectDatabases.Prepare("wsess")
+        Dim Session As New CLS_SessionWorkSpace With {.ReportId = 12, .UserInitials = "ADM", .Chain = "Cliente = 'O''Brien'",
+                                                       .SqlStatement = "SELECT * FROM CONTRATOS", .FilterSelection = "Importe > 10", .ActualPrompts = "Mes=3"}
+        Dim Id As Integer = Session.Save()
+        Assert.True(Id > 0)
+        Dim Found As CLS_SessionWorkSpace = CLS_SessionWorkSpace.FindBy(New CLS_SessionWorkSpace With {.ReportId = 12, .UserInitials = "ADM"}).Single()
+        Assert.Equal(Id, Found.Id)
+        Assert.Equal("SELECT * FROM CONTRATOS", Found.SqlStatement)
+        Dim Loaded As New CLS_SessionWorkSpace(Id)
+        Assert.Equal("Cliente = 'O''Brien'", Loaded.Chain)
+        Loaded.FilterSelection = "Importe > 20"
+        Loaded.Save()
+        Assert.Equal("Importe > 20", New CLS_SessionWorkSpace(Id).FilterSelection)
+    End Sub
+
 End Class

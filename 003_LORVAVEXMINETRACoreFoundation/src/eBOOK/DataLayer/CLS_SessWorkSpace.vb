@@ -47,10 +47,10 @@ Public Class CLS_SessWorkSpace
                     ' whole text lose their blanks.
                     Me.Chain = (dr("Chain_1").ToString() + dr("Chain_2").ToString() + dr("Chain_3").ToString()).Trim()
                     Me.Filter_Selection = dr("Filter_Selection").ToString().Trim()
-                    If Not IsDBNull(dr("WsReport_Id")) Then Me.Id = CInt(dr("Id"))
+                    If Not IsDBNull(dr("Id")) Then Me.Id = CInt(dr("Id"))
                     Me.SqlStatement = (dr("SQL_Statement_1").ToString() + dr("SQL_Statement_2").ToString() + dr("SQL_Statement_3").ToString()).Trim()
                     Me.User_Ini = dr("User_Ini").ToString().Trim()
-                    If Not IsDBNull(dr("Display_Sequence")) Then Me.WsReport_Id = CInt(dr("WsReport_Id"))
+                    If Not IsDBNull(dr("WsReport_Id")) Then Me.WsReport_Id = CInt(dr("WsReport_Id"))
                 End With
             Else
                 Throw New Exception("No encontrado")
@@ -72,7 +72,7 @@ Public Class CLS_SessWorkSpace
             ' Text is trimmed before splitting, so offsets count from the first non-blank
             ' character. Each sqlEscape result is placed as the whole value, with no quotes added
             ' here.
-            qry = "INSERT INTO SessWorkSpace (WsReport_Id, User_Ini,Chain_1,Chain_2,Chain_3,SQL_Statement_1,SQL_Statement_2,SQL_Statement_3,Actual_Prompts, Filter_Selection, Aditional_Info1,Aditional_Info2,Aditional_Info3) VALUES(" & WsReport_Id & ", " & Funciones.sqlEscape(User_Ini.Trim()) & ", " & Funciones.sqlEscape(Mid(Chain.Trim(), 1, 2000)) & ", " & Funciones.sqlEscape(Mid(Chain.Trim(), 2001, 4000)) & ", " & Funciones.sqlEscape(Mid(Chain.Trim(), 4001, 6000)) & ", " & Funciones.sqlEscape(Mid(SqlStatement.Trim(), 1, 2000)) & ", " & Funciones.sqlEscape(Mid(SqlStatement.Trim(), 2001, 4000)) & ", " & Funciones.sqlEscape(Mid(SqlStatement.Trim(), 4001, 6000)) & ", " & Funciones.sqlEscape(Actual_Prompts.Trim()) & ", " & Funciones.sqlEscape(Filter_Selection.Trim()) & ", " & Funciones.sqlEscape(Aditional_Info1.Trim()) & ", " & Funciones.sqlEscape(Aditional_Info2.Trim()) & ", " & Funciones.sqlEscape(Aditional_Info3.Trim()) & ")"
+            qry = "INSERT INTO SessWorkSpace (WsReport_Id, User_Ini,Chain_1,Chain_2,Chain_3,SQL_Statement_1,SQL_Statement_2,SQL_Statement_3,Actual_Prompts, Filter_Selection, Aditional_Info1,Aditional_Info2,Aditional_Info3) VALUES(" & WsReport_Id & ", N'" & Funciones.sqlEscape(User_Ini.Trim()) & "', N'" & Funciones.sqlEscape(Mid(Chain.Trim(), 1, 2000)) & "', N'" & Funciones.sqlEscape(Mid(Chain.Trim(), 2001, 4000)) & "', N'" & Funciones.sqlEscape(Mid(Chain.Trim(), 4001, 6000)) & "', N'" & Funciones.sqlEscape(Mid(SqlStatement.Trim(), 1, 2000)) & "', N'" & Funciones.sqlEscape(Mid(SqlStatement.Trim(), 2001, 4000)) & "', N'" & Funciones.sqlEscape(Mid(SqlStatement.Trim(), 4001, 6000)) & "', N'" & Funciones.sqlEscape(Actual_Prompts.Trim()) & "', N'" & Funciones.sqlEscape(Filter_Selection.Trim()) & "', N'" & Funciones.sqlEscape(Aditional_Info1.Trim()) & "', N'" & Funciones.sqlEscape(Aditional_Info2.Trim()) & "', N'" & Funciones.sqlEscape(Aditional_Info3.Trim()) & "')"
             Return qry
         Catch ex As Exception
             Dim msgerror As String = "Error Generando la instruccion INSERT : " + ex.Message
@@ -100,7 +100,7 @@ Public Class CLS_SessWorkSpace
         Try
             ' Unlike the insert script, values are not trimmed here, so leading spaces shift the
             ' 2000-char split points. Id must already be set, since it selects the row.
-            qry = "UPDATE SessWorkSpace SET WsReport_Id=" & WsReport_Id & ", User_Ini=" & Funciones.sqlEscape(User_Ini) & ", Chain_1=" & Funciones.sqlEscape(Mid(Chain, 1, 2000)) & ", Chain_2=" & Funciones.sqlEscape(Mid(Chain, 2001, 4000)) & ", Chain_3=" & Funciones.sqlEscape(Mid(Chain, 4001, 6000)) & ", SQL_Statement_1=" & Funciones.sqlEscape(Mid(SqlStatement, 1, 2000)) & ", SQL_Statement_2=" & Funciones.sqlEscape(Mid(SqlStatement, 2001, 4000)) & ", SQL_Statement_3=" & Funciones.sqlEscape(Mid(SqlStatement, 4001, 6000)) & ", Actual_Prompts=" & Funciones.sqlEscape(Actual_Prompts) & ", Filter_Selection=" & Funciones.sqlEscape(Filter_Selection) & ", Aditional_Info1=" & Funciones.sqlEscape(Aditional_Info1) & ", Aditional_Info2=" & Funciones.sqlEscape(Aditional_Info2) & ", Aditional_Info3=" & Funciones.sqlEscape(Aditional_Info3) & " WHERE Id=" & Id & " "
+            qry = "UPDATE SessWorkSpace SET WsReport_Id=" & WsReport_Id & ", User_Ini=N'" & Funciones.sqlEscape(User_Ini) & "', Chain_1=N'" & Funciones.sqlEscape(Mid(Chain, 1, 2000)) & "', Chain_2=N'" & Funciones.sqlEscape(Mid(Chain, 2001, 4000)) & "', Chain_3=N'" & Funciones.sqlEscape(Mid(Chain, 4001, 6000)) & "', SQL_Statement_1=N'" & Funciones.sqlEscape(Mid(SqlStatement, 1, 2000)) & "', SQL_Statement_2=N'" & Funciones.sqlEscape(Mid(SqlStatement, 2001, 4000)) & "', SQL_Statement_3=N'" & Funciones.sqlEscape(Mid(SqlStatement, 4001, 6000)) & "', Actual_Prompts=N'" & Funciones.sqlEscape(Actual_Prompts) & "', Filter_Selection=N'" & Funciones.sqlEscape(Filter_Selection) & "', Aditional_Info1=N'" & Funciones.sqlEscape(Aditional_Info1) & "', Aditional_Info2=N'" & Funciones.sqlEscape(Aditional_Info2) & "', Aditional_Info3=N'" & Funciones.sqlEscape(Aditional_Info3) & "' WHERE Id=" & Id & " "
             Return qry
         Catch ex As Exception
             Dim msgerror As String = "Error Generando la instruccion UPDATE : " + ex.Message
@@ -142,32 +142,32 @@ Public Class CLS_SessWorkSpace
                         End If
                         ' Text fields match as substrings through LIKE; conditions are joined with
                         ' AND.
-                        str.AppendFormat("Actual_Prompts LIKE '%' + {0} + '%' ", Funciones.sqlEscape(.Actual_Prompts))
+                        str.AppendFormat("Actual_Prompts LIKE '%' + N'{0}' + '%' ", Funciones.sqlEscape(.Actual_Prompts))
                     End If
 
                     If (.Aditional_Info1.Trim().ToUpper() <> emptySession.Aditional_Info1.Trim().ToUpper()) Then
                         If str.ToString().Trim() <> String.Empty Then
                             str.Append(" AND ")
                         End If
-                        str.AppendFormat("Aditional_Info1 LIKE '%' + {0} + '%' ", Funciones.sqlEscape(.Aditional_Info1))
+                        str.AppendFormat("Aditional_Info1 LIKE '%' + N'{0}' + '%' ", Funciones.sqlEscape(.Aditional_Info1))
                     End If
                     If (.Aditional_Info2.Trim().ToUpper() <> emptySession.Aditional_Info2.Trim().ToUpper()) Then
                         If str.ToString().Trim() <> String.Empty Then
                             str.Append(" AND ")
                         End If
-                        str.AppendFormat("Aditional_Info2 LIKE '%' + {0} + '%' ", Funciones.sqlEscape(.Aditional_Info2))
+                        str.AppendFormat("Aditional_Info2 LIKE '%' + N'{0}' + '%' ", Funciones.sqlEscape(.Aditional_Info2))
                     End If
                     If (.Aditional_Info3.Trim().ToUpper() <> emptySession.Aditional_Info3.Trim().ToUpper()) Then
                         If str.ToString().Trim() <> String.Empty Then
                             str.Append(" AND ")
                         End If
-                        str.AppendFormat("Aditional_Info3 LIKE '%' + {0} + '%' ", Funciones.sqlEscape(.Aditional_Info3))
+                        str.AppendFormat("Aditional_Info3 LIKE '%' + N'{0}' + '%' ", Funciones.sqlEscape(.Aditional_Info3))
                     End If
                     If (.Filter_Selection.Trim().ToUpper() <> emptySession.Filter_Selection.Trim().ToUpper()) Then
                         If str.ToString().Trim() <> String.Empty Then
                             str.Append(" AND ")
                         End If
-                        str.AppendFormat("Filter_Selection LIKE '%' + {0} + '%' ", Funciones.sqlEscape(.Filter_Selection))
+                        str.AppendFormat("Filter_Selection LIKE '%' + N'{0}' + '%' ", Funciones.sqlEscape(.Filter_Selection))
                     End If
                     ' Id and WsReport_Id match exactly, and only when non-zero.
                     If (.Id <> emptySession.Id) Then
@@ -180,7 +180,7 @@ Public Class CLS_SessWorkSpace
                         If str.ToString().Trim() <> String.Empty Then
                             str.Append(" AND ")
                         End If
-                        str.AppendFormat("User_Ini LIKE '%' + {0} + '%' ", Funciones.sqlEscape(.User_Ini))
+                        str.AppendFormat("User_Ini LIKE '%' + N'{0}' + '%' ", Funciones.sqlEscape(.User_Ini))
                     End If
                     If (.WsReport_Id <> emptySession.WsReport_Id) Then
                         If str.ToString().Trim() <> String.Empty Then
@@ -198,7 +198,7 @@ Public Class CLS_SessWorkSpace
                     ' row. Rows with a null Id are skipped.
                     For Each dr As DataRow In dtt.Rows()
                         If (Not IsDBNull(dr("Id"))) Then
-                            lst.Add(New CLS_SessWorkSpace(CInt(dr("Display_Sequence"))))
+                            lst.Add(New CLS_SessWorkSpace(CInt(dr("Id"))))
                         End If
                     Next
                     result = lst
