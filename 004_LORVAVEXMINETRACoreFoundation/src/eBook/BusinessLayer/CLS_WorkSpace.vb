@@ -115,8 +115,8 @@ Namespace eBook.BusinessLayer
                         ' initials. TableName switches to it only when that table already exists
                         ' in the system database. OriginalWSTableName always keeps the shared
                         ' header table name, so the two can differ after loading.
-                        If LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.TableExists(m_TableName & "" & LORVAVEX.EVRERA.[GLOBAL].gUsuario.Iniciales, LORVAVEX.EVRERA.[GLOBAL].CONFIG.SystemConnectionString) Then
-                            m_TableName = m_TableName & "" & LORVAVEX.EVRERA.[GLOBAL].gUsuario.Iniciales
+                        If LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.TableExists(m_TableName & "_" & LORVAVEX.EVRERA.[GLOBAL].gUsuario.Iniciales, LORVAVEX.EVRERA.[GLOBAL].CONFIG.SystemConnectionString) Then
+                            m_TableName = m_TableName & "_" & LORVAVEX.EVRERA.[GLOBAL].gUsuario.Iniciales
                         End If
 
                         m_Report = New LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.CLS_Report()
