@@ -119,6 +119,28 @@ Public Class ServersTests
     End Sub
 
     <Fact>
+    Public Sub ScheduleActivityIsSentByMailToEachAddressOfTheAssignedUser()
+        Dim first As String = Unique("agenda") & "@minetra.test", second As String = Unique("agenda") & "@minetra.test"
+        Dim comment As String = Unique("Llamar al cliente ")
+        LORVAVEX.EVRERA.GLOBAL.gUsuario = New LORVAVEX.EVRERA.Classes.CLS_USUARIO With {.Nombre = "Laura Vega"}
+        Dim activity As New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ScheduleAppointmentInfo With {
+            .ActivityTypeName = "Seguimiento", .Comment = comment, .HelpId1 = 3, .Help1 = "Viajes Norte"}
+        Dim user As New LORVAVEX.MINETRA.CoreFoundation.ABCP.EntityObjects.CLS_UserInfo With {.Email = first & "," & second, .UseMail = True}
+        Dim config As New LORVAVEX.MINETRA.CoreFoundation.Welravia.EntityObjects.CLS_WelraviaConfigurationInfo With {
+            .SmtpServer = Host, .SmtpPort = CInt(Setting("SMTP_PORT")), .SmtpLogin = "agenda@minetra.test", .SmtpPass = "x"}
+
+        Call New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks.CLS_ScheduleAppointment().SendActivityByEmail(activity, user, config)
+
+        For Each address In {first, second}
+            Dim mail As String = MailsTo(address).Single()
+            Assert.Contains("Subject: Recordatorio Agenda APROVE", mail)
+            Dim body As String = Text.Encoding.UTF8.GetString(Convert.FromBase64String(mail.Substring(mail.IndexOf(vbLf & vbLf)).Trim()))
+            Assert.Contains("Comentario: " & comment, body)
+            Assert.Contains("Cliente: Viajes Norte", body)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub HotelReplicationSendsTheCompanyRecordsToTheHotelServer()
         Dim hotel As New LORVAVEX.MINETRA.CoreFoundation.CRM.EntityObjects.CLS_HotelInfo With {.Name = "Hotel Centro", .Server = Host, .Port = CInt(Setting("HOTEL_PORT"))}
         Dim name As String = Unique("VIAJES NORTE ").ToUpper()
