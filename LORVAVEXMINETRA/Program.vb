@@ -2,6 +2,7 @@ Imports LORVAVEX.EVRERA
 Imports LORVAVEX.EVRERA.BusinessLayer
 Imports LORVAVEX.EVRERA.Classes
 Imports LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
+Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
 
 ''' <summary>
 ''' The program's start: reads the configuration into [GLOBAL].CONFIG, runs the licence check and
@@ -39,8 +40,8 @@ Public Module Program
 
     ''' <summary>
     ''' What runs behind the licence check: the login (which fills [GLOBAL].gUsuario), the verification
-    ''' of the project's databases, and the main window with the tool bar and the user's menu. Returns
-    ''' Nothing when the user cancels.
+    ''' of the project's databases, the installation of the internal books, and the main window with the
+    ''' tool bar and the user's menu. Returns Nothing when the user cancels.
     ''' </summary>
     Public Function Iniciar() As Form
         [GLOBAL].gUsuario = New CLS_USUARIO()
@@ -50,6 +51,8 @@ Public Module Program
         Proyecto.VerifyEbookDatabaseSchema([GLOBAL].CONFIG)
         Proyecto.VerifyPasswordsDatabaseSchema([GLOBAL].CONFIG)
         Proyecto.VerifyWelraviaDatabaseSchema([GLOBAL].CONFIG)
+        Dim Instalacion As New CLS_InternalBook_StructVerification With {.ProgressTable = New Data.GeneralTables.ProgressTableDataTable}
+        Instalacion.ExecuteBookVerification()
 
         Return New FRM_Principal([GLOBAL].gUsuario)
     End Function

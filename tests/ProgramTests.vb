@@ -42,8 +42,8 @@ Public Class ProgramTests
         Assert.Equal(2, Verificar(LicenseDatabase, "S-1", "C1"))
     End Sub
 
-    ' Job: the user signs in through the login dialog and gets the main window with the tool bar and the menu entries
-    ' his permissions allow, read from the Welravia database.
+    ' Job: the user signs in through the login dialog, the internal books are installed, and he gets the main window
+    ' with the tool bar and the menu entries his permissions allow, read from the Welravia database.
     <Fact>
     Public Sub BehindTheLicenceCheckTheUserSignsInAndGetsHisMenu()
         ProjectDatabases.Prepare("start")
@@ -73,6 +73,7 @@ Public Class ProgramTests
         Assert.Same(Principal, Principal.Herramientas.Parent)
         Dim Opciones = CType(Principal.MenuPrincipal.Items(0), ToolStripMenuItem).DropDownItems.Cast(Of ToolStripItem)().Select(Function(i) i.Text).ToArray()
         Assert.Equal({"Clientes"}, Opciones)
+        Assert.True(SqlHelper.TableExists("RH_Idiomas_Sist", [GLOBAL].CONFIG.SystemConnectionString))
         Principal.Dispose()
     End Sub
 End Class
