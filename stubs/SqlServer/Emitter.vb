@@ -68,9 +68,16 @@ Public Class Emitter
         Dim sb As New StringBuilder()
         Dim toks = frag.ScriptTokenStream
         For i = first To last
-            sb.Append(Tok(toks(i)))
+            Dim s = Tok(toks(i))
+            ' SQL Server reads "7AND" as a number and a keyword; MariaDB would read one identifier.
+            If i > 0 AndAlso s.Length > 0 AndAlso (Char.IsLetter(s(0)) OrElse s(0) = "_"c) AndAlso IsNumber(toks(i - 1)) Then sb.Append(" "c)
+            sb.Append(s)
         Next
         Return sb.ToString()
+    End Function
+
+    Private Function IsNumber(t As TSqlParserToken) As Boolean
+        Return t.TokenType = TSqlTokenType.Integer OrElse t.TokenType = TSqlTokenType.Numeric OrElse t.TokenType = TSqlTokenType.Real OrElse t.TokenType = TSqlTokenType.Money
     End Function
 
     Private Function Tok(t As TSqlParserToken) As String
