@@ -300,7 +300,26 @@ Public Class CLS_TABLEROCONTROL
         Try
             If Not [GLOBAL].CONFIG Is Nothing AndAlso Not [GLOBAL].CONFIG.CONN_STRING_BOOK.Trim = String.Empty Then
                 If Me.sNOMBRE.Trim <> String.Empty AndAlso Me.sARCHIVOCONFIGURACION.Trim <> String.Empty Then
-
+                    Dim cmd As New SqlCommand("INSERT INTO CONF20 (BDNombre20, BDNomRep20, Cvebloq20, Menu20, Estatus, RutaXls20, XlsFormateado20, crystalReports, BDMaximoDetalleCaroneERP, BDIdReportCaroneERP, BDProcedure20, BDBloqDet20, BDVistaDet20, ColNumDoc20, AllowZeros) " &
+                        "VALUES (@Nombre, @Archivo, @Area, @Menu, @Estatus, @RutaXls, @XlsFormateado, @Crystal, @MaximoDetalle, @IdReport, @SP, @BloqDet, @VistaDet, @ColNumDoc, @AllowZeros); SELECT SCOPE_IDENTITY()")
+                    cmd.Parameters.AddWithValue("@Nombre", Me.sNOMBRE.Trim)
+                    cmd.Parameters.AddWithValue("@Archivo", Me.sARCHIVOCONFIGURACION.Trim)
+                    cmd.Parameters.AddWithValue("@Area", Me.sIDCOL)
+                    cmd.Parameters.AddWithValue("@Menu", Me.iMenu)
+                    cmd.Parameters.AddWithValue("@Estatus", Me.sESTATUS)
+                    cmd.Parameters.AddWithValue("@RutaXls", Me.sRUTAXLS)
+                    cmd.Parameters.AddWithValue("@XlsFormateado", Me.sXLSFORMATEADO)
+                    cmd.Parameters.AddWithValue("@Crystal", Me.sCrystalReports)
+                    cmd.Parameters.AddWithValue("@MaximoDetalle", Me.mbMaximoDetalleERP)
+                    cmd.Parameters.AddWithValue("@IdReport", Me.iIdReportERP)
+                    cmd.Parameters.AddWithValue("@SP", Me.sSTOREDPROCEDURE)
+                    cmd.Parameters.AddWithValue("@BloqDet", Me.iBloqueDetalle)
+                    cmd.Parameters.AddWithValue("@VistaDet", Me.iVistaDetalle)
+                    cmd.Parameters.AddWithValue("@ColNumDoc", Me.sColumnaNumDoc)
+                    cmd.Parameters.AddWithValue("@AllowZeros", Me.sALLOWZEROS)
+                    iResult = CInt(SqlHelper.ExecuteScalar(cmd, [GLOBAL].CONFIG.CONN_STRING_BOOK))
+                    Me.IDTABLERO = iResult
+                    Me.iId = iResult
                 Else
                     MessageBox.Show("Seleccione un archivo de configuraciòn valido", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If

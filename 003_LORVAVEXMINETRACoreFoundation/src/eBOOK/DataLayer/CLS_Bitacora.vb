@@ -37,13 +37,13 @@ Public Class CLS_Bitacora
             If Row IsNot Nothing Then
                 Entity = New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.CLS_Bitacora_Info
                 With Entity
-                    If Not IsDBNull(Row("Id")) Then .Id = Row("Id")
-                    If Not IsDBNull(Row("LogDate")) Then .LogDate = Row("LogDate")
-                    If Not IsDBNull(Row("LogType")) Then .LogType = Row("LogType")
+                    If Not IsDBNull(Row(WhatCollection.Id)) Then .Id = Row(WhatCollection.Id)
+                    If Not IsDBNull(Row(WhatCollection.LogDate)) Then .LogDate = Row(WhatCollection.LogDate)
+                    If Not IsDBNull(Row(WhatCollection.LogType)) Then .LogType = Row(WhatCollection.LogType)
                     ' Message has no DBNull check because DBNull.ToString gives an empty string,
                     ' so a null Message becomes "".
-                    .Message = Row("Message").ToString.Trim()
-                    If Not IsDBNull(Row("UserId")) Then .UserId = Row("UserId")
+                    .Message = Row(WhatCollection.Message).ToString.Trim()
+                    If Not IsDBNull(Row(WhatCollection.UserId)) Then .UserId = Row(WhatCollection.UserId)
                 End With
             End If
 

@@ -86,13 +86,13 @@ Public Class CLS_Conf_Variablesx
             ' Id is not part of the column list, so the value in Me.Id is never written.
             sSQL = "Insert Into Conf_VariablesX (Variable, Descripcion, Tipo_Dato, TablaDato, Campo, Comparativo, DefValue, Id_Conf, HelpId, EnvironmentVariable ) " & _
             "Values (" & _
-            Funciones.SqlEscape(Me.Variable) & ", " & _
-            Funciones.SqlEscape(Me.Descripcion) & ", " & _
-            Funciones.SqlEscape(Me.Tipo_Dato) & ", " & _
-            Funciones.SqlEscape(Me.TablaDato) & ", " & _
-            Funciones.SqlEscape(Me.Campo) & ", " & _
-            Funciones.SqlEscape(Me.Comparativo) & ", " & _
-            Funciones.SqlEscape(Me.DefValue) & ", " & _
+            "'" & Funciones.SqlEscape(Me.Variable) & "', " & _
+            "'" & Funciones.SqlEscape(Me.Descripcion) & "', " & _
+            "'" & Funciones.SqlEscape(Me.Tipo_Dato) & "', " & _
+            "'" & Funciones.SqlEscape(Me.TablaDato) & "', " & _
+            "'" & Funciones.SqlEscape(Me.Campo) & "', " & _
+            "'" & Funciones.SqlEscape(Me.Comparativo) & "', " & _
+            "'" & Funciones.SqlEscape(Me.DefValue) & "', " & _
             CStr(Me.Id_Conf) & ", " & _
             CStr(Me.HelpId) & ", " & _
             CStr(Me.EnvironmentVariable) & ")"
@@ -108,13 +108,13 @@ Public Class CLS_Conf_Variablesx
         Try
             Dim sSQL As String
             sSQL = "Update Conf_VariablesX Set " & _
-            "Variable = " & Funciones.SqlEscape(Me.Variable) & ", " & _
-            "Descripcion = " & Funciones.SqlEscape(Me.Descripcion) & ", " & _
-            "Tipo_Dato = " & Funciones.SqlEscape(Me.Tipo_Dato) & ", " & _
-            "TablaDato = " & Funciones.SqlEscape(Me.TablaDato) & ", " & _
-            "Campo = " & Funciones.SqlEscape(Me.Campo) & ", " & _
-            "Comparativo = " & Funciones.SqlEscape(Me.Comparativo) & ", " & _
-            "DefValue = " & Funciones.SqlEscape(Me.DefValue) & ", " & _
+            "Variable = '" & Funciones.SqlEscape(Me.Variable) & "', " & _
+            "Descripcion = '" & Funciones.SqlEscape(Me.Descripcion) & "', " & _
+            "Tipo_Dato = '" & Funciones.SqlEscape(Me.Tipo_Dato) & "', " & _
+            "TablaDato = '" & Funciones.SqlEscape(Me.TablaDato) & "', " & _
+            "Campo = '" & Funciones.SqlEscape(Me.Campo) & "', " & _
+            "Comparativo = '" & Funciones.SqlEscape(Me.Comparativo) & "', " & _
+            "DefValue = '" & Funciones.SqlEscape(Me.DefValue) & "', " & _
             "Id_Conf = " & CStr(Me.Id_Conf) & ", " & _
             "HelpId = " & CStr(Me.HelpId) & ", " & _
             "EnvironmentVariable = " & CStr(Me.EnvironmentVariable) & " " & _

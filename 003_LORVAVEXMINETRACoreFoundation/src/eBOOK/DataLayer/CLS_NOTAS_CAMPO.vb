@@ -116,7 +116,7 @@ Namespace eBook.DataLayer
         Public Function Insert() As Integer
             Try
 
-                Dim sql As String = "insert into proc_mun300.et_notas_campo(cve_bloq,num_doc,campo,tipo_sec,renglon,nota) values(" & _Cve_Bloq & "," & Num_Doc & "," & Funciones.sqlEscape(_Campo) & "," & _Tipo_Sec & "," & _Renglon & "," & Funciones.sqlEscape(_Nota) & ") returning id into :id"
+                Dim sql As String = "insert into proc_mun300.et_notas_campo(cve_bloq,num_doc,campo,tipo_sec,renglon,nota) values(" & _Cve_Bloq & "," & Num_Doc & ",'" & Funciones.sqlEscape(_Campo) & "','" & _Tipo_Sec & "'," & _Renglon & ",'" & Funciones.sqlEscape(_Nota) & "'); select scope_identity()"
                 Return CInt(SqlHelper.ExecuteScalar(sql, [GLOBAL].CONFIG.SystemConnectionString))
             Catch ex As Exception
                 Console.WriteLine("Insert : " & ex.TargetSite.Name & " : " & ex.Message)
@@ -127,7 +127,7 @@ Namespace eBook.DataLayer
         Public Function Update() As Integer
             Try
 
-                Dim sql As String = "update proc_mun300.et_notas_campo set renglon=" & _Renglon & ",nota=" & Funciones.sqlEscape(_Nota) & " where id = " & _Id & " returning id into :id"
+                Dim sql As String = "update proc_mun300.et_notas_campo set renglon=" & _Renglon & ",nota='" & Funciones.sqlEscape(_Nota) & "' where id = " & _Id & "; if @@rowcount > 0 select " & _Id
                 Return CInt(SqlHelper.ExecuteScalar(sql, [GLOBAL].CONFIG.SystemConnectionString))
             Catch ex As Exception
                 Console.WriteLine("Update : " & ex.TargetSite.Name & " : " & ex.Message)
@@ -138,7 +138,7 @@ Namespace eBook.DataLayer
         Public Function Delete() As Integer
             Try
 
-                Dim sql As String = "delete from proc_mun300.et_notas_campo where id = " & _Id & " returning id into :id"
+                Dim sql As String = "delete from proc_mun300.et_notas_campo where id = " & _Id & "; if @@rowcount > 0 select " & _Id
                 Return CInt(SqlHelper.ExecuteScalar(sql, [GLOBAL].CONFIG.SystemConnectionString))
             Catch ex As Exception
                 Console.WriteLine("Delete : " & ex.TargetSite.Name & " : " & ex.Message)

@@ -64,9 +64,9 @@ Namespace eBOOK.DataLayer
 
                     'Por Estatus
                     If txtWhere.Trim = String.Empty Then
-                        txtWhere += " Estatus =  " & View.Estatus & "%'"
+                        txtWhere += " Estatus = '" & View.Estatus & "'"
                     Else
-                        txtWhere += " And Estatus =  " & View.Estatus & "%'"
+                        txtWhere += " And Estatus = '" & View.Estatus & "'"
                     End If
 
 
@@ -97,9 +97,9 @@ Namespace eBOOK.DataLayer
                     'Por Ult_Acc
                     If View.Ult_Acc <> v.Ult_Acc Then
                         If txtWhere.Trim = String.Empty Then
-                            txtWhere += " Ult_Acc =  " & View.Ult_Acc & "%'"
+                            txtWhere += " Ult_Acc = '" & View.Ult_Acc & "'"
                         Else
-                            txtWhere += " And Ult_Acc =  " & View.Ult_Acc & "%'"
+                            txtWhere += " And Ult_Acc = '" & View.Ult_Acc & "'"
                         End If
                     End If
 
@@ -112,9 +112,9 @@ Namespace eBOOK.DataLayer
                         End If
                     End If
                     If txtWhere.Trim <> String.Empty Then
-                        txtWhere = " WHERE " + txtWhere + " AND ISNULL(BLT002.Cve_doc, 0) >0"
+                        txtWhere = " WHERE " + txtWhere + " AND ISNULL(Cve_doc, 0) >0"
                     Else
-                        txtWhere = "WHERE ISNULL(BLT002.Cve_doc, 0) >0"
+                        txtWhere = "WHERE ISNULL(Cve_doc, 0) >0"
                     End If
 
                     Dim txtSelect As String = "SELECT * " & _
@@ -192,9 +192,9 @@ Namespace eBOOK.DataLayer
 
                     'Por Estatus
                     If txtWhere.Trim = String.Empty Then
-                        txtWhere += " Estatus =  " & View.Estatus & "%'"
+                        txtWhere += " Estatus = '" & View.Estatus & "'"
                     Else
-                        txtWhere += " And Estatus =  " & View.Estatus & "%'"
+                        txtWhere += " And Estatus = '" & View.Estatus & "'"
                     End If
 
 
@@ -225,9 +225,9 @@ Namespace eBOOK.DataLayer
                     'Por Ult_Acc
                     If View.Ult_Acc <> v.Ult_Acc Then
                         If txtWhere.Trim = String.Empty Then
-                            txtWhere += " Ult_Acc =  " & View.Ult_Acc & "%'"
+                            txtWhere += " Ult_Acc = '" & View.Ult_Acc & "'"
                         Else
-                            txtWhere += " And Ult_Acc =  " & View.Ult_Acc & "%'"
+                            txtWhere += " And Ult_Acc = '" & View.Ult_Acc & "'"
                         End If
                     End If
 
