@@ -94,4 +94,22 @@ Public Class EbookEngineTests
         Assert.Null(DataLayer.CLS_Conf_Variablesx.FindBy(New DataLayer.CLS_Conf_Variablesx With {.Variable = "ANIO"}))
     End Sub
 
+    Private Shared Sub Execute(Sql As String)
+        SqlHelper.ExecuteNonQuery(Sql, [GLOBAL].CONFIG.SystemConnectionString)
+    End Sub
+
+    ' Job 20: a book listed in the CRM master list is a CRM list; its master book comes from TR_BOOK_CATALOG and the
+    ' master fields list gives its fields; a book not listed is no CRM list.
+    <Fact>
+    Public Sub CrmListIsFoundThroughTheMasterList()
+        ProjectDatabases.Prepare("crm")
+        Execute("INSERT INTO CRM02_SISTEMA (List_Id, List_Reference_Id, List_Name, List_Status) VALUES (5, 9, 'Clientes VIP', 1), (6, 10, '', 1)")
+        Execute("INSERT INTO TR_BOOK_CATALOG (ListId, Book_Id) VALUES (9, 5)")
+        Execute("INSERT INTO CRM06_SISTEMA (List_Id, List_Name, List_Status, Field_Name) VALUES (5, 'Clientes VIP', 1, 'RFC')")
+        Assert.True(DataLayer.CLS_CRM_LISTCATALOG.isCRMList(5))
+        Assert.False(DataLayer.CLS_CRM_LISTCATALOG.isCRMList(6))
+        Assert.Equal(5, DataLayer.CLS_CRM_LISTCATALOG.GetCRMMasterBookId(9))
+        Assert.Equal("RFC", DataLayer.CLS_CRM_LISTMASTERFIELDS.GetFieldsInfo(5).Rows(0)("Field_Name").ToString())
+    End Sub
+
 End Class

@@ -601,8 +601,13 @@ CREATE TABLE CPR.CatISMs_Integrantes_RS (
     cve_bloq int NULL,
     Nombre   nvarchar(255) NULL
 );
--- CRM master catalogues (CLS_CRM_LISTCATALOG)
-CREATE TABLE TR_BOOK_CATALOG (Id int IDENTITY(1,1) PRIMARY KEY, ListId int NULL, BookId int NULL);
+-- CRM master catalogues (CLS_CRM_LISTCATALOG, CLS_CRM_LISTMASTERFIELDS): the master list and its fields are the tables
+-- the classes name (BookName), found through the extended properties ES_CRM_MASTER / ES_CRM_MASTER_FL.
+CREATE TABLE TR_BOOK_CATALOG (Id int IDENTITY(1,1) PRIMARY KEY, ListId int NULL, Book_Id int NULL);
+CREATE TABLE CRM02_SISTEMA (Id int IDENTITY(1,1) PRIMARY KEY, List_Id int NULL, List_Reference_Id int NULL, List_Name nvarchar(100) NULL, List_Status int NULL);
+EXEC sp_addextendedproperty @name = N'ES_CRM_MASTER', @value = N'1', @level0type = N'SCHEMA', @level0name = N'dbo', @level1type = N'TABLE', @level1name = N'CRM02_SISTEMA';
+CREATE TABLE CRM06_SISTEMA (Id int IDENTITY(1,1) PRIMARY KEY, List_Id int NULL, List_Name nvarchar(100) NULL, List_Status int NULL, Field_Name nvarchar(128) NULL);
+EXEC sp_addextendedproperty @name = N'ES_CRM_MASTER_FL', @value = N'1', @level0type = N'SCHEMA', @level0name = N'dbo', @level1type = N'TABLE', @level1name = N'CRM06_SISTEMA';
 -- Project views (CLS_VIEW.GetProjects)
 CREATE TABLE BLP005 (Cve_Titul int NOT NULL PRIMARY KEY, Titulo nvarchar(255) NULL);
 CREATE TABLE CPROJECT7 (Cve_Doc int NOT NULL PRIMARY KEY, Bookid int NULL);
