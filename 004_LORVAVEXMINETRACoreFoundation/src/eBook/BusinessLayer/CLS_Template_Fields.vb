@@ -94,6 +94,22 @@ Namespace eBook.BusinessLayer
             End Get
             Set(ByVal value As String)
                 m_FieldType = value.Trim.ToUpper
+                ' The books name their types in their own words (.NET names, Spanish names, letters as in
+                ' dBase/FoxPro where B is a double, and the codes of the old designer): each is kept as the
+                ' engine's type.
+                Select Case m_FieldType
+                    Case "STRING", "SYSTEM.STRING", "CHAR", "C", "M", "TEXTOLARGO", "TEXTAREA", "CADENA DE CARACTERES", "CADENA DE TEXTO",
+                         "CTEXTO", "CLISTAVALORES", "TEXBOX", "RADIOBUTTONLIST", "EBOOK_SEARCHER", "TABLA", "AYUDA", "1", "2", "4", "9", "261"
+                        m_FieldType = eFieldTypes.Texto.ToString.ToUpper
+                    Case "DATETIME", "SYSTEM.DATETIME", "D", "H", "6"
+                        m_FieldType = eFieldTypes.Fecha.ToString.ToUpper
+                    Case "INTEGER", "SYSTEM.INT32", "ENTERO", "N", "AUTOINCREMENTABLE", "10"
+                        m_FieldType = eFieldTypes.Numero.ToString.ToUpper
+                    Case "SYSTEM.DECIMAL", "NUMÉRICO DECIMAL", "B"
+                        m_FieldType = "DECIMAL"
+                    Case "SYSTEM.BOOLEAN"
+                        m_FieldType = "BOOLEAN"
+                End Select
             End Set
         End Property
 
