@@ -49,9 +49,10 @@ Public Class EbookBooksTests
         Return SqlHelper.ExecuteScalar(Sql, [GLOBAL].CONFIG.SystemConnectionString)
     End Function
 
-    ' Job 1: the internal-book installation finds every book class, creates the template (text fields in
-    ' DOC_GRL01, numbers in Doc_Num03), the CL_LIBROS row and the tables named after the book, and goes on past
-    ' the books that fail (hidden names and fields, field types the engine does not know).
+    ' Job 1: the internal-book installation finds every book class and creates the template (text fields in DOC_GRL01,
+    ' numbers in Doc_Num03), the CL_LIBROS row and the tables named after the book with a column for every field. Every
+    ' book whose name and fields are not hidden strings is installed; a second installation leaves the templates' fields
+    ' as they were.
     <Fact>
     Public Sub InternalBookInstallationCreatesTheBooksWhoseNamesAreKnown()
         ProjectDatabases.Prepare("ibook")
@@ -61,7 +62,6 @@ Public Class EbookBooksTests
 
         For Each Book As String In {"RH_Estado_Civil_Sist", "RH_Idiomas_Sist", "IND_AN_PROF", "iEmailTemplate", "Usuario_ConTabPwd"}
             Assert.Equal(Book, Scalar("SELECT TablaEncabezado FROM CL_LIBROS WHERE EsLibroInterno = 1 AND Nombre = '" & Book & "'"))
-            Assert.True(SqlHelper.TableExists(Book, [GLOBAL].CONFIG.SystemConnectionString), Book)
             Assert.True(SqlHelper.TableExists(Book & "_Detalle", [GLOBAL].CONFIG.SystemConnectionString), Book)
         Next
         Assert.Equal("Libro de Idiomas", Scalar("SELECT Descripcion FROM CL_LIBROS WHERE Nombre = 'RH_Idiomas_Sist'"))
@@ -70,6 +70,29 @@ Public Class EbookBooksTests
         ' A book whose name and fields are hidden strings is not installed.
         Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM CL_LIBROS WHERE Nombre = '" & New CLS_TemplateFilters().BookName & "'")))
         Assert.StartsWith("Validando", Installer.ProgressTable.Rows(0)("Message").ToString())
+
+        ' A hidden string is the decoder's id: a long number.
+        Dim Hidden As Func(Of String, Boolean) = Function(Text) Text IsNot Nothing AndAlso Text.Trim.Length > 5 AndAlso IsNumeric(Text)
+        Dim Missing As New List(Of String)
+        For Each BookType As Type In GetType(IInternalBook).Assembly.GetExportedTypes().Where(Function(t) t.IsClass AndAlso GetType(IInternalBook).IsAssignableFrom(t))
+            Dim Book As IInternalBook = CType(Activator.CreateInstance(BookType), IInternalBook)
+            Dim Fields As CLS_Template_Field_Collection = Book.GetTemplateFieldStruct()
+            If String.IsNullOrEmpty(Book.BookName) OrElse Hidden(Book.BookName) OrElse Fields Is Nothing OrElse Fields.Count = 0 OrElse
+               Fields.Cast(Of CLS_Template_Fields).Any(Function(f) Hidden(f.FieldName) OrElse Hidden(f.FieldType)) Then Continue For
+            Dim Table As Object = Scalar("SELECT TOP 1 e.nombre FROM ebook_documentos_capturados_enc e JOIN CL_LIBROS l ON l.Id = e.id WHERE l.EsLibroInterno = 1 AND l.Nombre = N'" & Book.BookName.Replace("'", "''") & "'")
+            If Table Is Nothing OrElse Not SqlHelper.TableExists(Table.ToString, [GLOBAL].CONFIG.SystemConnectionString) Then
+                Missing.Add(Book.BookName)
+                Continue For
+            End If
+            Dim Columns As DataColumnCollection = SqlHelper.GetTableWithNoData("[" & Table.ToString & "]", [GLOBAL].CONFIG.SystemConnectionString).Columns
+            Missing.AddRange(From f In Fields.Cast(Of CLS_Template_Fields) Where Not Columns.Contains(f.FieldName.Trim) Select Book.BookName & "." & f.FieldName)
+        Next
+        Assert.True(Missing.Count = 0, "not installed or without a field's column: " & String.Join(", ", Missing))
+
+        Dim Saved As String = "SELECT (SELECT COUNT(*) FROM DOC_GRL01) + (SELECT COUNT(*) FROM Doc_Num03) + (SELECT COUNT(*) FROM DOC_CVE02)"
+        Dim FieldCount As Integer = CInt(Scalar(Saved))
+        Installer.ExecuteBookVerification()
+        Assert.Equal(FieldCount, CInt(Scalar(Saved)))
     End Sub
 
     ' Job 2: a module's default book is verified through CLS_Book: the first time it is created (template, CL_LIBROS

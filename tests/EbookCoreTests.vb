@@ -2,10 +2,8 @@ Imports System.Data.SqlClient
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects
 Imports LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
-Imports CLS_FieldValues = LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.CLS_FieldValues
-Imports CLS_GENERAL_FILTER = LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.CLS_GENERAL_FILTER
 Imports Functions = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.Functions
-Imports ModEnums = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.ModEnums
+Imports Books = LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
 
 Public Class EbookCoreTests
     ' Job 7: the layouts of the fixed eBook tables, as Chk_Net's VerifyEbookDatabaseSchema takes them.
@@ -41,49 +39,30 @@ Public Class EbookCoreTests
 
     ' ---- Jobs against the SQL Server stand-in (tests/run exports LORVAVEX_SQLSERVER*) ----
 
-    Private Shared Function Setting(name As String) As String
-        Dim value As String = Environment.GetEnvironmentVariable("LORVAVEX_" & name)
-        If String.IsNullOrEmpty(value) Then Throw New Exception("LORVAVEX_" & name & " is not set: run the tests with bash tests/run")
-        Return value
+    ''' <summary>
+    ''' A new project made by the project's own setup (ProjectDatabases.Prepare); CONFIG points at it.
+    ''' </summary>
+    Private Shared Function NewEbookDatabase() As String
+        ProjectDatabases.Prepare("ebook")
+        LORVAVEX.EVRERA.[GLOBAL].gUsuario = New LORVAVEX.EVRERA.Classes.CLS_USUARIO With {.Login = "admin", .Iniciales = "ADM", .Nombre = "Administrador", .Password = "Clave#1"}
+        Return LORVAVEX.EVRERA.[GLOBAL].CONFIG.SystemConnectionString
     End Function
 
     ''' <summary>
-    ''' A new database with the eBook tables these tests rely on; CONFIG points at it.
+    ''' A book "VENTAS" created through CLS_Book.CreateBook: header fields Cliente (text), Importe (number) and Fecha (date),
+    ''' detail field Partida (text).
     ''' </summary>
-    Private Shared Function NewEbookDatabase() As String
-        Dim Server As String = String.Format("Data Source={0};User ID={1};Password={2};", Setting("SQLSERVER"), Setting("SQLSERVER_USER"), Setting("SQLSERVER_PASSWORD"))
-        Dim Name As String = "ebook_" & Guid.NewGuid().ToString("N").Substring(0, 10)
-        Using cn As New SqlConnection(Server & "Initial Catalog=master")
-            cn.Open()
-            Using cmd As New SqlCommand("CREATE DATABASE " & Name, cn)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
-        Dim ConnectionString As String = Server & "Initial Catalog=" & Name
-        Using cn As New SqlConnection(ConnectionString)
-            cn.Open()
-            For Each Sql As String In {
-                "CREATE TABLE CL_LIBROS (Id int IDENTITY(1,1) PRIMARY KEY, Nombre nvarchar(100), Descripcion nvarchar(500), ConfPlantillasId int, FechaCreacion datetime, FechaCierre datetime, FolioInicial int, FolioActual int, Status nvarchar(10), UltimoUsuario nvarchar(50), FechaUltimaModificacion datetime, ReporteFinal nvarchar(255), Posicion int, EsMensual char(1), ReporteIntermedio nvarchar(255), OptionalProcess nvarchar(255), OptionalParameters nvarchar(255), MandatoryProcess nvarchar(255), MandatoryParameters nvarchar(255), EsVirtual bit, EsAreaDeTrabajo bit, EsLibroInterno bit, EsLibroExcel bit, Parcial1 nvarchar(100), Parcial2 nvarchar(100), Parcial3 nvarchar(100), Parcial4 nvarchar(100), Parcial5 nvarchar(100), ListaTareas1 int, ListaTareas2 int, Carpeta nvarchar(255), EsForModule bit, ModuleName nvarchar(100), IdObjetoObligatorio int, Notas nvarchar(500), Documentacion nvarchar(max), Eliminado bit, PlantillaOrigenId int, TablaEncabezado nvarchar(128), TablaDetalle nvarchar(128), Icono nvarchar(255), FechaEliminacion datetime)",
-                "CREATE TABLE TB_CONF_DOC (Cve_Doc int IDENTITY(1,1) PRIMARY KEY, Tipo_Doc int, Desc_Doc nvarchar(255), Ult_Pasw nvarchar(50), Ult_Acc datetime, Alto_Pnlenc int, Reporte nvarchar(255), PlantillaPadre int, Cve_Bloq int, Estatus char(1), Common_Template int, Version nvarchar(50))",
-                "CREATE TABLE ebook_documentos_capturados_enc (id int, nom_tabla nvarchar(100), nombre nvarchar(128))",
-                "CREATE TABLE ebook_documentos_capturados_details (id int, nom_tabla nvarchar(100), nombre nvarchar(128))"}
-                Using cmd As New SqlCommand(Sql, cn)
-                    cmd.ExecuteNonQuery()
-                End Using
-            Next
-        End Using
-        LORVAVEX.EVRERA.[GLOBAL].CONFIG = New LORVAVEX.EVRERA.BusinessLayer.CLS_Config99() With {.SystemConnectionString = ConnectionString, .CONN_STRING_BOOK = ConnectionString}
-        Return ConnectionString
+    Private Shared Function NewSalesBook() As CLS_BookInfo
+        NewEbookDatabase()
+        Dim Fields As New Books.CLS_Template_Field_Collection From {
+            New Books.CLS_Template_Fields With {.FieldName = "Cliente", .Description = "Cliente", .FieldType = "TEXTO", .SectionType = "E"c, .Length = 60},
+            New Books.CLS_Template_Fields With {.FieldName = "Importe", .Description = "Importe", .FieldType = "NUMERO", .SectionType = "E"c, .Letter = "A"},
+            New Books.CLS_Template_Fields With {.FieldName = "Fecha", .Description = "Fecha", .FieldType = "FECHA", .SectionType = "E"c},
+            New Books.CLS_Template_Fields With {.FieldName = "Partida", .Description = "Partida", .FieldType = "TEXTO", .SectionType = "D"c, .Length = 20}}
+        Dim Template As New Books.CLS_Template With {.Description = "VENTAS", .Version = "1.0", .TemplateType = CLS_TemplateInfo.eType.classic, .Fields = Fields}
+        Dim Book As New CLS_BookInfo With {.Name = "VENTAS", .Description = "Ventas", .HeaderTableName = "VENTAS", .DetailTableName = "VENTAS_Detalle", .InitialFolio = 1, .ActualFolio = 1, .LastUser = "admin"}
+        Return New Books.CLS_Book().GetBook(New Books.CLS_Book().CreateBook(New Books.CLS_BookStructure("VENTAS", Book, String.Empty, Template)))
     End Function
-
-    Private Shared Sub Execute(ConnectionString As String, Sql As String)
-        Using cn As New SqlConnection(ConnectionString)
-            cn.Open()
-            Using cmd As New SqlCommand(Sql, cn)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
-    End Sub
 
     ' Job 1: a book row is saved in CL_LIBROS and read back by its new Id.
     <Fact>
@@ -123,67 +102,76 @@ Public Class EbookCoreTests
         Assert.Equal(CLS_TemplateInfo.eType.classic, Loaded.Tipo_Doc)
     End Sub
 
-    ' Job 5: a record is saved in a book's header table (found through ebook_documentos_capturados_enc),
-    ' changed by the identity the insert returned, and read back.
+    ' Job 5: a record with two lines is saved in a book made through CLS_Book.CreateBook, read back by its number,
+    ' changed and deleted (the header row keeps its number negated, the lines go with it).
     <Fact>
     Public Sub RecordIsSavedChangedAndReadBackInItsBook()
-        Dim ConnectionString As String = NewEbookDatabase()
-        Execute(ConnectionString, "CREATE TABLE bloqenc_1 (" & CLS_MAESTRA.sqlEncCreateFields & ", Cliente nvarchar(50), Importe numeric(18,2), Alta datetime)")
-        Execute(ConnectionString, "CREATE TABLE bloqdet_1 (" & CLS_MAESTRA.sqlDetCreateFields & ", Partida nvarchar(50))")
-        Execute(ConnectionString, "INSERT INTO ebook_documentos_capturados_enc VALUES (1, 'VENTAS', 'bloqenc_1')")
-        Execute(ConnectionString, "INSERT INTO ebook_documentos_capturados_details VALUES (1, 'VENTAS', 'bloqdet_1')")
+        Dim Book As CLS_BookInfo = NewSalesBook()
+        Dim Doc As New Books.CLS_Book_Document(Book)
+        Dim Header As DataRow = Doc.dtEnc.NewRow()
+        Header("Cliente") = "Ana O'Neil"
+        Header("Importe") = 150
+        Header("Fecha") = New Date(2024, 3, 1)
+        Doc.dtEnc.Rows.Add(Header)
+        For Each Partida As String In {"A", "B"}
+            Dim Line As DataRow = Doc.dtDet.NewRow()
+            Line("Partida") = Partida
+            Doc.dtDet.Rows.Add(Line)
+        Next
+        Dim Number As Integer = Doc.Save()
+        Assert.True(Number > 0)
 
-        Dim Header As New List(Of CLS_FieldValues) From {
-            New CLS_FieldValues("Cliente", "Ana O'Neil"),
-            New CLS_FieldValues("Importe", "150.5", ModEnums.FieldType.Numero),
-            New CLS_FieldValues("Alta", "2024-03-01", ModEnums.FieldType.Fecha)}
-        Dim Lines As New List(Of List(Of CLS_FieldValues)) From {
-            New List(Of CLS_FieldValues) From {New CLS_FieldValues("Partida", "A")},
-            New List(Of CLS_FieldValues) From {New CLS_FieldValues("Partida", "B")}}
-        Dim Id As Integer = Functions.InsertinBook("VENTAS", Header, Lines, ConnectionString)
-        Assert.True(Id > 0)
+        Dim Read As New Books.CLS_Book_Document(Book)
+        Read.SetNumDocto(Number)
+        Assert.Equal("Ana O'Neil", Read.dtEnc.Rows(0)("Cliente").ToString.Trim)
+        Assert.Equal(150D, CDec(Read.dtEnc.Rows(0)("Importe")))
+        Assert.Equal(New Date(2024, 3, 1), CDate(Read.dtEnc.Rows(0)("Fecha")))
+        Assert.Equal(2, Read.dtDet.Rows.Count)
+        Read.dtEnc.Rows(0)("Importe") = 99
+        Read.dtDet.Rows(1)("Partida") = "C"
+        Read.Update()
 
-        Dim Changed As Integer = Functions.UpdateinBook("VENTAS", New List(Of CLS_FieldValues) From {New CLS_FieldValues("Importe", 99, ModEnums.FieldType.Numero)}, Nothing, Id, ConnectionString)
-        Assert.Equal(1, Changed)
+        Dim Changed As New Books.CLS_Book_Document(Book)
+        Changed.SetNumDocto(Number)
+        Assert.Equal(99D, CDec(Changed.dtEnc.Rows(0)("Importe")))
+        Assert.Equal({"A", "C"}, Changed.dtDet.Rows.Cast(Of DataRow).Select(Function(r) r("Partida").ToString.Trim).OrderBy(Function(p) p).ToArray())
+        Changed.Delete()
 
-        Dim Row As DataRow = Functions.GetSimpleQueryTable(Nothing, "bloqenc_1", New CLS_GENERAL_FILTER() {
-            New CLS_GENERAL_FILTER(CLS_GENERAL_FILTER.JoinFilterOperator.None, "CVE_ENC", CLS_GENERAL_FILTER.Comparators.Equal, Id)}).Rows(0)
-        Assert.Equal("Ana O'Neil", Row("Cliente").ToString.Trim)
-        Assert.Equal(99D, CDec(Row("Importe")))
-        Assert.Equal(New Date(2024, 3, 1), CDate(Row("Alta")))
-        Assert.Equal(2, Functions.GetSimpleQueryTable({"Partida"}, "bloqdet_1", "CVE_ENC = " & Id).Rows.Count)
+        Dim Deleted As New Books.CLS_Book_Document(Book)
+        Deleted.SetNumDocto(Number)
+        Assert.Equal(0, Deleted.dtEnc.Rows.Count)
+        Assert.Equal(0, Deleted.dtDet.Rows.Count)
+        Deleted.SetNumDocto(-Number)
+        Assert.Equal("admin", Deleted.dtEnc.Rows(0)("USR_BAJA").ToString.Trim)
     End Sub
 
-    ' Job 1: a book's header and detail tables are created from the fixed columns and the template's
-    ' columns in catalogos.dbo.dic_datos.
+    ' Job 1: a book's header and detail tables get the fixed columns and its template's columns (written to
+    ' catalogos.dbo.dic_datos where the fields are saved); a field added to the template later gets its column in
+    ' both tables.
     <Fact>
     Public Sub BookTablesAreCreatedWithFixedAndTemplateColumns()
-        Dim ConnectionString As String = NewEbookDatabase()
-        Execute(ConnectionString, "CREATE TABLE eBOOK_AREAS (id_nombres int IDENTITY(1,1) PRIMARY KEY, area nvarchar(128) NOT NULL)")
-        Execute(ConnectionString, "IF DB_ID('catalogos') IS NULL CREATE DATABASE catalogos")
-        Execute(ConnectionString, "IF OBJECT_ID('catalogos.dbo.dic_datos') IS NULL CREATE TABLE catalogos.dbo.dic_datos (nom_col nvarchar(128), tipo_col char(1), tamano int, id_ref int, nom_tabla nvarchar(128))")
-        Dim TemplateId As Integer = New Random().Next(1000, 100000)
-        Execute(ConnectionString, String.Format("INSERT INTO catalogos.dbo.dic_datos VALUES ('Cliente', 'C', 60, {0}, '{0}'), ('Importe', 'N', 0, {0}, '{0}')", TemplateId))
-
-        Dim Maestra As New CLS_MAESTRA With {.ConnectionString = ConnectionString}
-        Maestra.CreateTabEnc("bloqenc_" & TemplateId, TemplateId)
-        Maestra.CreateTabDet("bloqdet_" & TemplateId, TemplateId)
-
-        Dim Header As DataTable = Functions.getTableSchema("bloqenc_" & TemplateId, ConnectionString)
-        For Each Column As String In {"CVE_ENC", "CVE_BLOQ", "NUM_DOC", "USUARIO", "ELIMINADO", "Cliente", "Importe"}
+        Dim Book As CLS_BookInfo = NewSalesBook()
+        Dim ConnectionString As String = LORVAVEX.EVRERA.[GLOBAL].CONFIG.SystemConnectionString
+        Dim Header As DataTable = Functions.getTableSchema(Functions.GetHeaderTableName(Book.Id), ConnectionString)
+        For Each Column As String In {"CVE_ENC", "CVE_BLOQ", "NUM_DOC", "USUARIO", "ELIMINADO", "Cliente", "Importe", "Fecha", "Partida"}
             Assert.True(Header.Columns.Contains(Column), Column)
         Next
         Assert.True(Header.Columns("CVE_ENC").AutoIncrement)
-        Dim Detail As DataTable = Functions.getTableSchema("bloqdet_" & TemplateId, ConnectionString)
-        Assert.True(Detail.Columns.Contains("CVE_ENC") AndAlso Detail.Columns.Contains("Cliente"))
-        Assert.Equal(2, Functions.GetSimpleQueryTable(Nothing, "eBOOK_AREAS", "area LIKE 'bloq%_" & TemplateId & "'").Rows.Count)
+        Assert.Equal(GetType(Date), Header.Columns("Fecha").DataType)
+        Assert.Equal(GetType(Decimal), Header.Columns("Importe").DataType)
+        Dim Detail As DataTable = Functions.getTableSchema(Functions.GetDetailTableName(Book.Id), ConnectionString)
+        Assert.True(Detail.Columns.Contains("CVE_ENC") AndAlso Detail.Columns.Contains("Partida"))
+
+        Dim Added As New Books.CLS_Template_Fields With {.TemplateId = Book.TemplateId, .FieldName = "Vendedor", .Description = "Vendedor", .FieldType = "TEXTO", .SectionType = "E"c, .Length = 40}
+        Added.Save()
+        Assert.True(Functions.getTableSchema(Functions.GetHeaderTableName(Book.Id), ConnectionString).Columns.Contains("Vendedor"))
+        Assert.True(Functions.getTableSchema(Functions.GetDetailTableName(Book.Id), ConnectionString).Columns.Contains("Vendedor"))
     End Sub
 
     ' Job 15: a file is attached to a record and read back with its data, by section and by Id.
     <Fact>
     Public Sub AttachedFileIsReadBackBySectionAndId()
         Dim ConnectionString As String = NewEbookDatabase()
-        Execute(ConnectionString, "CREATE TABLE FileAttach (Id int IDENTITY(1,1) PRIMARY KEY, FileName nvarchar(255), FileSize int, FileData varbinary(max), ContentType nvarchar(100), ProgramSec nvarchar(100), IdSec int, AttachDate datetime DEFAULT (getdate()))")
         Dim Files As New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.CLS_FileAttach With {.ConnectionString = ConnectionString}
         Dim Data As Byte() = System.Text.Encoding.UTF8.GetBytes("contrato firmado")
         Dim Id As Integer = Files.Save(New CLS_FileAttachInfo With {.FileName = "contrato.pdf", .FileSize = Data.Length, .FileData = Data, .ContentType = "application/pdf", .ProgramSec = "VENTAS", .IdSec = 12})

@@ -536,8 +536,10 @@ Public Class TdsReader
             Dim days = U16(), mins = U16()
             Return New DateTime(1900, 1, 1).AddDays(days).AddMinutes(mins)
         End If
+        ' A datetime counts 1/300 s; MariaDB keeps DATETIME(3), so the value is taken to the millisecond it is stored
+        ' as: read back and sent again (a data adapter's original values), it is the same 1/300 s and compares equal.
         Dim d = I32(), t = I32()
-        Return New DateTime(1900, 1, 1).AddDays(d).AddTicks(CLng(Math.Round(t * 10000000.0 / 300)))
+        Return New DateTime(1900, 1, 1).AddDays(d).AddMilliseconds(Math.Round(t * 10.0 / 3))
     End Function
 
     Private Function ReadMoney(len As Integer) As Decimal

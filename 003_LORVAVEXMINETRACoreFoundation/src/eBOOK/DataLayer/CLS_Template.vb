@@ -62,6 +62,8 @@ Partial Public Class CLS_Template
             ' default.
             If Not (Fields Is Nothing) AndAlso Fields.Count > 0 Then
                 Dim sqlScript As New System.Text.StringBuilder
+                Dim Saved As HashSet(Of String) = GetSavedFields(ConnString)
+                Dim Known As Integer = Saved.Count
                 For Each objField As Object In Fields
                     ' Exact type equality is used, so subclasses of CLS_TemplateFieldInfo are not
                     ' matched here.
@@ -74,8 +76,8 @@ Partial Public Class CLS_Template
                                     Dim newCVE As New CLS_DOC_CVE02
                                     newCVE.ConnectionString = ConnString
                                     sqlScript.AppendLine(String.Format("-- Campos de la Plantilla Num[{0}], Tipo de Secciones[{1}], Nombre de Campo[{2}] --", .TemplateId, .SectionType, .FieldName))
-                                    sqlScript.AppendLine(newCVE.GetInsertScript(CType(objField, CLS_TemplateFieldInfo)))
-                                    ' Each field contributes its insert, then its update, in one
+                                    If Saved.Add(FieldKey(.SectionType, .FieldName)) Then sqlScript.AppendLine(newCVE.GetInsertScript(CType(objField, CLS_TemplateFieldInfo)))
+                                    ' A new field contributes its insert, every field its update, in one
                                     ' batch: GO is no T-SQL, SQL Server rejects it from SqlClient.
                                     sqlScript.AppendLine(newCVE.GetUpdateScript(CType(objField, CLS_TemplateFieldInfo)))
                                 Case Else
@@ -95,11 +97,11 @@ Partial Public Class CLS_Template
                             ' the check but add nothing.
                             If (GetType(CLS_DOC_GRL01).Equals(objField.GetType)) Then
                                 sqlScript.AppendLine(String.Format("-- Campo GEN con C_doc:{0}, Tipo de sec:{1}, Nombre:{2} --", classGRL.Cve_Doc, classGRL.Tipo_Sec, classGRL.Nombre))
-                                sqlScript.AppendLine(CType(objField, CLS_DOC_GRL01).GetInsertScript())
+                                If Saved.Add(FieldKey(classGRL.Tipo_Sec, classGRL.Nombre)) Then sqlScript.AppendLine(CType(objField, CLS_DOC_GRL01).GetInsertScript())
                                 sqlScript.AppendLine(CType(objField, CLS_DOC_GRL01).GetUpdateScript(classGRL.Cve_Doc, classGRL.Tipo_Sec, classGRL.Nombre))
                             ElseIf (GetType(CLS_Doc_Num03).Equals(objField.GetType)) Then
                                 sqlScript.AppendLine(String.Format("-- Campo CHK con C_doc:{0}, Tipo de sec:{1}, Nombre:{2} --", classGRL.Cve_Doc, classGRL.Tipo_Sec, classGRL.Nombre))
-                                sqlScript.AppendLine(CType(objField, CLS_Doc_Num03).GetInsertScript)
+                                If Saved.Add(FieldKey(classGRL.Tipo_Sec, classGRL.Nombre)) Then sqlScript.AppendLine(CType(objField, CLS_Doc_Num03).GetInsertScript)
                                 sqlScript.AppendLine(CType(objField, CLS_Doc_Num03).GetUpdateScript(classGRL.Cve_Doc, classGRL.Tipo_Sec, classGRL.Nombre))
                             End If
                         End If
@@ -108,7 +110,10 @@ Partial Public Class CLS_Template
                 Next
                 strSQL = sqlScript.ToString
                 ' If every field was skipped, the script passed here is empty.
-                Return ExecuteNonQuery(sqlScript.ToString, ConnString)
+                Dim Result As Integer = ExecuteNonQuery(sqlScript.ToString, ConnString)
+                ' The new fields' columns of the book tables.
+                If Saved.Count > Known Then ExecuteStoredProcedure("MINETRA_CORE_CFG_DOCS_DIC_DATOS", New Hashtable From {{"@Cve_Doc", Cve_Doc}}, ConnString)
+                Return Result
             End If
         Catch ex As Exception
             Dim ExMessage As String = String.Format("Error en metodo VerifyTemplateFields, Mensaje: {0}{1}SQL:{2}", ex.Message, vbCrLf, strSQL)
@@ -129,6 +134,8 @@ Partial Public Class CLS_Template
 
             If Not (Fields Is Nothing) AndAlso Fields.Count > 0 Then
                 Dim sqlScript As New System.Text.StringBuilder
+                Dim Saved As HashSet(Of String) = GetSavedFields(ConnString)
+                Dim Known As Integer = Saved.Count
                 For Each objField As Object In Fields
                     If GetType(CLS_TemplateFieldInfo).Equals(objField.GetType) Then
                         With CType(objField, CLS_TemplateFieldInfo)
@@ -137,7 +144,7 @@ Partial Public Class CLS_Template
                                     Dim newCVE As New CLS_DOC_CVE02
                                     newCVE.ConnectionString = ConnString
                                     sqlScript.AppendLine(String.Format("-- Campos de la Plantilla Num[{0}], Tipo de Secciones[{1}], Nombre de Campo[{2}] --", .TemplateId, .SectionType, .FieldName))
-                                    sqlScript.AppendLine(newCVE.GetInsertScript(CType(objField, CLS_TemplateFieldInfo)))
+                                    If Saved.Add(FieldKey(.SectionType, .FieldName)) Then sqlScript.AppendLine(newCVE.GetInsertScript(CType(objField, CLS_TemplateFieldInfo)))
                                     sqlScript.AppendLine(newCVE.GetUpdateScript(CType(objField, CLS_TemplateFieldInfo), byCheckaModule))
                                 Case Else
                             End Select
@@ -149,11 +156,11 @@ Partial Public Class CLS_Template
                         If classGRL.Cve_Doc > 0 AndAlso Not (classGRL.Nombre Is Nothing) AndAlso classGRL.Nombre.Trim <> String.Empty AndAlso classGRL.Tipo_Sec <> String.Empty Then
                             If (GetType(CLS_DOC_GRL01).Equals(objField.GetType)) Then
                                 sqlScript.AppendLine(String.Format("-- Campo GEN con C_doc:{0}, Tipo de sec:{1}, Nombre:{2} --", classGRL.Cve_Doc, classGRL.Tipo_Sec, classGRL.Nombre))
-                                sqlScript.AppendLine(CType(objField, CLS_DOC_GRL01).GetInsertScript())
+                                If Saved.Add(FieldKey(classGRL.Tipo_Sec, classGRL.Nombre)) Then sqlScript.AppendLine(CType(objField, CLS_DOC_GRL01).GetInsertScript())
                                 sqlScript.AppendLine(CType(objField, CLS_DOC_GRL01).GetUpdateScript(classGRL.Cve_Doc, classGRL.Tipo_Sec, classGRL.Nombre, byCheckaModule))
                             ElseIf (GetType(CLS_Doc_Num03).Equals(objField.GetType)) Then
                                 sqlScript.AppendLine(String.Format("-- Campo CHK con C_doc:{0}, Tipo de sec:{1}, Nombre:{2} --", classGRL.Cve_Doc, classGRL.Tipo_Sec, classGRL.Nombre))
-                                sqlScript.AppendLine(CType(objField, CLS_Doc_Num03).GetInsertScript)
+                                If Saved.Add(FieldKey(classGRL.Tipo_Sec, classGRL.Nombre)) Then sqlScript.AppendLine(CType(objField, CLS_Doc_Num03).GetInsertScript)
                                 sqlScript.AppendLine(CType(objField, CLS_Doc_Num03).GetUpdateScript(classGRL.Cve_Doc, classGRL.Tipo_Sec, classGRL.Nombre, byCheckaModule))
                             End If
                         End If
@@ -161,7 +168,9 @@ Partial Public Class CLS_Template
                     End If
                 Next
                 strSQL = sqlScript.ToString
-                Return ExecuteNonQuery(sqlScript.ToString, ConnString)
+                Dim Result As Integer = ExecuteNonQuery(sqlScript.ToString, ConnString)
+                If Saved.Count > Known Then ExecuteStoredProcedure("MINETRA_CORE_CFG_DOCS_DIC_DATOS", New Hashtable From {{"@Cve_Doc", Cve_Doc}}, ConnString)
+                Return Result
             End If
         Catch ex As Exception
             Dim ExMessage As String = String.Format("Error en metodo VerifyTemplateFields, Mensaje: {0}{1}SQL:{2}", ex.Message, vbCrLf, strSQL)
@@ -169,6 +178,24 @@ Partial Public Class CLS_Template
             Console.WriteLine(ExMessage)
             Throw New Exception(ExMessage)
         End Try
+    End Function
+
+    ''' <summary>
+    ''' The fields the template has already (section and name, as FieldKey gives them): saving the template again
+    ''' only updates them.
+    ''' </summary>
+    Private Function GetSavedFields(ByVal ConnString As String) As HashSet(Of String)
+        Dim Saved As New HashSet(Of String)
+        Dim Sql As String = "SELECT Tipo_Sec, Nombre FROM DOC_GRL01 WHERE Cve_Doc = @Cve_Doc UNION ALL SELECT Tipo_Sec, Nombre FROM Doc_Num03 WHERE Cve_Doc = @Cve_Doc " &
+                            "UNION ALL SELECT SectionType, FieldName FROM DOC_CVE02 WHERE TemplateID = @Cve_Doc"
+        For Each Row As DataRow In ExecuteDatatable(Sql, New Hashtable From {{"@Cve_Doc", Cve_Doc}}, ConnString, 30).Rows
+            Saved.Add(FieldKey(Row(0).ToString, Row(1).ToString))
+        Next
+        Return Saved
+    End Function
+
+    Private Shared Function FieldKey(ByVal SectionType As String, ByVal FieldName As String) As String
+        Return SectionType.Trim.ToUpper & "|" & FieldName.Trim.ToUpper
     End Function
 
     Public Function GetLastLetter(ByVal TemplateId As Integer) As String

@@ -814,6 +814,8 @@ Namespace eBook.BusinessLayer
                                 res = tdn.Update(ConnString)
                             End If
                     End Select
+                    ' The template's columns of the book tables.
+                    LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteStoredProcedure("MINETRA_CORE_CFG_DOCS_DIC_DATOS", New Hashtable From {{"@Cve_Doc", TemplateId}}, ConnString)
 
                     Return res
                 End If

@@ -2,6 +2,54 @@
 -- every verification (CHK_NET CLS_Project.EbookVerificationScript, Constant.BDCurrentVersion), so a database made by an
 -- earlier version gets them too. One batch: each object is dropped when present and made again through EXEC.
 
+-- ---------------------------------------------------------------- the columns of a template's book tables (CLS_MAESTRA)
+-- Every field of template @Cve_Doc (DOC_GRL01, Doc_Num03, DOC_CVE02) gets its row in catalogos.dbo.dic_datos (id_ref =
+-- nom_tabla = the template id), from which CLS_MAESTRA.CreateTabEnc/CreateTabDet make the columns of a book's header and
+-- detail tables: nom_col the field's name as a column name in brackets (CreateTabEnc writes it into CREATE TABLE as it is),
+-- tipo_col C text (tamano its length), D date, R decimal, I yes/no, N number, C key. A field named as one of the fixed
+-- columns (CLS_MAESTRA.sqlEncCreateFields/sqlDetCreateFields) is kept in that column. The tables of the template's books
+-- that exist already get the columns they lack. Called where the fields are saved.
+IF OBJECT_ID(N'MINETRA_CORE_CFG_DOCS_DIC_DATOS') IS NOT NULL DROP PROCEDURE MINETRA_CORE_CFG_DOCS_DIC_DATOS;
+EXEC(N'CREATE PROCEDURE MINETRA_CORE_CFG_DOCS_DIC_DATOS @Cve_Doc int
+AS
+BEGIN
+    SET NOCOUNT ON;
+    DECLARE @Ref nvarchar(20) = CAST(@Cve_Doc AS nvarchar(20));
+    INSERT INTO catalogos.dbo.dic_datos (nom_col, tipo_col, tamano, id_ref, nom_tabla)
+    SELECT QUOTENAME(f.Nombre), MIN(f.Tipo), MAX(f.Tamano), @Cve_Doc, @Ref
+      FROM (SELECT LTRIM(RTRIM(Nombre)) AS Nombre, CASE F_Obs WHEN ''1'' THEN ''D'' WHEN ''2'' THEN ''R'' WHEN ''3'' THEN ''I'' ELSE ''C'' END AS Tipo,
+                   CASE WHEN Longitud > 0 THEN Longitud ELSE 50 END AS Tamano
+              FROM DOC_GRL01 WHERE Cve_Doc = @Cve_Doc
+            UNION ALL SELECT LTRIM(RTRIM(Nombre)), ''N'', 0 FROM Doc_Num03 WHERE Cve_Doc = @Cve_Doc
+            UNION ALL SELECT LTRIM(RTRIM(FieldName)), ''C'', 50 FROM DOC_CVE02 WHERE TemplateID = @Cve_Doc) f
+     WHERE ISNULL(f.Nombre, N'''') <> N''''
+       AND f.Nombre NOT IN (N''CVE_ENC'', N''CVE_BLOQ'', N''NUM_DOC'', N''FHA_ALTA'', N''FHA_CAMBIO'', N''USUARIO'', N''ULTIMOUSR'', N''ACTUALIZADO'',
+                            N''NUMDOCPADRE'', N''BLQPADRE'', N''CONT_ENC'', N''ELIMINADO'', N''FHA_BAJA'', N''USR_BAJA'', N''idDet'', N''CONT_DET'')
+       AND NOT EXISTS (SELECT 1 FROM catalogos.dbo.dic_datos d WHERE d.id_ref = @Cve_Doc AND d.nom_tabla = @Ref AND d.nom_col = QUOTENAME(f.Nombre))
+     GROUP BY f.Nombre;
+
+    DECLARE @Table nvarchar(128), @Column nvarchar(260), @Type nvarchar(30), @Sql nvarchar(max);
+    DECLARE Columnas CURSOR LOCAL FOR
+        SELECT t.nombre, d.nom_col,
+               CASE d.tipo_col WHEN ''N'' THEN N''numeric'' WHEN ''I'' THEN N''int'' WHEN ''D'' THEN N''datetime'' WHEN ''R'' THEN N''real''
+                    ELSE N''char('' + CAST(CASE WHEN d.tamano > 4000 THEN 4000 ELSE d.tamano END AS nvarchar(10)) + N'')'' END
+          FROM (SELECT e.nombre FROM ebook_documentos_capturados_enc e JOIN CL_LIBROS l ON l.Id = e.id WHERE l.ConfPlantillasId = @Cve_Doc
+                UNION SELECT e.nombre FROM ebook_documentos_capturados_details e JOIN CL_LIBROS l ON l.Id = e.id WHERE l.ConfPlantillasId = @Cve_Doc) t
+          JOIN INFORMATION_SCHEMA.TABLES i ON i.TABLE_NAME = t.nombre
+          JOIN catalogos.dbo.dic_datos d ON d.id_ref = @Cve_Doc AND d.nom_tabla = @Ref
+         WHERE NOT EXISTS (SELECT 1 FROM INFORMATION_SCHEMA.COLUMNS c WHERE c.TABLE_NAME = t.nombre AND c.COLUMN_NAME = SUBSTRING(d.nom_col, 2, LEN(d.nom_col) - 2));
+    OPEN Columnas;
+    FETCH NEXT FROM Columnas INTO @Table, @Column, @Type;
+    WHILE @@FETCH_STATUS = 0
+    BEGIN
+        SET @Sql = N''ALTER TABLE '' + QUOTENAME(@Table) + N'' ADD '' + @Column + N'' '' + @Type;
+        EXEC(@Sql);
+        FETCH NEXT FROM Columnas INTO @Table, @Column, @Type;
+    END
+    CLOSE Columnas;
+    DEALLOCATE Columnas;
+END');
+
 -- ---------------------------------------------------------------- text and date fields of a template (CLS_DOC_GRL01)
 -- Arguments in DOC_GRL01's column order; returns the new Id_Dato01.
 IF OBJECT_ID(N'MINETRA_CORE_CFG_DOCS_GRL01_INSERT') IS NOT NULL DROP PROCEDURE MINETRA_CORE_CFG_DOCS_GRL01_INSERT;
@@ -265,7 +313,7 @@ END');
 -- ---------------------------------------------------------------- the first-generation field designer (eBook CLS_ControlBase)
 -- spCR_eBookDetalle*: a new field of a template (name, template, NULL), then its values: TXT a text or date field
 -- (DOC_GRL01), SEC a key field (DOC_CVE02), LBL a number field (Doc_Num03). An existing field of that name in the
--- template is left as it is. Returns the field's id.
+-- template is left as it is. The template's columns are written (MINETRA_CORE_CFG_DOCS_DIC_DATOS). Returns the field's id.
 IF OBJECT_ID(N'spCR_eBookDetalleTXT') IS NOT NULL DROP PROCEDURE spCR_eBookDetalleTXT;
 EXEC(N'CREATE PROCEDURE spCR_eBookDetalleTXT
     @Nombre nvarchar(255), @Plantilla int, @Id int, @Cve_Doc int, @Descripcion nvarchar(255), @Tabla nvarchar(128),
@@ -290,6 +338,7 @@ BEGIN
             @Multiple, @SoloLectura, @EsCampoBase, @Relacional, @Nombre, @Documentacion, @ValidacionEspecial, @FuncionEspecial,
             @FuncionAutomatica, @DefValue, @HourType, @PageIndex, @Multilinea, @FieldIsEmail, @EnvironmentVariable,
             @DisplayFormat, @FunctionIn, @FunctionOut, @Configuracion);
+    EXEC MINETRA_CORE_CFG_DOCS_DIC_DATOS @Plantilla;
     SELECT MIN(Id_Dato01) FROM DOC_GRL01 WHERE Cve_Doc = @Plantilla AND Nombre = @Nombre;
 END');
 
@@ -317,6 +366,7 @@ BEGIN
             @TablaPassword, @WebService, @Duplicado, @SoloLectura, @EsCampoBase, @Relacional, @Nombre, @Documentacion,
             @ValidacionEspecial, @FuncionEspecial, @FuncionAutomatica, @DefValue, @PageIndex, @EnvironmentVariable,
             @DisplayFormat, @FunctionIn, @FunctionOut);
+    EXEC MINETRA_CORE_CFG_DOCS_DIC_DATOS @Plantilla;
     SELECT MIN(Id) FROM DOC_CVE02 WHERE TemplateID = @Plantilla AND ReportLabel = @Nombre;
 END');
 
@@ -344,6 +394,7 @@ BEGIN
             @ActualizaChecka, @Formula, @Letra, @OrdenCalculo, @SoloLectura, @EsCampoBase, @Relacional, @Nombre, @Documentacion,
             @ValidacionEspecial, @FuncionEspecial, @FuncionAutomatica, @LinkToBook, @LinkaVista, @DefValue, @PageIndex,
             @EnvironmentVariable, @DisplayFormat, @FunctionIn, @FunctionOut);
+    EXEC MINETRA_CORE_CFG_DOCS_DIC_DATOS @Plantilla;
     SELECT MIN(Id_Num) FROM Doc_Num03 WHERE Cve_Doc = @Plantilla AND Nombre = @Nombre;
 END');
 
