@@ -168,6 +168,17 @@ Public Class EbookCoreTests
         Assert.True(Functions.getTableSchema(Functions.GetDetailTableName(Book.Id), ConnectionString).Columns.Contains("Vendedor"))
     End Sub
 
+    ' Job 3: a template's fields are read back with the engine's types (text and dates from DOC_GRL01, numbers from
+    ' Doc_Num03).
+    <Fact>
+    Public Sub TemplateFieldsAreReadBackWithTheirTypes()
+        Dim Book As CLS_BookInfo = NewSalesBook()
+        Dim Fields As List(Of Books.CLS_Template_Fields) = Books.CLS_Template_Fields.GetFields(Book.TemplateId)
+        Assert.Equal({"Cliente", "Fecha", "Importe", "Partida"}, Fields.Select(Function(f) f.FieldName).OrderBy(Function(n) n).ToArray())
+        Dim Importe As New Books.CLS_Template_Fields(Books.CLS_Template_Fields.eFieldTypes.Numero.ToString, Fields.Single(Function(f) f.FieldName = "Importe").Id)
+        Assert.Equal("A", Importe.Letter)
+    End Sub
+
     ' Job 15: a file is attached to a record and read back with its data, by section and by Id.
     <Fact>
     Public Sub AttachedFileIsReadBackBySectionAndId()

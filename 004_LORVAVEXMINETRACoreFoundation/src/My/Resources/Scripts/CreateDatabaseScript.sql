@@ -176,6 +176,7 @@ CREATE TABLE Doc_Num03 (
     Llave                 nvarchar(10) NULL,
     Tab_Bng               int NULL,
     Oculto                nvarchar(10) NULL,
+    Unico                 nvarchar(10) NULL,
     Formula               nvarchar(max) NULL,
     Letra                 nvarchar(10) NULL,
     OrdenCalculo          int NULL,
