@@ -179,6 +179,18 @@ Public Class EbookCoreTests
         Assert.Equal("A", Importe.Letter)
     End Sub
 
+    ' Job 4: a first-generation template layout is inserted in TEMPLATECONF, its new key comes back, and it is loaded
+    ' by that key.
+    <Fact>
+    Public Sub FirstGenerationLayoutIsSavedWithItsNewKey()
+        NewEbookDatabase()
+        Dim Layout As New CLS_PLANTILLA With {.DESC_DOC = "Pedidos O'Hara", .ULT_PASW = "admin", .ESTATUS = "A"c}
+        Dim Id As Integer = Layout.Save()
+        Assert.True(Id > 0)
+        Assert.Equal(Id, Layout.CVE_DOC)
+        Assert.Equal("Pedidos O'Hara", New CLS_PLANTILLA(Id).DESC_DOC)
+    End Sub
+
     ' Job 15: a file is attached to a record and read back with its data, by section and by Id.
     <Fact>
     Public Sub AttachedFileIsReadBackBySectionAndId()

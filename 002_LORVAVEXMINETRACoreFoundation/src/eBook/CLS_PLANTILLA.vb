@@ -241,7 +241,8 @@ Public Class CLS_PLANTILLA
                     ' before quotes are doubled. A 25-character name is stored as its first 20.
                     strSqlText = "INSERT INTO TEMPLATECONF VALUES (" & _TIPO_DOC & "," &
                         "'" & Replace(Mid(_DESC_DOC, 1, 20), "'", "''") & "','" & Replace(_ULT_PASW, "'", "''") & "'," &
-                        _ALTO_PNLENC & "," & _PLANTILLAPADRE & "," & _CVE_BLOQ & ",'" & _ESTATUS & "'," & _CommonTemplate & ")"
+                        _ALTO_PNLENC & "," & _PLANTILLAPADRE & "," & _CVE_BLOQ & ",'" & _ESTATUS & "'," & _CommonTemplate & ")" &
+                        "; SELECT CAST(SCOPE_IDENTITY() AS int) AS RESULT"
 
                     ' The new key is read from a column named RESULT in the first returned row. If
                     ' there is no row, or RESULT is null, non-numeric or not above zero,
