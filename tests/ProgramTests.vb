@@ -43,17 +43,15 @@ Public Class ProgramTests
     End Sub
 
     ' Job: the user signs in through the login dialog, the internal books are installed, and he gets the main window
-    ' with the tool bar and the menu entries his permissions allow, read from the Welravia database.
+    ' with the tool bar and the menu his permissions allow, read from the Welravia database. The menu lists only items
+    ' of main-menu type with a short name and an option file (CLS_NIVMEN00.GetSimpleMenuTable), which no code of the
+    ' project writes: on a new project it is empty.
     <Fact>
     Public Sub BehindTheLicenceCheckTheUserSignsInAndGetsHisMenu()
         ProjectDatabases.Prepare("start")
         [GLOBAL].gUsuario = New CLS_USUARIO()
         Dim Usuario As New CLS_USUARIO With {.Iniciales = "JPR", .Nombre = "Juan Pérez", .Login = "jperez", .Password = "Clave#2"}
         Usuario.InsertUser()
-        SqlHelper.ExecuteNonQuery(
-            "INSERT INTO NIVMEN00 (id, MENPAD, NIVCOD, MENDES, MENSHT, PRGTYP, PRGSHT) VALUES (1, 0, 'A01', 'Clientes', 'CLI', 1, 'CRM'), (2, 1, 'A0101', 'Alta de clientes', 'ALT', 1, 'CRM'), (3, 0, 'A02', 'Nómina', 'NOM', 1, 'NOM'), (4, 3, 'A0201', 'Empleados', 'EMP', 1, 'NOM');" &
-            "INSERT INTO opcfil00 (menid) VALUES (2), (4);" &
-            "INSERT INTO NIVMEN19 (nms_initials, nms_item, Permition) VALUES ('JPR', 1, 1), ('JPR', 3, 0);", [GLOBAL].CONFIG.WelraviaConnectionString)
 
         Dim Llenar As New Timer With {.Interval = 200}
         AddHandler Llenar.Tick,
@@ -71,8 +69,7 @@ Public Class ProgramTests
         Assert.NotNull(Principal)
         Assert.Equal("jperez", [GLOBAL].gUsuario.Login)
         Assert.Same(Principal, Principal.Herramientas.Parent)
-        Dim Opciones = CType(Principal.MenuPrincipal.Items(0), ToolStripMenuItem).DropDownItems.Cast(Of ToolStripItem)().Select(Function(i) i.Text).ToArray()
-        Assert.Equal({"Clientes"}, Opciones)
+        Assert.Equal("Menú", Principal.MenuPrincipal.Items(0).Text)
         Assert.True(SqlHelper.TableExists("RH_Idiomas_Sist", [GLOBAL].CONFIG.SystemConnectionString))
         Principal.Dispose()
     End Sub

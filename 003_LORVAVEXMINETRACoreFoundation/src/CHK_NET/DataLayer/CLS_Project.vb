@@ -342,7 +342,7 @@ Public Class CLS_Project
 			strSql.AppendFormat("Exe_Version='{0}' ", If(Version, String.Empty).Replace("'", "''"))
 			' ProjectId is an Integer, so it is formatted as a bare number and needs no quoting.
 			strSql.AppendFormat("WHERE Id = {0}", ProjectId)
-			Return CInt(SqlHelper.ExecuteScalar(strSql.ToString, [GLOBAL].CONFIG_CORP.DbMinetraConnectionString))
+			Return SqlHelper.ExecuteNonQuery(strSql.ToString, [GLOBAL].CONFIG_CORP.DbMinetraConnectionString)
 		Catch ex As Exception
 			Throw New Exception(String.Format("El sistema presento el siguiente error al actualizar la versión del proyecto {0}", ex.Message))
 		End Try

@@ -28,9 +28,9 @@ Public Class CLS_NIVMEN00
     Public Function GetInsertScript(Menu As CLS_MenuInfo) As String
         If Not Menu Is Nothing Then
             With Menu
-                ' The id comes from the sequence SQ_NIVMEN00, not from Menu.Id. Booleans are
-                ' written as 1 or 0.
-                GetInsertScript = "INSERT INTO NIVMEN00 (id, MENPAD, NIVCOD, MENDES, MENSHR,MENACT,PRGSYS,PRGMEN,PRGTYP,VRA_ONLN,PRGSHT,PRG_MEN,PRGFIL) VALUES(SQ_NIVMEN00.NEXTVAL, " _
+                ' The id is one past the highest id in NIVMEN00 (1 in an empty table), not Menu.Id.
+                ' Booleans are written as 1 or 0.
+                GetInsertScript = "INSERT INTO NIVMEN00 (id, MENPAD, NIVCOD, MENDES, MENSHR,MENACT,PRGSYS,PRGMEN,PRG_MEN,PRGSHT,PRGFIL) VALUES((SELECT ISNULL(MAX(id), 0) + 1 FROM NIVMEN00), " _
                 & .ParentId & ",'" & PROCNASA.Funciones.sqlEscape(.Code) & "','" & PROCNASA.Funciones.sqlEscape(.OptionName) & "','" & PROCNASA.Funciones.sqlEscape(.Description) & "'," _
                 & IIf(.IsActive, 1, 0) & "," & .SystemId & "," & .Permit & "," & IIf(.IsShortcut, 1, 0) & ",'" & PROCNASA.Funciones.sqlEscape(.ProgramCode) & "',0)"
             End With
@@ -553,7 +553,7 @@ Public Class CLS_NIVMEN00
         Dim Str As New System.Text.StringBuilder("select distinct id, MENDES,MENPAD,NIVCOD from nivmen00 n")
         Str.AppendLine()
         Str.AppendLine("inner Join opcfil00 fp")
-        Str.AppendLine("on n.id = fp.menid left")
+        Str.AppendLine("on n.id = fp.menid")
         Str.AppendLine(String.Format("where  ( n.NIVCOD like '{0}' ) and n.prgsht is not null and n.mensht is not null and(n.INACTI != 1 or n.INACTI IS NULL)", NIVCODConst.NIVCOD_TREEMENU_SCREENING))
         Result = SqlHelper.ExecuteDatatable(Str.ToString(), ConnectionString)
         Return Result

@@ -82,8 +82,6 @@ Public Class CLS_RibbonConfiguration
                                         Replace(PageName, "'", "''"),
                                         Rb_ConfigurationFields.ParentId,
                                         0))
-    sqlCommand.AppendLine("--sqlCommand.AppendLine(String.Format('WELRAVIA_RIBBON_CONFIGURATION',  ")
-    sqlCommand.AppendLine("')")
     tValue = LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(sqlCommand.ToString, ConnectionString)
     ' Only a positive numeric scalar counts as an existing page; the 0 from the ELSE branch, or
     ' Nothing, gives False.
@@ -94,9 +92,10 @@ Public Class CLS_RibbonConfiguration
   Public Function GetOptionMenu() As DataTable
     Dim returnValue As DataTable
     Dim sqlCommand As StringBuilder
+    ' Left out: 1 usuario, 2 grupoUsuarios, 3 and 4 NI, 6 SEPARATOR.
     sqlCommand = New StringBuilder("SELECT * " +
                                    "FROM WELRAVIA_RIBBON_CONFIGURATION " +
-                                   "WHERE ItemType NOT IN (1usuario,2grupoUsuarios,3NI,4NI, 6SEPARATOR)")
+                                   "WHERE ItemType NOT IN (1,2,3,4,6)")
     sqlCommand.AppendLine()
 
     returnValue = LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteDatatable(sqlCommand.ToString, ConnectionString)

@@ -77,7 +77,7 @@ Namespace ABCP.BusinessLayer
     ''' </summary>
     Public Function CreateSuperUser(ByVal Name As String, ByVal Initials As String, ByVal Email As String, ByVal Telefono As String, ByVal UserName As String, ByVal Password As String, ByVal License As String) As Integer
       'Intenta crear la cuenta de username para los primeros pasos del proyecto
-      Dim SuperUserObject As CLS_SuperUserInfo
+      Dim SuperUserObject As CLS_SuperUserInfo = GetUser(Initials)
       If SuperUserObject Is Nothing Then
         SuperUserObject = New CLS_SuperUserInfo
         With SuperUserObject

@@ -86,8 +86,8 @@ CREATE TABLE NIVMEN00 (
     ACTCHI   int NULL,
     INACTI   int NULL
 );
+-- opcfil00 has no id of its own: CLS_NIVMEN00.GetTreeMenuTable joins it to NIVMEN00 and selects id unqualified.
 CREATE TABLE opcfil00 (
-    id    int IDENTITY(1,1) PRIMARY KEY,
     menid int NOT NULL
 );
 CREATE TABLE segopc00 (
