@@ -62,15 +62,12 @@ Public Class ApiTaldedorCoreTests
     End Sub
 
     ' The data layer's batch reads the gComprobantes book's header table (found through ebook_documentos_capturados_enc)
-    ' and maps all 36 *SAT columns: issuer, whole days and origin, and the receiver in the second form.
+    ' of a project made by the project's setup and maps all 36 *SAT columns: issuer, whole days and origin, and the
+    ' receiver in the second form.
     <Fact>
     Public Sub DataLayerReadsTheIssuersCfdisFromTheBookHeaderTable()
-        Dim ConnectionString As String = NewDatabase()
-        Dim Columns As String = String.Join(", ", GetType(CLS_gComprobantes_Info.FieldNames).GetFields().Select(Function(f) f.Name &
-            If(f.Name.StartsWith("Fecha"), " datetime", If({"DescuentoSAT", "IvaSAT", "SubtotalSAT", "TotalSAT", "ISHImporteSAT", "ISHPorcentajeSAT", "MontoPagoSAT", "TipoCambioSAT"}.Contains(f.Name), " float", " nvarchar(255)"))))
-        Execute(ConnectionString, "CREATE TABLE bloqenc_gComprobantes (CVE_ENC int IDENTITY(1,1) PRIMARY KEY, " & Columns & ")")
-        Execute(ConnectionString, "CREATE TABLE ebook_documentos_capturados_enc (id int, nom_tabla nvarchar(100), nombre nvarchar(128))")
-        Execute(ConnectionString, "INSERT INTO ebook_documentos_capturados_enc VALUES (1, 'gComprobantes', 'bloqenc_gComprobantes')")
+        ProjectDatabases.Prepare("api")
+        Dim ConnectionString As String = LORVAVEX.EVRERA.[GLOBAL].CONFIG.SystemConnectionString
         For Each Row As String In {"'0', 'U-1', 'AAA010101AAA', 'BBB010101BBB', '2024-01-31T23:30:00', 1500.5",
                                    "'0', 'U-2', 'AAA010101AAA', 'CCC010101CCC', '2024-01-02T08:00:00', 20",
                                    "'1', 'U-3', 'AAA010101AAA', 'BBB010101BBB', '2024-01-10T08:00:00', 30",
@@ -88,19 +85,6 @@ Public Class ApiTaldedorCoreTests
         Dim ToReceiver As List(Of CLS_gComprobantes_Info) = Dal.Comprobantes("AAA010101AAA", #1/1/2024#, #1/31/2024#, "0", "CCC010101CCC")
         Assert.Equal("U-2", ToReceiver.Single().UUIDSAT)
     End Sub
-
-    Private Shared Function Setting(name As String) As String
-        Dim value As String = Environment.GetEnvironmentVariable("LORVAVEX_" & name)
-        If String.IsNullOrEmpty(value) Then Throw New Exception("LORVAVEX_" & name & " is not set: run the tests with bash tests/run")
-        Return value
-    End Function
-
-    Private Shared Function NewDatabase() As String
-        Dim Server As String = String.Format("Data Source={0};User ID={1};Password={2};", Setting("SQLSERVER"), Setting("SQLSERVER_USER"), Setting("SQLSERVER_PASSWORD"))
-        Dim Name As String = "api_" & Guid.NewGuid().ToString("N").Substring(0, 10)
-        Execute(Server & "Initial Catalog=master", "CREATE DATABASE " & Name)
-        Return Server & "Initial Catalog=" & Name
-    End Function
 
     Private Shared Sub Execute(ConnectionString As String, Sql As String)
         Using cn As New SqlConnection(ConnectionString)

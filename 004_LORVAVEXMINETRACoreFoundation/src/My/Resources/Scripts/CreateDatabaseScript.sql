@@ -987,3 +987,5 @@ INSERT INTO dtic_sec_tpl (Tipo_Plant, Nombre, Long_reg) VALUES (2, N'InternalBoo
 INSERT INTO dtic_sec_tpl (Tipo_Plant, Nombre, Long_reg) VALUES (3, N'WorkSpace', NULL);
 INSERT INTO dtic_sec_tpl (Tipo_Plant, Nombre, Long_reg) VALUES (4, N'BookStructure', NULL);
 INSERT INTO dtic_sec_tpl (Tipo_Plant, Nombre, Long_reg) VALUES (5, N'User', NULL);
+-- The CFDI book, whose header table is bloqenc_gComprobantes (apiTaldedorCore GCOMPROBANTES_TABLENAME).
+INSERT INTO CL_LIBROS (Nombre, Descripcion, Status, TablaEncabezado) VALUES (N'gComprobantes', N'Comprobantes fiscales (CFDI)', N'ACTIVO', N'bloqenc_gComprobantes');
