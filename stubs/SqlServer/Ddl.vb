@@ -895,6 +895,8 @@ Partial Public Class Engine
         Dim p = TdsType.ToText(eng.Eval(devices(0).PhysicalDevice)).Replace("\"c, "/"c)
         Dim drive = RegularExpressions.Regex.Match(p, "^([A-Za-z]):/")
         If drive.Success Then p = Path.Combine(Program.DataDir, "drive_" & drive.Groups(1).Value.ToLowerInvariant(), p.Substring(3))
+        ' A bare file name is in the server's own folder, as SQL Server's backup folder, not in the stand-in's working folder.
+        If Not Path.IsPathRooted(p) Then p = Path.Combine(Program.DataDir, p)
         Return p
     End Function
 
@@ -925,7 +927,15 @@ Partial Public Class Engine
             Using fs = System.IO.File.Create(file)
                 Dim header = Encoding.UTF8.GetBytes($"-- SQL Server stand-in backup; database: {real}; date: {started:yyyy-MM-dd HH:mm:ss}" & vbLf)
                 fs.Write(header, 0, header.Length)
-                p.StandardOutput.BaseStream.CopyTo(fs)
+                ' The definers are left out of the dump (mariadbd runs without grant tables, so each is the empty user,
+                ' which a restore refuses for a view or function); read as Latin-1 so every byte goes through unchanged.
+                Using r As New StreamReader(p.StandardOutput.BaseStream, Encoding.Latin1), w As New StreamWriter(fs, Encoding.Latin1) With {.NewLine = vbLf}
+                    Dim line = r.ReadLine()
+                    While line IsNot Nothing
+                        w.WriteLine(If(line.StartsWith("INSERT INTO "), line, RegularExpressions.Regex.Replace(line, "DEFINER=([`""])[^`""]*\1(@([`""])[^`""]*\3)?\s*", "")))
+                        line = r.ReadLine()
+                    End While
+                End Using
             End Using
             p.WaitForExit()
             If p.ExitCode <> 0 Then Throw New TSqlError(3013, "BACKUP DATABASE is terminating abnormally. " & err.Result)
