@@ -225,17 +225,20 @@ Public Class ServersTests
         End Try
     End Sub
 
+    ' The handshake, then two records in one write: the hotel server stores and acknowledges each frame.
     <Fact>
     Public Sub SocketsSimpleMessageGetsTheHotelServersAcknowledgement()
         Dim port As Integer = CInt(Setting("HOTEL_PORT"))
         Dim handshake As String = Chr(15) & Chr(20)
         Dim record As String = "0" & "0000000131" & "0{TabEst~AB" & Chr(20) & Chr(20)
+        Dim second As String = "0" & "0000000135" & "0{TabCia~CD" & Chr(20) & Chr(20)
 
         Assert.Equal(Chr(21) & Chr(20), CLS_Sockets.SimpleMessage(Host, port, handshake))
-        Assert.Equal(Chr(21) & Chr(20), CLS_Sockets.SimpleMessage(Host, port, 15000, record))
+        Assert.Equal(Chr(21) & Chr(20) & Chr(21) & Chr(20), CLS_Sockets.SimpleMessage(Host, port, 15000, record & second))
 
         Dim frames = Directory.GetFiles(Received("hotel")).Select(Function(f) File.ReadAllText(f, System.Text.Encoding.ASCII)).ToList()
         Assert.Contains(handshake, frames)
         Assert.Contains(record, frames)
+        Assert.Contains(second, frames)
     End Sub
 End Class
