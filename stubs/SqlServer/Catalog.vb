@@ -298,18 +298,6 @@ Public Module Catalog
                $"FROM {R} r WHERE r.type = 'D')"
     End Function
 
-    Private Function TypesTable() As String
-        Dim rows As New List(Of String)
-        For Each t In {"image:34:16", "text:35:16", "uniqueidentifier:36:16", "date:40:3", "time:41:5", "datetime2:42:8", "datetimeoffset:43:10", "tinyint:48:1",
-                       "smallint:52:2", "int:56:4", "smalldatetime:58:4", "real:59:4", "money:60:8", "datetime:61:8", "float:62:8", "sql_variant:98:8016",
-                       "ntext:99:16", "bit:104:1", "decimal:106:17", "numeric:108:17", "smallmoney:122:4", "bigint:127:8", "varbinary:165:8000",
-                       "varchar:167:8000", "binary:173:8000", "char:175:8000", "timestamp:189:8", "nvarchar:231:8000", "nchar:239:8000", "xml:241:-1", "sysname:231:256"}
-            Dim p = t.Split(":"c)
-            rows.Add($"SELECT '{p(0)}' AS name, {p(1)} AS system_type_id, {If(p(0) = "sysname", "256", p(1))} AS user_type_id, 4 AS schema_id, NULL AS principal_id, {p(2)} AS max_length, 0 AS `precision`, 0 AS scale, 'SQL_Latin1_General_CP1_CI_AS' AS collation_name, 1 AS is_nullable, 0 AS is_user_defined, 0 AS is_assembly_type, 0 AS default_object_id, 0 AS rule_object_id, 0 AS is_table_type")
-        Next
-        Return "(" & String.Join(" UNION ALL ", rows) & ")"
-    End Function
-
     Private Function DatabasesTable() As String
         Return "(SELECT COALESCE(r.name, s.schema_name) AS name, master._tds_dbid(s.schema_name) AS database_id, NULL AS source_database_id, NULL AS owner_sid, " &
                "COALESCE(r.created, NOW()) AS create_date, 150 AS compatibility_level, 'SQL_Latin1_General_CP1_CI_AS' AS collation_name, 0 AS user_access, 'MULTI_USER' AS user_access_desc, " &
@@ -337,13 +325,7 @@ Public Module Catalog
                     Return $"(SELECT o.*, 0 AS lob_data_space_id, 0 AS max_column_id_used, 0 AS is_tracked_by_cdc, 0 AS temporal_type FROM {ObjectsBase(db)} o WHERE o.type = 'U')"
                 Case "views" : Return $"(SELECT o.* FROM {ObjectsBase(db)} o WHERE o.type = 'V')"
                 Case "procedures" : Return $"(SELECT o.* FROM {ObjectsBase(db)} o WHERE o.type = 'P')"
-                Case "objects", "all_objects", "system_objects" : Return ObjectsBase(db)
-                Case "key_constraints"
-                    Return $"(SELECT k.name, k.object_id, " & SchemaId("k.schema_name") & " AS schema_id, k.parent_object_id, k.type, k.type_desc, k.create_date, 1 AS unique_index_id FROM " & ConstraintsBase(db) & " k WHERE k.type IN ('PK','UQ'))"
-                Case "foreign_keys"
-                    Return $"(SELECT k.name, k.object_id, " & SchemaId("k.schema_name") & " AS schema_id, k.parent_object_id, k.type, k.type_desc, k.create_date FROM " & ConstraintsBase(db) & " k WHERE k.type = 'F')"
-                Case "default_constraints"
-                    Return $"(SELECT o.*, 0 AS parent_column_id FROM {ObjectsBase(db)} o WHERE o.type = 'D')"
+                Case "objects" : Return ObjectsBase(db)
                 Case "columns", "all_columns"
                     Return "(SELECT object_id, name, column_id, master._tds_typeid(type_name) AS system_type_id, IF(type_name = 'sysname', 256, master._tds_typeid(type_name)) AS user_type_id, " &
                            "CASE WHEN char_len = -1 THEN -1 WHEN type_name IN ('nchar','nvarchar') THEN char_len * 2 WHEN char_len IS NOT NULL THEN char_len WHEN type_name IN ('int','real','smalldatetime','smallmoney') THEN 4 " &
@@ -351,42 +333,22 @@ Public Module Catalog
                            "prec AS `precision`, scale, IF(type_name IN " & CharTypes & ", 'SQL_Latin1_General_CP1_CI_AS', NULL) AS collation_name, is_nullable, 1 AS is_ansi_padded, 0 AS is_rowguidcol, is_identity, is_computed, " &
                            "0 AS is_filestream, 0 AS is_replicated, 0 AS is_xml_document, 0 AS default_object_id, 0 AS rule_object_id, 0 AS is_sparse, 0 AS is_column_set " &
                            $"FROM {ColsTyped(db)} x)"
-                Case "types", "systypes" : Return TypesTable()
-                Case "schemas"
-                    Dim R = Q(MariaName(db)) & "." & Q(Registry)
-                    Return "(SELECT name, schema_id, 1 AS principal_id FROM (SELECT 'dbo' AS name, 1 AS schema_id UNION SELECT 'guest', 2 UNION SELECT 'INFORMATION_SCHEMA', 3 UNION SELECT 'sys', 4 UNION " &
-                           $"SELECT DISTINCT schema_name, {SchemaId("schema_name")} FROM {R} WHERE schema_name <> 'dbo' AND type <> 'DB' UNION SELECT DISTINCT schema_name, {SchemaId("schema_name")} FROM {TablesBase(db)} tb WHERE schema_name <> 'dbo') s)"
-                Case "databases", "sysdatabases" : Return If(n = "sysdatabases", $"(SELECT name, database_id AS dbid, create_date AS crdate, NULL AS filename FROM {DatabasesTable()} d)", DatabasesTable())
-                Case "master_files", "sysaltfiles"
+                Case "databases" : Return DatabasesTable()
+                Case "master_files"
                     Dim dir = Path.Combine(Program.DataDir, "db").Replace("'", "''") & "/"
                     Return "(SELECT d.database_id, f.file_id, NULL AS file_guid, f.type, f.type_desc, f.data_space_id, IF(f.file_id = 1, d.name, CONCAT(d.name, '_log')) AS name, " &
                            $"CONCAT('{dir}', d.name, IF(f.file_id = 1, '.mdf', '_log.ldf')) AS physical_name, 'ONLINE' AS state_desc, 1024 AS size, -1 AS max_size, 128 AS growth, 0 AS is_percent_growth " &
                            $"FROM {DatabasesTable()} d CROSS JOIN (SELECT 1 AS file_id, 0 AS type, 'ROWS' AS type_desc, 1 AS data_space_id UNION ALL SELECT 2, 1, 'LOG', 0) f)"
-                Case "database_files", "sysfiles"
+                Case "database_files"
                     Return $"({FilesOf(DB_, $"master._tds_dbid({DB_})", DB_)})"
                 Case "extended_properties"
                     Dim R = Q(MariaName(db)) & "." & Q(Registry)
                     Return $"(SELECT IF(r.parent = '', 0, 1) AS class, IF(r.parent = '', 'DATABASE', 'OBJECT_OR_COLUMN') AS class_desc, IF(r.parent = '', 0, master._tds_oid({Lit(MariaName(db))}, r.parent)) AS major_id, " &
                            $"COALESCE((SELECT c.ordinal_position FROM information_schema.columns c WHERE c.table_schema = {Lit(MariaName(db))} AND c.table_name = r.parent AND c.column_name = r.col), 0) AS minor_id, " &
                            $"r.name, r.definition AS value FROM {R} r WHERE r.type = 'EP')"
-                Case "indexes"
-                    Return $"(SELECT master._tds_oid(s.table_schema, s.table_name) AS object_id, IF(s.index_name = 'PRIMARY', COALESCE((SELECT p.name FROM {Q(MariaName(db))}.{Q(Registry)} p WHERE p.type = 'PK' AND p.mname = s.table_name LIMIT 1), CONCAT('PK_', s.table_name)), s.index_name) AS name, " &
-                           "IF(s.index_name = 'PRIMARY', 1, DENSE_RANK() OVER (PARTITION BY s.table_name ORDER BY s.index_name) + 1) AS index_id, IF(s.index_name = 'PRIMARY', 1, 2) AS type, IF(s.index_name = 'PRIMARY', 'CLUSTERED', 'NONCLUSTERED') AS type_desc, " &
-                           "IF(MIN(s.non_unique) = 0, 1, 0) AS is_unique, IF(s.index_name = 'PRIMARY', 1, 0) AS is_primary_key, 0 AS is_unique_constraint, 0 AS is_disabled, 0 AS is_hypothetical " &
-                           $"FROM information_schema.statistics s WHERE s.table_schema = {Lit(MariaName(db))} GROUP BY s.table_schema, s.table_name, s.index_name)"
-                Case "index_columns"
-                    Return $"(SELECT master._tds_oid(s.table_schema, s.table_name) AS object_id, IF(s.index_name = 'PRIMARY', 1, DENSE_RANK() OVER (PARTITION BY s.table_name ORDER BY s.index_name) + 1) AS index_id, " &
-                           "s.seq_in_index AS index_column_id, c.ordinal_position AS column_id, s.seq_in_index AS key_ordinal, 0 AS partition_ordinal, 0 AS is_descending_key, 0 AS is_included_column " &
-                           $"FROM information_schema.statistics s JOIN information_schema.columns c ON c.table_schema = s.table_schema AND c.table_name = s.table_name AND c.column_name = s.column_name WHERE s.table_schema = {Lit(MariaName(db))})"
                 Case "sysobjects"
                     Return $"(SELECT o.name, o.object_id AS id, RPAD(o.type, 2, ' ') AS xtype, 1 AS uid, 0 AS info, 0 AS status, 0 AS base_schema_ver, 0 AS replinfo, o.parent_object_id AS parent_obj, " &
                            $"o.create_date AS crdate, 0 AS ftcatid, 0 AS schema_ver, 0 AS stats_schema_ver, RPAD(o.type, 2, ' ') AS type, 0 AS userstat, 0 AS sysstat, 0 AS indexdel, o.modify_date AS refdate, 0 AS version, 0 AS category FROM {ObjectsBase(db)} o)"
-                Case "syscolumns"
-                    Return $"(SELECT x.name, x.object_id AS id, master._tds_typeid(x.type_name) AS xtype, x.column_id AS colid, COALESCE(x.char_len, 0) AS length, x.prec AS prec, x.scale, x.is_nullable AS isnullable FROM {ColsTyped(db)} x)"
-                Case "sysusers", "database_principals"
-                    Return "(SELECT 'dbo' AS name, 1 AS uid, 1 AS principal_id, 'S' AS type, 'SQL_USER' AS type_desc)"
-                Case "sysprocesses", "dm_exec_sessions"
-                    Return "(SELECT 1 AS spid, 1 AS session_id, 1 AS dbid, 'sleeping' AS status, '' AS loginame, '' AS login_name, '' AS hostname, '' AS program_name)"
             End Select
         ElseIf s = "information_schema" Then
             Select Case n
@@ -405,23 +367,13 @@ Public Module Catalog
                            "IF(char_len IS NULL OR type_name IN ('binary','varbinary','image'), NULL, IF(type_name IN ('nchar','nvarchar','ntext'), 'UNICODE', 'iso_1')) AS CHARACTER_SET_NAME, " &
                            "IF(char_len IS NULL OR type_name IN ('binary','varbinary','image'), NULL, 'SQL_Latin1_General_CP1_CI_AS') AS COLLATION_NAME, NULL AS DOMAIN_CATALOG, NULL AS DOMAIN_SCHEMA, NULL AS DOMAIN_NAME " &
                            $"FROM {ColsTyped(db)} x)"
-                Case "routines"
-                    Dim R = Q(MariaName(db)) & "." & Q(Registry)
-                    Return $"(SELECT {DB_} AS SPECIFIC_CATALOG, schema_name AS SPECIFIC_SCHEMA, name AS SPECIFIC_NAME, {DB_} AS ROUTINE_CATALOG, schema_name AS ROUTINE_SCHEMA, name AS ROUTINE_NAME, " &
-                           "IF(type = 'P', 'PROCEDURE', 'FUNCTION') AS ROUTINE_TYPE, IF(type = 'FN', 'sql_variant', IF(type = 'P', NULL, 'TABLE')) AS DATA_TYPE, 'SQL' AS ROUTINE_BODY, definition AS ROUTINE_DEFINITION, " &
-                           $"created AS CREATED, modified AS LAST_ALTERED FROM {R} r WHERE type IN ('P','FN','IF','TF'))"
-                Case "schemata"
-                    Return $"(SELECT {DB_} AS CATALOG_NAME, name AS SCHEMA_NAME, 'dbo' AS SCHEMA_OWNER FROM {View("sys", "schemas", db)} s)"
                 Case "table_constraints"
                     Return $"(SELECT {DB_} AS CONSTRAINT_CATALOG, schema_name AS CONSTRAINT_SCHEMA, name AS CONSTRAINT_NAME, {DB_} AS TABLE_CATALOG, schema_name AS TABLE_SCHEMA, table_name AS TABLE_NAME, " &
                            $"constraint_type AS CONSTRAINT_TYPE, 'NO' AS IS_DEFERRABLE, 'NO' AS INITIALLY_DEFERRED FROM {ConstraintsBase(db)} k)"
-                Case "key_column_usage", "constraint_column_usage"
+                Case "constraint_column_usage"
                     Return $"(SELECT {DB_} AS CONSTRAINT_CATALOG, k.schema_name AS CONSTRAINT_SCHEMA, k.name AS CONSTRAINT_NAME, {DB_} AS TABLE_CATALOG, k.schema_name AS TABLE_SCHEMA, k.table_name AS TABLE_NAME, " &
                            "u.column_name AS COLUMN_NAME, u.ordinal_position AS ORDINAL_POSITION " &
                            $"FROM {ConstraintsBase(db)} k JOIN information_schema.key_column_usage u ON u.table_schema = {Lit(MariaName(db))} AND u.table_name = k.tmname AND u.constraint_name = k.mname)"
-                Case "referential_constraints"
-                    Return $"(SELECT {DB_} AS CONSTRAINT_CATALOG, 'dbo' AS CONSTRAINT_SCHEMA, constraint_name AS CONSTRAINT_NAME, {DB_} AS UNIQUE_CONSTRAINT_CATALOG, 'dbo' AS UNIQUE_CONSTRAINT_SCHEMA, unique_constraint_name AS UNIQUE_CONSTRAINT_NAME, " &
-                           $"'SIMPLE' AS MATCH_OPTION, update_rule AS UPDATE_RULE, delete_rule AS DELETE_RULE FROM information_schema.referential_constraints WHERE constraint_schema = {Lit(MariaName(db))})"
             End Select
         End If
         Return Nothing

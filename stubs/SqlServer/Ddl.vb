@@ -97,7 +97,6 @@ Partial Public Class Engine
                 Dim n = DirectCast(st, CreateSchemaStatement).Name.Value
                 Catalog.RegPut(S.Db, Catalog.MariaName(S.Database), "SCHEMA", n.ToLowerInvariant(), n, n)
                 Done()
-            Case TypeOf st Is DropSchemaStatement : Done()
             Case TypeOf st Is CreateDatabaseStatement
                 Dim n = DirectCast(st, CreateDatabaseStatement).DatabaseName.Value
                 If Catalog.DatabaseName(S.Db, n) IsNot Nothing Then Throw New TSqlError(1801, $"Database '{n}' already exists. Choose a different database name.")
@@ -122,6 +121,9 @@ Partial Public Class Engine
             Case TypeOf st Is RestoreStatement : RestoreDatabase(DirectCast(st, RestoreStatement))
             Case TypeOf st Is MergeStatement
                 Throw New TSqlError(50000, "MERGE is not supported by the stand-in.")
+            Case TypeOf st Is DropSchemaStatement, TypeOf st Is KillStatement
+                ' MariaDB would run these as written with another meaning (DROP SCHEMA drops a database, KILL its own threads).
+                Throw New TSqlError(50000, $"{st.GetType().Name.Replace("Statement", "")} is not supported by the stand-in.")
             Case Else
                 ' Anything else is tried as it is written.
                 RunNonQuery(em, em.F(st))
@@ -684,8 +686,6 @@ Partial Public Class Engine
 
     ' ------------------------------------------------------------------ system procedures
 
-    Private Shared ReadOnly ExtPropNames As String() = {"@name", "@value", "@level0type", "@level0name", "@level1type", "@level1name", "@level2type", "@level2name"}
-
     Private Function ArgMap(args As List(Of ProcArg), names As String()) As Dictionary(Of String, Object)
         Dim map As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         Dim pos = 0
@@ -735,32 +735,6 @@ Partial Public Class Engine
                 Dim map = ArgMap(args, {"@objname", "@newname", "@objtype"})
                 Rename(Str(map, "@objname"), Str(map, "@newname"), If(Str(map, "@objtype"), "").ToUpperInvariant())
                 W.Message(False, 15477, 1, 10, "Caution: Changing any part of an object name could break scripts and stored procedures.", "sp_rename", 1)
-                Return 0
-            Case "sp_addextendedproperty", "sp_updateextendedproperty", "sp_dropextendedproperty"
-                Dim map = ArgMap(args, If(name = "sp_dropextendedproperty", ExtPropNames.Where(Function(n) n <> "@value").ToArray(), ExtPropNames))
-                Dim prop = Str(map, "@name")
-                Dim parent = If(Str(map, "@level1name") Is Nothing, "", Catalog.TableName(Str(map, "@level0name"), Str(map, "@level1name")).ToLowerInvariant())
-                Dim col = If(Str(map, "@level2name"), "")
-                Dim mdb = Catalog.MariaName(S.Database)
-                Dim key = prop.ToLowerInvariant()
-                If name = "sp_dropextendedproperty" Then
-                    S.Exec($"DELETE FROM {Catalog.Q(mdb)}.{Catalog.Q(Catalog.Registry)} WHERE type = 'EP' AND mname = {Catalog.Lit(key)} AND parent = {Catalog.Lit(parent)} AND col = {Catalog.Lit(col)}")
-                Else
-                    Catalog.RegPut(S.Db, mdb, "EP", key, prop, If(Str(map, "@level0name"), "dbo"), parent, col, Str(map, "@value"))
-                End If
-                Return 0
-            Case "sp_helptext"
-                Dim map = ArgMap(args, {"@objname"})
-                Dim parts = SplitName(Str(map, "@objname"))
-                Dim reg = Catalog.RegFind(S.Db, Catalog.MariaName(S.Database), "P,FN,IF,TF,V,TR", Catalog.TableName(If(parts.Count > 1, parts(parts.Count - 2), Nothing), parts.Last()).ToLowerInvariant())
-                If reg.Type Is Nothing Then Throw New TSqlError(15009, $"The object '{parts.Last()}' does not exist in database '{S.Database}' or is invalid for this operation.")
-                Dim em As New Emitter(Me)
-                Dim lines = reg.Definition.Replace(vbCrLf, vbLf).Split(vbLf)
-                RunQuery(em, String.Join(" UNION ALL ", lines.Select(Function(l, i) $"SELECT {em.Param(l & vbCrLf)} AS `Text`")))
-                Return 0
-            Case "sp_configure", "sp_dboption", "sp_detach_db", "sp_attach_db", "sp_addlogin", "sp_adduser", "sp_grantdbaccess", "sp_changedbowner",
-                 "sp_addrolemember", "sp_droplogin", "sp_dropuser", "sp_defaultdb", "sp_password", "sp_set_session_context", "sp_getapplock",
-                 "sp_releaseapplock", "sp_updatestats", "sp_recompile", "sp_refreshview", "sp_addsrvrolemember", "sp_settriggerorder"
                 Return 0
             Case Else
                 Throw New TSqlError(2812, $"Could not find stored procedure '{name}'.")
@@ -825,15 +799,6 @@ Partial Public Class Engine
         Return DBNull.Value
     End Function
 
-    Public Function IdentCurrent(name As String) As Object
-        Dim parts = SplitName(name)
-        Dim mdb = Catalog.MariaName(If(parts.Count > 2, parts(parts.Count - 3), S.Database))
-        Dim table = Catalog.TableName(If(parts.Count > 1, parts(parts.Count - 2), Nothing), parts.Last()).ToLowerInvariant()
-        Dim rows = ReadRows(New Emitter(Me), $"SELECT auto_increment FROM information_schema.tables WHERE table_schema = {Catalog.Lit(mdb)} AND table_name = {Catalog.Lit(table)}")
-        If rows.Count = 0 OrElse TypeOf rows(0)(0) Is DBNull Then Return DBNull.Value
-        Return CDec(Math.Max(1, Convert.ToInt64(rows(0)(0)) - 1))
-    End Function
-
     Public Function DatabaseById(id As Integer) As String
         Dim rows = ReadRows(New Emitter(Me), $"SELECT name FROM {Catalog.View("sys", "databases", S.Database)} d WHERE database_id = {id}")
         Return If(rows.Count > 0, CStr(rows(0)(0)), S.Database)
@@ -841,50 +806,8 @@ Partial Public Class Engine
 
     Public Function ServerProperty(p As String) As Object
         Select Case If(p, "").ToLowerInvariant()
-            Case "productversion" : Return "15.0.2000.5"
-            Case "productlevel" : Return "RTM"
-            Case "productmajorversion" : Return "15"
-            Case "edition" : Return "Developer Edition (64-bit)"
-            Case "engineedition" : Return 3
-            Case "machinename", "servername", "computernamephysicalnetbios" : Return Program.ServerName
-            Case "instancename" : Return DBNull.Value
-            Case "collation" : Return "SQL_Latin1_General_CP1_CI_AS"
-            Case "isintegratedsecurityonly", "isclustered", "issingleuser", "isfulltextinstalled", "ishadrenabled" : Return 0
-            Case "processid" : Return Environment.ProcessId
-            Case "instancedefaultdatapath", "instancedefaultlogpath" : Return Path.Combine(Program.DataDir, "db") & "/"
+            Case "servername" : Return Program.ServerName
             Case Else : Return DBNull.Value
-        End Select
-    End Function
-
-    Public Function DatabaseProperty(p As String) As Object
-        Select Case If(p, "").ToLowerInvariant()
-            Case "status" : Return "ONLINE"
-            Case "recovery" : Return "FULL"
-            Case "collation" : Return "SQL_Latin1_General_CP1_CI_AS"
-            Case "updateability" : Return "READ_WRITE"
-            Case "useraccess" : Return "MULTI_USER"
-            Case "version" : Return 904
-            Case Else : Return DBNull.Value
-        End Select
-    End Function
-
-    Public Function ColLength(table As String, column As String) As Object
-        Dim parts = SplitName(table)
-        Dim mdb = Catalog.MariaName(If(parts.Count > 2, parts(parts.Count - 3), S.Database))
-        Dim mt = Catalog.TableName(If(parts.Count > 1, parts(parts.Count - 2), Nothing), parts.Last())
-        Dim cols = Catalog.Columns(S.Db, mdb, mt)
-        Dim info As Catalog.ColumnInfo = Nothing
-        If Not cols.TryGetValue(column, info) Then Return DBNull.Value
-        Dim t = info.Type
-        Select Case t.Name
-            Case "nvarchar", "nchar" : Return If(t.Length < 0, -1, t.Length * 2)
-            Case "varchar", "char", "binary", "varbinary" : Return t.Length
-            Case "int", "real", "smallmoney", "smalldatetime" : Return 4
-            Case "bigint", "float", "datetime", "money" : Return 8
-            Case "smallint" : Return 2
-            Case "tinyint", "bit" : Return 1
-            Case "uniqueidentifier", "text", "ntext", "image" : Return 16
-            Case Else : Return 17
         End Select
     End Function
 
@@ -971,13 +894,9 @@ Partial Public Class Engine
                 RunQuery(em, $"SELECT {em.Param(header.Database)} AS LogicalName, {em.Param(dir & header.Database & ".mdf")} AS PhysicalName, 'D' AS Type, 'PRIMARY' AS FileGroupName, 8388608 AS Size, 35184372080640 AS MaxSize, 1 AS FileId " &
                              $"UNION ALL SELECT {em.Param(header.Database & "_log")}, {em.Param(dir & header.Database & "_log.ldf")}, 'L', NULL, 8388608, 2199023255552, 2")
                 Return
-            Case RestoreStatementKind.VerifyOnly, RestoreStatementKind.LabelOnly
-                W.Message(False, 3262, 1, 0, "The backup set on file 1 is valid.", "", 1)
-                Done()
-                Return
-            Case RestoreStatementKind.TransactionLog
-                Done()
-                Return
+            Case RestoreStatementKind.Database
+            Case Else
+                Throw New TSqlError(50000, $"RESTORE {st.Kind} is not supported by the stand-in.")
         End Select
         Dim target = If(st.DatabaseName.Identifier IsNot Nothing, st.DatabaseName.Identifier.Value, TdsType.ToText(Eval(DirectCast(st.DatabaseName.ValueExpression, ScalarExpression))))
         Dim replace = st.Options.Any(Function(o) o.OptionKind = RestoreOptionKind.Replace)

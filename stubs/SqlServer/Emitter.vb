@@ -275,16 +275,7 @@ Public Class Emitter
             Case "@@ROWCOUNT" : Return Param(S.RowCount)
             Case "@@TRANCOUNT" : Return Param(S.TranCount)
             Case "@@ERROR" : Return Param(S.LastError)
-            Case "@@VERSION" : Return Param("Microsoft SQL Server 2019 (RTM) - 15.0.2000.5 (X64) (stand-in on MariaDB)")
-            Case "@@SERVERNAME" : Return Param(Program.ServerName)
-            Case "@@SERVICENAME" : Return Param("MSSQLSERVER")
-            Case "@@SPID" : Return Param(S.Spid)
-            Case "@@FETCH_STATUS" : Return Param(E.Sc.FetchStatus)
-            Case "@@LANGUAGE" : Return Param("us_english")
-            Case "@@DATEFIRST" : Return "7"
-            Case "@@NESTLEVEL" : Return Param(E.Sc.Depth)
-            Case "@@MAX_PRECISION" : Return "38"
-            Case Else : Return "0"
+            Case Else : Throw New TSqlError(137, $"Must declare the scalar variable ""{name}"".")
         End Select
     End Function
 
@@ -404,7 +395,6 @@ Public Class Emitter
                 Return v.Type.Cls
             Case TypeOf x Is GlobalVariableExpression
                 Select Case DirectCast(x, GlobalVariableExpression).Name.ToUpperInvariant()
-                    Case "@@VERSION", "@@SERVERNAME", "@@SERVICENAME", "@@LANGUAGE" : Return "s"c
                     Case "@@IDENTITY" : Return "n"c
                     Case Else : Return "i"c
                 End Select
@@ -466,23 +456,17 @@ Public Class Emitter
             Case TypeOf x Is FunctionCall
                 Dim fc = DirectCast(x, FunctionCall)
                 Select Case fc.FunctionName.Value.ToUpperInvariant()
-                    Case "LTRIM", "RTRIM", "TRIM", "UPPER", "LOWER", "SUBSTRING", "REPLACE", "REPLICATE", "SPACE", "STR", "CHAR", "NCHAR", "QUOTENAME",
-                         "CONCAT", "CONCAT_WS", "STUFF", "REVERSE", "FORMAT", "DB_NAME", "OBJECT_NAME", "OBJECT_SCHEMA_NAME", "SCHEMA_NAME", "HOST_NAME",
-                         "APP_NAME", "SUSER_SNAME", "SUSER_NAME", "USER_NAME", "DATENAME", "STRING_AGG", "ERROR_MESSAGE", "ERROR_PROCEDURE", "SERVERPROPERTY",
-                         "LEFT", "RIGHT", "TRANSLATE", "STRING_ESCAPE", "SOUNDEX", "DATABASEPROPERTYEX", "OBJECT_DEFINITION"
+                    Case "LTRIM", "RTRIM", "TRIM", "UPPER", "LOWER", "SUBSTRING", "REPLACE", "SPACE", "STR", "CHAR", "NCHAR", "QUOTENAME",
+                         "CONCAT", "REVERSE", "FORMAT", "OBJECT_NAME", "OBJECT_SCHEMA_NAME", "SERVERPROPERTY", "LEFT", "RIGHT", "OBJECT_DEFINITION"
                         Return "s"c
-                    Case "LEN", "DATALENGTH", "CHARINDEX", "PATINDEX", "DATEDIFF", "DATEPART", "YEAR", "MONTH", "DAY", "COUNT", "COUNT_BIG", "ROW_NUMBER",
-                         "RANK", "DENSE_RANK", "NTILE", "ASCII", "UNICODE", "OBJECT_ID", "DB_ID", "ISNUMERIC", "ISDATE", "ERROR_NUMBER", "ERROR_SEVERITY",
-                         "ERROR_STATE", "ERROR_LINE", "COL_LENGTH", "SCHEMA_ID", "OBJECTPROPERTY", "COLUMNPROPERTY"
+                    Case "LEN", "CHARINDEX", "DATEDIFF", "YEAR", "MONTH", "COUNT", "ROW_NUMBER", "RANK", "DENSE_RANK", "OBJECT_ID", "DB_ID", "ISNUMERIC", "ISDATE"
                         Return "i"c
-                    Case "SUM", "AVG", "ABS", "ROUND", "FLOOR", "CEILING", "POWER", "SQRT", "RAND", "PI", "EXP", "LOG", "LOG10", "SIGN", "SCOPE_IDENTITY",
-                         "IDENT_CURRENT", "SQUARE"
+                    Case "SUM", "AVG", "ABS", "ROUND", "CEILING", "SQRT", "LOG", "SCOPE_IDENTITY"
                         If fc.FunctionName.Value.ToUpperInvariant() = "SUM" AndAlso fc.Parameters.Count > 0 AndAlso TypeClass(fc.Parameters(0)) = "i"c Then Return "i"c
                         Return "n"c
-                    Case "GETDATE", "GETUTCDATE", "SYSDATETIME", "SYSUTCDATETIME", "SYSDATETIMEOFFSET", "DATEADD", "EOMONTH", "DATEFROMPARTS", "DATETIMEFROMPARTS"
+                    Case "GETDATE", "GETUTCDATE", "SYSDATETIME", "DATEADD"
                         Return "d"c
-                    Case "NEWID", "NEWSEQUENTIALID" : Return "g"c
-                    Case "ISNULL", "MAX", "MIN", "NULLIF", "COALESCE"
+                    Case "ISNULL", "MAX", "MIN", "COALESCE"
                         For Each a In fc.Parameters
                             Dim t = TypeClass(a)
                             If t <> "u"c Then Return t
@@ -596,20 +580,13 @@ Public Class Emitter
             Case "ISNULL" : Return $"IFNULL({arg(0)}, {arg(1)})"
             Case "GETDATE" : Return "NOW(3)"
             Case "GETUTCDATE" : Return "UTC_TIMESTAMP(3)"
-            Case "SYSDATETIME", "SYSDATETIMEOFFSET" : Return "NOW(6)"
-            Case "SYSUTCDATETIME" : Return "UTC_TIMESTAMP(6)"
+            Case "SYSDATETIME" : Return "NOW(6)"
             Case "LEN" : Return $"master._tds_int(CHAR_LENGTH(RTRIM({arg(0)})))"
-            Case "DATALENGTH" : Return $"master._tds_int(LENGTH({arg(0)}))"
             Case "CHARINDEX" : Return If(a.Count > 2, $"master._tds_int(LOCATE({arg(0)}, {arg(1)}, {arg(2)}))", $"master._tds_int(LOCATE({arg(0)}, {arg(1)}))")
-            Case "PATINDEX"
-                Return $"REGEXP_INSTR({arg(1)}, REPLACE(REPLACE(TRIM(BOTH '%' FROM {arg(0)}), '%', '.*'), '_', '.'))"
-            Case "REPLICATE" : Return $"REPEAT({arg(0)}, {arg(1)})"
             Case "STR"
                 Dim len = If(a.Count > 1, arg(1), "10"), dec = If(a.Count > 2, arg(2), "0")
                 Return $"LPAD(CAST(ROUND({arg(0)}, {dec}) AS CHAR), {len}, ' ')"
             Case "CHAR", "NCHAR" : Return $"CHAR({arg(0)} USING utf8mb4)"
-            Case "UNICODE" : Return $"ORD({arg(0)})"
-            Case "STUFF" : Return $"INSERT({arg(0)}, {arg(1)}, {arg(2)}, {arg(3)})"
             Case "QUOTENAME"
                 Dim q = If(a.Count > 1, CStr(E.Eval(a(1))), "[")
                 Dim open = If(q = "]" OrElse q = "[" OrElse q = "", "[", q)
@@ -620,14 +597,12 @@ Public Class Emitter
                 If part = "MILLISECOND" Then Return $"TIMESTAMPADD(MICROSECOND, ({arg(1)}) * 1000, {arg(2)})"
                 If part = "DAYOFYEAR" OrElse part = "WEEKDAY" Then part = "DAY"
                 Return $"TIMESTAMPADD({part}, {arg(1)}, {DateOperand(a(2), True)})"
-            Case "DATEDIFF", "DATEDIFF_BIG"
+            Case "DATEDIFF"
                 Return "master._tds_int(" & DateDiff(a) & ")"
-            Case "DATEPART"
-                Return "master._tds_int(" & DatePartCall(a) & ")"
             Case "COUNT"
                 Dim d = If(fc.UniqueRowFilter = UniqueRowFilter.Distinct, "DISTINCT ", "")
                 Return $"master._tds_int(COUNT({d}{args()}){over})"
-            Case "ROW_NUMBER", "RANK", "DENSE_RANK", "NTILE" : Return $"master._tds_int({name}({args()}){over})"
+            Case "ROW_NUMBER", "RANK", "DENSE_RANK" : Return $"master._tds_int({name}({args()}){over})"
         End Select
         Return Func2(fc, name, a, arg, args, over)
     End Function
@@ -649,38 +624,13 @@ Public Class Emitter
                 End Select
     End Function
 
-    Private Function DatePartCall(a As IList(Of ScalarExpression)) As String
-                Dim part = DatePart(a(0))
-                Dim d = DateOperand(a(1), True)
-                Select Case part
-                    Case "DAY" : Return $"DAYOFMONTH({d})"
-                    Case "WEEKDAY" : Return $"DAYOFWEEK({d})"
-                    Case "WEEK" : Return $"WEEK({d}, 0) + 1"
-                    Case "MILLISECOND" : Return $"FLOOR(MICROSECOND({d}) / 1000)"
-                    Case Else : Return $"{part}({d})"
-                End Select
-    End Function
-
     Private Function Func2(fc As FunctionCall, name As String, a As IList(Of ScalarExpression), arg As Func(Of Integer, String), args As Func(Of String), over As String) As String
         Select Case name
-            Case "DATENAME"
-                Dim part = DatePart(a(0))
-                Dim d = DateOperand(a(1), True)
-                If part = "MONTH" Then Return $"MONTHNAME({d})"
-                If part = "WEEKDAY" Then Return $"DAYNAME({d})"
-                Return $"CAST({If(part = "DAY", "DAYOFMONTH", part)}({d}) AS CHAR)"
-            Case "DAY" : Return $"master._tds_int(DAYOFMONTH({DateOperand(a(0), True)}))"
             Case "YEAR", "MONTH" : Return $"master._tds_int({name}({DateOperand(a(0), True)}))"
-            Case "EOMONTH"
-                Return If(a.Count > 1, $"LAST_DAY(TIMESTAMPADD(MONTH, {arg(1)}, {arg(0)}))", $"LAST_DAY({arg(0)})")
-            Case "DATEFROMPARTS" : Return $"STR_TO_DATE(CONCAT_WS('-', {arg(0)}, {arg(1)}, {arg(2)}), '%Y-%c-%e')"
             Case "ISDATE" : Return $"IF(CAST({arg(0)} AS DATETIME) IS NULL, 0, 1)"
             Case "ISNUMERIC"
                 Return $"IF(CAST({arg(0)} AS CHAR) REGEXP '^[[:space:]]*[-+]?([0-9]+[.]?[0-9]*|[.][0-9]+)([eE][-+]?[0-9]+)?[[:space:]]*$', 1, 0)"
-            Case "NEWID", "NEWSEQUENTIALID" : Return "UPPER(UUID())"
             Case "SCOPE_IDENTITY" : Return $"CAST({Param(E.Sc.ScopeIdentity)} AS DECIMAL(38,0))"
-            Case "IDENT_CURRENT" : Return Param(E.IdentCurrent(CStr(E.Eval(a(0)))))
-            Case "IDENT_SEED", "IDENT_INCR" : Return "1"
             Case "OBJECT_ID"
                 If E.IsConstant(a(0)) Then
                     Return Param(E.ObjectId(Convert.ToString(E.Eval(a(0))), If(a.Count > 1, Convert.ToString(E.Eval(a(1))), Nothing)))
@@ -691,44 +641,11 @@ Public Class Emitter
                 Return $"(SELECT o.{If(name = "OBJECT_NAME", "name", "schema_name")} FROM {Catalog.View("sys", "objects", db)} o WHERE o.object_id = {arg(0)} LIMIT 1)"
             Case "OBJECT_DEFINITION"
                 Return $"(SELECT r.definition FROM {Catalog.Q(Catalog.MariaName(S.Database))}.{Catalog.Q(Catalog.Registry)} r WHERE master._tds_oid({Catalog.Lit(Catalog.MariaName(S.Database))}, CONCAT('proc/', r.mname)) = {arg(0)} OR master._tds_oid({Catalog.Lit(Catalog.MariaName(S.Database))}, r.mname) = {arg(0)} LIMIT 1)"
-            Case "OBJECTPROPERTY"
-                Dim prop = CStr(E.Eval(a(1))).ToLowerInvariant()
-                Dim type = If(prop.Contains("table"), "U", If(prop.Contains("view"), "V", If(prop.Contains("procedure"), "P", "")))
-                Return $"(SELECT IF(o.type = {Catalog.Lit(type)}, 1, 0) FROM {Catalog.View("sys", "objects", S.Database)} o WHERE o.object_id = {arg(0)} LIMIT 1)"
-            Case "SCHEMA_NAME"
-                If a.Count = 0 Then Return Param("dbo")
-                Return $"(SELECT s.name FROM {Catalog.View("sys", "schemas", S.Database)} s WHERE s.schema_id = {arg(0)} LIMIT 1)"
-            Case "SCHEMA_ID"
-                If a.Count = 0 Then Return "1"
-                Return $"(SELECT s.schema_id FROM {Catalog.View("sys", "schemas", S.Database)} s WHERE s.name = {arg(0)} LIMIT 1)"
-            Case "DB_NAME"
-                If a.Count = 0 Then Return Param(S.Database)
-                Return $"(SELECT d.name FROM {Catalog.View("sys", "databases", S.Database)} d WHERE d.database_id = {arg(0)} LIMIT 1)"
             Case "DB_ID" : Return If(a.Count = 0, $"master._tds_dbid({Param(S.Database)})", $"(SELECT d.database_id FROM {Catalog.View("sys", "databases", S.Database)} d WHERE d.name = {arg(0)})")
-            Case "SUSER_SNAME", "SUSER_NAME", "SYSTEM_USER", "ORIGINAL_LOGIN" : Return Param(S.LoginName)
-            Case "USER_NAME", "CURRENT_USER" : Return Param("dbo")
-            Case "HOST_NAME" : Return Param(Environment.MachineName)
-            Case "APP_NAME" : Return Param("")
             Case "SERVERPROPERTY" : Return Param(E.ServerProperty(CStr(E.Eval(a(0)))))
-            Case "DATABASEPROPERTYEX", "DATABASEPROPERTY" : Return Param(E.DatabaseProperty(CStr(E.Eval(a(1)))))
-            Case "COL_LENGTH"
-                Return Param(E.ColLength(CStr(E.Eval(a(0))), CStr(E.Eval(a(1)))))
-            Case "COUNT_BIG" : name = "COUNT"
-            Case "SQUARE" : Return $"POW({arg(0)}, 2)"
-            Case "ATN2" : Return $"ATAN2({arg(0)}, {arg(1)})"
             Case "LOG" : If a.Count > 1 Then Return $"LOG({arg(1)}, {arg(0)})"
             Case "ROUND" : If a.Count > 2 Then Return $"IF({arg(2)} = 0, ROUND({arg(0)}, {arg(1)}), TRUNCATE({arg(0)}, {arg(1)}))"
-            Case "CHOOSE" : Return $"ELT({args()})"
-            Case "STRING_AGG" : Return $"GROUP_CONCAT({arg(0)} SEPARATOR {arg(1)})"
             Case "FORMAT" : Return $"DATE_FORMAT({arg(0)}, {Catalog.Lit(NetToMariaFormat(CStr(E.Eval(a(1)))))})"
-            Case "ERROR_MESSAGE" : Return Param(E.Sc.ErrorInfo?.Message)
-            Case "ERROR_NUMBER" : Return Param(E.Sc.ErrorInfo?.Number)
-            Case "ERROR_SEVERITY" : Return Param(E.Sc.ErrorInfo?.Severity)
-            Case "ERROR_STATE" : Return Param(E.Sc.ErrorInfo?.State)
-            Case "ERROR_LINE" : Return Param(If(E.Sc.ErrorInfo Is Nothing, CObj(DBNull.Value), 1))
-            Case "ERROR_PROCEDURE" : Return Param(If(E.Sc.ErrorInfo Is Nothing, CObj(DBNull.Value), E.Sc.ProcName))
-            Case "TRY_PARSE", "PARSE" : Return Generic(fc)
-            Case "GETANSINULL" : Return "1"
         End Select
         If E.IsUserFunction(Nothing, fc.FunctionName.Value) Then Return E.UserFunctionCall(Me, Nothing, fc)
         Dim distinct = If(fc.UniqueRowFilter = UniqueRowFilter.Distinct, "DISTINCT ", "")

@@ -20,16 +20,8 @@ Public Class Scope
     Public Depth As Integer
     Public TempTables As New List(Of String)
     Public TableVars As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
-    Public Cursors As New Dictionary(Of String, CursorState)(StringComparer.OrdinalIgnoreCase)
-    Public FetchStatus As Integer = -1
     Public ErrorInfo As TSqlError
     Public Silent As Boolean
-End Class
-
-Public Class CursorState
-    Public Query As SelectStatement
-    Public Rows As List(Of Object())
-    Public Position As Integer = -1
 End Class
 
 Public Class ReturnSignal
@@ -216,10 +208,6 @@ Partial Public Class Engine
             Case TypeOf st Is DeclareTableVariableStatement : DeclareTableVariable(DirectCast(st, DeclareTableVariableStatement))
             Case TypeOf st Is SetVariableStatement
                 Dim sv = DirectCast(st, SetVariableStatement)
-                If sv.CursorDefinition IsNot Nothing Then
-                    Sc.Cursors(sv.Variable.Name) = New CursorState With {.Query = sv.CursorDefinition.Select}
-                    Return
-                End If
                 Assign(sv.Variable.Name, sv.AssignmentKind, Eval(sv.Expression))
             Case TypeOf st Is IfStatement
                 Dim i = DirectCast(st, IfStatement)
@@ -280,52 +268,20 @@ Partial Public Class Engine
                         S.DateFormat = Convert.ToString(If(TypeOf g.Parameter Is ColumnReferenceExpression, DirectCast(g.Parameter, ColumnReferenceExpression).MultiPartIdentifier.Identifiers(0).Value, Eval(g.Parameter))).ToLowerInvariant()
                     End If
                 Next
-            Case TypeOf st Is SetTransactionIsolationLevelStatement
-                Dim lvl = DirectCast(st, SetTransactionIsolationLevelStatement).Level
-                Dim name = If(lvl = IsolationLevel.ReadUncommitted, "READ UNCOMMITTED", If(lvl = IsolationLevel.RepeatableRead, "REPEATABLE READ", If(lvl = IsolationLevel.Serializable, "SERIALIZABLE", "READ COMMITTED")))
-                S.Exec("SET SESSION TRANSACTION ISOLATION LEVEL " & name)
             Case TypeOf st Is SetIdentityInsertStatement : SetIdentityInsert(DirectCast(st, SetIdentityInsertStatement))
-            Case TypeOf st Is SetOnOffStatement, TypeOf st Is SetRowCountStatement, TypeOf st Is SetTextSizeStatement
             Case TypeOf st Is UseStatement : S.UseDatabase(DirectCast(st, UseStatement).DatabaseName.Value)
             Case TypeOf st Is BeginTransactionStatement : S.BeginTran()
             Case TypeOf st Is CommitTransactionStatement : S.CommitTran()
             Case TypeOf st Is RollbackTransactionStatement
-                Dim rb = DirectCast(st, RollbackTransactionStatement)
-                If rb.Name IsNot Nothing AndAlso S.TranCount > 0 AndAlso _savepoints.Contains(rb.Name.Value) Then
-                    S.Exec("ROLLBACK TO SAVEPOINT " & Catalog.Q(rb.Name.Value))
-                Else
-                    S.RollbackTran()
-                End If
-            Case TypeOf st Is SaveTransactionStatement
-                Dim n = DirectCast(st, SaveTransactionStatement).Name.Value
-                S.Exec("SAVEPOINT " & Catalog.Q(n))
-                _savepoints.Add(n)
+                S.RollbackTran()
             Case TypeOf st Is ExecuteStatement : ExecExecute(DirectCast(st, ExecuteStatement))
-            Case TypeOf st Is DeclareCursorStatement
-                Dim dc = DirectCast(st, DeclareCursorStatement)
-                Sc.Cursors(dc.Name.Value) = New CursorState With {.Query = dc.CursorDefinition.Select}
-            Case TypeOf st Is OpenCursorStatement : OpenCursor(DirectCast(st, OpenCursorStatement).Cursor.Name.Value)
-            Case TypeOf st Is FetchCursorStatement : FetchCursor(DirectCast(st, FetchCursorStatement))
-            Case TypeOf st Is CloseCursorStatement, TypeOf st Is DeallocateCursorStatement
-                Dim name = DirectCast(st, CursorStatement).Cursor.Name.Value
-                If TypeOf st Is DeallocateCursorStatement Then Sc.Cursors.Remove(name) Else If Sc.Cursors.ContainsKey(name) Then Sc.Cursors(name).Rows = Nothing
-            Case TypeOf st Is WaitForStatement
-                Dim wf = DirectCast(st, WaitForStatement)
-                Dim span As TimeSpan
-                If wf.WaitForOption = WaitForOption.Delay AndAlso TimeSpan.TryParse(TdsType.ToText(Eval(wf.Parameter)), span) Then Threading.Thread.Sleep(span)
             Case TypeOf st Is DbccStatement, TypeOf st Is CheckpointStatement, TypeOf st Is BackupTransactionLogStatement, TypeOf st Is AlterDatabaseStatement,
-                 TypeOf st Is GrantStatement, TypeOf st Is RevokeStatement, TypeOf st Is DenyStatement,
-                 TypeOf st Is CreateUserStatement, TypeOf st Is CreateLoginStatement, TypeOf st Is AlterTableConstraintModificationStatement,
-                 TypeOf st Is AlterTableSetStatement, TypeOf st Is AlterTableTriggerModificationStatement, TypeOf st Is AlterTableRebuildStatement,
-                 TypeOf st Is UpdateStatisticsStatement, TypeOf st Is KillStatement, TypeOf st Is GoToStatement,
-                 TypeOf st Is LabelStatement, TypeOf st Is ReconfigureStatement, TypeOf st Is AlterIndexStatement
+                 TypeOf st Is AlterTableTriggerModificationStatement
                 ' nothing to do on MariaDB
             Case Else
                 ExecDdl(st)
         End Select
     End Sub
-
-    Private ReadOnly _savepoints As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
 
     Private Sub RaiseError(r As RaiseErrorStatement)
         Dim msgVal = Eval(r.FirstParameter)
@@ -906,37 +862,6 @@ Partial Public Class Engine
             If target IsNot Nothing Then em.PopScope()
         End Try
     End Function
-
-    ' ------------------------------------------------------------------ cursors
-
-    Private Sub OpenCursor(name As String)
-        Dim c As CursorState = Nothing
-        If Not Sc.Cursors.TryGetValue(name, c) Then Throw New TSqlError(16916, $"A cursor with the name '{name}' does not exist.")
-        Dim em As New Emitter(Me)
-        c.Rows = ReadRows(em, SelectText(em, c.Query))
-        c.Position = -1
-    End Sub
-
-    Private Sub FetchCursor(f As FetchCursorStatement)
-        Dim c As CursorState = Nothing
-        If Not Sc.Cursors.TryGetValue(f.Cursor.Name.Value, c) OrElse c.Rows Is Nothing Then Throw New TSqlError(16917, $"Cursor is not open.")
-        Dim orient = If(f.FetchType Is Nothing, FetchOrientation.Next, f.FetchType.Orientation)
-        Select Case orient
-            Case FetchOrientation.First : c.Position = 0
-            Case FetchOrientation.Last : c.Position = c.Rows.Count - 1
-            Case FetchOrientation.Prior : c.Position -= 1
-            Case Else : c.Position += 1
-        End Select
-        If c.Position < 0 OrElse c.Position >= c.Rows.Count Then
-            Sc.FetchStatus = -1
-            Return
-        End If
-        Sc.FetchStatus = 0
-        Dim row = c.Rows(c.Position)
-        For i = 0 To f.IntoVariables.Count - 1
-            Assign(f.IntoVariables(i).Name, AssignmentKind.Equals, row(i))
-        Next
-    End Sub
 
     ' ------------------------------------------------------------------ errors
 

@@ -252,7 +252,6 @@ Public Class Session
                     BeginTran()
                 Case 7 : CommitTran()
                 Case 8 : RollbackTran()
-                Case 9 ' save point
                 Case Else
                     Throw New TSqlError(8509, "This transaction request is not supported by the stand-in.")
             End Select
