@@ -248,7 +248,6 @@ Partial Public Class Engine
                 End Try
             Case TypeOf st Is PrintStatement
                 W.Message(False, 0, 1, 0, TdsType.ToText(Eval(DirectCast(st, PrintStatement).Expression)), Sc.ProcName, 1)
-            Case TypeOf st Is RaiseErrorStatement : RaiseError(DirectCast(st, RaiseErrorStatement))
             Case TypeOf st Is ThrowStatement
                 Dim t = DirectCast(st, ThrowStatement)
                 If t.ErrorNumber Is Nothing Then
@@ -281,22 +280,6 @@ Partial Public Class Engine
             Case Else
                 ExecDdl(st)
         End Select
-    End Sub
-
-    Private Sub RaiseError(r As RaiseErrorStatement)
-        Dim msgVal = Eval(r.FirstParameter)
-        Dim sev = Convert.ToInt32(Eval(r.SecondParameter))
-        Dim state = Convert.ToInt32(Eval(r.ThirdParameter))
-        Dim msg = TdsType.ToText(msgVal)
-        Dim args = r.OptionalParameters.Select(Function(p) Eval(p)).ToList()
-        Dim ai = 0
-        msg = RegularExpressions.Regex.Replace(msg, "%[-+ 0#]*\d*(\.\d+)?(l|h|I64)?[sdiuoxX]", Function(m)
-                                                                                         If ai >= args.Count Then Return "(null)"
-                                                                                         ai += 1
-                                                                                         Return TdsType.ToText(args(ai - 1))
-                                                                                     End Function)
-        If sev >= 11 Then Throw New TSqlError(50000, msg, sev, state)
-        W.Message(False, 50000, state, sev, msg, Sc.ProcName, 1)
     End Sub
 
     ' ------------------------------------------------------------------ variables
