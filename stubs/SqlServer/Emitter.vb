@@ -275,6 +275,7 @@ Public Class Emitter
             Case "@@ROWCOUNT" : Return Param(S.RowCount)
             Case "@@TRANCOUNT" : Return Param(S.TranCount)
             Case "@@ERROR" : Return Param(S.LastError)
+            Case "@@FETCH_STATUS" : Return Param(E.Sc.FetchStatus)
             Case Else : Throw New TSqlError(137, $"Must declare the scalar variable ""{name}"".")
         End Select
     End Function

@@ -20,8 +20,16 @@ Public Class Scope
     Public Depth As Integer
     Public TempTables As New List(Of String)
     Public TableVars As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+    Public Cursors As New Dictionary(Of String, CursorState)(StringComparer.OrdinalIgnoreCase)
+    Public FetchStatus As Integer = -1
     Public ErrorInfo As TSqlError
     Public Silent As Boolean
+End Class
+
+Public Class CursorState
+    Public Query As SelectStatement
+    Public Rows As List(Of Object())
+    Public Position As Integer = -1
 End Class
 
 Public Class ReturnSignal
@@ -274,6 +282,14 @@ Partial Public Class Engine
             Case TypeOf st Is RollbackTransactionStatement
                 S.RollbackTran()
             Case TypeOf st Is ExecuteStatement : ExecExecute(DirectCast(st, ExecuteStatement))
+            Case TypeOf st Is DeclareCursorStatement
+                Dim dc = DirectCast(st, DeclareCursorStatement)
+                Sc.Cursors(dc.Name.Value) = New CursorState With {.Query = dc.CursorDefinition.Select}
+            Case TypeOf st Is OpenCursorStatement : OpenCursor(DirectCast(st, OpenCursorStatement).Cursor.Name.Value)
+            Case TypeOf st Is FetchCursorStatement : FetchCursor(DirectCast(st, FetchCursorStatement))
+            Case TypeOf st Is CloseCursorStatement, TypeOf st Is DeallocateCursorStatement
+                Dim name = DirectCast(st, CursorStatement).Cursor.Name.Value
+                If TypeOf st Is DeallocateCursorStatement Then Sc.Cursors.Remove(name) Else If Sc.Cursors.ContainsKey(name) Then Sc.Cursors(name).Rows = Nothing
             Case TypeOf st Is DbccStatement, TypeOf st Is CheckpointStatement, TypeOf st Is BackupTransactionLogStatement, TypeOf st Is AlterDatabaseStatement,
                  TypeOf st Is AlterTableTriggerModificationStatement
                 ' nothing to do on MariaDB
@@ -845,6 +861,31 @@ Partial Public Class Engine
             If target IsNot Nothing Then em.PopScope()
         End Try
     End Function
+
+    ' ------------------------------------------------------------------ cursors (BDCurrentVersion.sql's MINETRA_CORE_CFG_DOCS_DIC_DATOS)
+
+    Private Sub OpenCursor(name As String)
+        Dim c As CursorState = Nothing
+        If Not Sc.Cursors.TryGetValue(name, c) Then Throw New TSqlError(16916, $"A cursor with the name '{name}' does not exist.")
+        Dim em As New Emitter(Me)
+        c.Rows = ReadRows(em, SelectText(em, c.Query))
+        c.Position = -1
+    End Sub
+
+    Private Sub FetchCursor(f As FetchCursorStatement)
+        Dim c As CursorState = Nothing
+        If Not Sc.Cursors.TryGetValue(f.Cursor.Name.Value, c) OrElse c.Rows Is Nothing Then Throw New TSqlError(16917, $"Cursor is not open.")
+        c.Position += 1
+        If c.Position >= c.Rows.Count Then
+            Sc.FetchStatus = -1
+            Return
+        End If
+        Sc.FetchStatus = 0
+        Dim row = c.Rows(c.Position)
+        For i = 0 To f.IntoVariables.Count - 1
+            Assign(f.IntoVariables(i).Name, AssignmentKind.Equals, row(i))
+        Next
+    End Sub
 
     ' ------------------------------------------------------------------ errors
 
