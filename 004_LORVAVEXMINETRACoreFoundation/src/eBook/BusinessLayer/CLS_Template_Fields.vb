@@ -94,12 +94,12 @@ Namespace eBook.BusinessLayer
             End Get
             Set(ByVal value As String)
                 m_FieldType = value.Trim.ToUpper
-                ' The books name their types in their own words (.NET names, Spanish names, letters as in
-                ' dBase/FoxPro where B is a double, and the codes of the old designer): each is kept as the
-                ' engine's type.
+                ' The books name their types in their own words (.NET names, Spanish names, control names, letters
+                ' as in FoxPro where B is a double and A alphanumeric, and the codes of the old designer): each is
+                ' kept as the engine's type.
                 Select Case m_FieldType
-                    Case "STRING", "SYSTEM.STRING", "CHAR", "C", "M", "TEXTOLARGO", "TEXTAREA", "CADENA DE CARACTERES", "CADENA DE TEXTO",
-                         "CTEXTO", "CLISTAVALORES", "TEXBOX", "RADIOBUTTONLIST", "EBOOK_SEARCHER", "TABLA", "AYUDA", "1", "2", "4", "9", "261"
+                    Case "STRING", "SYSTEM.STRING", "CHAR", "A", "C", "M", "TEXTOLARGO", "TEXTAREA", "CADENA DE CARACTERES", "CADENA DE TEXTO",
+                         "CTEXTO", "CLISTAVALORES", "COMBO", "TEXBOX", "RADIOBUTTONLIST", "EBOOK_SEARCHER", "TABLA", "AYUDA", "1", "2", "4", "9", "261"
                         m_FieldType = eFieldTypes.Texto.ToString.ToUpper
                     Case "DATETIME", "SYSTEM.DATETIME", "D", "H", "6"
                         m_FieldType = eFieldTypes.Fecha.ToString.ToUpper
