@@ -1,4 +1,5 @@
 Imports LORVAVEX.EVRERA
+Imports LORVAVEX.EVRERA.Classes
 Imports LORVAVEX.EVRERA.DataAccess
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects
@@ -110,6 +111,35 @@ Public Class EbookEngineTests
         Assert.False(DataLayer.CLS_CRM_LISTCATALOG.isCRMList(6))
         Assert.Equal(5, DataLayer.CLS_CRM_LISTCATALOG.GetCRMMasterBookId(9))
         Assert.Equal("RFC", DataLayer.CLS_CRM_LISTMASTERFIELDS.GetFieldsInfo(5).Rows(0)("Field_Name").ToString())
+    End Sub
+
+    ' Job 17: the first ten values of a help over CL_LIBROS and over a book's own header table, whose rows are not
+    ' deleted; no help, no table.
+    <Fact>
+    Public Sub TopTenHelpLeavesOutDeletedRows()
+        ProjectDatabases.Prepare("help10")
+        [GLOBAL].gUsuario = New CLS_USUARIO With {.Login = "admin", .Iniciales = "ADM"}
+        Dim Fields As New CLS_Template_Field_Collection
+        Fields.Add(New CLS_Template_Fields With {.FieldName = "Contrato", .Description = "Contrato", .FieldType = "TEXTO", .SectionType = "E"c, .Length = 50})
+        Dim Template As New CLS_Template With {.Description = "CONTRATOS", .Version = "1.0", .TemplateType = CLS_TemplateInfo.eType.classic, .Fields = Fields}
+        Dim Book As New CLS_BookInfo With {.Name = "CONTRATOS", .Description = "Contratos", .HeaderTableName = "CONTRATOS", .DetailTableName = "CONTRATOS_Detalle",
+                                           .InitialFolio = 1, .ActualFolio = 1, .LastUser = "admin"}
+        Dim BookId As Integer = New CLS_Book().CreateBook(New CLS_BookStructure("CONTRATOS", Book, String.Empty, Template))
+
+        Dim Helps As New CLS_HELP
+        Dim BookList As DataTable = Helps.GetTop10HelpTable(New CLS_TabEstInfo With {.TableName = "CL_LIBROS", .Field1 = "Nombre", .Field2 = "Descripcion"})
+        Assert.Equal("Contratos", BookList.Select("Nombre = 'CONTRATOS'").Single()("Descripcion").ToString())
+
+        For Each Contract As String In {"C-2", "C-1"}
+            Dim Doc As New CLS_Book_Document(New CLS_Book().GetBook(BookId))
+            Dim Row As DataRow = Doc.dtEnc.NewRow()
+            Row("Contrato") = Contract
+            Doc.dtEnc.Rows.Add(Row)
+            Doc.Save()
+        Next
+        Dim Contracts As DataTable = Helps.GetTop10HelpTable(New CLS_TabEstInfo With {.TableName = "CONTRATOS", .Field1 = "Contrato"})
+        Assert.Equal({"C-1", "C-2"}, Contracts.Rows.Cast(Of DataRow).Select(Function(r) r("Contrato").ToString().Trim()).ToArray())
+        Assert.Null(Helps.GetTop10HelpTable(Nothing))
     End Sub
 
 End Class

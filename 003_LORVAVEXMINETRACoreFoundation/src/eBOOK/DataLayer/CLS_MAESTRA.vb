@@ -23,7 +23,9 @@ Namespace eBOOK.DataLayer
         & "CONT_ENC int DEFAULT (1), " _
         & "ELIMINADO bit DEFAULT (0), " _
         & "FHA_BAJA datetime, " _
-        & "USR_BAJA nvarchar(50) "
+        & "USR_BAJA nvarchar(50), " _
+        & "Deleted AS (CASE WHEN FHA_BAJA IS NULL THEN 0 ELSE 1 END), " _
+        & "DeletedAt AS (FHA_BAJA) "
 #End Region
 
 

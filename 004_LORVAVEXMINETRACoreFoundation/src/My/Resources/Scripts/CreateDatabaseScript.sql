@@ -47,7 +47,10 @@ CREATE TABLE CL_LIBROS (
     TablaEncabezado         nvarchar(128) NULL,
     TablaDetalle            nvarchar(128) NULL,
     Icono                   nvarchar(255) NULL,
-    FechaEliminacion        datetime NULL
+    FechaEliminacion        datetime NULL,
+    -- read by the helps (CLS_Help GetTop10HelpTable/GetAllHelpTable): a book is deleted once it has its deletion date
+    Deleted                 AS (CASE WHEN FechaEliminacion IS NULL THEN 0 ELSE 1 END),
+    DeletedAt               AS (FechaEliminacion)
 );
 CREATE TABLE NC_USUARIOS_LIBROS (Id int IDENTITY(1,1) PRIMARY KEY, LibroId int NOT NULL, UsuarioId int NULL);
 CREATE TABLE CL_CONF_LIBROS_USUARIOS (Id int NOT NULL, UsuarioId int NULL);
