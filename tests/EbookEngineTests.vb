@@ -116,7 +116,7 @@ Public Class EbookEngineTests
     ' Job 17: the first ten values of a help over CL_LIBROS and over a book's own header table, whose rows are not
     ' deleted; no help, no table.
     <Fact>
-    Public Sub TopTenHelpLeavesOutDeletedRows()
+    Public Sub TopTenHelpListsBooksAndRecords()
         ProjectDatabases.Prepare("help10")
         [GLOBAL].gUsuario = New CLS_USUARIO With {.Login = "admin", .Iniciales = "ADM"}
         Dim Fields As New CLS_Template_Field_Collection

@@ -63,6 +63,7 @@ Public Class CLS_Book_Document
             If (Not (_nameTabla Is Nothing)) AndAlso (_nameTabla.Trim <> String.Empty) Then
                 _Data.SetDataAdapter_("SELECT * FROM " & _nameTabla)
                 _Data.DataAdapter.FillSchema(_dtDoc, SchemaType.Mapped)
+                If _dtDoc.Columns.Contains("Deleted") Then _dtDoc.Columns("Deleted").DefaultValue = 0
                 If (Not (_dtDoc Is Nothing)) AndAlso (_dtDoc.Columns.Contains("gui_id")) Then
                     _dtDoc.Columns("gui_id").DefaultValue = Guid.NewGuid
                 End If

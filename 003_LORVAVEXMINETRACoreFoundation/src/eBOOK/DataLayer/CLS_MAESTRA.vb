@@ -24,8 +24,8 @@ Namespace eBOOK.DataLayer
         & "ELIMINADO bit DEFAULT (0), " _
         & "FHA_BAJA datetime, " _
         & "USR_BAJA nvarchar(50), " _
-        & "Deleted AS (CASE WHEN FHA_BAJA IS NULL THEN 0 ELSE 1 END), " _
-        & "DeletedAt AS (FHA_BAJA) "
+        & "Deleted bit DEFAULT (0), " _
+        & "DeletedAt datetime "
 #End Region
 
 

@@ -221,6 +221,7 @@ Namespace eBOOK.DataLayer.Datasets
 
                     _HeaderTable.Columns("CVE_BLOQ").DefaultValue = BookId
                     _HeaderTable.Columns("Eliminado").DefaultValue = 0
+                    If _HeaderTable.Columns.Contains("Deleted") Then _HeaderTable.Columns("Deleted").DefaultValue = 0
 
                     If _HeaderTable.Columns.Contains("Activo") Then _HeaderTable.Columns("Activo").DefaultValue = 0
                     If _HeaderTable.Columns.Contains("Existe") Then _HeaderTable.Columns("Existe").DefaultValue = 1
