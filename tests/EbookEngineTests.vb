@@ -4,6 +4,7 @@ Imports LORVAVEX.EVRERA.DataAccess
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects
 Imports DataLayer = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
+Imports SubsetInfo = LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks
 
 ''' <summary>
 ''' eBook jobs of the second part (views, dashboards, virtual books, field notes, helps, subsets, CRM list catalogues,
@@ -140,6 +141,34 @@ Public Class EbookEngineTests
         Dim Contracts As DataTable = Helps.GetTop10HelpTable(New CLS_TabEstInfo With {.TableName = "CONTRATOS", .Field1 = "Contrato"})
         Assert.Equal({"C-1", "C-2"}, Contracts.Rows.Cast(Of DataRow).Select(Function(r) r("Contrato").ToString().Trim()).ToArray())
         Assert.Null(Helps.GetTop10HelpTable(Nothing))
+    End Sub
+
+    ' Job 19: the subsets book is installed like the other internal books; a subset is stored with its process and read
+    ' back by its code and by its id; a subset must be given.
+    <Fact>
+    Public Sub SubsetIsStoredInItsInternalBook()
+        ProjectDatabases.Prepare("subset")
+        [GLOBAL].gUsuario = New CLS_USUARIO With {.Login = "admin", .Iniciales = "ADM"}
+        Dim Book As InternalBooks.IInternalBook = New InternalBooks.CLS_SubSet_Sist()
+        Dim Created As Boolean
+        CLS_InternalBook_StructVerification.VerifyBookStruct(Book.BookName, Book.BookDescription, Book.GetTemplateFieldStruct(), Book.Version, Book.FixedHeaderTable, Created)
+        Assert.True(Created)
+
+        Dim Subsets As New DataLayer.CLS_Subset
+        Dim Sales As Integer = Subsets.Insert(New SubsetInfo.CLS_SubsetInfo With {.Code = "VENTAS", .Title = "Ventas de O'Brien", .AllowNew = True, .SourceId = 4,
+            .Processes = New List(Of SubsetInfo.CLS_SubsetProcessInfo) From {New SubsetInfo.CLS_SubsetProcessInfo With {.ProcessName = "Cierre", .FullPath = "cierre.exe", .Visible = True}}})
+        Dim Purchases As Integer = Subsets.Insert(New SubsetInfo.CLS_SubsetInfo With {.Code = "COMPRAS", .Title = "Compras"})
+        Assert.True(Sales > 0)
+        Assert.NotEqual(Sales, Purchases)
+
+        Dim Read As SubsetInfo.CLS_SubsetInfo = Subsets.GetSubSetConfiguration("VENTAS")
+        Assert.Equal(Sales, Read.Id)
+        Assert.Equal("Ventas de O'Brien", Read.Title)
+        Assert.True(Read.AllowNew)
+        Assert.False(Read.AllowEdit)
+        Assert.Equal(4, Read.SourceId)
+        Assert.Equal("COMPRAS", Subsets.GetSubSetConfiguration(Purchases).Code)
+        Assert.ThrowsAny(Of Exception)(Function() Subsets.Insert(Nothing))
     End Sub
 
 End Class

@@ -736,6 +736,12 @@ Partial Public Class Engine
                 Rename(Str(map, "@objname"), Str(map, "@newname"), If(Str(map, "@objtype"), "").ToUpperInvariant())
                 W.Message(False, 15477, 1, 10, "Caution: Changing any part of an object name could break scripts and stored procedures.", "sp_rename", 1)
                 Return 0
+            Case "sp_addextendedproperty"
+                ' The eBook script marks the CRM master tables (sys.extended_properties, CLS_CRM_LISTCATALOG).
+                Dim map = ArgMap(args, {"@name", "@value", "@level0type", "@level0name", "@level1type", "@level1name", "@level2type", "@level2name"})
+                Dim parent = If(Str(map, "@level1name") Is Nothing, "", Catalog.TableName(Str(map, "@level0name"), Str(map, "@level1name")).ToLowerInvariant())
+                Catalog.RegPut(S.Db, Catalog.MariaName(S.Database), "EP", Str(map, "@name").ToLowerInvariant(), Str(map, "@name"), If(Str(map, "@level0name"), "dbo"), parent, If(Str(map, "@level2name"), ""), Str(map, "@value"))
+                Return 0
             Case Else
                 Throw New TSqlError(2812, $"Could not find stored procedure '{name}'.")
         End Select

@@ -165,7 +165,7 @@ Partial Public Class Engine
     Private Shared Function ParseParamDecl(decl As String) As List(Of Variable)
         Dim list As New List(Of Variable)
         If String.IsNullOrWhiteSpace(decl) Then Return list
-        Dim script = Parse("DECLARE " & RegularExpressions.Regex.Replace(decl, "\b(OUTPUT|OUT|READONLY)\b", "", RegularExpressions.RegexOptions.IgnoreCase))
+        Dim script = Parse("DECLARE " & RegularExpressions.Regex.Replace(decl, "(?<!@)\b(OUTPUT|OUT|READONLY)\b", "", RegularExpressions.RegexOptions.IgnoreCase))
         For Each d In DirectCast(script.Batches(0).Statements(0), DeclareVariableStatement).Declarations
             list.Add(New Variable With {.Name = d.VariableName.Value, .Type = SqlType.FromRef(d.DataType)})
         Next

@@ -208,6 +208,10 @@ Namespace eBOOK.DataLayer
                 DetailTable = If(TypeOf Book Is String, GetDetailTableName(CStr(Book), ConnectionString), GetDetailTableName(CInt(Book), ConnectionString))
                 If String.IsNullOrEmpty(DetailTable) Then Throw New Exception(String.Format("No existe la tabla de detalle del libro {0}.", Book))
             End If
+            ' A book's own Id field (declared Autoincrementable) that the values leave empty takes the new record's number.
+            Dim IdentityField As String = GetIdentityField(HeaderTable, ConnectionString)
+            Dim NumberId As Boolean = Not String.Equals(IdentityField, ModEnums.Fields.Id, StringComparison.OrdinalIgnoreCase) AndAlso getTableSchema(HeaderTable, ConnectionString).Columns.Contains(ModEnums.Fields.Id) AndAlso
+                Not Values.Exists(Function(v) v IsNot Nothing AndAlso String.Equals(v.FieldName, ModEnums.Fields.Id, StringComparison.OrdinalIgnoreCase) AndAlso Val(v.Value) <> 0)
 
             Using cn As New SqlConnection(ConnectionString)
                 cn.Open()
@@ -220,6 +224,12 @@ Namespace eBOOK.DataLayer
                         cmd.CommandText = String.Format("INSERT INTO {0} ({1}) VALUES ({2}); SELECT CAST(SCOPE_IDENTITY() AS INT)", HeaderTable, String.Join(",", Names), String.Join(",", Params))
                         NewId = CInt(cmd.ExecuteScalar())
                     End Using
+                    If NumberId Then
+                        Using cmd As New SqlCommand(String.Format("UPDATE {0} SET [{1}] = @Id WHERE [{2}] = @Id", HeaderTable, ModEnums.Fields.Id, IdentityField), cn, tr)
+                            cmd.Parameters.AddWithValue("@Id", NewId)
+                            cmd.ExecuteNonQuery()
+                        End Using
+                    End If
                     If DetailTable IsNot Nothing Then InsertDetails(cn, tr, DetailTable, NewId, Details)
                     tr.Commit()
                     Return NewId
