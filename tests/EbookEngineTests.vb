@@ -171,4 +171,22 @@ Public Class EbookEngineTests
         Assert.ThrowsAny(Of Exception)(Function() Subsets.Insert(Nothing))
     End Sub
 
+    ' Job 14: a virtual book fed from an Excel file is created with its template (Clave the key, Nombre a text), its
+    ' CL_LIBROS row marked virtual and its key column; no book, no update.
+    <Fact>
+    Public Sub VirtualBookIsCreatedFromItsFileColumns()
+        ProjectDatabases.Prepare("vbook")
+        [GLOBAL].gUsuario = New CLS_USUARIO With {.Login = "admin", .Iniciales = "ADM"}
+        Dim Book As New CLS_BookVirtual With {.BookName = "CLIENTES_XLS", .IsFileBased = True, .FileName = "clientes.xlsx", .WorkSheetName = "Hoja1"}
+        Book.FieldConfigurations.Add(New CLS_VirtualBookField With {.ColumnName = "Clave", .OriginalColumn = "Clave", .ColumnType = CLS_Template_Fields.eFieldTypes.Texto, .IsKeyColumn = "True", .IncludeColumn = True})
+        Book.FieldConfigurations.Add(New CLS_VirtualBookField With {.ColumnName = "Nombre", .OriginalColumn = "Nombre", .ColumnType = CLS_Template_Fields.eFieldTypes.Texto, .IsKeyColumn = "False", .IncludeColumn = True})
+        Dim TemplateId As Integer = Book.Save()
+        Assert.True(TemplateId > 0)
+        Dim Created As CLS_BookInfo = New CLS_Book().GetBook(New CLS_Book().GetId("CLIENTES_XLS"))
+        Assert.True(Created.IsVirtualBook)
+        Assert.Equal(TemplateId, Created.TemplateId)
+        Assert.Equal("Clave", SqlHelper.ExecuteScalar("SELECT LlaveTablaOrigen FROM CPR.CatConexionesVirtuales WHERE cve_bloq = " & Created.Id, [GLOBAL].CONFIG.SystemConnectionString))
+        Assert.ThrowsAny(Of Exception)(Function() CLS_BookVirtual.UpdateVirtualBook(0))
+    End Sub
+
 End Class

@@ -411,7 +411,7 @@ Public Class CLS_BookVirtual
                 Dim conf_doc As New CLS_CONF_DOC
                 conf_doc.Desc_Doc = Book.Name
                 conf_doc.Estatus = "A"c
-                Dim script As String = conf_doc.GetInsertScript & vbCrLf
+                Dim script As String = conf_doc.GetInsertScript & "; SELECT CAST(SCOPE_IDENTITY() AS INT)" & vbCrLf
                 conf_doc = Nothing
                 Try
                     'crear libro

@@ -61,7 +61,7 @@ Namespace eBOOK.DataLayer
             Dim script As String = String.Empty
             Dim sb As New StringBuilder("INSERT INTO [CPR].[CatConexionesVirtuales]")
             Try
-                sb.Append("([UserId],[cve_bloq])VALUES(")
+                sb.Append("([cve_bloq],[Servidor],[Usuario],[Contra],[BaseDatos],[EsquemaTablaOrigen],[TablaOrigen],[LlaveTablaOrigen],[TablaEquivalente],[StoredProcedure],[AvanceCEDIS],[UseFile],[FileName],[WorkSheet],[Service_Name],[Protocolo],[Puerto],[ProveedorBD])VALUES(")
                 sb.Append(UCve_bloq)
                 sb.Append(",'")
                 sb.Append(Funciones.sqlEscape(UServidor))
