@@ -383,44 +383,44 @@ Partial Public Class CLS_Doc_Num03
             End If
             If Not Numero.Dato_Num.Trim.ToUpper = defaultValue.Dato_Num.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Dato_Num] = " & sqlEscape(Numero.Dato_Num)
+                    query = query & "[Dato_Num] = '" & sqlEscape(Numero.Dato_Num) & "'"
                 Else
-                    query = query & " AND [Dato_Num] = " & sqlEscape(Numero.Dato_Num)
+                    query = query & " AND [Dato_Num] = '" & sqlEscape(Numero.Dato_Num) & "'"
                 End If
             End If
             If Not Numero.DefValue Is Nothing AndAlso Not Numero.DefValue.ToString.Trim.ToUpper = defaultValue.DefValue.ToString.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[DefValue] = " & sqlEscape(Numero.DefValue)
+                    query = query & "[DefValue] = '" & sqlEscape(Numero.DefValue) & "'"
                 Else
-                    query = query & " AND [DefValue] = " & sqlEscape(Numero.DefValue)
+                    query = query & " AND [DefValue] = '" & sqlEscape(Numero.DefValue) & "'"
                 End If
             End If
             If Not Numero.Documentacion.Trim.ToUpper = defaultValue.Documentacion.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Documentacion] = " & sqlEscape(Numero.Documentacion)
+                    query = query & "[Documentacion] = '" & sqlEscape(Numero.Documentacion) & "'"
                 Else
-                    query = query & " AND [Documentacion] = " & sqlEscape(Numero.Documentacion)
+                    query = query & " AND [Documentacion] = '" & sqlEscape(Numero.Documentacion) & "'"
                 End If
             End If
             If Not Numero.Formula.Trim.ToUpper = defaultValue.Formula.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Formula] = " & sqlEscape(Numero.Formula)
+                    query = query & "[Formula] = '" & sqlEscape(Numero.Formula) & "'"
                 Else
-                    query = query & " AND [Formula] = " & sqlEscape(Numero.Formula)
+                    query = query & " AND [Formula] = '" & sqlEscape(Numero.Formula) & "'"
                 End If
             End If
             If Not Numero.FuncionAutomatica.Trim.ToUpper = defaultValue.FuncionAutomatica.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[FuncionAutomatica] = " & sqlEscape(Numero.FuncionAutomatica)
+                    query = query & "[FuncionAutomatica] = '" & sqlEscape(Numero.FuncionAutomatica) & "'"
                 Else
-                    query = query & " AND [FuncionAutomatica] = " & sqlEscape(Numero.FuncionAutomatica)
+                    query = query & " AND [FuncionAutomatica] = '" & sqlEscape(Numero.FuncionAutomatica) & "'"
                 End If
             End If
             If Not Numero.FuncionEsp.Trim.ToUpper = defaultValue.FuncionEsp.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[FuncionEsp] = " & sqlEscape(Numero.FuncionEsp)
+                    query = query & "[FuncionEsp] = '" & sqlEscape(Numero.FuncionEsp) & "'"
                 Else
-                    query = query & " AND [FuncionEsp] = " & sqlEscape(Numero.FuncionEsp)
+                    query = query & " AND [FuncionEsp] = '" & sqlEscape(Numero.FuncionEsp) & "'"
                 End If
             End If
             If Not Numero.Id_Num = defaultValue.Id_Num Then
@@ -439,9 +439,9 @@ Partial Public Class CLS_Doc_Num03
             End If
             If Not Numero.Letra.Trim.ToUpper = defaultValue.Letra.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Letra] = " & sqlEscape(Numero.Letra)
+                    query = query & "[Letra] = '" & sqlEscape(Numero.Letra) & "'"
                 Else
-                    query = query & " AND [Letra] = " & sqlEscape(Numero.Letra)
+                    query = query & " AND [Letra] = '" & sqlEscape(Numero.Letra) & "'"
                 End If
             End If
             If Not Numero.LinkBook = defaultValue.LinkBook Then
@@ -460,37 +460,37 @@ Partial Public Class CLS_Doc_Num03
             End If
             If Not Numero.Llave.Trim.ToUpper = defaultValue.Llave.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Llave] = " & sqlEscape(Numero.Llave)
+                    query = query & "[Llave] = '" & sqlEscape(Numero.Llave) & "'"
                 Else
-                    query = query & " AND [Llave] = " & sqlEscape(Numero.Llave)
+                    query = query & " AND [Llave] = '" & sqlEscape(Numero.Llave) & "'"
                 End If
             End If
             If Not Numero.Nom_Col.Trim.ToUpper = defaultValue.Nom_Col.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Nom_Col] = " & sqlEscape(Numero.Nom_Col)
+                    query = query & "[Nom_Col] = '" & sqlEscape(Numero.Nom_Col) & "'"
                 Else
-                    query = query & " AND [Nom_Col] = " & sqlEscape(Numero.Nom_Col)
+                    query = query & " AND [Nom_Col] = '" & sqlEscape(Numero.Nom_Col) & "'"
                 End If
             End If
             If Not Numero.Nombre.Trim.ToUpper() = defaultValue.Nombre.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Nombre] = " & sqlEscape(Numero.Nombre)
+                    query = query & "[Nombre] = '" & sqlEscape(Numero.Nombre) & "'"
                 Else
-                    query = query & " AND [Nombre] = " & sqlEscape(Numero.Nombre)
+                    query = query & " AND [Nombre] = '" & sqlEscape(Numero.Nombre) & "'"
                 End If
             End If
             If Not Numero.O_Num = defaultValue.O_Num Then
                 If query.Trim = String.Empty Then
-                    query = query & "[O_Num] = " & sqlEscape(Numero.O_Num)
+                    query = query & "[O_Num] = '" & sqlEscape(Numero.O_Num) & "'"
                 Else
-                    query = query & " AND [O_Num] = " & sqlEscape(Numero.O_Num)
+                    query = query & " AND [O_Num] = '" & sqlEscape(Numero.O_Num) & "'"
                 End If
             End If
             If Not Numero.Oculto.Trim.ToUpper = defaultValue.Oculto.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Oculto] = " & sqlEscape(Numero.Oculto)
+                    query = query & "[Oculto] = '" & sqlEscape(Numero.Oculto) & "'"
                 Else
-                    query = query & " AND [Oculto] = " & sqlEscape(Numero.Oculto)
+                    query = query & " AND [Oculto] = '" & sqlEscape(Numero.Oculto) & "'"
                 End If
             End If
             If Not Numero.OrdenCalculo = defaultValue.OrdenCalculo Then
@@ -516,16 +516,16 @@ Partial Public Class CLS_Doc_Num03
             End If
             If Not Numero.Rel_Def = defaultValue.Rel_Def Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Rel_Def] = " & sqlEscape(Numero.Rel_Def)
+                    query = query & "[Rel_Def] = '" & sqlEscape(Numero.Rel_Def) & "'"
                 Else
-                    query = query & " AND [Rel_Def] = " & sqlEscape(Numero.Rel_Def)
+                    query = query & " AND [Rel_Def] = '" & sqlEscape(Numero.Rel_Def) & "'"
                 End If
             End If
             If Not Numero.SoloLectura.Trim.ToUpper = defaultValue.SoloLectura.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Nom_SoloL] = " & sqlEscape(Numero.SoloLectura)
+                    query = query & "[Nom_SoloL] = '" & sqlEscape(Numero.SoloLectura) & "'"
                 Else
-                    query = query & " AND [Nom_SoloL] = " & sqlEscape(Numero.SoloLectura)
+                    query = query & " AND [Nom_SoloL] = '" & sqlEscape(Numero.SoloLectura) & "'"
                 End If
             End If
             If Not Numero.Tab_Bng = defaultValue.Tab_Bng Then
@@ -537,23 +537,23 @@ Partial Public Class CLS_Doc_Num03
             End If
             If Not Numero.Tipo_Sec = defaultValue.Tipo_Sec Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Tipo_Sec] = " & sqlEscape(Numero.Tipo_Sec)
+                    query = query & "[Tipo_Sec] = '" & sqlEscape(Numero.Tipo_Sec) & "'"
                 Else
-                    query = query & " AND [Tipo_Sec] = " & sqlEscape(Numero.Tipo_Sec)
+                    query = query & " AND [Tipo_Sec] = '" & sqlEscape(Numero.Tipo_Sec) & "'"
                 End If
             End If
             If Not Numero.Valida.Trim.ToUpper = defaultValue.Valida.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Valida] = " & sqlEscape(Numero.Valida)
+                    query = query & "[Valida] = '" & sqlEscape(Numero.Valida) & "'"
                 Else
-                    query = query & " AND [Valida] = " & sqlEscape(Numero.Valida)
+                    query = query & " AND [Valida] = '" & sqlEscape(Numero.Valida) & "'"
                 End If
             End If
             If Not Numero.ValidacionEsp.Trim.ToUpper = defaultValue.ValidacionEsp.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[ValidacionEsp] = " & sqlEscape(Numero.ValidacionEsp)
+                    query = query & "[ValidacionEsp] = '" & sqlEscape(Numero.ValidacionEsp) & "'"
                 Else
-                    query = query & " AND [ValidacionEsp] = " & sqlEscape(Numero.ValidacionEsp)
+                    query = query & " AND [ValidacionEsp] = '" & sqlEscape(Numero.ValidacionEsp) & "'"
                 End If
             End If
             If Not Numero.Width = defaultValue.Width Then
@@ -601,30 +601,30 @@ Partial Public Class CLS_Doc_Num03
             End If
             If Not Numero.Cmp_Binding.Trim.ToUpper = defaultValue.Cmp_Binding.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Cmp_Binding] = " & sqlEscape(Numero.Cmp_Binding)
+                    query = query & "[Cmp_Binding] = '" & sqlEscape(Numero.Cmp_Binding) & "'"
                 Else
-                    query = query & " AND [Cmp_Binding] = " & sqlEscape(Numero.Cmp_Binding)
+                    query = query & " AND [Cmp_Binding] = '" & sqlEscape(Numero.Cmp_Binding) & "'"
                 End If
             End If
             If Not Numero.Cmp_Filtro.Trim.ToUpper = defaultValue.Cmp_Filtro.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Cmp_Filtro] = " & sqlEscape(Numero.Cmp_Filtro)
+                    query = query & "[Cmp_Filtro] = '" & sqlEscape(Numero.Cmp_Filtro) & "'"
                 Else
-                    query = query & " AND [Cmp_Filtro] = " & sqlEscape(Numero.Cmp_Filtro)
+                    query = query & " AND [Cmp_Filtro] = '" & sqlEscape(Numero.Cmp_Filtro) & "'"
                 End If
             End If
             If Not Numero.Cmp_Padre.Trim.ToUpper = defaultValue.Cmp_Padre.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Cmp_Padre] = " & sqlEscape(Numero.Cmp_Padre)
+                    query = query & "[Cmp_Padre] = '" & sqlEscape(Numero.Cmp_Padre) & "'"
                 Else
-                    query = query & " AND [Cmp_Padre] = " & sqlEscape(Numero.Cmp_Padre)
+                    query = query & " AND [Cmp_Padre] = '" & sqlEscape(Numero.Cmp_Padre) & "'"
                 End If
             End If
             If Not Numero.CmpBase = defaultValue.CmpBase Then
                 If query.Trim = String.Empty Then
-                    query = query & "[CmpBase] = " & sqlEscape(Numero.CmpBase)
+                    query = query & "[CmpBase] = '" & sqlEscape(Numero.CmpBase) & "'"
                 Else
-                    query = query & " AND [CmpBase] = " & sqlEscape(Numero.CmpBase)
+                    query = query & " AND [CmpBase] = '" & sqlEscape(Numero.CmpBase) & "'"
                 End If
             End If
             If Not Numero.Coord_X = defaultValue.Coord_X Then
@@ -650,44 +650,44 @@ Partial Public Class CLS_Doc_Num03
             End If
             If Not Numero.Dato_Num.Trim.ToUpper = defaultValue.Dato_Num.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Dato_Num] = " & sqlEscape(Numero.Dato_Num)
+                    query = query & "[Dato_Num] = '" & sqlEscape(Numero.Dato_Num) & "'"
                 Else
-                    query = query & " AND [Dato_Num] = " & sqlEscape(Numero.Dato_Num)
+                    query = query & " AND [Dato_Num] = '" & sqlEscape(Numero.Dato_Num) & "'"
                 End If
             End If
             If Not Numero.DefValue Is Nothing AndAlso Numero.DefValue.ToString().Trim.ToUpper() <> defaultValue.DefValue.ToString.Trim.ToUpper() Then
                 If query.Trim = String.Empty Then
-                    query = query & "[DefValue] = " & sqlEscape(Numero.DefValue)
+                    query = query & "[DefValue] = '" & sqlEscape(Numero.DefValue) & "'"
                 Else
-                    query = query & " AND [DefValue] = " & sqlEscape(Numero.DefValue)
+                    query = query & " AND [DefValue] = '" & sqlEscape(Numero.DefValue) & "'"
                 End If
             End If
             If Not Numero.Documentacion.Trim.ToUpper = defaultValue.Documentacion.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Documentacion] = " & sqlEscape(Numero.Documentacion)
+                    query = query & "[Documentacion] = '" & sqlEscape(Numero.Documentacion) & "'"
                 Else
-                    query = query & " AND [Documentacion] = " & sqlEscape(Numero.Documentacion)
+                    query = query & " AND [Documentacion] = '" & sqlEscape(Numero.Documentacion) & "'"
                 End If
             End If
             If Not Numero.Formula.Trim.ToUpper = defaultValue.Formula.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Formula] = " & sqlEscape(Numero.Formula)
+                    query = query & "[Formula] = '" & sqlEscape(Numero.Formula) & "'"
                 Else
-                    query = query & " AND [Formula] = " & sqlEscape(Numero.Formula)
+                    query = query & " AND [Formula] = '" & sqlEscape(Numero.Formula) & "'"
                 End If
             End If
             If Not Numero.FuncionAutomatica.Trim.ToUpper = defaultValue.FuncionAutomatica.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[FuncionAutomatica] = " & sqlEscape(Numero.FuncionAutomatica)
+                    query = query & "[FuncionAutomatica] = '" & sqlEscape(Numero.FuncionAutomatica) & "'"
                 Else
-                    query = query & " AND [FuncionAutomatica] = " & sqlEscape(Numero.FuncionAutomatica)
+                    query = query & " AND [FuncionAutomatica] = '" & sqlEscape(Numero.FuncionAutomatica) & "'"
                 End If
             End If
             If Not Numero.FuncionEsp.Trim.ToUpper = defaultValue.FuncionEsp.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[FuncionEsp] = " & sqlEscape(Numero.FuncionEsp)
+                    query = query & "[FuncionEsp] = '" & sqlEscape(Numero.FuncionEsp) & "'"
                 Else
-                    query = query & " AND [FuncionEsp] = " & sqlEscape(Numero.FuncionEsp)
+                    query = query & " AND [FuncionEsp] = '" & sqlEscape(Numero.FuncionEsp) & "'"
                 End If
             End If
             If Not Numero.Id_Num = defaultValue.Id_Num Then
@@ -706,9 +706,9 @@ Partial Public Class CLS_Doc_Num03
             End If
             If Not Numero.Letra.Trim.ToUpper = defaultValue.Letra.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Letra] = " & sqlEscape(Numero.Letra)
+                    query = query & "[Letra] = '" & sqlEscape(Numero.Letra) & "'"
                 Else
-                    query = query & " AND [Letra] = " & sqlEscape(Numero.Letra)
+                    query = query & " AND [Letra] = '" & sqlEscape(Numero.Letra) & "'"
                 End If
             End If
             If Not Numero.LinkBook = defaultValue.LinkBook Then
@@ -727,37 +727,37 @@ Partial Public Class CLS_Doc_Num03
             End If
             If Not Numero.Llave.Trim.ToUpper = defaultValue.Llave.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Llave] = " & sqlEscape(Numero.Llave)
+                    query = query & "[Llave] = '" & sqlEscape(Numero.Llave) & "'"
                 Else
-                    query = query & " AND [Llave] = " & sqlEscape(Numero.Llave)
+                    query = query & " AND [Llave] = '" & sqlEscape(Numero.Llave) & "'"
                 End If
             End If
             If Not Numero.Nom_Col.Trim.ToUpper = defaultValue.Nom_Col.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Nom_Col] = " & sqlEscape(Numero.Nom_Col)
+                    query = query & "[Nom_Col] = '" & sqlEscape(Numero.Nom_Col) & "'"
                 Else
-                    query = query & " AND [Nom_Col] = " & sqlEscape(Numero.Nom_Col)
+                    query = query & " AND [Nom_Col] = '" & sqlEscape(Numero.Nom_Col) & "'"
                 End If
             End If
             If Not Numero.Nombre.Trim.ToUpper() = defaultValue.Nombre.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Nombre] = " & sqlEscape(Numero.Nombre)
+                    query = query & "[Nombre] = '" & sqlEscape(Numero.Nombre) & "'"
                 Else
-                    query = query & " AND [Nombre] = " & sqlEscape(Numero.Nombre)
+                    query = query & " AND [Nombre] = '" & sqlEscape(Numero.Nombre) & "'"
                 End If
             End If
             If Not Numero.O_Num = defaultValue.O_Num Then
                 If query.Trim = String.Empty Then
-                    query = query & "[O_Num] = " & sqlEscape(Numero.O_Num)
+                    query = query & "[O_Num] = '" & sqlEscape(Numero.O_Num) & "'"
                 Else
-                    query = query & " AND [O_Num] = " & sqlEscape(Numero.O_Num)
+                    query = query & " AND [O_Num] = '" & sqlEscape(Numero.O_Num) & "'"
                 End If
             End If
             If Not Numero.Oculto.Trim.ToUpper = defaultValue.Oculto.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Oculto] = " & sqlEscape(Numero.Oculto)
+                    query = query & "[Oculto] = '" & sqlEscape(Numero.Oculto) & "'"
                 Else
-                    query = query & " AND [Oculto] = " & sqlEscape(Numero.Oculto)
+                    query = query & " AND [Oculto] = '" & sqlEscape(Numero.Oculto) & "'"
                 End If
             End If
             If Not Numero.OrdenCalculo = defaultValue.OrdenCalculo Then
@@ -783,16 +783,16 @@ Partial Public Class CLS_Doc_Num03
             End If
             If Not Numero.Rel_Def = defaultValue.Rel_Def Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Rel_Def] = " & sqlEscape(Numero.Rel_Def)
+                    query = query & "[Rel_Def] = '" & sqlEscape(Numero.Rel_Def) & "'"
                 Else
-                    query = query & " AND [Rel_Def] = " & sqlEscape(Numero.Rel_Def)
+                    query = query & " AND [Rel_Def] = '" & sqlEscape(Numero.Rel_Def) & "'"
                 End If
             End If
             If Not Numero.SoloLectura.Trim.ToUpper = defaultValue.SoloLectura.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Nom_SoloL] = " & sqlEscape(Numero.SoloLectura)
+                    query = query & "[Nom_SoloL] = '" & sqlEscape(Numero.SoloLectura) & "'"
                 Else
-                    query = query & " AND [Nom_SoloL] = " & sqlEscape(Numero.SoloLectura)
+                    query = query & " AND [Nom_SoloL] = '" & sqlEscape(Numero.SoloLectura) & "'"
                 End If
             End If
             If Not Numero.Tab_Bng = defaultValue.Tab_Bng Then
@@ -804,23 +804,23 @@ Partial Public Class CLS_Doc_Num03
             End If
             If Not Numero.Tipo_Sec = defaultValue.Tipo_Sec Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Tipo_Sec] = " & sqlEscape(Numero.Tipo_Sec)
+                    query = query & "[Tipo_Sec] = '" & sqlEscape(Numero.Tipo_Sec) & "'"
                 Else
-                    query = query & " AND [Tipo_Sec] = " & sqlEscape(Numero.Tipo_Sec)
+                    query = query & " AND [Tipo_Sec] = '" & sqlEscape(Numero.Tipo_Sec) & "'"
                 End If
             End If
             If Not Numero.Valida.Trim.ToUpper = defaultValue.Valida.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[Valida] = " & sqlEscape(Numero.Valida)
+                    query = query & "[Valida] = '" & sqlEscape(Numero.Valida) & "'"
                 Else
-                    query = query & " AND [Valida] = " & sqlEscape(Numero.Valida)
+                    query = query & " AND [Valida] = '" & sqlEscape(Numero.Valida) & "'"
                 End If
             End If
             If Not Numero.ValidacionEsp.Trim.ToUpper = defaultValue.ValidacionEsp.Trim.ToUpper Then
                 If query.Trim = String.Empty Then
-                    query = query & "[ValidacionEsp] = " & sqlEscape(Numero.ValidacionEsp)
+                    query = query & "[ValidacionEsp] = '" & sqlEscape(Numero.ValidacionEsp) & "'"
                 Else
-                    query = query & " AND [ValidacionEsp] = " & sqlEscape(Numero.ValidacionEsp)
+                    query = query & " AND [ValidacionEsp] = '" & sqlEscape(Numero.ValidacionEsp) & "'"
                 End If
             End If
             If Not Numero.Width = defaultValue.Width Then

@@ -217,7 +217,9 @@ Namespace eBOOK.DataLayer
                     Using cmd As New SqlCommand(String.Empty, cn, tr)
                         Dim Names As New List(Of String), Params As New List(Of String)
                         AddFieldParameters(cmd, Values, Names, Params)
-                        cmd.CommandText = String.Format("INSERT INTO {0} ({1}) VALUES ({2}); SELECT CAST(SCOPE_IDENTITY() AS INT)", HeaderTable, String.Join(",", Names), String.Join(",", Params))
+                        ' The record's number (NUM_DOC) is its key unless a value is given, as CLS_Book_Document numbers documents.
+                        cmd.CommandText = String.Format("INSERT INTO {0} ({1}) VALUES ({2}); DECLARE @NewId INT = SCOPE_IDENTITY(); " &
+                                                        "UPDATE {0} SET NUM_DOC = @NewId WHERE CVE_ENC = @NewId AND NUM_DOC IS NULL; SELECT @NewId", HeaderTable, String.Join(",", Names), String.Join(",", Params))
                         NewId = CInt(cmd.ExecuteScalar())
                     End Using
                     If DetailTable IsNot Nothing Then InsertDetails(cn, tr, DetailTable, NewId, Details)

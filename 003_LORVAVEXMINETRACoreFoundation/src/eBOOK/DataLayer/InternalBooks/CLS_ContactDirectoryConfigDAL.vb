@@ -32,7 +32,7 @@ Public Class CLS_ContactDirectoryConfigDAL
                 ' a null in either of them fails here.
                 .Code = Row("Codigo")
                 If Not IsDBNull(Row("Descripcion")) Then .Description = Row("Descripcion")
-                If Not IsDBNull(Row("Id_Registro")) Then .Id = Row("Id_Registro")
+                If Not IsDBNull(Row("CVE_ENC")) Then .Id = Row("CVE_ENC")
                 If Not IsDBNull(Row("ES_Publico")) Then .IsPublic = Row("ES_Publico")
                 .Name = Row("Nombre")
             End With
@@ -48,7 +48,7 @@ Public Class CLS_ContactDirectoryConfigDAL
         Dim Tabla As String = Libro.GetHeaderTableName(BookName)
         Dim DT As DataTable
         Dim DirectoryConfigInfo As CLS_ContactDirectoryConfigInfo = Nothing
-        Dim Query As String = String.Format("SELECT * FROM {0} WHERE {1}={2}", Tabla, "Id_Registro", Id)
+        Dim Query As String = String.Format("SELECT * FROM {0} WHERE {1}={2}", Tabla, "CVE_ENC", Id)
 
         DT = SqlHelper.ExecuteDatatable(Query, ConnectionString)
         ' If several rows match, only the first one is mapped.
@@ -102,7 +102,7 @@ Public Class CLS_ContactDirectoryConfigDAL
         ' When the table name cannot be resolved, nothing is deleted and the default 0 is
         ' returned.
         If Not String.IsNullOrEmpty(Tabla) Then
-            Dim Query As String = String.Format("DELETE FROM {0} WHERE {1}={2}", Tabla, "Id_Registro", ConfigurationID)
+            Dim Query As String = String.Format("DELETE FROM {0} WHERE {1}={2}", Tabla, "CVE_ENC", ConfigurationID)
             Resultado = SqlHelper.ExecuteScalar(Query, ConnectionString)
         End If
         Return Resultado
@@ -164,7 +164,7 @@ Public Class CLS_ContactDirectoryConfigDAL
         Dim val As Integer
         ' Unlike Delete, an unresolved table name is an error here.
         If Not String.IsNullOrEmpty(Tabla) Then
-            Dim Query As String = String.Format("SELECT Id_Registro FROM {0} WHERE {1}='{2}' ", Tabla, "Codigo", If(DirectoryCode, String.Empty).Replace("'", "''"))
+            Dim Query As String = String.Format("SELECT CVE_ENC FROM {0} WHERE {1}='{2}' ", Tabla, "Codigo", If(DirectoryCode, String.Empty).Replace("'", "''"))
             result = SqlHelper.ExecuteScalar(Query, ConnectionString)
             ' When the query yields nothing, val keeps its default of 0, which callers such as
             ' Insert read as "no such record".
@@ -181,7 +181,7 @@ Public Class CLS_ContactDirectoryConfigDAL
         Dim Libro As New CLS_MAESTRA
         Libro.ConnectionString = ConnectionString
         Dim Tabla As String = Libro.GetHeaderTableName(BookName)
-        Dim Query As String = String.Format("SELECT {0},{1},{2} FROM {3} WHERE {4}={5}", "Id_Registro", "Codigo", "Nombre", Tabla, "Libro_Id", "ES_Publico")
+        Dim Query As String = String.Format("SELECT {0},{1},{2} FROM {3} WHERE {4}={5}", "CVE_ENC", "Codigo", "Nombre", Tabla, "Libro_Id", "ES_Publico")
         Dim DT As DataTable = SqlHelper.ExecuteDatatable(Query, ConnectionString)
 
         Return DT
@@ -200,7 +200,7 @@ Public Class CLS_ContactDirectoryConfigDAL
             ' case adds no filter. IsPublic is never used as a filter.
             If String.Compare(.Code, Original.Code, True) <> 0 Then SQL += String.Format(" and {0} = '{1}'", "Codigo", Funciones.sqlEscape(.Code))
             If String.Compare(.Description, Original.Description, True) <> 0 Then SQL += String.Format(" and {0} = '{1}'", "Descripcion", Funciones.sqlEscape(.Description))
-            If .Id <> Original.Id Then SQL += String.Format(" and {0} = {1}", "Id_Registro", CInt(.Id))
+            If .Id <> Original.Id Then SQL += String.Format(" and {0} = {1}", "CVE_ENC", CInt(.Id))
             If String.Compare(.Name, Original.Name, True) <> 0 Then SQL += String.Format(" and {0} = '{1}'", "Nombre", Funciones.sqlEscape(.Name))
 
         End With

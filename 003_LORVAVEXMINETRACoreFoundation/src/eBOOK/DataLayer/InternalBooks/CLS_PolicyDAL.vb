@@ -69,7 +69,7 @@ Public Class CLS_PolicyDAL
             Dim cnx As String = Me.ConnectionString
             Dim tableName As String = Functions.GetHeaderTableName(BookName, cnx)
             ' ConfigId is an Integer, so only digits and a minus sign can enter the SQL text.
-            Dim sql As String = String.Format("Select * from {0} where Id = {1}", tableName, ConfigId)
+            Dim sql As String = String.Format("Select * from {0} where {1} = {2}", tableName, eBook.EntityObjects.InternalBooks.CLS_PolicyConfigInfo.FieldName.Id, ConfigId)
             Dim table As DataTable = DataAccess.SqlHelper.ExecuteDatatable(sql, cnx)
             ' If several rows match, only the first one returned is used.
             If table IsNot Nothing AndAlso table.Rows.Count > 0 Then

@@ -25,8 +25,8 @@ Namespace eBook.DataLayer.InternalBooks
                 Dim TABLENAME As String = BOOKDAL.GetHeaderTableName("eLayoutConfig")
                 If String.IsNullOrWhiteSpace(TABLENAME) Then Throw New Exception(String.Format("El libro «{0}» no existe en el sistema de traducción", "eLayoutConfig"))
                 ' Id is an Integer, so only digits reach the SQL text; for Id 42 the statement
-                ' ends in "where Id = 42".
-                Dim SQLSentence As String = String.Format("SELECT * FROM {0} where Id = {1}", TABLENAME, Id)
+                ' ends in "where CVE_ENC = 42" (the book's key).
+                Dim SQLSentence As String = String.Format("SELECT * FROM {0} where CVE_ENC = {1}", TABLENAME, Id)
                 Dim DATATABLE As DataTable = SqlHelper.ExecuteDatatable(SQLSentence, ConnectionString)
                 ' No matching row returns Nothing rather than an error. If several rows match,
                 ' only the first is used.
@@ -50,7 +50,7 @@ Namespace eBook.DataLayer.InternalBooks
                     ' A DBNull column is skipped and its property keeps its default. Every column
                     ' named here must exist in the result, or the row indexer throws and the whole
                     ' conversion fails.
-                    If Not IsDBNull(DataRow("Id")) Then .Id = DataRow("Id")
+                    If Not IsDBNull(DataRow("CVE_ENC")) Then .Id = DataRow("CVE_ENC")
                     If Not IsDBNull(DataRow("Name")) Then .Name = DataRow("Name")
                     If Not IsDBNull(DataRow("Description")) Then .Description = DataRow("Description")
                     If Not IsDBNull(DataRow("FileExtention")) Then .FileExtention = DataRow("FileExtention")

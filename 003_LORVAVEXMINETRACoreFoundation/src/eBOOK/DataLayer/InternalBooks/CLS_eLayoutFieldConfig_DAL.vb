@@ -25,8 +25,8 @@ Namespace eBook.DataLayer.InternalBooks
                 Dim TABLENAME As String = BOOKDAL.GetHeaderTableName("eLayoutFieldConfig")
                 If String.IsNullOrWhiteSpace(TABLENAME) Then Throw New Exception(String.Format("El libro «{0}» no existe en el sistema de traducción", "eLayoutFieldConfig"))
                 ' Because Id is an Integer, the text holds only digits; for Id 7 it ends in "where
-                ' Id = 7".
-                Dim SQLSentence As String = String.Format("SELECT * FROM {0} where Id = {1}", TABLENAME, Id)
+                ' CVE_ENC = 7" (the book's key).
+                Dim SQLSentence As String = String.Format("SELECT * FROM {0} where CVE_ENC = {1}", TABLENAME, Id)
                 Dim DATATABLE As DataTable = SqlHelper.ExecuteDatatable(SQLSentence, ConnectionString)
                 ' No row returns Nothing, and only the first of several matching rows is used.
                 If Not DATATABLE Is Nothing AndAlso DATATABLE.Rows.Count > 0 Then
@@ -47,7 +47,7 @@ Namespace eBook.DataLayer.InternalBooks
                     ' DBNull leaves a property at its default, and a missing column makes the
                     ' indexer throw. IsMandatory is assigned from the column value, so it must
                     ' convert to Boolean.
-                    If Not IsDBNull(DataRow("Id")) Then .Id = DataRow("Id")
+                    If Not IsDBNull(DataRow("CVE_ENC")) Then .Id = DataRow("CVE_ENC")
                     If Not IsDBNull(DataRow("eLayoutBookConfigId")) Then .eLayoutBookConfigId = DataRow("eLayoutBookConfigId")
                     If Not IsDBNull(DataRow("FieldName")) Then .FieldName = DataRow("FieldName")
                     If Not IsDBNull(DataRow("ValueIndex")) Then .ValueIndex = DataRow("ValueIndex")

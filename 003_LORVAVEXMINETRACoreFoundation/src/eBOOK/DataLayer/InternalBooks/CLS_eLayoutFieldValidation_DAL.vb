@@ -48,7 +48,7 @@ Public Class CLS_eLayoutFieldValidation_DAL
 
             ' Id is an Integer, so it is formatted into the SQL as digits. The table name comes
             ' from the book configuration, not from the caller.
-            Dim strSQL As String = String.Format("SELECT * FROM {0} WHERE Id={1} ", pvtTableName, Id)
+            Dim strSQL As String = String.Format("SELECT * FROM {0} WHERE CVE_ENC={1} ", pvtTableName, Id)
             Dim dt As DataTable = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(strSQL, Me.ConnectionString)
 
             ' A missing row returns Nothing rather than throwing, so callers must check for it.
@@ -83,8 +83,8 @@ Public Class CLS_eLayoutFieldValidation_DAL
             ' Each column is copied only when it is not DBNull, so null columns leave the entity's
             ' default value in place. A column missing from the table throws, and the Catch below
             ' wraps that error.
-            If Not IsDBNull(Row("Id")) Then
-                m_objResult.Id = Row("Id")
+            If Not IsDBNull(Row("CVE_ENC")) Then
+                m_objResult.Id = Row("CVE_ENC")
             End If
 
 

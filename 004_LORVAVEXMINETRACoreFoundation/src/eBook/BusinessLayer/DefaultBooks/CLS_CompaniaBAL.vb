@@ -128,6 +128,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .InitialFolio = 1
                     .LastUser = gUsuario.Login
                     .Name = "eFact_CompanyInfo"
+                    .HeaderTableName = _bookHeadTableName
                     .Description = "Información de la Compañía"
                     .Status = CLS_BookInfo.eStatus.Active
                 End With

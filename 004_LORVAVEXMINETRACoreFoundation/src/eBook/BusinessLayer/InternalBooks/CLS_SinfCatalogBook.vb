@@ -10,7 +10,16 @@ Namespace eBook.BusinessLayer.InternalBooks
 
         ''' <summary>One mandatory text field per name, in one column, in the header section.</summary>
         Friend Function TextFields(ByVal ParamArray FieldNames() As String) As CLS_Template_Field_Collection
+            Return BookFields(FieldNames, New String() {})
+        End Function
+
+        ''' <summary>
+        ''' The text fields (TEXTO, mandatory), then the number fields (NUMERO) and the date fields
+        ''' (FECHA), in one column, in the header section.
+        ''' </summary>
+        Friend Function BookFields(ByVal TextNames() As String, ByVal NumberNames() As String, Optional ByVal DateNames() As String = Nothing) As CLS_Template_Field_Collection
             Dim result As New CLS_Template_Field_Collection
+            Dim FieldNames() As String = TextNames.Concat(NumberNames).Concat(If(DateNames, New String() {})).ToArray()
             For idx As Integer = 0 To FieldNames.Length - 1
                 Dim fld As New CLS_Template_Fields
                 With fld
@@ -19,8 +28,8 @@ Namespace eBook.BusinessLayer.InternalBooks
                     .Coord_Y = 5 + 20 * idx
                     .Description = FieldNames(idx)
                     .FieldName = FieldNames(idx)
-                    .FieldType = "TEXTO"
-                    .isMandatory = True
+                    .FieldType = If(idx < TextNames.Length, "TEXTO", If(idx < TextNames.Length + NumberNames.Length, "NUMERO", "FECHA"))
+                    .isMandatory = idx < TextNames.Length
                     .Length = 250
                     .Letter = String.Empty
                     .Read_Only = False

@@ -3,18 +3,23 @@ Imports LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.Sinf
 Imports LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL
 Imports LORVAVEX.EVRERA.GLOBAL
 Imports LORVAVEX.EVRERA.Exceptions
+Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks
 
 Namespace eBook.BusinessLayer.Sinf
 	''' <summary>
-	''' Reads general configuration through a single DAL. This class is not an internal book and
-	''' implements no book interface.
+	''' General configuration of the financial information system: the internal book eConfigGral
+	''' (one row) with the fields its DAL reads.
 	''' </summary>
 	Public Class CLS_GeneralConfigBAL
+        Inherits CLS_InternalBook
+        Implements IInternalBook
 
         Private m_DAL As New CLS_GeneralConfigDAL()
 
 #Region "Constants"
-        Public Const BookName As String = "eConfigGral"
+        Public Const m_BookName As String = CLS_GeneralConfigDAL.BookName
+        Public Const m_BookDescription As String = "Configuración general"
+        Public Const m_FixedTableName As Boolean = True
 #End Region
 
 #Region "Constructor"
@@ -24,6 +29,34 @@ Namespace eBook.BusinessLayer.Sinf
 #End Region
 
 #Region "Properties"
+
+        Public ReadOnly Property BookName As String Implements IInternalBook.BookName
+            Get
+                Return m_BookName
+            End Get
+        End Property
+
+        Public ReadOnly Property BookDescription As String Implements IInternalBook.BookDescription
+            Get
+                Return m_BookDescription
+            End Get
+        End Property
+
+        Public ReadOnly Property Version As String Implements IInternalBook.Version
+            Get
+                Return "1.0"
+            End Get
+        End Property
+
+        Public ReadOnly Property FixedHeaderTable As Boolean Implements IInternalBook.FixedHeaderTable
+            Get
+                Return m_FixedTableName
+            End Get
+        End Property
+
+        Public Function GetTemplateFieldStruct() As CLS_Template_Field_Collection Implements IInternalBook.GetTemplateFieldStruct
+            Return CLS_SinfCatalogBook.TextFields(CLS_GeneralConfigInfo.FieldNames.CtaBajaCoparmex)
+        End Function
 
         Public Property ConnectionString() As String
             Get
