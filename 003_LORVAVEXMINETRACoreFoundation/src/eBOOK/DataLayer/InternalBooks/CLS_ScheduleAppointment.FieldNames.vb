@@ -12,7 +12,8 @@ Namespace eBOOK.DataLayer.InternalBooks
 
         Public NotInheritable Class FieldNames
             Public NotInheritable Class eBookDebug
-                Public Const ID As String = "Id"
+                ''' <summary>The record's number (NUM_DOC, its key); a deleted appointment keeps it negated.</summary>
+                Public Const ID As String = "NUM_DOC"
                 Public Const CREADO As String = "FHA_ALTA"
                 ''' <summary>Alias of the schedule table in the queries.</summary>
                 Public Const BODY As String = "BODY"

@@ -796,7 +796,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                         End If
 
                         ' Añade el filtro de código de libro
-                        filter.Append(String.Format("{0}.{1}='{2}'", FieldNames.eBookDebug.ID, FieldNames.ScheduleAppointment.SCHEDULECONFIG, codeBook))
+                        filter.Append(String.Format("{0}.{1}='{2}'", tableName, FieldNames.ScheduleAppointment.SCHEDULECONFIG, codeBook))
 
                         ' Construye la sentencia
                         simpleSQLSentence = String.Format("SELECT * FROM {0} WHERE {1}",
