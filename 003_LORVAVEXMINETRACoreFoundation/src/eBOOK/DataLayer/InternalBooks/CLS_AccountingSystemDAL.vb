@@ -40,8 +40,8 @@ Namespace eBOOK.DataLayer.InternalBooks
                     With oCLS_AccountingSystemInfo_temp
                         ' A DBNull column leaves its property at the default of a new
                         ' CLS_AccountingSystemInfo instead of failing.
-                        If Not IsDBNull(dr("id_SistemaContable")) Then
-                            .Id = CInt(dr("id_SistemaContable"))
+                        If Not IsDBNull(dr("CVE_ENC")) Then
+                            .Id = CInt(dr("CVE_ENC"))
                         End If
 
                         If Not IsDBNull(dr("CLAVE")) Then
@@ -170,7 +170,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                 ' Zero or negative ids return Nothing without querying. Since Id is an Integer,
                 ' only digits and a sign can reach the SQL text.
                 If Id > 0 Then
-                    Dim sql As String = String.Format("select * from {0} where id_SistemaContable={1}", TableName, Id)
+                    Dim sql As String = String.Format("select * from {0} where CVE_ENC={1}", TableName, Id)
                     Dim dt As DataTable = LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteDatatable(sql, Me.ConnectionString)
                     If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                         ' Only the first row is mapped. No match returns Nothing, not an empty
@@ -331,7 +331,7 @@ Namespace eBOOK.DataLayer.InternalBooks
             Try
                 ' With no table name resolved, nothing is deleted and the function returns 0.
                 If Not String.IsNullOrEmpty(TableName) Then
-                    Dim sql As String = String.Format("delete from {0} where id_SistemaContable={1}", TableName, Id)
+                    Dim sql As String = String.Format("delete from {0} where CVE_ENC={1}", TableName, Id)
                     ' This call takes its connection string straight from the global
                     ' configuration, not from the ConnectionString property.
                     Dim ra As Integer = CInt(SqlHelper.ExecuteScalar(sql, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString))

@@ -661,8 +661,7 @@ Namespace eBook.BusinessLayer.InternalBooks
 
         Public ReadOnly Property BookName As String Implements IInternalBook.BookName
             Get
-                ' The display name returned here is m_BookDescription, not m_BookName.
-                Return m_BookDescription
+                Return m_BookName
             End Get
         End Property
 
