@@ -4,6 +4,7 @@ Imports LORVAVEX.EVRERA.DataAccess
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects
+Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks
 
 Public Class EbookBooksTests
 
@@ -49,6 +50,22 @@ Public Class EbookBooksTests
         Return SqlHelper.ExecuteScalar(Sql, [GLOBAL].CONFIG.SystemConnectionString)
     End Function
 
+    Private Shared InstalledConfig As LORVAVEX.EVRERA.BusinessLayer.CLS_Config99
+
+    ''' <summary>
+    ''' A project whose internal books the installer has installed as Program.Iniciar does (made on first use, then
+    ''' shared by the book-family tests); [GLOBAL].CONFIG points at it.
+    ''' </summary>
+    Private Shared Sub InstalledBooks()
+        [GLOBAL].gUsuario = New CLS_USUARIO With {.Login = "admin", .Iniciales = "ADM", .Nombre = "Administrador"}
+        If InstalledConfig Is Nothing Then
+            ProjectDatabases.Prepare("books")
+            Call New CLS_InternalBook_StructVerification With {.ProgressTable = New Data.GeneralTables.ProgressTableDataTable}.ExecuteBookVerification()
+            InstalledConfig = [GLOBAL].CONFIG
+        End If
+        [GLOBAL].CONFIG = InstalledConfig
+    End Sub
+
     ' Job 1: the internal-book installation finds every book class and creates the template (text fields in DOC_GRL01,
     ' numbers in Doc_Num03), the CL_LIBROS row and the tables named after the book with a column for every field. Every
     ' book whose name and fields are not hidden strings is installed; a second installation leaves the templates' fields
@@ -93,6 +110,210 @@ Public Class EbookBooksTests
         Dim FieldCount As Integer = CInt(Scalar(Saved))
         Installer.ExecuteBookVerification()
         Assert.Equal(FieldCount, CInt(Scalar(Saved)))
+    End Sub
+
+    ' ---- One job per book family, on the project whose internal books are installed (InstalledBooks) ----
+
+    ''' <summary>Two rows in the header table of a book that has no data code of its own, through the engine's book dataset.</summary>
+    Private Shared Sub AddRows(Book As String, Field As String, ParamArray Values() As Object)
+        Dim Data As New CLS_BookDataset(Book)
+        For Each Value As Object In Values
+            Dim Row As DataRow = Data.HeaderTable.NewRow()
+            Row(Field) = Value
+            Data.HeaderTable.Rows.Add(Row)
+        Next
+        Data.Update()
+    End Sub
+
+    ' HR books describe only their template: their rows are stored and found through the engine by the book's name.
+    <Fact>
+    Public Sub HumanResourcesBookStoresAndFindsItsRows()
+        InstalledBooks()
+        AddRows(CLS_RH_Idiomas.m_BookName, "RH_Idiomas_Sist", "Inglés", "Francés")
+        Dim Read As New CLS_BookDataset(CLS_RH_Idiomas.m_BookName, "RH_Idiomas_Sist = 'Francés'")
+        Assert.Equal(1, Read.HeaderTable.Rows.Count)
+        Assert.Equal("Francés", Read.HeaderTable.Rows(0)("RH_Idiomas_Sist").ToString().Trim())
+    End Sub
+
+    ' Indicator books likewise; each row is tied to its book.
+    <Fact>
+    Public Sub IndicatorBookStoresAndFindsItsRows()
+        InstalledBooks()
+        AddRows(CLS_IND_METASEM.m_BookName, "IND_CLAVE", "S01", "S02")
+        Dim Read As New CLS_BookDataset(CLS_IND_METASEM.m_BookName, "IND_CLAVE = 'S02'")
+        Assert.Equal(1, Read.HeaderTable.Rows.Count)
+        Assert.Equal(New CLS_Book().GetBook(CLS_IND_METASEM.m_BookName).Id, CInt(Read.HeaderTable.Rows(0)("CVE_BLOQ")))
+    End Sub
+
+    ' Signature cycle: the signers of a group are saved, listed by group and read back by Id or initials.
+    <Fact>
+    Public Sub SignersAreSavedListedByGroupAndReadBack()
+        InstalledBooks()
+        Dim Signers As New CLS_UsuariosFirmantesBAL
+        Dim First As Integer = Signers.Save(New CLS_UsuariosFirmantesInfo With {.IdUsuario = 7, .Iniciales = "LVG", .Nombre = "Laura Vega", .IdGrupo = 3})
+        Signers.Save(New CLS_UsuariosFirmantesInfo With {.IdUsuario = 8, .Iniciales = "OBR", .Nombre = "Ana O'Brien", .IdGrupo = 4})
+        Assert.Equal(1, Signers.GetEntityObjects(3).Rows.Count)
+        Dim Read As CLS_UsuariosFirmantesInfo = Signers.GetEntityObject(First)
+        Assert.Equal("Laura Vega", Read.Nombre)
+        Assert.Equal(7, Read.IdUsuario)
+        Assert.Equal(First, Read.Id)
+    End Sub
+
+    ' Schedule: an appointment (type Llamada, user, date) is saved, found among the system schedule's appointments, read
+    ' back and sent by mail to the SMTP sink; one without an activity type is refused.
+    <Fact>
+    Public Sub AppointmentIsSavedFoundReadBackAndMailed()
+        InstalledBooks()
+        Dim Schedule As New CLS_ScheduleAppointment
+        Dim Comment As String = "Llamar a O'Brien " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim Appointment As New CLS_ScheduleAppointmentInfo With {.ActivityTypeName = "Llamada", .AssignedUser = "LVG", .Comment = Comment,
+            .StartDate = New Date(2026, 3, 9, 10, 0, 0), .StartHour = 10, .ScheduleConfigCode = CLS_ScheduleAppointment.m_BookName}
+        Dim Id As Integer = Schedule.Save(Appointment)
+        Schedule.Save(New CLS_ScheduleAppointmentInfo With {.ActivityTypeName = "Visita", .AssignedUser = "OBR", .ScheduleConfigCode = CLS_ScheduleAppointment.m_BookName})
+        Dim Found As CLS_ScheduleAppointmentInfo = Schedule.FindBy(New CLS_ScheduleAppointmentInfo With {.AssignedUser = "LVG"}).Single()
+        Assert.Equal(Id, CInt(Found.Id))
+        Dim Read As CLS_ScheduleAppointmentInfo = Schedule.GetEntityObject(Id)
+        Assert.Equal("Llamada", Read.ActivityTypeName)
+        Assert.Equal(Comment, Read.Comment)
+        Assert.Equal(New Date(2026, 3, 9), Read.StartDate.Date)
+        Assert.Contains("tipo de actividad", Assert.ThrowsAny(Of Exception)(Function() Schedule.Save(New CLS_ScheduleAppointmentInfo With {.AssignedUser = "LVG"})).Message)
+
+        Dim Address As String = "lvg" & Id & Guid.NewGuid().ToString("N").Substring(0, 6) & "@minetra.test"
+        Schedule.SendActivityByEmail(Read, New LORVAVEX.MINETRA.CoreFoundation.ABCP.EntityObjects.CLS_UserInfo With {.Email = Address, .UseMail = True},
+            New LORVAVEX.MINETRA.CoreFoundation.Welravia.EntityObjects.CLS_WelraviaConfigurationInfo With {.SmtpServer = "127.0.0.1",
+                .SmtpPort = CInt(Environment.GetEnvironmentVariable("LORVAVEX_SMTP_PORT")), .SmtpLogin = "agenda@minetra.test", .SmtpPass = "x"})
+        Dim Mail As String = IO.Directory.GetFiles(IO.Path.Combine(Environment.GetEnvironmentVariable("LORVAVEX_SERVERS_DIR"), "mail", "new")).
+            Select(Function(f) IO.File.ReadAllText(f)).Single(Function(m) m.Contains("X-RcptTo: " & Address))
+        Assert.Contains("Subject: Recordatorio Agenda APROVE", Mail)
+    End Sub
+
+    ' Policies and accounts: project variables (the policy series SINF/POLIZAS/SERIE) are saved, found by program,
+    ' section and name and read back by Id; the accounting systems are listed; a variable without a name is refused.
+    <Fact>
+    Public Sub ProjectVariablesAndAccountingSystemsAreSavedAndReadBack()
+        InstalledBooks()
+        Dim Variables As New CLS_ProjectVariableBAL
+        Dim Id As Integer = Variables.Save(New CLS_ProjectVariableInfo With {.ProgramName = "SINF", .SectionName = "POLIZAS", .VariableName = "SERIE", .TextoValue = "PD-O'B", .NumeroValue = 12})
+        Variables.Save(New CLS_ProjectVariableInfo With {.ProgramName = "SINF", .SectionName = "POLIZAS", .VariableName = "FOLIO", .NumeroValue = 7})
+        Dim Found As CLS_ProjectVariableInfo = Variables.GetProjectVariable("SINF", "POLIZAS", "SERIE")
+        Assert.Equal(Id, Found.Id)
+        Assert.Equal("PD-O'B", Variables.GetProjectVariable(Id).TextoValue)
+        Assert.Equal(12.0, Variables.GetProjectVariable(Id).NumeroValue)
+        Assert.Contains("nombre de la variable", Assert.ThrowsAny(Of Exception)(Function() Variables.Save(New CLS_ProjectVariableInfo With {.ProgramName = "SINF", .VariableName = Nothing})).Message)
+
+        Dim Systems As New CLS_AccountingSystemBAL
+        Dim SystemId As Integer = Systems.Save(New CLS_AccountingSystemInfo With {.Clave = "SC1", .Nombre = "Contabilidad general", .IdCatalogoCuentas = 4})
+        Systems.Save(New CLS_AccountingSystemInfo With {.Clave = "SC2", .Nombre = "Consolidada"})
+        Assert.Equal(2, Systems.GetEntityObjects().Count)
+        Assert.Equal(SystemId, Systems.GetEntityObjects("SC1").Id)
+        Assert.Equal(4, Systems.GetEntityObjects(SystemId).IdCatalogoCuentas)
+    End Sub
+
+    ' Facturak: the general configuration and the series are read by their own data layer from the books the installer
+    ' made (the invoices module writes them; here the engine does).
+    <Fact>
+    Public Sub FacturakConfigurationAndPaymentSeriesAreRead()
+        InstalledBooks()
+        Dim Data As New CLS_BookDataset(LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.Facturak.CLS_GeneralConfigBook.m_BookName)
+        Dim Row As DataRow = Data.HeaderTable.NewRow()
+        Row("ID_CONFIG") = 5
+        Row("MOSTRARFHAGENERARCFD") = 1
+        Row("MODOAGENCIASAUTO") = 0
+        Row("CHKFECONTABILIZACION") = 0
+        Row("EN_PRODUCCION") = 1
+        Row("REGIMEN_FISCAL") = "601"
+        Data.HeaderTable.Rows.Add(Row)
+        Data.Update()
+        Dim Config = New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.Facturak.CLS_GeneralConfigDAL().GetGeneralConfiguracion()
+        Assert.Equal(5, Config.Id)
+        Assert.True(Config.MostrarFhaGenerarCFD)
+        Assert.True(Config.CFDIEnProduccion)
+        Assert.Equal("601", Config.RegimenFiscal)
+        AddRows("Series_0", "Id", 1, 2)
+        AddRows("Asignacion_0", "serie", 2, 2)
+        Dim Series As DataTable = New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.Facturak.CLS_SerieDAL().GetSeriesPAG()
+        Assert.Equal(2, Series.Rows.Count)
+        Assert.Equal(2, CInt(Series.Rows(0)("Id")))
+        Assert.Equal(2, New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.Facturak.CLS_SerieDAL().GetSeriesBookIds().Count)
+    End Sub
+
+    ' SQL triggers: two definitions are saved and read back by code and by Id.
+    <Fact>
+    Public Sub TriggerDefinitionsAreSavedAndReadBack()
+        InstalledBooks()
+        Dim Triggers As New CLS_TriggersSQL_BAL
+        Dim Id As Integer = Triggers.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_TriggersSQL_Info With {
+            .Code = "TRG1", .Name = "Bitácora de O'Brien", .BookNameTrigger = "CONTRATOS", .TriggerScript = "SELECT 1", .IsTriggerInserted = True})
+        Triggers.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_TriggersSQL_Info With {.Code = "TRG2", .Name = "Otro", .BookNameTrigger = "VENTAS"})
+        Dim Read = Triggers.GetEntityObjectsByCode("TRG1")
+        Assert.Equal(Id, Read.Id)
+        Assert.Equal("Bitácora de O'Brien", Read.Name)
+        Assert.True(Read.IsTriggerInserted)
+        Assert.Equal("VENTAS", Triggers.GetEntityObjects(Triggers.GetEntityObjectsByCode("TRG2").Id).BookNameTrigger)
+    End Sub
+
+    ' OLAP cube: two field settings are saved, found by cube and read back; one without a caption is refused.
+    <Fact>
+    Public Sub CubeFieldSettingsAreSavedFoundAndReadBack()
+        InstalledBooks()
+        Dim Id As Integer = CLS_OLAPCubeFieldCfg.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_OLAPCubeFieldsCfgInfo With {
+            .OLAPCubeId = 2, .FieldName = "Importe", .Caption = "Importe total"})
+        CLS_OLAPCubeFieldCfg.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_OLAPCubeFieldsCfgInfo With {.OLAPCubeId = 3, .FieldName = "Cliente", .Caption = "Cliente"})
+        Dim Found = New CLS_OLAPCubeFieldCfg().FindBy(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_OLAPCubeFieldsCfgInfo With {.OLAPCubeId = 2}).Single()
+        Assert.Equal(Id, Found.Id)
+        Assert.Equal("Importe total", CLS_OLAPCubeFieldCfg.GetEntityObject(Id).Caption)
+        Assert.Contains("descripción del campo", Assert.ThrowsAny(Of Exception)(Function() CLS_OLAPCubeFieldCfg.Save(
+            New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_OLAPCubeFieldsCfgInfo With {.OLAPCubeId = 2, .FieldName = "X"})).Message)
+    End Sub
+
+    ' e-layouts: two layouts are inserted and read back by their Id; an empty one is refused.
+    <Fact>
+    Public Sub LayoutsAreInsertedAndReadBack()
+        InstalledBooks()
+        Dim Layouts As New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.InternalBooks.CLS_eLayoutConfig_DAL
+        Dim Id As Integer = Layouts.Insert(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_eLayoutConfig_Info With {
+            .Name = "Nómina", .Description = "Layout de O'Brien", .FileExtention = "csv", .SeparationType = 1, .Separator = ",", .EndLine = "CRLF", .DecimalSeparator = "."})
+        Dim Other As Integer = Layouts.Insert(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_eLayoutConfig_Info With {.Name = "Bancos", .FileExtention = "txt", .SeparationType = 2})
+        Dim Read = Layouts.GetEntityObject(Id)
+        Assert.Equal(Id, Read.Id)
+        Assert.Equal("Layout de O'Brien", Read.Description)
+        Assert.Equal(1, Read.SeparationType)
+        Assert.Equal("txt", Layouts.GetEntityObject(Other).FileExtention)
+        Assert.Contains("ObjetoEntidad", Assert.ThrowsAny(Of Exception)(Function() Layouts.Insert(Nothing)).Message)
+    End Sub
+
+    ' Contact directory: two directories are saved, found by code and read back by Id; a second one with a code already
+    ' taken is refused.
+    <Fact>
+    Public Sub ContactDirectoriesAreSavedFoundAndReadBack()
+        InstalledBooks()
+        Dim Directories As New CLS_ContactDirectoryConfigBAL
+        Dim Id As Integer = Directories.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ContactDirectoryConfigInfo With {
+            .Code = "PROV", .Name = "Proveedores de O'Brien", .BookId = 4, .IsPublic = True})
+        Directories.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ContactDirectoryConfigInfo With {.Code = "CLI", .Name = "Clientes", .BookId = 5})
+        Assert.Equal(Id, Directories.GetId("PROV"))
+        Dim Read = Directories.GetDirectoryConfig(Id)
+        Assert.Equal("Proveedores de O'Brien", Read.Name)
+        Assert.True(Read.IsPublic)
+        Assert.Equal(5, Directories.GetDirectoryConfig("CLI").BookId)
+        Assert.Contains("Ya existe", Assert.ThrowsAny(Of Exception)(Function() Directories.Save(
+            New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ContactDirectoryConfigInfo With {.Code = "PROV", .Name = "Otro", .BookId = 4})).Message)
+    End Sub
+
+    ' Buttons: two process buttons are saved, found by program, section and prompt and read back; one without a
+    ' program is refused.
+    <Fact>
+    Public Sub ProcessButtonsAreSavedFoundAndReadBack()
+        InstalledBooks()
+        Dim Buttons As New CLS_Button
+        Dim Id As Integer = Buttons.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ButtonInfo With {
+            .ProgramName = "CONTRATOS", .ProgramSectionName = "Alta", .Prompt = "Imprimir", .Description = "Imprime el contrato de O'Brien", .StoredProcedure = "sp_imprime"})
+        Buttons.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ButtonInfo With {.ProgramName = "CONTRATOS", .ProgramSectionName = "Alta", .Prompt = "Enviar"})
+        Dim Found = Buttons.GetEntityObject("CONTRATOS", "Alta", "Imprimir")
+        Assert.Equal(Id, Found.Id)
+        Assert.Equal("Imprime el contrato de O'Brien", Buttons.GetEntityObject(Id).Description)
+        Assert.Equal(2, Buttons.FindBy(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ButtonInfo With {.ProgramName = "CONTRATOS"}).Count)
+        Assert.ThrowsAny(Of Exception)(Function() Buttons.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ButtonInfo With {.ProgramSectionName = "Alta", .Prompt = "X"}))
     End Sub
 
     ' Job 2: a module's default book is verified through CLS_Book: the first time it is created (template, CL_LIBROS

@@ -146,6 +146,8 @@ Namespace eBOOK.DataLayer
                     If TypeOf Value Is String Then
                         If CStr(Value).Trim = String.Empty Then Return DBNull.Value
                         If IsNumeric(Value) Then Return CDec(Value)
+                        Dim Flag As Boolean
+                        If Boolean.TryParse(CStr(Value).Trim, Flag) Then Return If(Flag, 1, 0)
                     End If
                     If TypeOf Value Is [Enum] Then Return Convert.ToInt32(Value)
                     Return Value

@@ -5,7 +5,7 @@ Namespace eBook.EntityObjects.InternalBooks
 Public Class CLS_TriggersSQL_Info
     Public Const ID_COLUMN As String = "NUM_DOC"
     Public Const CODE_COLUMN As String = "Codigo"
-    Public Const NAME_COLUMN As String = "Clave"
+    Public Const NAME_COLUMN As String = "Nombre"
     Public Const DESCRIPTION_COLUMN As String = "Descripcion"
     Public Const SCRIPT_COLUMN As String = "TriggerSQLScript"
     Public Const BOOK_NAME_TRIGGER_COLUMN As String = "Tabla"

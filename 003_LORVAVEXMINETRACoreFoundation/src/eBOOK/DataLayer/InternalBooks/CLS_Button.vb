@@ -331,13 +331,13 @@ Namespace eBOOK.DataLayer.InternalBooks
                         End With
                         'Terminar
                         If (SQLQueryBuilder.ToString().Trim() <> String.Empty) Then
-                            SQLQueryBuilder.Append(vbCrLf & " and")
+                            SQLQueryBuilder.Insert(0, vbCrLf & " and")
                         End If
-                        SQLQueryBuilder.Append(String.Format(" WHERE {0} > 0", CLS_ButtonInfo.FieldName.Id))
+                        SQLQueryBuilder.Insert(0, String.Format(" WHERE {0} > 0", CLS_ButtonInfo.FieldName.Id))
 
-                        ' With no filters the statement is "select * from T  WHERE Id > 0 order by
-                        ' Order", returning every button with a positive id, sorted by display
-                        ' order.
+                        ' The filters follow "WHERE Id > 0"; with none the statement is "select * from T
+                        ' WHERE Id > 0 order by Order", every button with a positive id, sorted by
+                        ' display order.
                         Dim SQLQuery = String.Format("select * from {0} {1} order by {2}", TableName, SQLQueryBuilder.ToString(), CLS_ButtonInfo.FieldName.Order)
                         Dim _dataTable = SqlHelper.ExecuteDatatable(SQLQuery, CONFIG.SystemConnectionString)
 

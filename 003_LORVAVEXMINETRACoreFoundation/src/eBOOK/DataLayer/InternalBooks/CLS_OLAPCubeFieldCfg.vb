@@ -6,10 +6,11 @@ Namespace eBOOK.DataLayer.InternalBooks
 ''' <summary>Clase para manipular el Libro Interno de sistema "eOLAPCubeField_Sist"</summary>
 Public Class CLS_OLAPCubeFieldCfg
     ''' <summary>
-    ''' Book name used both to look up the physical header table and to build the key column name,
-    ''' e.g. "eOLAPCubeField_Sist" gives "eOLAPCubeField_Sist_Id".
+    ''' Book name used to look up the physical header table.
     ''' </summary>
     Public Const BookName As String = "eOLAPCubeField_Sist"
+    ''' <summary>The key column: the record's number (NUM_DOC), which the book gives each new record.</summary>
+    Private Const KeyColumn As String = "NUM_DOC"
 
 #Region " Consultas "
 
@@ -19,9 +20,9 @@ Public Class CLS_OLAPCubeFieldCfg
         Dim objEntity As MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_OLAPCubeFieldsCfgInfo = Nothing
         Try
             Dim SystemTableName As String = Functions.GetHeaderTableName(BookName) '--> Determina el nombre físico de la tabla cabecera del Libro de Datos.
-            If Not String.IsInterned(SystemTableName) Then
+            If Not String.IsNullOrEmpty(SystemTableName) Then
                 ' Id is a Long, so it is formatted into the statement without quotes.
-                Dim SqlCmdText As String = String.Format("Select * from [{0}] Where [{1}]={2}", SystemTableName, BookName & "_Id", Id)
+                Dim SqlCmdText As String = String.Format("Select * from [{0}] Where [{1}]={2}", SystemTableName, KeyColumn, Id)
                 Dim result As DataTable = SQLDisconectedSchema.ExecuteDatatable(SqlCmdText, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
                 ' Only the first row is used, and Nothing is returned when the table yields no
                 ' rows.
@@ -51,7 +52,7 @@ Public Class CLS_OLAPCubeFieldCfg
                 With objEntity
                     ' Numeric columns that are DBNull are skipped, so those properties keep their
                     ' default values.
-                    If Not IsDBNull(Row(BookName & "_Id")) Then .Id = Row(BookName & "_Id")
+                    If Not IsDBNull(Row(KeyColumn)) Then .Id = Row(KeyColumn)
                     ' Text columns go through ToString, so DBNull becomes an empty string instead
                     ' of Nothing.
                     .Caption = Row("SL_Caption").ToString.Trim
@@ -102,7 +103,7 @@ Public Class CLS_OLAPCubeFieldCfg
 
                         If .Id <> description.Id Then
                             If SentenceWhere.ToString.Trim <> String.Empty Then SentenceWhere.Append(" AND ")
-                            SentenceWhere.Append(String.Format("[{0}] = {1}", BookName & "_Id", .Id))
+                            SentenceWhere.Append(String.Format("[{0}] = {1}", KeyColumn, .Id))
                         End If
 
                         If .OLAPCubeId <> description.OLAPCubeId Then
@@ -120,8 +121,8 @@ Public Class CLS_OLAPCubeFieldCfg
                     If SentenceWhere.ToString.Trim <> String.Empty Then SentenceWhere.Append(" AND ")
                     ' This clause is always appended, so the WHERE is never empty and rows with
                     ' key -1 are always excluded. With only OLAPCubeId = 5 set, the result is
-                    ' "[B_OLAPCube_Id] = 5 AND [eOLAPCubeField_Sist_Id] <> -1".
-                    SentenceWhere.Append(String.Format("[{0}] <> -1", BookName & "_Id"))
+                    ' "[B_OLAPCube_Id] = 5 AND [NUM_DOC] <> -1".
+                    SentenceWhere.Append(String.Format("[{0}] <> -1", KeyColumn))
 
                     ' There is no ORDER BY, so when more than ten rows match, SQL Server does not
                     ' guarantee which ten are returned.
@@ -198,7 +199,7 @@ Public Class CLS_OLAPCubeFieldCfg
 
                 ' The key is sent both as a field value and as the last argument to UpdateinBook,
                 ' which identifies the row to update.
-                ListaValores.Add(New CLS_FieldValues(BookName & "_Id", .Id, ModEnums.FieldType.Numero))
+                ListaValores.Add(New CLS_FieldValues(KeyColumn, .Id, ModEnums.FieldType.Numero))
                 ListaValores.Add(New CLS_FieldValues("SL_Caption", .Caption, ModEnums.FieldType.Texto))
                 ListaValores.Add(New CLS_FieldValues("SL_FieldName", .FieldName, ModEnums.FieldType.Texto))
                 ListaValores.Add(New CLS_FieldValues("B_OLAPCube_Id", .OLAPCubeId, ModEnums.FieldType.Numero))

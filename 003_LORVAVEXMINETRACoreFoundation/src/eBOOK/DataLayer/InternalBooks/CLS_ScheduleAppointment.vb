@@ -595,7 +595,8 @@ Namespace eBOOK.DataLayer.InternalBooks
 
                     If (Not String.IsNullOrEmpty(tableName)) Then
                         ' Crea la instancia para operar contra la entidad
-                        dmaScheduleAppointmentEntity = New CLS_ScheduleAppointmentInfo
+                        ' ModificationDate defaults to the moment an object is made, so the two defaults differ and are no filter.
+                        dmaScheduleAppointmentEntity = New CLS_ScheduleAppointmentInfo With {.ModificationDate = ScheduleAppointment.ModificationDate}
                         filter = New StringBuilder()
 
                         ' Actividad

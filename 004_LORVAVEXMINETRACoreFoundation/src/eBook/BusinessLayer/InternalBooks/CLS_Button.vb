@@ -475,7 +475,12 @@ Public Class CLS_Button : Inherits CLS_InternalBook : Implements IInternalBook
 
             oFields.Add(oField)
 
-            Return oFields
+            ' The other columns the data layer's CLS_Button writes and reads.
+            Return CLS_SinfCatalogBook.AddFields(oFields,
+                New String() {Entity.InternalBooks.CLS_ButtonInfo.FieldName.ProgramName, Entity.InternalBooks.CLS_ButtonInfo.FieldName.ProgramSectionName, Entity.InternalBooks.CLS_ButtonInfo.FieldName.ExeFullPath, Entity.InternalBooks.CLS_ButtonInfo.FieldName.StoredProcedure,
+                              Entity.InternalBooks.CLS_ButtonInfo.FieldName.Prompt, Entity.InternalBooks.CLS_ButtonInfo.FieldName.Description, Entity.InternalBooks.CLS_ButtonInfo.FieldName.IconPath, Entity.InternalBooks.CLS_ButtonInfo.FieldName.ExeParameters, Entity.InternalBooks.CLS_ButtonInfo.FieldName.MinetraParameters},
+                New String() {Entity.InternalBooks.CLS_ButtonInfo.FieldName.ProcessType, Entity.InternalBooks.CLS_ButtonInfo.FieldName.Order, Entity.InternalBooks.CLS_ButtonInfo.FieldName.OptionType, Entity.InternalBooks.CLS_ButtonInfo.FieldName.IdOptionType,
+                              Entity.InternalBooks.CLS_ButtonInfo.FieldName.IdConfiguracion, Entity.InternalBooks.CLS_ButtonInfo.FieldName.UpdateAfterExecution, Entity.InternalBooks.CLS_ButtonInfo.FieldName.Enabled})
         Catch ex As Exception
             ' The error is logged to the console before it is rethrown to the caller.
             Console.WriteLine(String.Format(ERROR_GETTEMPLATE_STRUCT, ex.Message))

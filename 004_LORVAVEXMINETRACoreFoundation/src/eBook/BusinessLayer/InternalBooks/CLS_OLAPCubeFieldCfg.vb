@@ -111,7 +111,7 @@ Namespace eBook.BusinessLayer.InternalBooks
 
         Public ReadOnly Property Version As String Implements IInternalBook.Version
             Get
-                Return "5.0.0.3"
+                Return "5.0.0.4"
             End Get
         End Property
 
@@ -263,7 +263,9 @@ Namespace eBook.BusinessLayer.InternalBooks
                 Throw ex
             End Try
 
-            Return l_Template_Fields_Collection
+            ' The columns the data layer's CLS_OLAPCubeFieldCfg writes and reads.
+            Return CLS_SinfCatalogBook.AddFields(l_Template_Fields_Collection, New String() {"SL_FieldName", "SL_Caption", "SL_formatString"},
+                                                 New String() {"B_OLAPCube_Id", "SL_Width", "SL_area", "SL_formatType"})
         End Function
 
     End Class

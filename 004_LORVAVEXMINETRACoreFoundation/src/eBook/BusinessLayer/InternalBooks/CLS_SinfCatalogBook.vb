@@ -42,6 +42,20 @@ Namespace eBook.BusinessLayer.InternalBooks
         End Function
 
         ''' <summary>
+        ''' Adds to Fields, below a book's own fields, the optional columns (no base field) its data layer
+        ''' writes and reads besides them.
+        ''' </summary>
+        Friend Function AddFields(ByVal Fields As CLS_Template_Field_Collection, ByVal TextNames() As String, ByVal NumberNames() As String, Optional ByVal DateNames() As String = Nothing) As CLS_Template_Field_Collection
+            For Each fld As CLS_Template_Fields In BookFields(TextNames, NumberNames, DateNames)
+                fld.BaseField = 0
+                fld.isMandatory = False
+                fld.Coord_Y += 20 * Fields.Count
+                Fields.Add(fld)
+            Next
+            Return Fields
+        End Function
+
+        ''' <summary>
         ''' Adds the rows (each one value per column, in the order of Columns) when the book's header
         ''' table is empty; a book that holds any row is left as it is.
         ''' </summary>

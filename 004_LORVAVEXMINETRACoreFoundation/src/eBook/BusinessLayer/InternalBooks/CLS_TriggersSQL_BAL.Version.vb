@@ -1,5 +1,5 @@
 Namespace eBook.BusinessLayer.InternalBooks
     Partial Public Class CLS_TriggersSQL_BAL
-        Public Const m_Version As String = "1.0"
+        Public Const m_Version As String = "1.1"
     End Class
 End Namespace

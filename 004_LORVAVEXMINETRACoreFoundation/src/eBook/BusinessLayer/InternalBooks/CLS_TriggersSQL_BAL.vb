@@ -197,7 +197,9 @@ Public Class CLS_TriggersSQL_BAL : Inherits CLS_InternalBook : Implements IInter
         _Field.Width = 112
 
         _fields.Add(_Field)
-        Return _fields
+        ' The other columns CLS_TriggersSQL_DAL writes and reads.
+        Return CLS_SinfCatalogBook.AddFields(_fields, New String() {CLS_TriggersSQL_Info.NAME_COLUMN}, New String() {CLS_TriggersSQL_Info.IS_TRIGGER_INSERT_SECUENCE_COLUMN,
+                                             CLS_TriggersSQL_Info.IS_TRIGGER_UPDATE_SECUENCE_COLUMN, CLS_TriggersSQL_Info.IS_TRIGGER_DELETE_SECUENCE_COLUMN})
     End Function
 
     ''' <summary>

@@ -11,7 +11,7 @@ Public Class CLS_UsuariosFirmantesBAL : Inherits CLS_InternalBook : Implements I
 
     Public Const m_BookName As String = "iUsuariosFirmantes"
     Public Const m_BookDescription As String = "Configuracion de Usuarios de firmantes."
-    Public Const m_Version As String = "4.0.9.6"
+    Public Const m_Version As String = "4.0.9.7"
     Private _dalObj As CLS_UsuariosFirmantesDAL
     Public Const m_FixedTableName As Boolean = True
 
@@ -196,7 +196,9 @@ Public Class CLS_UsuariosFirmantesBAL : Inherits CLS_InternalBook : Implements I
         End With
         _fields.Add(_Field)
 
-        Return _fields
+        ' The other columns CLS_UsuariosFirmantesDAL writes and reads.
+        Return CLS_SinfCatalogBook.AddFields(_fields, New String() {CLS_UsuariosFirmantesInfo.FieldName.Nombre},
+                                             New String() {CLS_UsuariosFirmantesInfo.FieldName.IdUsuario, CLS_UsuariosFirmantesInfo.FieldName.IdGrupo})
     End Function
 
 

@@ -788,16 +788,12 @@ Partial Public Class CLS_ScheduleAppointment
             coll.Add(fld)
 
             ' The other columns the data layer's CLS_ScheduleAppointment writes and reads.
-            For Each fld In CLS_SinfCatalogBook.BookFields(
+            CLS_SinfCatalogBook.AddFields(coll,
                 New String() {"SubActivityTypeName", "Supervisor", "Supervisor2", "AsignadoPor", "Subject", "Location", "Help2", "Help3", "HighPriority",
                               "Resultado", "Meta", "Enterado", "ReminderInfo"},
                 New String() {"HelpId1", "HelpId2", "HelpId3", "StartHour", "StartMinute", "VolumeFrom", "VolumeTo", "NumberFrom", "NumberTo",
                               "IsbnFrom", "IsbnTo", "AllDay", "PercentComplete", "Type"},
                 New String() {"EndDate", "EstimatedDate", "OriginalDate", "ReprogDate", "CancelationDate"})
-                fld.BaseField = 0
-                fld.isMandatory = False
-                coll.Add(fld)
-            Next
 
             ' Assigned only after every field has been added, so a failure part way through leaves
             ' no result.
