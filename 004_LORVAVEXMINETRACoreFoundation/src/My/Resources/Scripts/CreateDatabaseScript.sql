@@ -176,6 +176,7 @@ CREATE TABLE Doc_Num03 (
     Llave                 nvarchar(10) NULL,
     Tab_Bng               int NULL,
     Oculto                nvarchar(10) NULL,
+    Unico                 nvarchar(10) NULL,
     Formula               nvarchar(max) NULL,
     Letra                 nvarchar(10) NULL,
     OrdenCalculo          int NULL,
@@ -987,3 +988,5 @@ INSERT INTO dtic_sec_tpl (Tipo_Plant, Nombre, Long_reg) VALUES (2, N'InternalBoo
 INSERT INTO dtic_sec_tpl (Tipo_Plant, Nombre, Long_reg) VALUES (3, N'WorkSpace', NULL);
 INSERT INTO dtic_sec_tpl (Tipo_Plant, Nombre, Long_reg) VALUES (4, N'BookStructure', NULL);
 INSERT INTO dtic_sec_tpl (Tipo_Plant, Nombre, Long_reg) VALUES (5, N'User', NULL);
+-- The CFDI book, whose header table is bloqenc_gComprobantes (apiTaldedorCore GCOMPROBANTES_TABLENAME).
+INSERT INTO CL_LIBROS (Nombre, Descripcion, Status, TablaEncabezado) VALUES (N'gComprobantes', N'Comprobantes fiscales (CFDI)', N'ACTIVO', N'bloqenc_gComprobantes');
