@@ -38,6 +38,7 @@ Public Class EbookBooksTests
     ' verify, while the clients book looks for its book and fails without one.
     <Fact>
     Public Sub DefaultBookHelpsAreVerifiedOnlyForTheNamedBook()
+        ProjectDatabases.Prepare("helps")
         Dim Books As New CLS_Book
         Books.VerifyDefaultBookHelps("ePresupuesto")
         Dim Failure As Exception = Assert.ThrowsAny(Of Exception)(Sub() Books.VerifyDefaultBookHelps(" eclient "))
@@ -314,6 +315,41 @@ Public Class EbookBooksTests
         Assert.Equal("Imprime el contrato de O'Brien", Buttons.GetEntityObject(Id).Description)
         Assert.Equal(2, Buttons.FindBy(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ButtonInfo With {.ProgramName = "CONTRATOS"}).Count)
         Assert.ThrowsAny(Of Exception)(Function() Buttons.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ButtonInfo With {.ProgramSectionName = "Alta", .Prompt = "X"}))
+    End Sub
+
+    ''' <summary>The installed project with a module's default book verified through CLS_Book, as the module installers do.</summary>
+    Private Shared Sub InstalledDefaultBook(Book As Func(Of CLS_BookStructure))
+        InstalledBooks()
+        Dim Created As Boolean
+        Assert.True(New CLS_Book().VerifyBookStruct(Book(), Created) > 0)
+    End Sub
+
+    ' Clients: two clients are saved, found by RFC and read back by Id; an empty client is refused.
+    <Fact>
+    Public Sub ClientsAreSavedFoundAndReadBack()
+        InstalledDefaultBook(Function() New DefaultBooks.Client().GetClientsBookStructure("CRM"))
+        Dim Clients As New DefaultBooks.Client
+        Dim Id As Integer = Clients.Save(New DefaultBooks.CLS_ClientInfo With {.Clave = "C01", .RFC = "VNO010101AB1", .RazonSocial = "Viajes O'Brien", .CodigoPostal = "64000"})
+        Clients.Save(New DefaultBooks.CLS_ClientInfo With {.Clave = "C02", .RFC = "TNO020202CD2", .RazonSocial = "Turismo Norte"})
+        Dim Found As DefaultBooks.CLS_ClientInfo = Clients.GetClient("VNO010101AB1")
+        Assert.Equal(Id, Found.Id)
+        Assert.Equal("Viajes O'Brien", Clients.GetClient(CLng(Id)).RazonSocial)
+        Assert.Equal("64000", Found.CodigoPostal)
+        Assert.Contains("vacío", Assert.ThrowsAny(Of Exception)(Function() Clients.Save(Nothing)).Message)
+    End Sub
+
+    ' Suppliers: two suppliers are saved, found by RFC and read back by Id.
+    <Fact>
+    Public Sub SuppliersAreSavedFoundAndReadBack()
+        InstalledDefaultBook(Function() New DefaultBooks.CLS_SupplierBAL().GetBookStructure("CRM"))
+        Dim Suppliers As New DefaultBooks.CLS_SupplierBAL
+        Dim Id As Integer = Suppliers.Save(New DefaultBooks.CLS_SupplierInfo With {.Clave = "P01", .RFC = "PAP010101AB1", .RazonSocial = "Papelera O'Brien", .CveCtaContableExtra = "2101"})
+        Suppliers.Save(New DefaultBooks.CLS_SupplierInfo With {.Clave = "P02", .RFC = "TRA020202CD2", .RazonSocial = "Transportes"})
+        Assert.Equal(Id, Suppliers.GetEntityObjectByRfc("PAP010101AB1").Id)
+        Dim Read As DefaultBooks.CLS_SupplierInfo = Suppliers.GetSupplier(Id)
+        Assert.Equal("Papelera O'Brien", Read.RazonSocial)
+        Assert.Equal("2101", Read.CveCtaContableExtra)
+        Assert.Equal(2, Suppliers.GetSuppliers().Count)
     End Sub
 
     ' Job 2: a module's default book is verified through CLS_Book: the first time it is created (template, CL_LIBROS

@@ -1278,7 +1278,15 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 List.Add(L)
 
 
-                Return List
+                ' Below the form's fields, the columns CLS_ClientDAL and CLS_SupplierDAO write and read (CLS_ClientInfo.FieldName, CLS_SupplierInfo.FieldName).
+                Return InternalBooks.CLS_SinfCatalogBook.AddFields(List,
+                    New String() {"Clave", "RFC", "RazonSocial", "NombreComercial", "Calle", "NoExterior", "NoInterior", "Referencia", "Colonia", "Localidad",
+                                  "Municipio", "Estado", "Pais", "CodigoPostal", "Telefono", "Telefono2", "Fax", "Web", "Email", "Observaciones", "RefCliente",
+                                  "DescDepartamento", "Departamento", "DescCtaContable", "ClaveCliente", "ClaveProveedor", "CveCtaContable", "cxpFormaPago",
+                                  "CtaDestSAT", "BancoDestNalSAT", "BancoDestExtranjeroSAT", "NumCtaPago", "Grupo", "ValInterna", "CveFlujoPagosClientes",
+                                  "CveFlujoPagosProv", "CveCtaContableExtra", "CveDeptoContableExtra"},
+                    New String() {"CoreBusinessId", "ExecutiveId", "ParentId", "IsActive", "MarketSegmentId", "RFCType", "StatusId", "IdEstado",
+                                  "DiasCredito", "IdPais", "ValidaCtaContable"})
             Catch ex As Exception
                 Dim sqlError As String = String.Format("Ocurrio el siguiente error al leer los campos de clientes. {0}", ex.Message)
                 Console.WriteLine(sqlError)

@@ -43,10 +43,15 @@ Namespace eBook.BusinessLayer.InternalBooks
 
         ''' <summary>
         ''' Adds to Fields, below a book's own fields, the optional columns (no base field) its data layer
-        ''' writes and reads besides them.
+        ''' writes and reads besides them; a name the book already has is left as it is.
         ''' </summary>
         Friend Function AddFields(ByVal Fields As CLS_Template_Field_Collection, ByVal TextNames() As String, ByVal NumberNames() As String, Optional ByVal DateNames() As String = Nothing) As CLS_Template_Field_Collection
+            Dim Names As New List(Of String)
+            For Each fld As CLS_Template_Fields In Fields
+                Names.Add(fld.FieldName.Trim.ToUpper)
+            Next
             For Each fld As CLS_Template_Fields In BookFields(TextNames, NumberNames, DateNames)
+                If Names.Contains(fld.FieldName.ToUpper) Then Continue For
                 fld.BaseField = 0
                 fld.isMandatory = False
                 fld.Coord_Y += 20 * Fields.Count
