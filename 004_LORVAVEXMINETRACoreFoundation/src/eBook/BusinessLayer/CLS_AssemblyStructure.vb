@@ -22,9 +22,15 @@ Namespace eBook.BusinessLayer
                 Dim BookLogic As New CLS_Book()
                 For Each BookStruct As CLS_BookStructure In BookList
                     If BookStruct IsNot Nothing Then
-                        Dim BookCreated As Boolean
-                        BookLogic.VerifyBookStruct(BookStruct, BookCreated)
-                        If BookCreated Then Created += 1
+                        ' A book that fails is written to the console and left behind, as the internal-book
+                        ' installation does; the remaining books are still verified.
+                        Try
+                            Dim BookCreated As Boolean
+                            BookLogic.VerifyBookStruct(BookStruct, BookCreated)
+                            If BookCreated Then Created += 1
+                        Catch ex As Exception
+                            Console.WriteLine(String.Format("BookInstallation: {0}", ex.Message))
+                        End Try
                     End If
                 Next
             End If
