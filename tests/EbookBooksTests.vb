@@ -317,6 +317,30 @@ Public Class EbookBooksTests
         Assert.ThrowsAny(Of Exception)(Function() Buttons.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ButtonInfo With {.ProgramSectionName = "Alta", .Prompt = "X"}))
     End Sub
 
+    ' Dashboards: two dashboards are saved, found by name and read back by Id; one without a name is refused.
+    <Fact>
+    Public Sub DashboardsAreSavedFoundAndReadBack()
+        InstalledBooks()
+        Dim Dashboards As New CLS_DashboardBAL
+        Dim Id As Integer = Dashboards.Save(New CLS_DashboardInfo With {.Name = "Ventas de O'Brien", .Description = "Ventas", .XMLName = "ventas.xml", .XMLContent = "<tablero/>"}, Nothing)
+        Dashboards.Save(New CLS_DashboardInfo With {.Name = "Compras", .XMLName = "compras.xml", .XMLContent = "<tablero/>"}, Nothing)
+        Assert.Equal(Id, Dashboards.GetId("Ventas de O'Brien"))
+        Assert.Equal("<tablero/>", Dashboards.GetEntityObject(Id).XMLContent)
+        Assert.Contains("nombre del Tablero", Assert.ThrowsAny(Of Exception)(Function() Dashboards.Save(New CLS_DashboardInfo With {.XMLName = "x.xml", .XMLContent = "<t/>"}, Nothing)).Message)
+    End Sub
+
+    ' Integrator subsets: the subsets of two integrators are saved, found by integrator and read back by Id.
+    <Fact>
+    Public Sub IntegratorSubsetsAreSavedFoundAndReadBack()
+        InstalledBooks()
+        Dim Subsets As New CLS_SubConjuntosIntegradorBAL
+        Dim Id As Integer = Subsets.Save(New CLS_SubConjuntosIntegradorInfo With {.IntegradorId = 3, .SubconjuntoId = 9, .SubconjuntoName = "Clientes de O'Brien"})
+        Subsets.Save(New CLS_SubConjuntosIntegradorInfo With {.IntegradorId = 4, .SubconjuntoId = 9, .SubconjuntoName = "Otros"})
+        Assert.Equal(Id, Subsets.GetIdRelacion_IntegradorIdSubConjuntoId(3, 9))
+        Assert.Equal(3, Subsets.GetEntityObject(Id).IntegradorId)
+        Assert.Equal(1, Subsets.FindBy(New CLS_SubConjuntosIntegradorInfo With {.IntegradorId = 4}).Count)
+    End Sub
+
     ''' <summary>The installed project with a module's default book verified through CLS_Book, as the module installers do.</summary>
     Private Shared Sub InstalledDefaultBook(Book As Func(Of CLS_BookStructure))
         InstalledBooks()

@@ -174,7 +174,7 @@ Namespace eBOOK.DataLayer
                     Dim Params As New List(Of String) From {"@HeaderId"}
                     cmd.Parameters.AddWithValue("@HeaderId", HeaderId)
                     AddFieldParameters(cmd, Row, Names, Params)
-                    cmd.CommandText = String.Format("INSERT INTO {0} ({1}) VALUES ({2})", DetailTable, String.Join(",", Names), String.Join(",", Params))
+                    cmd.CommandText = String.Format("INSERT INTO [{0}] ({1}) VALUES ({2})", DetailTable, String.Join(",", Names), String.Join(",", Params))
                     cmd.ExecuteNonQuery()
                 End Using
             Next
@@ -220,8 +220,8 @@ Namespace eBOOK.DataLayer
                         Dim Names As New List(Of String), Params As New List(Of String)
                         AddFieldParameters(cmd, Values, Names, Params)
                         ' The record's number (NUM_DOC) is its key unless a value is given, as CLS_Book_Document numbers documents.
-                        cmd.CommandText = String.Format("INSERT INTO {0} ({1}) VALUES ({2}); DECLARE @NewId INT = SCOPE_IDENTITY(); " &
-                                                        "UPDATE {0} SET NUM_DOC = @NewId WHERE CVE_ENC = @NewId AND NUM_DOC IS NULL; SELECT @NewId", HeaderTable, String.Join(",", Names), String.Join(",", Params))
+                        cmd.CommandText = String.Format("INSERT INTO [{0}] ({1}) VALUES ({2}); DECLARE @NewId INT = SCOPE_IDENTITY(); " &
+                                                        "UPDATE [{0}] SET NUM_DOC = @NewId WHERE CVE_ENC = @NewId AND NUM_DOC IS NULL; SELECT @NewId", HeaderTable, String.Join(",", Names), String.Join(",", Params))
                         NewId = CInt(cmd.ExecuteScalar())
                     End Using
                     If DetailTable IsNot Nothing Then InsertDetails(cn, tr, DetailTable, NewId, Details)
@@ -254,7 +254,7 @@ Namespace eBOOK.DataLayer
         ''' Columna identidad de la tabla (la que devuelve SCOPE_IDENTITY() al insertar); si no la hay, su llave primaria.
         ''' </summary>
         Private Function GetIdentityField(ByVal TableName As String, ByVal ConnectionString As String) As String
-            Dim Schema As DataTable = getTableSchema(TableName, ConnectionString)
+            Dim Schema As DataTable = getTableSchema("[" & TableName & "]", ConnectionString)
             For Each Column As DataColumn In Schema.Columns
                 If Column.AutoIncrement Then Return Column.ColumnName
             Next
@@ -284,12 +284,12 @@ Namespace eBOOK.DataLayer
                                 Sets.Add(Names(i) & " = " & Params(i))
                             Next
                             cmd.Parameters.AddWithValue("@Id", Id)
-                            cmd.CommandText = String.Format("UPDATE {0} SET {1} WHERE [{2}] = @Id", HeaderTable, String.Join(",", Sets), IdField)
+                            cmd.CommandText = String.Format("UPDATE [{0}] SET {1} WHERE [{2}] = @Id", HeaderTable, String.Join(",", Sets), IdField)
                             Result = cmd.ExecuteNonQuery()
                         End Using
                     End If
                     If Not String.IsNullOrEmpty(DetailTable) Then
-                        Using cmd As New SqlCommand(String.Format("DELETE FROM {0} WHERE [{1}] = @Id", DetailTable, DetailHeaderField), cn, tr)
+                        Using cmd As New SqlCommand(String.Format("DELETE FROM [{0}] WHERE [{1}] = @Id", DetailTable, DetailHeaderField), cn, tr)
                             cmd.Parameters.AddWithValue("@Id", Id)
                             cmd.ExecuteNonQuery()
                         End Using

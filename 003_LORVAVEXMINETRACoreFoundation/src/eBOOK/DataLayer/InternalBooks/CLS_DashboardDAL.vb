@@ -22,7 +22,8 @@ Namespace eBook.DataLayer.InternalBooks
         Private Function TableName() As String
             Dim Name As String = Functions.GetHeaderTableName(BookName, ConnectionString)
             If String.IsNullOrEmpty(Name) Then Throw New Exception(String.Format("No se encuentra la tabla del libro {0}", BookName))
-            Return Name
+            ' The book's name, "Tablero Analítico", has a space: its tables are named in brackets.
+            Return "[" & Name & "]"
         End Function
 
         Private Function Query(ByVal Sql As String, ByVal ParamArray Values() As Object) As DataTable

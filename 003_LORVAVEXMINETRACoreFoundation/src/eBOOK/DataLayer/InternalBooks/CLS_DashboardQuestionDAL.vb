@@ -19,7 +19,8 @@ Namespace eBook.DataLayer.InternalBooks
         Private Function TableName() As String
             Dim Name As String = Functions.GetDetailTableName(CLS_DashboardDAL.BookName, ConnectionString)
             If String.IsNullOrEmpty(Name) Then Throw New Exception(String.Format("No se encuentra la tabla de detalle del libro {0}", CLS_DashboardDAL.BookName))
-            Return Name
+            ' The book's name, "Tablero Analítico", has a space: its tables are named in brackets.
+            Return "[" & Name & "]"
         End Function
 
         Public Function GetEntityObject(ByVal Row As DataRow) As CLS_DashboardQuestionInfo

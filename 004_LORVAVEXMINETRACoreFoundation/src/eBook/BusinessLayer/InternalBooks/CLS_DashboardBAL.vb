@@ -315,7 +315,7 @@ Namespace eBook.BusinessLayer.InternalBooks
         End Property
         Public ReadOnly Property Version As String Implements IInternalBook.Version
             Get
-                Return "24042023"
+                Return "24042024"
             End Get
         End Property
         ''' <summary>
@@ -419,7 +419,10 @@ Namespace eBook.BusinessLayer.InternalBooks
                     .TabIndex = 20
                 End With
                 _Template_Field_Collection.Add(_Template_Field)
-                RetVal = _Template_Field_Collection
+                ' The other columns CLS_DashboardDAL writes and reads (CLS_DashboardInfo.FieldName).
+                RetVal = CLS_SinfCatalogBook.AddFields(_Template_Field_Collection,
+                    New String() {CLS_DashboardInfo.FieldName.Name, CLS_DashboardInfo.FieldName.Description, CLS_DashboardInfo.FieldName.XMLContent, CLS_DashboardInfo.FieldName.XMLName},
+                    New String() {CLS_DashboardInfo.FieldName.UpdateByChk, CLS_DashboardInfo.FieldName.DashboardType})
             Catch ex As Exception
                 Console.WriteLine(String.Format("Error en GetTemplateFieldStruct:{0}", ex.Message))
                 Throw ex
