@@ -376,6 +376,19 @@ Public Class EbookBooksTests
         Assert.Equal(2, Suppliers.GetSuppliers().Count)
     End Sub
 
+    ' Employees: two employees are saved, found by RFC and by number and read back by Id; an empty one is refused.
+    <Fact>
+    Public Sub EmployeesAreSavedFoundAndReadBack()
+        InstalledDefaultBook(Function() New DefaultBooks.CLS_EmployeeBAL().GetEmployeeBookStructure("Nomina"))
+        Dim Employees As New DefaultBooks.CLS_EmployeeBAL
+        Dim Id As Integer = Employees.Save(New DefaultBooks.CLS_EmployeeInfo With {.RFC = "VEGL800101AB1", .Nombre = "Laura O'Brien", .NumEmpleado = "101", .Puesto = "Contadora", .FechaInicioRelLaboral = New Date(2020, 1, 6)})
+        Employees.Save(New DefaultBooks.CLS_EmployeeInfo With {.RFC = "PEAN810202CD2", .Nombre = "Andrés Pérez", .NumEmpleado = "102", .FechaInicioRelLaboral = New Date(2021, 3, 1)})
+        Assert.Equal(Id, Employees.GetEmployee("VEGL800101AB1").Id)
+        Assert.Equal("Andrés Pérez", Employees.GetEmployeeByNumEmpleado("102").Nombre)
+        Assert.Equal("Contadora", Employees.GetEmployee(CLng(Id)).Puesto)
+        Assert.ThrowsAny(Of Exception)(Function() Employees.Save(Nothing))
+    End Sub
+
     ' Job 2: a module's default book is verified through CLS_Book: the first time it is created (template, CL_LIBROS
     ' row, tables) and its default book verifies its helps; the second time the existing book is found.
     <Fact>

@@ -29,7 +29,7 @@ Namespace eBOOK.DataLayer.DefaultBooks
                 Dim TableName As String = cData.GetHeaderTableName(BookName)
                 If Not String.IsNullOrEmpty(TableName) Then
                     ' Id is a Long, so it is formatted as a plain number with no quoting.
-                    Dim SQL_DT As String = String.Format("SELECT * FROM {0} WHERE ID = {1}", TableName, Id)
+                    Dim SQL_DT As String = String.Format("SELECT * FROM {0} WHERE NUM_DOC = {1}", TableName, Id)
                     Dim dt As DataTable = SqlHelper.ExecuteDatatable(SQL_DT, Me.ConnectionString)
                     If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                         ' Only the first row is used if the query returns more than one.
@@ -105,9 +105,9 @@ Namespace eBOOK.DataLayer.DefaultBooks
                 If Row IsNot Nothing Then
                     Employee = New CLS_EmployeeInfo
                     With Employee
-                        ' ID is assigned with no DBNull check, so a row without an ID fails the
+                        ' NUM_DOC (the Id) is assigned with no DBNull check, so a row without it fails the
                         ' conversion instead of getting a default.
-                        .Id = Row("ID")
+                        .Id = Row("NUM_DOC")
                         If Not IsDBNull(Row("NUMERO_RFC")) Then .RFC = Row("NUMERO_RFC") Else .RFC = String.Empty
                         ' DBNull.ToString returns an empty string, so columns read through
                         ' ToString.Trim also map NULL to "" and are trimmed. The IsDBNull branches

@@ -789,7 +789,14 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 End With
                 Collection.Add(Field)
 
-                Return Collection
+                ' Below the form's fields, the columns CLS_EmployeeDAL writes and reads.
+                Return InternalBooks.CLS_SinfCatalogBook.AddFields(Collection,
+                    New String() {"AGRUPADOR_SAT", "ANTIGUEDAD", "BANCO", "CLAVE_CENTROC", "CLAVE_DEPARTAMENTO", "CLAVE_EMPRESA", "CLAVE_ENT_FED", "CLAVE_PUESTO",
+                                  "CLAVE_SUCURSAL", "CUENTA_BANCARIA", "DEPARTAMENTO", "METODO_PAGO", "NOMBRE", "NUMERO_CURP", "NUMERO_RFC", "NUMERO_RFC_EMPRESA",
+                                  "NUMERO_SEG_SOCIAL", "NUMERO_TRABAJADOR", "PERIODICIDAD_PAGO", "PUESTO", "RAZON_SOCIAL", "REGISTRO_PATRONAL", "RIESGO_PUESTO",
+                                  "SINDICALIZADO", "TIPO_CONTRATO", "TIPO_JORNADA", "TIPO_REGIMEN"},
+                    New String() {"ESTATUS_EMPLEADO", "SALARIO_BASE_COT_APOR", "SALARIO_DIARIO_INTEGRADO"},
+                    New String() {"FECHA_INICIO_REL_LAB"})
 
             Catch Ex As Exception
                 Dim Msg As String = String.Format(My.Resources.NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_ERR, Ex.Message)
