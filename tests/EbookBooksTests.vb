@@ -389,6 +389,23 @@ Public Class EbookBooksTests
         Assert.ThrowsAny(Of Exception)(Function() Employees.Save(Nothing))
     End Sub
 
+    ' Company: the company record is saved and read back with its fiscal address; a second record is numbered after it.
+    <Fact>
+    Public Sub CompanyIsSavedAndReadBack()
+        InstalledDefaultBook(Function() New DefaultBooks.CLS_CompaniaBAL().GetCompanyInfoBookStructure("Facturak"))
+        Dim Company As New DefaultBooks.CLS_CompaniaBAL
+        Dim Info As New DefaultBooks.CLS_CompaniaInfo With {.Rfc = "AAA010101AAA", .RazonSocial = "Hoteles O'Brien", .Telefono = "8181818181"}
+        Info.DomicilioFical.Calle = "Hidalgo"
+        Info.DomicilioFical.CodigoPostal = "64000"
+        Dim Id As Integer = Company.Save(Info)
+        Dim Second As Integer = Company.Save(New DefaultBooks.CLS_CompaniaInfo With {.Rfc = "BBB020202BBB", .RazonSocial = "Otra"})
+        Dim Read As DefaultBooks.CLS_CompaniaInfo = Company.GetCompaniaInfo()
+        Assert.Equal(Id, Read.Id)
+        Assert.Equal("Hoteles O'Brien", Read.RazonSocial)
+        Assert.Equal("Hidalgo", Read.DomicilioFical.Calle)
+        Assert.Equal(Second, Company.GetDocumentNumber())
+    End Sub
+
     ' Job 2: a module's default book is verified through CLS_Book: the first time it is created (template, CL_LIBROS
     ' row, tables) and its default book verifies its helps; the second time the existing book is found.
     <Fact>

@@ -59,7 +59,8 @@ Namespace eBOOK.DataLayer
         ''' </summary>
         Public Const DATABASE_DATEFORMAT_FULL As String = "yyyy-MM-dd HH:mm:ss"
 
-        Public Const V_CompaniaInfoTableName As String = "V_CompaniaInfo"
+        ''' <summary>The company book (CLS_CompaniaBAL.BookName) that CLS_CompaniaDAO reads and writes.</summary>
+        Public Const V_CompaniaInfoTableName As String = "eFact_CompanyInfo"
 
         ''' <summary>
         ''' Nombre de la columna de un libro que guarda el campo indicado.

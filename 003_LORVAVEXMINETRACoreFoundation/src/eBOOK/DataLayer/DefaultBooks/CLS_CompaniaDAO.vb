@@ -41,7 +41,7 @@ Namespace eBook.DataLayer.DefaultBooks
 
                     ' CInt fails on a DBNull Id. The text columns below use ToString instead, so
                     ' DBNull in them becomes an empty string.
-                    _Output.Id = CInt(_DataRow("Id"))
+                    _Output.Id = CInt(_DataRow("NUM_DOC"))
                     _Output.Rfc = _DataRow("Rfc").ToString
                     _Output.RazonSocial = _DataRow("RazonSocial").ToString
 
@@ -99,7 +99,7 @@ Namespace eBook.DataLayer.DefaultBooks
         Public Function GetDocumentNumber() As Integer
             Dim _Maestra As New CLS_MAESTRA() With {.ConnectionString = ConnectionString}
             Dim _CompaniaTable As String = _Maestra.GetHeaderTableName(ModEnums.V_CompaniaInfoTableName)
-            Dim SqlCmd As String = String.Format("SELECT MAX(Id) FROM {0}", _CompaniaTable)
+            Dim SqlCmd As String = String.Format("SELECT MAX(NUM_DOC) FROM {0}", _CompaniaTable)
             Dim value As Object = SqlHelper.ExecuteScalar(SqlCmd, ConnectionString)
             ' On an empty table MAX gives DBNull, and IsNumeric rejects it before CType can throw.
             If value IsNot Nothing AndAlso IsNumeric(value) AndAlso CType(value, Integer) > 0 Then Return CType(value, Integer)

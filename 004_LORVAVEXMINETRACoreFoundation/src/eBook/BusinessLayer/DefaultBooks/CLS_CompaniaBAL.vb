@@ -373,7 +373,10 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 Dim _Template_Info As New CLS_Template
                 With _Template_Info
                     .Description = _bookInfoHeader.Name
-                    .Fields = _Template_Fields_Collection
+                    ' Below the form's fields, the columns CLS_CompaniaDAO writes and reads.
+                    .Fields = InternalBooks.CLS_SinfCatalogBook.AddFields(_Template_Fields_Collection,
+                        New String() {"RazonSocial", "noExterior", "noInterior", "Colonia", "Localidad", "Municipio", "Estado", "Pais", "CodigoPostal", "Telefono"},
+                        New String() {})
                     .Version = "3.6.0.0"
                 End With
                 Dim _struc As New CLS_BookStructure(_AssemblyName, _bookInfoHeader, _bookHeadTableName, _Template_Info)
