@@ -406,6 +406,19 @@ Public Class EbookBooksTests
         Assert.Equal(Second, Company.GetDocumentNumber())
     End Sub
 
+    ' Products: two products are inserted, found by code and read back by Id.
+    <Fact>
+    Public Sub ProductsAreInsertedFoundAndReadBack()
+        InstalledBooks()
+        Dim Products As New LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.DefaultBooks.CLS_ProductDAO
+        Dim Id As Integer = Products.Insert(New DefaultBooks.CLS_ProductInfo With {.Code = "P01", .Name = "Café de O'Brien", .Price = 35.5D})
+        Products.Insert(New DefaultBooks.CLS_ProductInfo With {.Code = "P02", .Name = "Té"})
+        Assert.Equal(Id, CInt(Products.GetEntityObject("P01").Id))
+        Dim Read As DefaultBooks.CLS_ProductInfo = Products.GetEntityObject(CLng(Id))
+        Assert.Equal("Café de O'Brien", Read.Name)
+        Assert.Equal(2, Products.FindBy(New DefaultBooks.CLS_ProductInfo()).Count)
+    End Sub
+
     ' Job 2: a module's default book is verified through CLS_Book: the first time it is created (template, CL_LIBROS
     ' row, tables) and its default book verifies its helps; the second time the existing book is found.
     <Fact>

@@ -95,7 +95,7 @@ Namespace eBOOK.DataLayer.DefaultBooks
                 ' No quotes are added around {2}; the text sqlEscape returns goes into the
                 ' statement as is. Clave is not trimmed, while codes read back through
                 ' GetEntityObject(Row) are.
-                Dim SQL As String = String.Format("Select * From {0} where {1}={2}", HeaderTableName, Fields.Code, PROCNASA.Funciones.sqlEscape(Clave))
+                Dim SQL As String = String.Format("Select * From {0} where {1}='{2}'", HeaderTableName, Fields.Code, PROCNASA.Funciones.sqlEscape(Clave))
                 DT = SqlHelper.ExecuteDatatable(SQL, Me.ConnectionString)
                 If DT IsNot Nothing AndAlso DT.Rows.Count > 0 Then
                     ' Only the first match is used; Nothing is returned when no row has this code.
