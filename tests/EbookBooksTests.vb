@@ -419,6 +419,18 @@ Public Class EbookBooksTests
         Assert.Equal(2, Products.FindBy(New DefaultBooks.CLS_ProductInfo()).Count)
     End Sub
 
+    ' Workers: the workers' book is created through its structure with its table, whose columns are its template's fields
+    ' (verifying the book's helps finds its number fields by name).
+    <Fact>
+    Public Sub WorkersBookIsCreatedWithItsTable()
+        InstalledDefaultBook(Function() New DefaultBooks.Trabajador().GetClientsBookStructure("Nomina"))
+        Dim Table As String = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.Functions.GetHeaderTableName(DefaultBooks.Trabajador.BookName)
+        Dim Columns As DataColumnCollection = SqlHelper.GetTableWithNoData(Table, [GLOBAL].CONFIG.SystemConnectionString).Columns
+        For Each Field As CLS_Template_Fields In DefaultBooks.Trabajador.ClientsFieldCollection()
+            Assert.True(Columns.Contains(Field.FieldName), Field.FieldName)
+        Next
+    End Sub
+
     ' Job 2: a module's default book is verified through CLS_Book: the first time it is created (template, CL_LIBROS
     ' row, tables) and its default book verifies its helps; the second time the existing book is found.
     <Fact>
