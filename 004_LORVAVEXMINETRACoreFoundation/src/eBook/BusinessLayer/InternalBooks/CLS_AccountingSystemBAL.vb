@@ -636,11 +636,11 @@ Public Class CLS_AccountingSystemBAL
         ' The other columns CLS_AccountingSystemDAL writes and reads (its Id is the book's key).
         Return CLS_SinfCatalogBook.AddFields(TFColl, New String() {"esNOMBRE", "esDESCRIPCION", "esEmpresaConsolidadora", "lBloquearEditarPolizas"},
                                              New String() {"id_book_generico", "id_book_saldos", "id_book_presupuestos", "id_book_generico_origen",
-                                                                    "id_catalogo_cuentas", "id_catalogo_deptos", "id_balanza_comprobacion", "id_polizas_por_fecha",
-                                                                    "id_polizas_por_fecha_resumen", "id_aux_mensual", "id_aux_anual", "id_book_cta_depto",
-                                                                    "id_balanza_comprobacion_anual", "id_auxiliar_mensual_depto", "id_auxiliar_mensual_depto_nivel",
-                                                                    "id_auxiliar_anual_depto", "id_auxiliar_anual_depto_nivel", "id_polizas_por_fecha_resumen_depto",
-                                                                    "id_estado_resultados", "id_estado_resultados_depto", "id_balance_general"})
+                                                           "id_catalogo_cuentas", "id_catalogo_deptos", "id_balanza_comprobacion", "id_polizas_por_fecha",
+                                                           "id_polizas_por_fecha_resumen", "id_aux_mensual", "id_aux_anual", "id_book_cta_depto",
+                                                           "id_balanza_comprobacion_anual", "id_auxiliar_mensual_depto", "id_auxiliar_mensual_depto_nivel",
+                                                           "id_auxiliar_anual_depto", "id_auxiliar_anual_depto_nivel", "id_polizas_por_fecha_resumen_depto",
+                                                           "id_estado_resultados", "id_estado_resultados_depto", "id_balance_general"})
     End Function
 
 #End Region

@@ -4,7 +4,7 @@ Namespace eBook.BusinessLayer.InternalBooks
     ''' <summary>
     ''' What the Sinf catalogue books (account types, months, years, search keys, movement types,
     ''' dashboard helps) share: their text fields, the seeding of their default rows and the help
-    ''' that lists them.
+    ''' that lists them. The books defined for their data layers take their fields from here too.
     ''' </summary>
     Friend Module CLS_SinfCatalogBook
 
