@@ -189,7 +189,8 @@ Public Class EbookBooksTests
     End Sub
 
     ' Policies and accounts: project variables (the policy series SINF/POLIZAS/SERIE) are saved, found by program,
-    ' section and name and read back by Id; the accounting systems are listed; a variable without a name is refused.
+    ' section and name and read back by Id; a variable without a name is refused; the accounting systems and the policy
+    ' capture configurations are listed and read back.
     <Fact>
     Public Sub ProjectVariablesAndAccountingSystemsAreSavedAndReadBack()
         InstalledBooks()
@@ -208,6 +209,15 @@ Public Class EbookBooksTests
         Assert.Equal(2, Systems.GetEntityObjects().Count)
         Assert.Equal(SystemId, Systems.GetEntityObjects("SC1").Id)
         Assert.Equal(4, Systems.GetEntityObjects(SystemId).IdCatalogoCuentas)
+
+        ' Policy capture configurations (their fields' configuration is hidden, so they are written by the data layer).
+        Dim Policies As New CLS_PolicyBAL
+        Dim PolicyId As Integer = New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.InternalBooks.CLS_PolicyDAL().Insert(
+            New CLS_PolicyConfigInfo With {.Code = "PD", .Name = "Diario de O'Brien", .AccountingSystemId = SystemId})
+        Call New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.InternalBooks.CLS_PolicyDAL().Insert(New CLS_PolicyConfigInfo With {.Code = "PE", .Name = "Egresos"})
+        Assert.Equal(2, Policies.GetAllConfigurations().Count)
+        Assert.Equal(PolicyId, Policies.GetPolicyInfo("PD").Id)
+        Assert.Equal("Diario de O'Brien", Policies.GetPolicyInfo(PolicyId).Name)
     End Sub
 
     ' Facturak: the general configuration and the series are read by their own data layer from the books the installer
