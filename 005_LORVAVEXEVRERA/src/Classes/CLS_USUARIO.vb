@@ -1067,10 +1067,10 @@ Namespace Classes
             Anyo = 31
             'inicializaciones
             HoraIniCom1 = Now()
-            HoraIniCom2 = Now()
+            HoraIniCom2 = Date.MaxValue
             HoraIniCom3 = Now()
             HoraFinCom1 = Now()
-            HoraFinCom2 = Now()
+            HoraFinCom2 = Date.MinValue
             HoraFinCom3 = Now()
 
             If CONFIG Is Nothing OrElse String.IsNullOrEmpty(CONFIG.CONN_STRING_PASS) Then
@@ -1217,7 +1217,7 @@ Namespace Classes
                                 If Cad3.Length < 7 Then Cad3 = Cad3.PadRight(7)
                             Catch : End Try
                             For i = 0 To 6
-                                Coincide = Cad1.Substring(i, 1) = "X" Or Cad2.Substring(i, 1) = "X" Or Cad3.Substring(i, 1) = "X"
+                                Coincide = InStr(" -0", Cad1.Substring(i, 1)) = 0 Or InStr(" -0", Cad2.Substring(i, 1)) = 0 Or InStr(" -0", Cad3.Substring(i, 1)) = 0
                                 If Coincide Then
                                     DiasSync += "X"
                                 Else
@@ -1230,13 +1230,13 @@ Namespace Classes
                         'Nuevos campos en el proyecto (PositionCode y GroupCode)
                         USR.m_PositionCode = dr(CLS_TABLE_USUARIO_SCHEME.PUESTOSID).ToString.Trim
 
-                        USR.m_LUNES = IIf(Trim(Mid(USR.m_DIAS, 1, 1)) = String.Empty, False, True)
-                        USR.m_MARTES = IIf(Trim(Mid(USR.m_DIAS, 2, 1)) = String.Empty, False, True)
-                        USR.m_MIERCOLES = IIf(Trim(Mid(USR.m_DIAS, 3, 1)) = String.Empty, False, True)
-                        USR.m_JUEVES = IIf(Trim(Mid(USR.m_DIAS, 4, 1)) = String.Empty, False, True)
-                        USR.m_VIERNES = IIf(Trim(Mid(USR.m_DIAS, 5, 1)) = String.Empty, False, True)
-                        USR.m_SABADO = IIf(Trim(Mid(USR.m_DIAS, 6, 1)) = String.Empty, False, True)
-                        USR.m_DOMINGO = IIf(Trim(Mid(USR.m_DIAS, 7, 1)) = String.Empty, False, True)
+                        USR.m_LUNES = IIf(InStr(" -0", Mid(USR.m_DIAS, 1, 1)) > 0, False, True)
+                        USR.m_MARTES = IIf(InStr(" -0", Mid(USR.m_DIAS, 2, 1)) > 0, False, True)
+                        USR.m_MIERCOLES = IIf(InStr(" -0", Mid(USR.m_DIAS, 3, 1)) > 0, False, True)
+                        USR.m_JUEVES = IIf(InStr(" -0", Mid(USR.m_DIAS, 4, 1)) > 0, False, True)
+                        USR.m_VIERNES = IIf(InStr(" -0", Mid(USR.m_DIAS, 5, 1)) > 0, False, True)
+                        USR.m_SABADO = IIf(InStr(" -0", Mid(USR.m_DIAS, 6, 1)) > 0, False, True)
+                        USR.m_DOMINGO = IIf(InStr(" -0", Mid(USR.m_DIAS, 7, 1)) > 0, False, True)
                         USR.m_UseEmail = IIf(dr(CLS_TABLE_USUARIO_SCHEME.UseEmail).ToString.Trim.Length = 0, 0, dr(CLS_TABLE_USUARIO_SCHEME.UseEmail).ToString.Trim)
 
                         USR.GroupsIds.Clear()
@@ -1336,10 +1336,10 @@ Namespace Classes
             Anyo = 31
             'inicializaciones
             HoraIniCom1 = Now()
-            HoraIniCom2 = Now()
+            HoraIniCom2 = Date.MaxValue
             HoraIniCom3 = Now()
             HoraFinCom1 = Now()
-            HoraFinCom2 = Now()
+            HoraFinCom2 = Date.MinValue
             HoraFinCom3 = Now()
 
             If CONFIG Is Nothing OrElse String.IsNullOrWhiteSpace(CONFIG_CORP.DbMinetraConnectionString) Then
@@ -1489,7 +1489,7 @@ Namespace Classes
                                 If Cad3.Length < 7 Then Cad3 = Cad3.PadRight(7)
                             Catch : End Try
                             For i = 0 To 6
-                                Coincide = Cad1.Substring(i, 1) = "X" Or Cad2.Substring(i, 1) = "X" Or Cad3.Substring(i, 1) = "X"
+                                Coincide = InStr(" -0", Cad1.Substring(i, 1)) = 0 Or InStr(" -0", Cad2.Substring(i, 1)) = 0 Or InStr(" -0", Cad3.Substring(i, 1)) = 0
                                 If Coincide Then
                                     DiasSync += "X"
                                 Else
@@ -1503,13 +1503,13 @@ Namespace Classes
                         USR.m_GroupCode = dr(CLS_TABLE_GROUP_SCHEME.Code).ToString.Trim
                         USR.m_PositionCode = dr(CLS_TABLE_MINETRA_USERS_SCHEME.Position).ToString.Trim
 
-                        USR.m_LUNES = IIf(Trim(Mid(USR.m_DIAS, 1, 1)) = String.Empty, False, True)
-                        USR.m_MARTES = IIf(Trim(Mid(USR.m_DIAS, 2, 1)) = String.Empty, False, True)
-                        USR.m_MIERCOLES = IIf(Trim(Mid(USR.m_DIAS, 3, 1)) = String.Empty, False, True)
-                        USR.m_JUEVES = IIf(Trim(Mid(USR.m_DIAS, 4, 1)) = String.Empty, False, True)
-                        USR.m_VIERNES = IIf(Trim(Mid(USR.m_DIAS, 5, 1)) = String.Empty, False, True)
-                        USR.m_SABADO = IIf(Trim(Mid(USR.m_DIAS, 6, 1)) = String.Empty, False, True)
-                        USR.m_DOMINGO = IIf(Trim(Mid(USR.m_DIAS, 7, 1)) = String.Empty, False, True)
+                        USR.m_LUNES = IIf(InStr(" -0", Mid(USR.m_DIAS, 1, 1)) > 0, False, True)
+                        USR.m_MARTES = IIf(InStr(" -0", Mid(USR.m_DIAS, 2, 1)) > 0, False, True)
+                        USR.m_MIERCOLES = IIf(InStr(" -0", Mid(USR.m_DIAS, 3, 1)) > 0, False, True)
+                        USR.m_JUEVES = IIf(InStr(" -0", Mid(USR.m_DIAS, 4, 1)) > 0, False, True)
+                        USR.m_VIERNES = IIf(InStr(" -0", Mid(USR.m_DIAS, 5, 1)) > 0, False, True)
+                        USR.m_SABADO = IIf(InStr(" -0", Mid(USR.m_DIAS, 6, 1)) > 0, False, True)
+                        USR.m_DOMINGO = IIf(InStr(" -0", Mid(USR.m_DIAS, 7, 1)) > 0, False, True)
                         USR.m_UseEmail = IIf(dr(CLS_TABLE_MINETRA_USERS_SCHEME.UseEmail).ToString.Trim.Length = 0, 0, dr(CLS_TABLE_MINETRA_USERS_SCHEME.UseEmail).ToString.Trim)
 
                         USR.GroupsIds.Clear()
@@ -1550,10 +1550,10 @@ Namespace Classes
         Dim Anyo As Integer = 31
         'Variables para calcular las Horas
         Dim HoraIniCom1 As Date = Now()
-        Dim HoraIniCom2 As Date = Now()
+        Dim HoraIniCom2 As Date = Date.MaxValue
         Dim HoraIniCom3 As Date = Now()
         Dim HoraFinCom1 As Date = Now()
-        Dim HoraFinCom2 As Date = Now()
+        Dim HoraFinCom2 As Date = Date.MinValue
         Dim HoraFinCom3 As Date = Now()
         Dim Cad1 As String = ""
         Dim Cad2 As String = ""
@@ -1702,7 +1702,7 @@ Namespace Classes
                     If Cad3.Length < 7 Then Cad3 = Cad3.PadRight(7)
                 Catch : End Try
                 For i = 0 To 6
-                    Coincide = Cad1.Substring(i, 1) = "X" Or Cad2.Substring(i, 1) = "X" Or Cad3.Substring(i, 1) = "X"
+                    Coincide = InStr(" -0", Cad1.Substring(i, 1)) = 0 Or InStr(" -0", Cad2.Substring(i, 1)) = 0 Or InStr(" -0", Cad3.Substring(i, 1)) = 0
                     If Coincide Then
                         DiasSync += "X"
                     Else
@@ -1716,13 +1716,13 @@ Namespace Classes
             USR.m_GroupCode = dr(CLS_TABLE_GROUP_SCHEME.Code).ToString.Trim
             USR.m_PositionCode = dr(CLS_TABLE_MINETRA_USERS_SCHEME.Position).ToString.Trim
 
-            USR.m_LUNES = IIf(Trim(Mid(USR.m_DIAS, 1, 1)) = String.Empty, False, True)
-            USR.m_MARTES = IIf(Trim(Mid(USR.m_DIAS, 2, 1)) = String.Empty, False, True)
-            USR.m_MIERCOLES = IIf(Trim(Mid(USR.m_DIAS, 3, 1)) = String.Empty, False, True)
-            USR.m_JUEVES = IIf(Trim(Mid(USR.m_DIAS, 4, 1)) = String.Empty, False, True)
-            USR.m_VIERNES = IIf(Trim(Mid(USR.m_DIAS, 5, 1)) = String.Empty, False, True)
-            USR.m_SABADO = IIf(Trim(Mid(USR.m_DIAS, 6, 1)) = String.Empty, False, True)
-            USR.m_DOMINGO = IIf(Trim(Mid(USR.m_DIAS, 7, 1)) = String.Empty, False, True)
+            USR.m_LUNES = IIf(InStr(" -0", Mid(USR.m_DIAS, 1, 1)) > 0, False, True)
+            USR.m_MARTES = IIf(InStr(" -0", Mid(USR.m_DIAS, 2, 1)) > 0, False, True)
+            USR.m_MIERCOLES = IIf(InStr(" -0", Mid(USR.m_DIAS, 3, 1)) > 0, False, True)
+            USR.m_JUEVES = IIf(InStr(" -0", Mid(USR.m_DIAS, 4, 1)) > 0, False, True)
+            USR.m_VIERNES = IIf(InStr(" -0", Mid(USR.m_DIAS, 5, 1)) > 0, False, True)
+            USR.m_SABADO = IIf(InStr(" -0", Mid(USR.m_DIAS, 6, 1)) > 0, False, True)
+            USR.m_DOMINGO = IIf(InStr(" -0", Mid(USR.m_DIAS, 7, 1)) > 0, False, True)
             USR.m_UseEmail = IIf(dr(CLS_TABLE_MINETRA_USERS_SCHEME.UseEmail).ToString.Trim.Length = 0, 0, dr(CLS_TABLE_MINETRA_USERS_SCHEME.UseEmail).ToString.Trim)
 
             USR.GroupsIds.Clear()
@@ -1750,10 +1750,10 @@ Namespace Classes
         Dim Anyo As Integer = 31
         'Variables para calcular las Horas
         Dim HoraIniCom1 As Date = Now()
-        Dim HoraIniCom2 As Date = Now()
+        Dim HoraIniCom2 As Date = Date.MaxValue
         Dim HoraIniCom3 As Date = Now()
         Dim HoraFinCom1 As Date = Now()
-        Dim HoraFinCom2 As Date = Now()
+        Dim HoraFinCom2 As Date = Date.MinValue
         Dim HoraFinCom3 As Date = Now()
         Dim Cad1 As String = ""
         Dim Cad2 As String = ""
@@ -1900,7 +1900,7 @@ Namespace Classes
                 If Cad3.Length < 7 Then Cad3 = Cad3.PadRight(7)
             Catch : End Try
             For i = 0 To 6
-                Coincide = Cad1.Substring(i, 1) = "X" Or Cad2.Substring(i, 1) = "X" Or Cad3.Substring(i, 1) = "X"
+                Coincide = InStr(" -0", Cad1.Substring(i, 1)) = 0 Or InStr(" -0", Cad2.Substring(i, 1)) = 0 Or InStr(" -0", Cad3.Substring(i, 1)) = 0
                 If Coincide Then
                     DiasSync += "X"
                 Else
@@ -1914,13 +1914,13 @@ Namespace Classes
         USR.m_GroupCode = row(CLS_TABLE_GROUP_SCHEME.Code).ToString.Trim
         USR.m_PositionCode = row(CLS_TABLE_MINETRA_USERS_SCHEME.Position).ToString.Trim
 
-        USR.m_LUNES = IIf(Trim(Mid(USR.m_DIAS, 1, 1)) = String.Empty, False, True)
-        USR.m_MARTES = IIf(Trim(Mid(USR.m_DIAS, 2, 1)) = String.Empty, False, True)
-        USR.m_MIERCOLES = IIf(Trim(Mid(USR.m_DIAS, 3, 1)) = String.Empty, False, True)
-        USR.m_JUEVES = IIf(Trim(Mid(USR.m_DIAS, 4, 1)) = String.Empty, False, True)
-        USR.m_VIERNES = IIf(Trim(Mid(USR.m_DIAS, 5, 1)) = String.Empty, False, True)
-        USR.m_SABADO = IIf(Trim(Mid(USR.m_DIAS, 6, 1)) = String.Empty, False, True)
-        USR.m_DOMINGO = IIf(Trim(Mid(USR.m_DIAS, 7, 1)) = String.Empty, False, True)
+        USR.m_LUNES = IIf(InStr(" -0", Mid(USR.m_DIAS, 1, 1)) > 0, False, True)
+        USR.m_MARTES = IIf(InStr(" -0", Mid(USR.m_DIAS, 2, 1)) > 0, False, True)
+        USR.m_MIERCOLES = IIf(InStr(" -0", Mid(USR.m_DIAS, 3, 1)) > 0, False, True)
+        USR.m_JUEVES = IIf(InStr(" -0", Mid(USR.m_DIAS, 4, 1)) > 0, False, True)
+        USR.m_VIERNES = IIf(InStr(" -0", Mid(USR.m_DIAS, 5, 1)) > 0, False, True)
+        USR.m_SABADO = IIf(InStr(" -0", Mid(USR.m_DIAS, 6, 1)) > 0, False, True)
+        USR.m_DOMINGO = IIf(InStr(" -0", Mid(USR.m_DIAS, 7, 1)) > 0, False, True)
         USR.m_UseEmail = IIf(row(CLS_TABLE_MINETRA_USERS_SCHEME.UseEmail).ToString.Trim.Length = 0, 0, row(CLS_TABLE_MINETRA_USERS_SCHEME.UseEmail).ToString.Trim)
 
         Return USR
@@ -1958,10 +1958,10 @@ Namespace Classes
         Anyo = 31
         'inicializaciones
         HoraIniCom1 = Now()
-        HoraIniCom2 = Now()
+        HoraIniCom2 = Date.MaxValue
         HoraIniCom3 = Now()
         HoraFinCom1 = Now()
-        HoraFinCom2 = Now()
+        HoraFinCom2 = Date.MinValue
         HoraFinCom3 = Now()
         Cad1 = ""
         Cad2 = ""
@@ -2106,7 +2106,7 @@ Namespace Classes
                         If Cad3.Length < 7 Then Cad3 = Cad3.PadRight(7)
                     Catch : End Try
                     For i = 0 To 6
-                        Coincide = Cad1.Substring(i, 1) = "X" Or Cad2.Substring(i, 1) = "X" Or Cad3.Substring(i, 1) = "X"
+                        Coincide = InStr(" -0", Cad1.Substring(i, 1)) = 0 Or InStr(" -0", Cad2.Substring(i, 1)) = 0 Or InStr(" -0", Cad3.Substring(i, 1)) = 0
                         If Coincide Then
                             DiasSync += "X"
                         Else
@@ -2120,13 +2120,13 @@ Namespace Classes
                 USR.m_GroupCode = row(CLS_TABLE_GROUP_SCHEME.Code).ToString.Trim
                 USR.m_PositionCode = row(CLS_TABLE_USUARIO_SCHEME.PUESTOSID).ToString.Trim
 
-                USR.m_LUNES = IIf(Trim(Mid(USR.m_DIAS, 1, 1)) = String.Empty, False, True)
-                USR.m_MARTES = IIf(Trim(Mid(USR.m_DIAS, 2, 1)) = String.Empty, False, True)
-                USR.m_MIERCOLES = IIf(Trim(Mid(USR.m_DIAS, 3, 1)) = String.Empty, False, True)
-                USR.m_JUEVES = IIf(Trim(Mid(USR.m_DIAS, 4, 1)) = String.Empty, False, True)
-                USR.m_VIERNES = IIf(Trim(Mid(USR.m_DIAS, 5, 1)) = String.Empty, False, True)
-                USR.m_SABADO = IIf(Trim(Mid(USR.m_DIAS, 6, 1)) = String.Empty, False, True)
-                USR.m_DOMINGO = IIf(Trim(Mid(USR.m_DIAS, 7, 1)) = String.Empty, False, True)
+                USR.m_LUNES = IIf(InStr(" -0", Mid(USR.m_DIAS, 1, 1)) > 0, False, True)
+                USR.m_MARTES = IIf(InStr(" -0", Mid(USR.m_DIAS, 2, 1)) > 0, False, True)
+                USR.m_MIERCOLES = IIf(InStr(" -0", Mid(USR.m_DIAS, 3, 1)) > 0, False, True)
+                USR.m_JUEVES = IIf(InStr(" -0", Mid(USR.m_DIAS, 4, 1)) > 0, False, True)
+                USR.m_VIERNES = IIf(InStr(" -0", Mid(USR.m_DIAS, 5, 1)) > 0, False, True)
+                USR.m_SABADO = IIf(InStr(" -0", Mid(USR.m_DIAS, 6, 1)) > 0, False, True)
+                USR.m_DOMINGO = IIf(InStr(" -0", Mid(USR.m_DIAS, 7, 1)) > 0, False, True)
                 USR.m_UseEmail = IIf(row(CLS_TABLE_USUARIO_SCHEME.UseEmail).ToString.Trim.Length = 0, 0, row(CLS_TABLE_USUARIO_SCHEME.UseEmail).ToString.Trim)
 
                 Return USR
@@ -2214,7 +2214,7 @@ Namespace Classes
                 If i >= 7 Then
                     Exit For
                 End If
-                newRow(i) = If(String.IsNullOrWhiteSpace(charDia.ToString), "-", "X")
+                newRow(i) = If(InStr(" -0", charDia) > 0, "-", "X")
                 i += 1
             Next
 

@@ -44,27 +44,31 @@ CREATE TABLE grupos (
     CreateDate  datetime NOT NULL DEFAULT GETDATE()
 );
 
--- The groups of a user: CLS_USUARIO writes (ID_GRUPO, ID_USUARIO, ID_USER) and reads the row back with the group's
--- code, level, days and hours under CLS_TABLE_USUARIO_SCHEME's names and CLS_GROUP's.
-CREATE TABLE GRUPO_USER (
+-- The groups of a user: CLS_USUARIO writes (ID_GRUPO, ID_USUARIO, ID_USER) into GRUPO_USER and reads the row back with
+-- its group's code, level, days and hours from grupos under CLS_TABLE_USUARIO_SCHEME's names and CLS_GROUP's
+-- (HoraFinGroup is the group's first hour, HoraIniGroup its last, as CLS_USUARIO reads them); a group missing from
+-- grupos reads as the full schedule. GRUPO_USER is a view of GRUPO_USER_IDS, so its inserts and deletes reach the ids.
+CREATE TABLE GRUPO_USER_IDS (
     ID_GRUPO       int NOT NULL,
     ID_USUARIO     int NOT NULL,
-    ID_USER        int NULL,
-    Code           nvarchar(20)  NOT NULL DEFAULT 'AD',
-    LevelGroup     int NOT NULL DEFAULT 99,
-    FirstDayGroup  int NOT NULL DEFAULT 1,
-    DayEnd         int NOT NULL DEFAULT 31,
-    HoraFinGroup   nvarchar(8) NOT NULL DEFAULT '00:00',
-    HoraIniGroup   nvarchar(8) NOT NULL DEFAULT '23:59',
-    LastDiasLibres nvarchar(7) NOT NULL DEFAULT 'XXXXXXX',
-    Clave          nvarchar(20)  NOT NULL DEFAULT 'AD',
-    Descripcion    nvarchar(100) NOT NULL DEFAULT '',
-    DiasInicial    int NOT NULL DEFAULT 1,
-    DiasFinal      int NOT NULL DEFAULT 31,
-    HoraInicial    nvarchar(8) NOT NULL DEFAULT '00:00',
-    HoraFinal      nvarchar(8) NOT NULL DEFAULT '23:59',
-    CreateDate     datetime NOT NULL DEFAULT GETDATE()
+    ID_USER        int NULL
 );
+EXEC(N'CREATE VIEW GRUPO_USER AS SELECT u.ID_GRUPO, u.ID_USUARIO, u.ID_USER,
+    ISNULL((SELECT g.Clave FROM grupos g WHERE g.Id = u.ID_GRUPO), N''AD'') AS Code,
+    ISNULL((SELECT g.Nivel FROM grupos g WHERE g.Id = u.ID_GRUPO), 99) AS LevelGroup,
+    ISNULL((SELECT g.DiasInicial FROM grupos g WHERE g.Id = u.ID_GRUPO), 1) AS FirstDayGroup,
+    ISNULL((SELECT g.DiasFinal FROM grupos g WHERE g.Id = u.ID_GRUPO), 31) AS DayEnd,
+    ISNULL((SELECT g.HoraInicial FROM grupos g WHERE g.Id = u.ID_GRUPO), N''00:00'') AS HoraFinGroup,
+    ISNULL((SELECT g.HoraFinal FROM grupos g WHERE g.Id = u.ID_GRUPO), N''23:59'') AS HoraIniGroup,
+    ISNULL((SELECT g.Dias FROM grupos g WHERE g.Id = u.ID_GRUPO), N''XXXXXXX'') AS LastDiasLibres,
+    ISNULL((SELECT g.Clave FROM grupos g WHERE g.Id = u.ID_GRUPO), N''AD'') AS Clave,
+    ISNULL((SELECT g.Descripcion FROM grupos g WHERE g.Id = u.ID_GRUPO), N'''') AS Descripcion,
+    ISNULL((SELECT g.DiasInicial FROM grupos g WHERE g.Id = u.ID_GRUPO), 1) AS DiasInicial,
+    ISNULL((SELECT g.DiasFinal FROM grupos g WHERE g.Id = u.ID_GRUPO), 31) AS DiasFinal,
+    ISNULL((SELECT g.HoraInicial FROM grupos g WHERE g.Id = u.ID_GRUPO), N''00:00'') AS HoraInicial,
+    ISNULL((SELECT g.HoraFinal FROM grupos g WHERE g.Id = u.ID_GRUPO), N''23:59'') AS HoraFinal,
+    ISNULL((SELECT g.CreateDate FROM grupos g WHERE g.Id = u.ID_GRUPO), GETDATE()) AS CreateDate
+  FROM GRUPO_USER_IDS u');
 
 CREATE TABLE USUARIO_JEFE (
     ID_USUARIO int NOT NULL,
