@@ -165,6 +165,46 @@ Public Class EvreraTests
         End Using
     End Sub
 
+    ' Job: the log line goes to LogFiles/<yyyyMM>.txt under the working folder, stamped with the date and time.
+    <Fact>
+    Public Sub LogFileIsTheMonthsFileInLogFiles()
+        Dim folder As String = NewTempFolder()
+        Dim previous As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = folder
+        Try
+            CLS_EventLog.AppendToLogFile("Respaldo terminado")
+        Finally
+            Environment.CurrentDirectory = previous
+        End Try
+        Dim line As String = File.ReadAllLines(Path.Combine(folder, "LogFiles", Now.ToString("yyyyMM") & ".txt")).Single()
+        Assert.Matches("^" & Now.ToString("yyyy-MM-dd") & " \d\d:\d\d:\d\d .*: Respaldo terminado$", line)
+    End Sub
+
+    <Fact>
+    Public Sub CleanDiacriticsKeepsTheLettersWithoutTheirAccents()
+        Assert.Equal("Perez Nandu, S.A.", CLS_RegEx.CleanDiacritics("Pérez Ñandú, S.A."))
+    End Sub
+
+    ' Job: a grid's rows go to a new Excel book (the Excel.Application stand-in writes it as Book1.xlsx when shown).
+    <Fact>
+    Public Sub GridExportWritesTheRowsToExcel()
+        Dim table As New DataTable("Clientes")
+        table.Columns.Add("Clave")
+        table.Columns.Add("Nombre")
+        table.Rows.Add("01", "Uno")
+        table.Rows.Add("02", "Dos")
+        Dim grid As New DataGrid With {.DataSource = table}
+        Dim style As New DataGridTableStyle With {.MappingName = "Clientes"}
+        style.GridColumnStyles.Add(New DataGridTextBoxColumn With {.MappingName = "Nombre", .HeaderText = "Nombre"})
+        grid.TableStyles.Add(style)
+        Dim book As String = Path.Combine(Path.GetTempPath(), "Book1.xlsx")
+        File.Delete(book)
+
+        Assert.Equal(1, EvreraProjectTests.CerrandoAvisos(Sub() Funciones.ExportaDataGrid2Excel(grid)))
+        Dim sheet As DataTable = CLS_Excel.GetExcelDataXLSX(book).Tables(0)
+        Assert.Equal({"Uno", "Dos"}, sheet.Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()).ToArray())
+    End Sub
+
     <Fact>
     Public Sub LookupDialogsShowTheColumnsTheyAreGiven()
         Dim table As New DataTable("Clientes")

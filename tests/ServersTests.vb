@@ -102,6 +102,30 @@ Public Class ServersTests
         Next
     End Sub
 
+    ' Job: a message sent through the desktop mail program (the Outlook stand-in, whose account is the SMTP sink) goes to
+    ' both To addresses and the CC address with its subject, HTML body and attachment.
+    <Fact>
+    Public Sub OutlookMailReachesToAndCcWithBodyAndAttachment()
+        Dim first As String = Unique("ana") & "@minetra.test", second As String = Unique("luis") & "@minetra.test"
+        Dim copy As String = Unique("copia") & "@minetra.test"
+        Dim subject As String = Unique("Pedido ")
+        Dim attached As String = Attachment("pedido adjunto")
+        Environment.SetEnvironmentVariable("OUTLOOK_SMTP_SERVER", Host & ":" & Setting("SMTP_PORT"))
+
+        Assert.Equal(0, CLS_Email.SendEmailByOutlook(subject, "<p>Pedido <b>listo</b></p>", New List(Of String) From {first, second},
+                                                     New List(Of String) From {copy}, New List(Of String) From {attached}))
+
+        Dim mail As String = Directory.GetFiles(Path.Combine(Received("mail"), "new")).Select(Function(f) File.ReadAllText(f)).
+            Single(Function(m) m.Contains("Subject: " & subject & vbLf))
+        Assert.Contains("X-RcptTo: " & first & ", " & second & ", " & copy & vbLf, mail)
+        Assert.Contains("To: " & first & ", " & second & vbLf, mail)
+        Assert.Contains("Cc: " & copy & vbLf, mail)
+        Assert.Contains("content-type: text/html", mail)
+        Assert.Contains("<p>Pedido <b>listo</b></p>", mail)
+        Assert.Contains("filename=" & Path.GetFileName(attached), mail)
+        Assert.Contains(Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes("pedido adjunto")), mail)
+    End Sub
+
     <Fact>
     Public Sub AbcpMessageSendByMailReachesTheRecipientsWithTheAttachment()
         Dim address As String = Unique("direccion") & "@minetra.test"

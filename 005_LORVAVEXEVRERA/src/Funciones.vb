@@ -1284,7 +1284,7 @@ Public NotInheritable Class Funciones
         Catch ex As Exception
             System.Windows.Forms.MessageBox.Show("Error: " & ex.Message)
         Finally
-            If Not Excel Is Nothing Then
+            If Not Excel Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(Excel) Then
                 System.Runtime.InteropServices.Marshal.ReleaseComObject(Excel)
             End If
         End Try

@@ -726,9 +726,9 @@ Namespace BusinessLayer
         Public Shared Function SendEmailByOutlook(ByVal sSubject As String, ByVal sBody As String, ByVal sTo As List(Of String), ByVal sCC As List(Of String), ByVal AttachFileList As List(Of String)) As Integer
             Try
                 Dim appOutlook As Outlook._Application
-                ' This creates Outlook through COM from the class id shown. It needs Outlook
-                ' registered on the machine and otherwise throws, which is rewrapped below.
-                appOutlook = CType(Activator.CreateInstance(GetTypeFromCLSID(New Guid("06967671-C8ED-101B-90B5-444553540000"))), Outlook.Application)
+                ' This creates Outlook from the class id shown (TypeFromCLSID). Without such a class
+                ' it throws, which is rewrapped below.
+                appOutlook = CType(Activator.CreateInstance(TypeFromCLSID(New Guid("06967671-C8ED-101B-90B5-444553540000"))), Outlook.Application)
 
                 Dim OutlookMailItem As Outlook._MailItem = CType(appOutlook.CreateItem(Outlook.OlItemType.olMailItem), Outlook._MailItem)
 
@@ -792,6 +792,22 @@ Namespace BusinessLayer
                 Throw New System.Exception(ex.Message)
             End Try
 
+        End Function
+
+        ''' <summary>
+        ''' The class a class id names: the program's class that carries that Guid, as CreateObject finds a ProgId
+        ''' among the program's assemblies; else the COM class registered on the machine.
+        ''' </summary>
+        Private Shared Function TypeFromCLSID(ByVal ClassId As Guid) As Type
+            For Each Asm As Assembly In AppDomain.CurrentDomain.GetAssemblies()
+                Try
+                    For Each ClassType As Type In Asm.GetTypes()
+                        If ClassType.IsClass AndAlso Attribute.IsDefined(ClassType, GetType(GuidAttribute)) AndAlso ClassType.GUID = ClassId Then Return ClassType
+                    Next
+                Catch ex As ReflectionTypeLoadException
+                End Try
+            Next
+            Return GetTypeFromCLSID(ClassId)
         End Function
 
         Public Shared Function SendEmailBySendGrid(ByVal SmtpServer As String, ByVal SmtpPort As Integer, ByVal SmtpLogin As String, ByVal SmtpPass As String, ByVal sSubject As String, ByVal sBody As String, ByVal sFrom As String, ByVal sFromName As String, ByVal sTo As List(Of String), ByVal sCC As List(Of String), ByVal AttachFileList As List(Of String))

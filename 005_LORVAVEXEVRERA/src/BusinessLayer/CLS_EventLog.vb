@@ -34,13 +34,13 @@ Namespace BusinessLayer
             Dim LogFile As IO.TextWriter
             Dim LogPath As String = IO.Path.Combine(System.Environment.CurrentDirectory, "LogFiles")
             If Not IO.Directory.Exists(LogPath) Then IO.Directory.CreateDirectory(LogPath)
-            Dim LogFileFullPath As String = IO.Path.Combine(LogPath, String.Format("{0:yyyyMM}.txt", LogPath, DateTime.Now.ToString("yyyyMM")))
+            Dim LogFileFullPath As String = IO.Path.Combine(LogPath, String.Format("{0:yyyyMM}.txt", DateTime.Now))
             If Not IO.File.Exists(LogFileFullPath) Then
                 LogFile = IO.File.CreateText(LogFileFullPath)
             Else
                 LogFile = IO.File.AppendText(LogFileFullPath)
             End If
-            LogFile.WriteLine(String.Format("{0:yyyy-MM-dd hh:mm:ss tt zzz}: {1}", DateTime.Now.ToString(), Message))
+            LogFile.WriteLine(String.Format("{0:yyyy-MM-dd hh:mm:ss tt zzz}: {1}", DateTime.Now, Message))
             LogFile.Flush()
             LogFile.Close()
         End Sub

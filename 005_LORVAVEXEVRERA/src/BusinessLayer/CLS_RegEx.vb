@@ -94,7 +94,7 @@ Public Class CLS_RegEx
     End Function
 
     ' 4.- Caracteres raros
-    Public Shared Function CleanDiacritics(ByVal Value As String, Optional ByVal Regex As String = "[&^_@|a-zA-Z0-9 ,./-]") As String
+    Public Shared Function CleanDiacritics(ByVal Value As String, Optional ByVal Regex As String = "[^&^_@|a-zA-Z0-9 ,./-]") As String
         Try
             If String.IsNullOrEmpty(Value) = False Then
                 ' FormD splits "é" into "e" plus a separate combining mark, so the pattern sees

@@ -37,7 +37,7 @@ Public Class CLS_OLEDB_DATA
             DB = dt_Config.Tables(0).Rows(Registro)("bd")
             User = dt_Config.Tables(0).Rows(Registro)("usuario")
             Pass = dt_Config.Tables(0).Rows(Registro)("password")
-            StringConnection = "Provider=SQLOLEDB;Data Source=" & server & Pass & "; Persist Security Info=False;Initial Catalog=" & DB
+            StringConnection = "Provider=SQLOLEDB;Data Source=" & server & ";User ID=" & User & ";Password=" & Pass & "; Persist Security Info=False;Initial Catalog=" & DB
         End If
     End Sub
     Public Sub SetConnection_()

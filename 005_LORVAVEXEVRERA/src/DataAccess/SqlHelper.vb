@@ -1094,10 +1094,8 @@ Namespace DataAccess
         End Function
 
         ''' <summary>
-        ''' Works on SystemConnectionString. ALTER is used only when the view found is
-        ''' uvw_QueryProductosVenta. For any other name CREATE is issued, and SQL Server rejects
-        ''' CREATE VIEW for a name that already exists. Errors are shown in a message box, and the
-        ''' function then returns False.
+        ''' Works on SystemConnectionString. ALTER is used when the view already exists, CREATE
+        ''' otherwise. Errors are shown in a message box, and the function then returns False.
         ''' </summary>
         Public Shared Function CreateView(ViewName As String, ViewQuery As String) As Boolean
             Try
@@ -1115,7 +1113,7 @@ Namespace DataAccess
 
                 Dim SPSQL As String
 
-                If Result IsNot Nothing AndAlso Result = "uvw_QueryProductosVenta" Then
+                If Result IsNot Nothing AndAlso String.Equals(Result, ViewName, StringComparison.OrdinalIgnoreCase) Then
                     SPSQL = "ALTER VIEW " + QuoteName(ViewName) + " as" + vbLf
                 Else
                     SPSQL = "CREATE VIEW " + QuoteName(ViewName) + " as" + vbLf
@@ -1134,8 +1132,8 @@ Namespace DataAccess
         End Function
 
         ''' <summary>
-        ''' Drops only the view named uvw_QueryProductosVenta. For any other name nothing runs and
-        ''' False is returned.
+        ''' Drops the view when it exists. For a name that is not a view nothing runs and False is
+        ''' returned.
         ''' </summary>
         Public Shared Function DropView(ViewName As String) As Boolean
             Dim result As String
@@ -1152,7 +1150,7 @@ Namespace DataAccess
                     cmd.Parameters.AddWithValue("@ViewName", If(ViewName, String.Empty))
                     result = CStr(ExecuteScalar(cmd, [GLOBAL].CONFIG.SystemConnectionString))
                 End Using
-                If result IsNot Nothing AndAlso result = "uvw_QueryProductosVenta" Then
+                If result IsNot Nothing AndAlso String.Equals(result, ViewName, StringComparison.OrdinalIgnoreCase) Then
                     Res = "DROP VIEW " + QuoteName(ViewName) + ";"
                     validar = True
                 Else
@@ -1202,7 +1200,7 @@ Namespace DataAccess
         End Function
 
         ''' <summary>
-        ''' Returns rows only for uvw_QueryProductosVenta; any other name gives Nothing.
+        ''' Returns the rows of the view; a name that is not a view gives Nothing.
         ''' </summary>
         Public Shared Function SelectView(ViewName As String) As DataTable
             Dim query As String
@@ -1221,7 +1219,7 @@ Namespace DataAccess
                     cmd.Parameters.AddWithValue("@ViewName", If(ViewName, String.Empty))
                     item = CStr(ExecuteScalar(cmd, [GLOBAL].CONFIG.SystemConnectionString))
                 End Using
-                If item IsNot Nothing AndAlso item = "uvw_QueryProductosVenta" Then
+                If item IsNot Nothing AndAlso String.Equals(item, ViewName, StringComparison.OrdinalIgnoreCase) Then
                     sscript = "SELECT * FROM " + QuoteName(ViewName) + ";"
                     validar = True
                 Else

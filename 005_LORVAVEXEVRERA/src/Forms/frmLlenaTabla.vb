@@ -63,7 +63,7 @@ Public Class frmLlenaTabla
             End Try
 
             cn = New SqlConnection(Me.mConnString)
-            cmd = New SqlCommand("SELECT COUNT(*) FROM " & Mid(Me.mQuery.Trim.ToUpper, InStr(Me.mQuery.Trim.ToUpper, "FROM")) & "", cn)
+            cmd = New SqlCommand("SELECT COUNT(*) " & Mid(Me.mQuery.Trim.ToUpper, InStr(Me.mQuery.Trim.ToUpper, "FROM")) & "", cn)
 
             cn.Open()
             progressbar.Visible = True
