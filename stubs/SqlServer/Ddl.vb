@@ -67,32 +67,19 @@ Partial Public Class Engine
             Case TypeOf st Is FunctionStatementBody : CreateFunction(DirectCast(st, FunctionStatementBody))
             Case TypeOf st Is TriggerStatementBody
                 StoreModule(DirectCast(st, TriggerStatementBody).Name, "TR", st, TypeOf st Is CreateTriggerStatement, False)
-            Case TypeOf st Is DropProcedureStatement, TypeOf st Is DropFunctionStatement, TypeOf st Is DropTriggerStatement
+            Case TypeOf st Is DropProcedureStatement, TypeOf st Is DropFunctionStatement
                 Dim d = DirectCast(st, DropObjectsStatement)
-                Dim type = If(TypeOf st Is DropProcedureStatement, "P", If(TypeOf st Is DropTriggerStatement, "TR", "FN,IF,TF"))
+                Dim type = If(TypeOf st Is DropProcedureStatement, "P", "FN,IF,TF")
                 For Each o In d.Objects
                     Dim found = Catalog.RegFind(S.Db, DbOf(o), type, MName(o))
                     If found.Type Is Nothing AndAlso Not d.IsIfExists Then
-                        Throw New TSqlError(3701, $"Cannot drop the {If(type = "P", "procedure", If(type = "TR", "trigger", "function"))} '{o.BaseIdentifier.Value}', because it does not exist or you do not have permission.", 11)
+                        Throw New TSqlError(3701, $"Cannot drop the {If(type = "P", "procedure", "function")} '{o.BaseIdentifier.Value}', because it does not exist or you do not have permission.", 11)
                     End If
                     Catalog.RegDelete(S.Db, DbOf(o), type, MName(o))
-                    If type <> "P" AndAlso type <> "TR" Then S.Exec($"DROP FUNCTION IF EXISTS {Catalog.Q(DbOf(o))}.{Catalog.Q(MName(o))}")
+                    If type <> "P" Then S.Exec($"DROP FUNCTION IF EXISTS {Catalog.Q(DbOf(o))}.{Catalog.Q(MName(o))}")
                 Next
                 Done()
             Case TypeOf st Is CreateIndexStatement : CreateIndex(em, DirectCast(st, CreateIndexStatement))
-            Case TypeOf st Is DropIndexStatement
-                Dim d = DirectCast(st, DropIndexStatement)
-                For Each c In d.DropIndexClauses
-                    If TypeOf c Is DropIndexClause Then
-                        Dim dc = DirectCast(c, DropIndexClause)
-                        RunNonQuery(em, $"DROP INDEX {If(d.IsIfExists, "IF EXISTS ", "")}{Catalog.Q(dc.Index.Value)} ON {em.ObjectName(dc.Object)}")
-                    Else
-                        Dim bc = DirectCast(c, BackwardsCompatibleDropIndexClause).Index
-                        Dim ids = bc.Identifiers
-                        Dim table = Catalog.TableName(If(ids.Count > 2, ids(ids.Count - 3).Value, Nothing), ids(ids.Count - 2).Value)
-                        RunNonQuery(em, $"DROP INDEX {Catalog.Q(ids.Last().Value)} ON {Catalog.Q(table)}")
-                    End If
-                Next
             Case TypeOf st Is CreateSchemaStatement
                 Dim n = DirectCast(st, CreateSchemaStatement).Name.Value
                 Catalog.RegPut(S.Db, Catalog.MariaName(S.Database), "SCHEMA", n.ToLowerInvariant(), n, n)
@@ -746,23 +733,10 @@ Partial Public Class Engine
         Dim parts = SplitName(objName)
         Dim mdb = Catalog.MariaName(S.Database)
         Select Case objType
-            Case "COLUMN"
-                Dim table = Catalog.TableName(If(parts.Count > 2, parts(parts.Count - 3), Nothing), parts(parts.Count - 2))
-                S.Exec($"ALTER TABLE {Catalog.Q(table)} RENAME COLUMN {Catalog.Q(parts.Last())} TO {Catalog.Q(newName)}")
-            Case "INDEX"
-                Dim table = Catalog.TableName(If(parts.Count > 2, parts(parts.Count - 3), Nothing), parts(parts.Count - 2))
-                S.Exec($"ALTER TABLE {Catalog.Q(table)} RENAME INDEX {Catalog.Q(parts.Last())} TO {Catalog.Q(newName)}")
-            Case "DATABASE"
-                Throw New TSqlError(50000, "Renaming a database is not supported by the stand-in.")
-            Case Else
+            Case ""
                 Dim schema = If(parts.Count > 1, parts(parts.Count - 2), Nothing)
                 Dim oldM = Catalog.TableName(schema, parts.Last()).ToLowerInvariant()
                 Dim newM = Catalog.TableName(schema, SplitName(newName).Last()).ToLowerInvariant()
-                Dim reg = Catalog.RegFind(S.Db, mdb, "P,FN,IF,TF,TR", oldM)
-                If reg.Type IsNot Nothing Then
-                    S.Exec($"UPDATE {Catalog.Q(mdb)}.{Catalog.Q(Catalog.Registry)} SET mname = {Catalog.Lit(newM)}, name = {Catalog.Lit(SplitName(newName).Last())} WHERE type = {Catalog.Lit(reg.Type)} AND mname = {Catalog.Lit(oldM)}")
-                    Return
-                End If
                 If Not Catalog.TableExists(S.Db, mdb, oldM) Then
                     Throw New TSqlError(15248, "Either the parameter @objname is ambiguous or the claimed @objtype is wrong.", 11)
                 End If
@@ -770,6 +744,8 @@ Partial Public Class Engine
                 S.Exec($"UPDATE {Catalog.Q(mdb)}.{Catalog.Q(Catalog.Registry)} SET mname = {Catalog.Lit(newM)}, name = {Catalog.Lit(SplitName(newName).Last())} WHERE type IN ('U','V') AND mname = {Catalog.Lit(oldM)}")
                 S.Exec($"UPDATE {Catalog.Q(mdb)}.{Catalog.Q(Catalog.Registry)} SET parent = {Catalog.Lit(newM)} WHERE parent = {Catalog.Lit(oldM)}")
                 S.Exec($"UPDATE {Catalog.Q(mdb)}.{Catalog.Q(Catalog.Registry)} SET mname = {Catalog.Lit(newM)} WHERE type = 'PK' AND mname = {Catalog.Lit(oldM)}")
+            Case Else
+                Throw New TSqlError(50000, $"sp_rename of a {objType} is not supported by the stand-in.")
         End Select
         Catalog.InvalidateColumns()
     End Sub

@@ -208,10 +208,6 @@ Public Class Emitter
         Return sql
     End Function
 
-    Public Function Expr(x As ScalarExpression) As String
-        Return F(x)
-    End Function
-
     ' ------------------------------------------------------------------ names
 
     Public Function VarRef(name As String) As String
@@ -459,9 +455,9 @@ Public Class Emitter
                     Case "LTRIM", "RTRIM", "TRIM", "UPPER", "LOWER", "SUBSTRING", "REPLACE", "SPACE", "STR", "CHAR", "NCHAR", "QUOTENAME",
                          "CONCAT", "REVERSE", "FORMAT", "OBJECT_NAME", "OBJECT_SCHEMA_NAME", "SERVERPROPERTY", "LEFT", "RIGHT", "OBJECT_DEFINITION"
                         Return "s"c
-                    Case "LEN", "CHARINDEX", "DATEDIFF", "YEAR", "MONTH", "COUNT", "ROW_NUMBER", "RANK", "DENSE_RANK", "OBJECT_ID", "DB_ID", "ISNUMERIC", "ISDATE"
+                    Case "LEN", "CHARINDEX", "DATEDIFF", "YEAR", "MONTH", "COUNT", "OBJECT_ID", "DB_ID", "ISNUMERIC", "ISDATE"
                         Return "i"c
-                    Case "SUM", "AVG", "ABS", "ROUND", "CEILING", "SQRT", "LOG", "SCOPE_IDENTITY"
+                    Case "SUM", "ABS", "ROUND", "CEILING", "SQRT", "LOG", "SCOPE_IDENTITY"
                         If fc.FunctionName.Value.ToUpperInvariant() = "SUM" AndAlso fc.Parameters.Count > 0 AndAlso TypeClass(fc.Parameters(0)) = "i"c Then Return "i"c
                         Return "n"c
                     Case "GETDATE", "GETUTCDATE", "SYSDATETIME", "DATEADD"
@@ -602,7 +598,6 @@ Public Class Emitter
             Case "COUNT"
                 Dim d = If(fc.UniqueRowFilter = UniqueRowFilter.Distinct, "DISTINCT ", "")
                 Return $"master._tds_int(COUNT({d}{args()}){over})"
-            Case "ROW_NUMBER", "RANK", "DENSE_RANK" : Return $"master._tds_int({name}({args()}){over})"
         End Select
         Return Func2(fc, name, a, arg, args, over)
     End Function

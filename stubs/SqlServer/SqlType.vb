@@ -172,16 +172,6 @@ Public Class SqlType
         End Select
     End Function
 
-    Public Shared Function FromTds(t As TdsType) As SqlType
-        Select Case t.Kind
-            Case "guid" : Return New SqlType("uniqueidentifier")
-            Case "decimal" : Return New SqlType("decimal", 0, t.Precision, t.Scale)
-            Case "nvarchar", "varbinary" : Return New SqlType(t.Kind, t.Length)
-            Case "datetime2", "time" : Return New SqlType(t.Kind, 0, 0, t.Scale)
-            Case Else : Return New SqlType(t.Kind)
-        End Select
-    End Function
-
     ''' <summary>Converts a value to this type, as assigning it to a variable of this type does.</summary>
     Public Function Coerce(v As Object) As Object
         If v Is Nothing OrElse TypeOf v Is DBNull Then Return DBNull.Value

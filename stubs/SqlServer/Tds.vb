@@ -344,18 +344,6 @@ Public Class TdsType
         If TypeOf v Is Boolean Then Return If(CBool(v), "1", "0")
         Return Convert.ToString(v, Globalization.CultureInfo.InvariantCulture)
     End Function
-
-    ''' <summary>The T-SQL name of the type, as DECLARE would write it.</summary>
-    Public Function SqlName() As String
-        Select Case Kind
-            Case "decimal" : Return $"decimal({Precision},{Scale})"
-            Case "nvarchar" : Return If(Length < 0 OrElse Length > 4000, "nvarchar(max)", $"nvarchar({Math.Max(Length, 1)})")
-            Case "varbinary" : Return If(Length < 0 OrElse Length > 8000, "varbinary(max)", $"varbinary({Math.Max(Length, 1)})")
-            Case "guid" : Return "uniqueidentifier"
-            Case "datetime2", "time" : Return $"{Kind}({Scale})"
-            Case Else : Return Kind
-        End Select
-    End Function
 End Class
 
 ''' <summary>Reads request payloads: parameters of RPC calls with their TYPE_INFO.</summary>
