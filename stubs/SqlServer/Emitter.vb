@@ -651,55 +651,14 @@ Public Class Emitter
         Return fmt.Replace("yyyy", "%Y").Replace("yy", "%y").Replace("MM", "%m").Replace("dd", "%d").Replace("HH", "%H").Replace("hh", "%h").Replace("mm", "%i").Replace("ss", "%s")
     End Function
 
-    Private Shared Function StyleFormat(style As Integer) As String
-        Select Case style
-            Case 1 : Return "%m/%d/%y"
-            Case 101 : Return "%m/%d/%Y"
-            Case 2 : Return "%y.%m.%d"
-            Case 102 : Return "%Y.%m.%d"
-            Case 3 : Return "%d/%m/%y"
-            Case 103 : Return "%d/%m/%Y"
-            Case 4 : Return "%d.%m.%y"
-            Case 104 : Return "%d.%m.%Y"
-            Case 5 : Return "%d-%m-%y"
-            Case 105 : Return "%d-%m-%Y"
-            Case 6 : Return "%d %b %y"
-            Case 106 : Return "%d %b %Y"
-            Case 7 : Return "%b %d, %y"
-            Case 107 : Return "%b %d, %Y"
-            Case 8, 108, 24 : Return "%H:%i:%s"
-            Case 10 : Return "%m-%d-%y"
-            Case 110 : Return "%m-%d-%Y"
-            Case 11 : Return "%y/%m/%d"
-            Case 111 : Return "%Y/%m/%d"
-            Case 12 : Return "%y%m%d"
-            Case 112 : Return "%Y%m%d"
-            Case 13, 113 : Return "%d %b %Y %H:%i:%s.%f"
-            Case 14, 114 : Return "%H:%i:%s.%f"
-            Case 20, 120 : Return "%Y-%m-%d %H:%i:%s"
-            Case 21, 121, 25 : Return "%Y-%m-%d %H:%i:%s.%f"
-            Case 23 : Return "%Y-%m-%d"
-            Case 126, 127 : Return "%Y-%m-%dT%H:%i:%s.%f"
-            Case Else : Return Nothing
-        End Select
-    End Function
-
     Private Function Cast(x As ScalarExpression, t As SqlType, styleExpr As ScalarExpression) As String
         Dim src = TypeClass(x)
-        Dim style As Integer = -1
-        If styleExpr IsNot Nothing Then style = Convert.ToInt32(E.Eval(styleExpr))
+        If styleExpr IsNot Nothing Then Throw New TSqlError(50000, "CONVERT with a style is not supported by the stand-in.")
         Dim v = F(x)
         Select Case t.Cls
             Case "s"c
-                If src = "d"c OrElse (style >= 0 AndAlso src = "u"c AndAlso StyleFormat(style) IsNot Nothing) Then
-                    Dim fmt = If(style >= 0, StyleFormat(style), Nothing)
-                    Dim text As String
-                    If fmt Is Nothing Then
-                        text = $"CONCAT(DATE_FORMAT({v}, '%b '), LPAD(DAY({v}), 2, ' '), DATE_FORMAT({v}, ' %Y '), LPAD(DATE_FORMAT({v}, '%l:%i'), 5, ' '), DATE_FORMAT({v}, '%p'))"
-                    Else
-                        text = $"DATE_FORMAT({v}, {Catalog.Lit(fmt)})"
-                        If fmt.EndsWith("%f") Then text = $"LEFT({text}, CHAR_LENGTH({text}) - 3)"
-                    End If
+                If src = "d"c Then
+                    Dim text = $"CONCAT(DATE_FORMAT({v}, '%b '), LPAD(DAY({v}), 2, ' '), DATE_FORMAT({v}, ' %Y '), LPAD(DATE_FORMAT({v}, '%l:%i'), 5, ' '), DATE_FORMAT({v}, '%p'))"
                     Return If(t.Length > 0, $"LEFT({text}, {t.Length})", text)
                 End If
                 If src = "n"c AndAlso (x.GetType() Is GetType(NumericLiteral) OrElse TypeOf x Is ColumnReferenceExpression) Then
@@ -707,9 +666,6 @@ Public Class Emitter
                 End If
                 Return $"CAST({v} AS {t.CastTarget()})"
             Case "d"c
-                If src = "s"c AndAlso style >= 0 AndAlso StyleFormat(style) IsNot Nothing Then
-                    Return $"CAST(STR_TO_DATE({v}, {Catalog.Lit(StyleFormat(style).Replace(".%f", ""))}) AS {t.CastTarget()})"
-                End If
                 If TypeOf x Is StringLiteral Then Return $"CAST({DateOperand(x, True)} AS {t.CastTarget()})"
                 Return $"CAST({v} AS {t.CastTarget()})"
             Case "i"c
