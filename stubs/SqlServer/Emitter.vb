@@ -134,12 +134,6 @@ Public Class Emitter
             Case TypeOf x Is TryCastCall
                 Dim c = DirectCast(x, TryCastCall)
                 Return Cast(c.Parameter, SqlType.FromRef(c.DataType), Nothing)
-            Case TypeOf x Is TryConvertCall
-                Dim c = DirectCast(x, TryConvertCall)
-                Return Cast(c.Parameter, SqlType.FromRef(c.DataType), c.Style)
-            Case TypeOf x Is IIfCall
-                Dim c = DirectCast(x, IIfCall)
-                Return $"IF({Pred(c.Predicate)}, {F(c.ThenExpression)}, {F(c.ElseExpression)})"
             Case TypeOf x Is ParameterlessCall
                 Select Case DirectCast(x, ParameterlessCall).ParameterlessCallType
                     Case ParameterlessCallType.CurrentTimestamp : Return "NOW(3)"
@@ -400,7 +394,6 @@ Public Class Emitter
             Case TypeOf x Is CastCall : Return SqlType.FromRef(DirectCast(x, CastCall).DataType).Cls
             Case TypeOf x Is ConvertCall : Return SqlType.FromRef(DirectCast(x, ConvertCall).DataType).Cls
             Case TypeOf x Is TryCastCall : Return SqlType.FromRef(DirectCast(x, TryCastCall).DataType).Cls
-            Case TypeOf x Is TryConvertCall : Return SqlType.FromRef(DirectCast(x, TryConvertCall).DataType).Cls
             Case TypeOf x Is ParenthesisExpression : Return TypeClass(DirectCast(x, ParenthesisExpression).Expression)
             Case TypeOf x Is UnaryExpression : Return TypeClass(DirectCast(x, UnaryExpression).Expression)
             Case TypeOf x Is LeftFunctionCall, TypeOf x Is RightFunctionCall : Return "s"c
@@ -435,9 +428,6 @@ Public Class Emitter
                 Next
                 Return "u"c
             Case TypeOf x Is NullIfExpression : Return TypeClass(DirectCast(x, NullIfExpression).FirstExpression)
-            Case TypeOf x Is IIfCall
-                Dim t = TypeClass(DirectCast(x, IIfCall).ThenExpression)
-                Return If(t <> "u"c, t, TypeClass(DirectCast(x, IIfCall).ElseExpression))
             Case TypeOf x Is ScalarSubquery
                 Dim q = TryCast(DirectCast(x, ScalarSubquery).QueryExpression, QuerySpecification)
                 If q Is Nothing OrElse q.SelectElements.Count = 0 Then Return "u"c
@@ -452,12 +442,12 @@ Public Class Emitter
             Case TypeOf x Is FunctionCall
                 Dim fc = DirectCast(x, FunctionCall)
                 Select Case fc.FunctionName.Value.ToUpperInvariant()
-                    Case "LTRIM", "RTRIM", "TRIM", "UPPER", "LOWER", "SUBSTRING", "REPLACE", "SPACE", "STR", "CHAR", "NCHAR", "QUOTENAME",
-                         "CONCAT", "REVERSE", "FORMAT", "OBJECT_NAME", "OBJECT_SCHEMA_NAME", "SERVERPROPERTY", "LEFT", "RIGHT", "OBJECT_DEFINITION"
+                    Case "LTRIM", "RTRIM", "TRIM", "UPPER", "LOWER", "SUBSTRING", "REPLACE", "CHAR", "NCHAR", "QUOTENAME",
+                         "OBJECT_NAME", "OBJECT_SCHEMA_NAME", "SERVERPROPERTY", "LEFT", "OBJECT_DEFINITION"
                         Return "s"c
-                    Case "LEN", "CHARINDEX", "DATEDIFF", "YEAR", "MONTH", "COUNT", "OBJECT_ID", "DB_ID", "ISNUMERIC", "ISDATE"
+                    Case "LEN", "CHARINDEX", "DATEDIFF", "YEAR", "MONTH", "COUNT", "OBJECT_ID", "DB_ID"
                         Return "i"c
-                    Case "SUM", "ABS", "ROUND", "CEILING", "SQRT", "LOG", "SCOPE_IDENTITY"
+                    Case "SUM", "ABS", "SCOPE_IDENTITY"
                         If fc.FunctionName.Value.ToUpperInvariant() = "SUM" AndAlso fc.Parameters.Count > 0 AndAlso TypeClass(fc.Parameters(0)) = "i"c Then Return "i"c
                         Return "n"c
                     Case "GETDATE", "GETUTCDATE", "SYSDATETIME", "DATEADD"
@@ -579,9 +569,6 @@ Public Class Emitter
             Case "SYSDATETIME" : Return "NOW(6)"
             Case "LEN" : Return $"master._tds_int(CHAR_LENGTH(RTRIM({arg(0)})))"
             Case "CHARINDEX" : Return If(a.Count > 2, $"master._tds_int(LOCATE({arg(0)}, {arg(1)}, {arg(2)}))", $"master._tds_int(LOCATE({arg(0)}, {arg(1)}))")
-            Case "STR"
-                Dim len = If(a.Count > 1, arg(1), "10"), dec = If(a.Count > 2, arg(2), "0")
-                Return $"LPAD(CAST(ROUND({arg(0)}, {dec}) AS CHAR), {len}, ' ')"
             Case "CHAR", "NCHAR" : Return $"CHAR({arg(0)} USING utf8mb4)"
             Case "QUOTENAME"
                 Dim q = If(a.Count > 1, CStr(E.Eval(a(1))), "[")
@@ -622,9 +609,6 @@ Public Class Emitter
     Private Function Func2(fc As FunctionCall, name As String, a As IList(Of ScalarExpression), arg As Func(Of Integer, String), args As Func(Of String), over As String) As String
         Select Case name
             Case "YEAR", "MONTH" : Return $"master._tds_int({name}({DateOperand(a(0), True)}))"
-            Case "ISDATE" : Return $"IF(CAST({arg(0)} AS DATETIME) IS NULL, 0, 1)"
-            Case "ISNUMERIC"
-                Return $"IF(CAST({arg(0)} AS CHAR) REGEXP '^[[:space:]]*[-+]?([0-9]+[.]?[0-9]*|[.][0-9]+)([eE][-+]?[0-9]+)?[[:space:]]*$', 1, 0)"
             Case "SCOPE_IDENTITY" : Return $"CAST({Param(E.Sc.ScopeIdentity)} AS DECIMAL(38,0))"
             Case "OBJECT_ID"
                 If E.IsConstant(a(0)) Then
@@ -638,17 +622,10 @@ Public Class Emitter
                 Return $"(SELECT r.definition FROM {Catalog.Q(Catalog.MariaName(S.Database))}.{Catalog.Q(Catalog.Registry)} r WHERE master._tds_oid({Catalog.Lit(Catalog.MariaName(S.Database))}, CONCAT('proc/', r.mname)) = {arg(0)} OR master._tds_oid({Catalog.Lit(Catalog.MariaName(S.Database))}, r.mname) = {arg(0)} LIMIT 1)"
             Case "DB_ID" : Return If(a.Count = 0, $"master._tds_dbid({Param(S.Database)})", $"(SELECT d.database_id FROM {Catalog.View("sys", "databases", S.Database)} d WHERE d.name = {arg(0)})")
             Case "SERVERPROPERTY" : Return Param(E.ServerProperty(CStr(E.Eval(a(0)))))
-            Case "LOG" : If a.Count > 1 Then Return $"LOG({arg(1)}, {arg(0)})"
-            Case "ROUND" : If a.Count > 2 Then Return $"IF({arg(2)} = 0, ROUND({arg(0)}, {arg(1)}), TRUNCATE({arg(0)}, {arg(1)}))"
-            Case "FORMAT" : Return $"DATE_FORMAT({arg(0)}, {Catalog.Lit(NetToMariaFormat(CStr(E.Eval(a(1)))))})"
         End Select
         If E.IsUserFunction(Nothing, fc.FunctionName.Value) Then Return E.UserFunctionCall(Me, Nothing, fc)
         Dim distinct = If(fc.UniqueRowFilter = UniqueRowFilter.Distinct, "DISTINCT ", "")
         Return $"{name}({distinct}{args()}){over}"
-    End Function
-
-    Private Shared Function NetToMariaFormat(fmt As String) As String
-        Return fmt.Replace("yyyy", "%Y").Replace("yy", "%y").Replace("MM", "%m").Replace("dd", "%d").Replace("HH", "%H").Replace("hh", "%h").Replace("mm", "%i").Replace("ss", "%s")
     End Function
 
     Private Function Cast(x As ScalarExpression, t As SqlType, styleExpr As ScalarExpression) As String
