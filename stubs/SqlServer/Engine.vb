@@ -32,14 +32,6 @@ Public Class ReturnSignal
     End Sub
 End Class
 
-Public Class BreakSignal
-    Inherits Exception
-End Class
-
-Public Class ContinueSignal
-    Inherits Exception
-End Class
-
 Partial Public Class Engine
     Public Const Unnamed As String = "__unnamed_"
     Public ReadOnly S As Session
@@ -185,7 +177,7 @@ Partial Public Class Engine
     Private Shared ReadOnly StatementErrors As New HashSet(Of Integer) From {2627, 2601, 547, 515, 544, 545, 8101, 8152, 3701, 245, 8134, 1754, 4924, 3728, 2714, 1801, 50000}
 
     Private Shared Function IsStatementError(ex As Exception) As Boolean
-        If TypeOf ex Is ReturnSignal OrElse TypeOf ex Is BreakSignal OrElse TypeOf ex Is ContinueSignal Then Return False
+        If TypeOf ex Is ReturnSignal Then Return False
         If Not (TypeOf ex Is TSqlError OrElse TypeOf ex Is MySqlException) Then Return False
         Dim e = ToTSqlError(ex)
         Return e.Severity <= 16 AndAlso StatementErrors.Contains(e.Number)
@@ -219,16 +211,9 @@ Partial Public Class Engine
             Case TypeOf st Is WhileStatement
                 Dim w = DirectCast(st, WhileStatement)
                 While Test(w.Predicate)
-                    Try
-                        ExecStmt(w.Statement)
-                    Catch b As BreakSignal
-                        Exit While
-                    Catch c As ContinueSignal
-                    End Try
+                    ExecStmt(w.Statement)
                 End While
             Case TypeOf st Is BeginEndBlockStatement : ExecList(DirectCast(st, BeginEndBlockStatement).StatementList.Statements)
-            Case TypeOf st Is BreakStatement : Throw New BreakSignal()
-            Case TypeOf st Is ContinueStatement : Throw New ContinueSignal()
             Case TypeOf st Is ReturnStatement
                 Dim r = DirectCast(st, ReturnStatement)
                 Throw New ReturnSignal(If(r.Expression Is Nothing, 0, Convert.ToInt32(Eval(r.Expression))))
@@ -241,7 +226,7 @@ Partial Public Class Engine
                     Finally
                         S.TryDepth -= 1
                     End Try
-                Catch ex As Exception When Not (TypeOf ex Is ReturnSignal OrElse TypeOf ex Is BreakSignal OrElse TypeOf ex Is ContinueSignal)
+                Catch ex As Exception When Not TypeOf ex Is ReturnSignal
                     Sc.ErrorInfo = ToTSqlError(ex)
                     S.LastError = Sc.ErrorInfo.Number
                     ExecList(tc.CatchStatements.Statements)
@@ -267,7 +252,6 @@ Partial Public Class Engine
                         S.DateFormat = Convert.ToString(If(TypeOf g.Parameter Is ColumnReferenceExpression, DirectCast(g.Parameter, ColumnReferenceExpression).MultiPartIdentifier.Identifiers(0).Value, Eval(g.Parameter))).ToLowerInvariant()
                     End If
                 Next
-            Case TypeOf st Is SetIdentityInsertStatement : SetIdentityInsert(DirectCast(st, SetIdentityInsertStatement))
             Case TypeOf st Is UseStatement : S.UseDatabase(DirectCast(st, UseStatement).DatabaseName.Value)
             Case TypeOf st Is BeginTransactionStatement : S.BeginTran()
             Case TypeOf st Is CommitTransactionStatement : S.CommitTran()
@@ -713,15 +697,11 @@ Partial Public Class Engine
         If cols IsNot Nothing Then
             Dim shown = If(TypeOf spec.Target Is NamedTableReference, DirectCast(spec.Target, NamedTableReference).SchemaObject.BaseIdentifier.Value, target.Alias)
             Dim idCol = cols.Values.FirstOrDefault(Function(c) c.IsIdentity)
-            Dim explicitOn = idCol IsNot Nothing AndAlso S.IdentityInsert = IdentityKey(target)
             If colNames.Count = 0 Then
-                If explicitOn Then Throw New TSqlError(8101, $"An explicit value for the identity column in table '{shown}' can only be specified when a column list is used and IDENTITY_INSERT is ON.")
                 ' Without a column list the values go to the columns other than the IDENTITY and computed ones, in order.
                 If cols.Values.Any(Function(c) c.IsIdentity OrElse c.IsComputed) Then colNames = cols.Values.Where(Function(c) Not c.IsIdentity AndAlso Not c.IsComputed).Select(Function(c) c.Name).ToList()
             ElseIf idCol IsNot Nothing AndAlso colNames.Contains(idCol.Name, StringComparer.OrdinalIgnoreCase) Then
-                If Not explicitOn Then Throw New TSqlError(544, $"Cannot insert explicit value for identity column in table '{shown}' when IDENTITY_INSERT is set to OFF.")
-            ElseIf explicitOn Then
-                Throw New TSqlError(545, $"Explicit value must be specified for identity column in table '{shown}' either when IDENTITY_INSERT is set to ON or when a replication user is inserting into a NOT FOR REPLICATION identity column.")
+                Throw New TSqlError(544, $"Cannot insert explicit value for identity column in table '{shown}' when IDENTITY_INSERT is set to OFF.")
             End If
         End If
         If colNames.Count > 0 Then sb.Append(" (" & String.Join(", ", colNames.Select(Function(c) Catalog.Q(c))) & ")")
@@ -766,27 +746,6 @@ Partial Public Class Engine
         Dim tname = If(target.Table.StartsWith("#"), Catalog.Q(target.Table), Catalog.Q(target.Db) & "." & Catalog.Q(target.Table))
         Dim cols = String.Join(", ", spec.OutputClause.SelectColumns.Select(Function(c) sel.F(c)))
         RunQuery(sel, $"SELECT {cols} FROM {tname} AS `INSERTED` WHERE {Catalog.Q(idCol.Name)} BETWEEN {first} AND {first + n - 1} ORDER BY {Catalog.Q(idCol.Name)}")
-    End Sub
-
-    ''' <summary>The key of a table in Session.IdentityInsert: MariaDB database and table, in lower case.</summary>
-    Private Shared Function IdentityKey(t As Emitter.TableRef) As String
-        Return If(t.Table.StartsWith("#"), t.Table, t.Db & "." & t.Table).ToLowerInvariant()
-    End Function
-
-    ''' <summary>SET IDENTITY_INSERT: one table of the session at a time takes explicit IDENTITY values.</summary>
-    Private Sub SetIdentityInsert(st As SetIdentityInsertStatement)
-        Dim t = New Emitter(Me).RefOf(st.Table, Nothing)
-        Dim name = $"{If(st.Table.DatabaseIdentifier?.Value, S.Database)}.{If(st.Table.SchemaIdentifier?.Value, "dbo")}.{st.Table.BaseIdentifier.Value}"
-        If Not Catalog.Columns(S.Db, t.Db, t.Table).Values.Any(Function(c) c.IsIdentity) Then
-            Throw New TSqlError(8106, $"Table '{name}' does not have the identity property. Cannot perform SET operation.")
-        End If
-        If Not st.IsOn Then
-            If S.IdentityInsert = IdentityKey(t) Then S.IdentityInsert = Nothing
-        ElseIf S.IdentityInsert IsNot Nothing AndAlso S.IdentityInsert <> IdentityKey(t) Then
-            Throw New TSqlError(8107, $"IDENTITY_INSERT is already ON for table '{S.IdentityInsertName}'. Cannot perform SET operation for table '{name}'.")
-        Else
-            S.IdentityInsert = IdentityKey(t) : S.IdentityInsertName = name
-        End If
     End Sub
 
     Private Sub InsertExec(em As Emitter, spec As InsertSpecification, exec As ExecuteInsertSource)

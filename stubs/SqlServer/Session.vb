@@ -45,9 +45,6 @@ Public Class Session
     Public TranDescriptor As Long
     Public LastError As Integer
     Public DateFormat As String = "mdy"
-    ''' <summary>The table with SET IDENTITY_INSERT ON (Engine.IdentityKey), and its name for messages.</summary>
-    Public IdentityInsert As String
-    Public IdentityInsertName As String
     Public HasTempTables As Boolean
     Public TryDepth As Integer
     Public BatchFailed As Boolean
@@ -278,7 +275,7 @@ Public Class Session
         Try
             If TranCount > 0 Then Exec("ROLLBACK")
             TranCount = 0 : TranDescriptor = 0
-            NoCount = False : FmtOnly = False : Browse = False : DateFormat = "mdy" : IdentityInsert = Nothing
+            NoCount = False : FmtOnly = False : Browse = False : DateFormat = "mdy"
             Identity = DBNull.Value : RowCount = 0 : LastError = 0
             If HasTempTables Then
                 Db.Close()
@@ -294,12 +291,12 @@ Public Class Session
     End Sub
 
     ''' <summary>SET options made inside a procedure or dynamic SQL end with it, as on SQL Server.</summary>
-    Public Function SaveOptions() As (NoCount As Boolean, FmtOnly As Boolean, Browse As Boolean, IdentityInsert As String, IdentityInsertName As String)
-        Return (NoCount, FmtOnly, Browse, IdentityInsert, IdentityInsertName)
+    Public Function SaveOptions() As (NoCount As Boolean, FmtOnly As Boolean, Browse As Boolean)
+        Return (NoCount, FmtOnly, Browse)
     End Function
 
-    Public Sub RestoreOptions(o As (NoCount As Boolean, FmtOnly As Boolean, Browse As Boolean, IdentityInsert As String, IdentityInsertName As String))
-        NoCount = o.NoCount : FmtOnly = o.FmtOnly : Browse = o.Browse : IdentityInsert = o.IdentityInsert : IdentityInsertName = o.IdentityInsertName
+    Public Sub RestoreOptions(o As (NoCount As Boolean, FmtOnly As Boolean, Browse As Boolean))
+        NoCount = o.NoCount : FmtOnly = o.FmtOnly : Browse = o.Browse
     End Sub
 
     Public Sub Exec(sql As String)
