@@ -134,12 +134,6 @@ Public Class Emitter
             Case TypeOf x Is TryCastCall
                 Dim c = DirectCast(x, TryCastCall)
                 Return Cast(c.Parameter, SqlType.FromRef(c.DataType), Nothing)
-            Case TypeOf x Is TryConvertCall
-                Dim c = DirectCast(x, TryConvertCall)
-                Return Cast(c.Parameter, SqlType.FromRef(c.DataType), c.Style)
-            Case TypeOf x Is IIfCall
-                Dim c = DirectCast(x, IIfCall)
-                Return $"IF({Pred(c.Predicate)}, {F(c.ThenExpression)}, {F(c.ElseExpression)})"
             Case TypeOf x Is ParameterlessCall
                 Select Case DirectCast(x, ParameterlessCall).ParameterlessCallType
                     Case ParameterlessCallType.CurrentTimestamp : Return "NOW(3)"
@@ -208,10 +202,6 @@ Public Class Emitter
         Return sql
     End Function
 
-    Public Function Expr(x As ScalarExpression) As String
-        Return F(x)
-    End Function
-
     ' ------------------------------------------------------------------ names
 
     Public Function VarRef(name As String) As String
@@ -275,16 +265,8 @@ Public Class Emitter
             Case "@@ROWCOUNT" : Return Param(S.RowCount)
             Case "@@TRANCOUNT" : Return Param(S.TranCount)
             Case "@@ERROR" : Return Param(S.LastError)
-            Case "@@VERSION" : Return Param("Microsoft SQL Server 2019 (RTM) - 15.0.2000.5 (X64) (stand-in on MariaDB)")
-            Case "@@SERVERNAME" : Return Param(Program.ServerName)
-            Case "@@SERVICENAME" : Return Param("MSSQLSERVER")
-            Case "@@SPID" : Return Param(S.Spid)
             Case "@@FETCH_STATUS" : Return Param(E.Sc.FetchStatus)
-            Case "@@LANGUAGE" : Return Param("us_english")
-            Case "@@DATEFIRST" : Return "7"
-            Case "@@NESTLEVEL" : Return Param(E.Sc.Depth)
-            Case "@@MAX_PRECISION" : Return "38"
-            Case Else : Return "0"
+            Case Else : Throw New TSqlError(137, $"Must declare the scalar variable ""{name}"".")
         End Select
     End Function
 
@@ -404,7 +386,6 @@ Public Class Emitter
                 Return v.Type.Cls
             Case TypeOf x Is GlobalVariableExpression
                 Select Case DirectCast(x, GlobalVariableExpression).Name.ToUpperInvariant()
-                    Case "@@VERSION", "@@SERVERNAME", "@@SERVICENAME", "@@LANGUAGE" : Return "s"c
                     Case "@@IDENTITY" : Return "n"c
                     Case Else : Return "i"c
                 End Select
@@ -414,7 +395,6 @@ Public Class Emitter
             Case TypeOf x Is CastCall : Return SqlType.FromRef(DirectCast(x, CastCall).DataType).Cls
             Case TypeOf x Is ConvertCall : Return SqlType.FromRef(DirectCast(x, ConvertCall).DataType).Cls
             Case TypeOf x Is TryCastCall : Return SqlType.FromRef(DirectCast(x, TryCastCall).DataType).Cls
-            Case TypeOf x Is TryConvertCall : Return SqlType.FromRef(DirectCast(x, TryConvertCall).DataType).Cls
             Case TypeOf x Is ParenthesisExpression : Return TypeClass(DirectCast(x, ParenthesisExpression).Expression)
             Case TypeOf x Is UnaryExpression : Return TypeClass(DirectCast(x, UnaryExpression).Expression)
             Case TypeOf x Is LeftFunctionCall, TypeOf x Is RightFunctionCall : Return "s"c
@@ -449,9 +429,6 @@ Public Class Emitter
                 Next
                 Return "u"c
             Case TypeOf x Is NullIfExpression : Return TypeClass(DirectCast(x, NullIfExpression).FirstExpression)
-            Case TypeOf x Is IIfCall
-                Dim t = TypeClass(DirectCast(x, IIfCall).ThenExpression)
-                Return If(t <> "u"c, t, TypeClass(DirectCast(x, IIfCall).ElseExpression))
             Case TypeOf x Is ScalarSubquery
                 Dim q = TryCast(DirectCast(x, ScalarSubquery).QueryExpression, QuerySpecification)
                 If q Is Nothing OrElse q.SelectElements.Count = 0 Then Return "u"c
@@ -466,23 +443,17 @@ Public Class Emitter
             Case TypeOf x Is FunctionCall
                 Dim fc = DirectCast(x, FunctionCall)
                 Select Case fc.FunctionName.Value.ToUpperInvariant()
-                    Case "LTRIM", "RTRIM", "TRIM", "UPPER", "LOWER", "SUBSTRING", "REPLACE", "REPLICATE", "SPACE", "STR", "CHAR", "NCHAR", "QUOTENAME",
-                         "CONCAT", "CONCAT_WS", "STUFF", "REVERSE", "FORMAT", "DB_NAME", "OBJECT_NAME", "OBJECT_SCHEMA_NAME", "SCHEMA_NAME", "HOST_NAME",
-                         "APP_NAME", "SUSER_SNAME", "SUSER_NAME", "USER_NAME", "DATENAME", "STRING_AGG", "ERROR_MESSAGE", "ERROR_PROCEDURE", "SERVERPROPERTY",
-                         "LEFT", "RIGHT", "TRANSLATE", "STRING_ESCAPE", "SOUNDEX", "DATABASEPROPERTYEX", "OBJECT_DEFINITION"
+                    Case "LTRIM", "RTRIM", "TRIM", "UPPER", "LOWER", "SUBSTRING", "REPLACE", "CHAR", "NCHAR", "QUOTENAME",
+                         "OBJECT_NAME", "OBJECT_SCHEMA_NAME", "SERVERPROPERTY", "LEFT", "OBJECT_DEFINITION"
                         Return "s"c
-                    Case "LEN", "DATALENGTH", "CHARINDEX", "PATINDEX", "DATEDIFF", "DATEPART", "YEAR", "MONTH", "DAY", "COUNT", "COUNT_BIG", "ROW_NUMBER",
-                         "RANK", "DENSE_RANK", "NTILE", "ASCII", "UNICODE", "OBJECT_ID", "DB_ID", "ISNUMERIC", "ISDATE", "ERROR_NUMBER", "ERROR_SEVERITY",
-                         "ERROR_STATE", "ERROR_LINE", "COL_LENGTH", "SCHEMA_ID", "OBJECTPROPERTY", "COLUMNPROPERTY"
+                    Case "LEN", "CHARINDEX", "DATEDIFF", "YEAR", "MONTH", "COUNT", "OBJECT_ID", "DB_ID"
                         Return "i"c
-                    Case "SUM", "AVG", "ABS", "ROUND", "FLOOR", "CEILING", "POWER", "SQRT", "RAND", "PI", "EXP", "LOG", "LOG10", "SIGN", "SCOPE_IDENTITY",
-                         "IDENT_CURRENT", "SQUARE"
+                    Case "SUM", "ABS", "SCOPE_IDENTITY"
                         If fc.FunctionName.Value.ToUpperInvariant() = "SUM" AndAlso fc.Parameters.Count > 0 AndAlso TypeClass(fc.Parameters(0)) = "i"c Then Return "i"c
                         Return "n"c
-                    Case "GETDATE", "GETUTCDATE", "SYSDATETIME", "SYSUTCDATETIME", "SYSDATETIMEOFFSET", "DATEADD", "EOMONTH", "DATEFROMPARTS", "DATETIMEFROMPARTS"
+                    Case "GETDATE", "GETUTCDATE", "SYSDATETIME", "DATEADD"
                         Return "d"c
-                    Case "NEWID", "NEWSEQUENTIALID" : Return "g"c
-                    Case "ISNULL", "MAX", "MIN", "NULLIF", "COALESCE"
+                    Case "ISNULL", "MAX", "MIN", "COALESCE"
                         For Each a In fc.Parameters
                             Dim t = TypeClass(a)
                             If t <> "u"c Then Return t
@@ -596,20 +567,10 @@ Public Class Emitter
             Case "ISNULL" : Return $"IFNULL({arg(0)}, {arg(1)})"
             Case "GETDATE" : Return "NOW(3)"
             Case "GETUTCDATE" : Return "UTC_TIMESTAMP(3)"
-            Case "SYSDATETIME", "SYSDATETIMEOFFSET" : Return "NOW(6)"
-            Case "SYSUTCDATETIME" : Return "UTC_TIMESTAMP(6)"
+            Case "SYSDATETIME" : Return "NOW(6)"
             Case "LEN" : Return $"master._tds_int(CHAR_LENGTH(RTRIM({arg(0)})))"
-            Case "DATALENGTH" : Return $"master._tds_int(LENGTH({arg(0)}))"
             Case "CHARINDEX" : Return If(a.Count > 2, $"master._tds_int(LOCATE({arg(0)}, {arg(1)}, {arg(2)}))", $"master._tds_int(LOCATE({arg(0)}, {arg(1)}))")
-            Case "PATINDEX"
-                Return $"REGEXP_INSTR({arg(1)}, REPLACE(REPLACE(TRIM(BOTH '%' FROM {arg(0)}), '%', '.*'), '_', '.'))"
-            Case "REPLICATE" : Return $"REPEAT({arg(0)}, {arg(1)})"
-            Case "STR"
-                Dim len = If(a.Count > 1, arg(1), "10"), dec = If(a.Count > 2, arg(2), "0")
-                Return $"LPAD(CAST(ROUND({arg(0)}, {dec}) AS CHAR), {len}, ' ')"
             Case "CHAR", "NCHAR" : Return $"CHAR({arg(0)} USING utf8mb4)"
-            Case "UNICODE" : Return $"ORD({arg(0)})"
-            Case "STUFF" : Return $"INSERT({arg(0)}, {arg(1)}, {arg(2)}, {arg(3)})"
             Case "QUOTENAME"
                 Dim q = If(a.Count > 1, CStr(E.Eval(a(1))), "[")
                 Dim open = If(q = "]" OrElse q = "[" OrElse q = "", "[", q)
@@ -620,14 +581,11 @@ Public Class Emitter
                 If part = "MILLISECOND" Then Return $"TIMESTAMPADD(MICROSECOND, ({arg(1)}) * 1000, {arg(2)})"
                 If part = "DAYOFYEAR" OrElse part = "WEEKDAY" Then part = "DAY"
                 Return $"TIMESTAMPADD({part}, {arg(1)}, {DateOperand(a(2), True)})"
-            Case "DATEDIFF", "DATEDIFF_BIG"
+            Case "DATEDIFF"
                 Return "master._tds_int(" & DateDiff(a) & ")"
-            Case "DATEPART"
-                Return "master._tds_int(" & DatePartCall(a) & ")"
             Case "COUNT"
                 Dim d = If(fc.UniqueRowFilter = UniqueRowFilter.Distinct, "DISTINCT ", "")
                 Return $"master._tds_int(COUNT({d}{args()}){over})"
-            Case "ROW_NUMBER", "RANK", "DENSE_RANK", "NTILE" : Return $"master._tds_int({name}({args()}){over})"
         End Select
         Return Func2(fc, name, a, arg, args, over)
     End Function
@@ -649,38 +607,10 @@ Public Class Emitter
                 End Select
     End Function
 
-    Private Function DatePartCall(a As IList(Of ScalarExpression)) As String
-                Dim part = DatePart(a(0))
-                Dim d = DateOperand(a(1), True)
-                Select Case part
-                    Case "DAY" : Return $"DAYOFMONTH({d})"
-                    Case "WEEKDAY" : Return $"DAYOFWEEK({d})"
-                    Case "WEEK" : Return $"WEEK({d}, 0) + 1"
-                    Case "MILLISECOND" : Return $"FLOOR(MICROSECOND({d}) / 1000)"
-                    Case Else : Return $"{part}({d})"
-                End Select
-    End Function
-
     Private Function Func2(fc As FunctionCall, name As String, a As IList(Of ScalarExpression), arg As Func(Of Integer, String), args As Func(Of String), over As String) As String
         Select Case name
-            Case "DATENAME"
-                Dim part = DatePart(a(0))
-                Dim d = DateOperand(a(1), True)
-                If part = "MONTH" Then Return $"MONTHNAME({d})"
-                If part = "WEEKDAY" Then Return $"DAYNAME({d})"
-                Return $"CAST({If(part = "DAY", "DAYOFMONTH", part)}({d}) AS CHAR)"
-            Case "DAY" : Return $"master._tds_int(DAYOFMONTH({DateOperand(a(0), True)}))"
             Case "YEAR", "MONTH" : Return $"master._tds_int({name}({DateOperand(a(0), True)}))"
-            Case "EOMONTH"
-                Return If(a.Count > 1, $"LAST_DAY(TIMESTAMPADD(MONTH, {arg(1)}, {arg(0)}))", $"LAST_DAY({arg(0)})")
-            Case "DATEFROMPARTS" : Return $"STR_TO_DATE(CONCAT_WS('-', {arg(0)}, {arg(1)}, {arg(2)}), '%Y-%c-%e')"
-            Case "ISDATE" : Return $"IF(CAST({arg(0)} AS DATETIME) IS NULL, 0, 1)"
-            Case "ISNUMERIC"
-                Return $"IF(CAST({arg(0)} AS CHAR) REGEXP '^[[:space:]]*[-+]?([0-9]+[.]?[0-9]*|[.][0-9]+)([eE][-+]?[0-9]+)?[[:space:]]*$', 1, 0)"
-            Case "NEWID", "NEWSEQUENTIALID" : Return "UPPER(UUID())"
             Case "SCOPE_IDENTITY" : Return $"CAST({Param(E.Sc.ScopeIdentity)} AS DECIMAL(38,0))"
-            Case "IDENT_CURRENT" : Return Param(E.IdentCurrent(CStr(E.Eval(a(0)))))
-            Case "IDENT_SEED", "IDENT_INCR" : Return "1"
             Case "OBJECT_ID"
                 If E.IsConstant(a(0)) Then
                     Return Param(E.ObjectId(Convert.ToString(E.Eval(a(0))), If(a.Count > 1, Convert.ToString(E.Eval(a(1))), Nothing)))
@@ -691,103 +621,22 @@ Public Class Emitter
                 Return $"(SELECT o.{If(name = "OBJECT_NAME", "name", "schema_name")} FROM {Catalog.View("sys", "objects", db)} o WHERE o.object_id = {arg(0)} LIMIT 1)"
             Case "OBJECT_DEFINITION"
                 Return $"(SELECT r.definition FROM {Catalog.Q(Catalog.MariaName(S.Database))}.{Catalog.Q(Catalog.Registry)} r WHERE master._tds_oid({Catalog.Lit(Catalog.MariaName(S.Database))}, CONCAT('proc/', r.mname)) = {arg(0)} OR master._tds_oid({Catalog.Lit(Catalog.MariaName(S.Database))}, r.mname) = {arg(0)} LIMIT 1)"
-            Case "OBJECTPROPERTY"
-                Dim prop = CStr(E.Eval(a(1))).ToLowerInvariant()
-                Dim type = If(prop.Contains("table"), "U", If(prop.Contains("view"), "V", If(prop.Contains("procedure"), "P", "")))
-                Return $"(SELECT IF(o.type = {Catalog.Lit(type)}, 1, 0) FROM {Catalog.View("sys", "objects", S.Database)} o WHERE o.object_id = {arg(0)} LIMIT 1)"
-            Case "SCHEMA_NAME"
-                If a.Count = 0 Then Return Param("dbo")
-                Return $"(SELECT s.name FROM {Catalog.View("sys", "schemas", S.Database)} s WHERE s.schema_id = {arg(0)} LIMIT 1)"
-            Case "SCHEMA_ID"
-                If a.Count = 0 Then Return "1"
-                Return $"(SELECT s.schema_id FROM {Catalog.View("sys", "schemas", S.Database)} s WHERE s.name = {arg(0)} LIMIT 1)"
-            Case "DB_NAME"
-                If a.Count = 0 Then Return Param(S.Database)
-                Return $"(SELECT d.name FROM {Catalog.View("sys", "databases", S.Database)} d WHERE d.database_id = {arg(0)} LIMIT 1)"
             Case "DB_ID" : Return If(a.Count = 0, $"master._tds_dbid({Param(S.Database)})", $"(SELECT d.database_id FROM {Catalog.View("sys", "databases", S.Database)} d WHERE d.name = {arg(0)})")
-            Case "SUSER_SNAME", "SUSER_NAME", "SYSTEM_USER", "ORIGINAL_LOGIN" : Return Param(S.LoginName)
-            Case "USER_NAME", "CURRENT_USER" : Return Param("dbo")
-            Case "HOST_NAME" : Return Param(Environment.MachineName)
-            Case "APP_NAME" : Return Param("")
             Case "SERVERPROPERTY" : Return Param(E.ServerProperty(CStr(E.Eval(a(0)))))
-            Case "DATABASEPROPERTYEX", "DATABASEPROPERTY" : Return Param(E.DatabaseProperty(CStr(E.Eval(a(1)))))
-            Case "COL_LENGTH"
-                Return Param(E.ColLength(CStr(E.Eval(a(0))), CStr(E.Eval(a(1)))))
-            Case "COUNT_BIG" : name = "COUNT"
-            Case "SQUARE" : Return $"POW({arg(0)}, 2)"
-            Case "ATN2" : Return $"ATAN2({arg(0)}, {arg(1)})"
-            Case "LOG" : If a.Count > 1 Then Return $"LOG({arg(1)}, {arg(0)})"
-            Case "ROUND" : If a.Count > 2 Then Return $"IF({arg(2)} = 0, ROUND({arg(0)}, {arg(1)}), TRUNCATE({arg(0)}, {arg(1)}))"
-            Case "CHOOSE" : Return $"ELT({args()})"
-            Case "STRING_AGG" : Return $"GROUP_CONCAT({arg(0)} SEPARATOR {arg(1)})"
-            Case "FORMAT" : Return $"DATE_FORMAT({arg(0)}, {Catalog.Lit(NetToMariaFormat(CStr(E.Eval(a(1)))))})"
-            Case "ERROR_MESSAGE" : Return Param(E.Sc.ErrorInfo?.Message)
-            Case "ERROR_NUMBER" : Return Param(E.Sc.ErrorInfo?.Number)
-            Case "ERROR_SEVERITY" : Return Param(E.Sc.ErrorInfo?.Severity)
-            Case "ERROR_STATE" : Return Param(E.Sc.ErrorInfo?.State)
-            Case "ERROR_LINE" : Return Param(If(E.Sc.ErrorInfo Is Nothing, CObj(DBNull.Value), 1))
-            Case "ERROR_PROCEDURE" : Return Param(If(E.Sc.ErrorInfo Is Nothing, CObj(DBNull.Value), E.Sc.ProcName))
-            Case "TRY_PARSE", "PARSE" : Return Generic(fc)
-            Case "GETANSINULL" : Return "1"
         End Select
         If E.IsUserFunction(Nothing, fc.FunctionName.Value) Then Return E.UserFunctionCall(Me, Nothing, fc)
         Dim distinct = If(fc.UniqueRowFilter = UniqueRowFilter.Distinct, "DISTINCT ", "")
         Return $"{name}({distinct}{args()}){over}"
     End Function
 
-    Private Shared Function NetToMariaFormat(fmt As String) As String
-        Return fmt.Replace("yyyy", "%Y").Replace("yy", "%y").Replace("MM", "%m").Replace("dd", "%d").Replace("HH", "%H").Replace("hh", "%h").Replace("mm", "%i").Replace("ss", "%s")
-    End Function
-
-    Private Shared Function StyleFormat(style As Integer) As String
-        Select Case style
-            Case 1 : Return "%m/%d/%y"
-            Case 101 : Return "%m/%d/%Y"
-            Case 2 : Return "%y.%m.%d"
-            Case 102 : Return "%Y.%m.%d"
-            Case 3 : Return "%d/%m/%y"
-            Case 103 : Return "%d/%m/%Y"
-            Case 4 : Return "%d.%m.%y"
-            Case 104 : Return "%d.%m.%Y"
-            Case 5 : Return "%d-%m-%y"
-            Case 105 : Return "%d-%m-%Y"
-            Case 6 : Return "%d %b %y"
-            Case 106 : Return "%d %b %Y"
-            Case 7 : Return "%b %d, %y"
-            Case 107 : Return "%b %d, %Y"
-            Case 8, 108, 24 : Return "%H:%i:%s"
-            Case 10 : Return "%m-%d-%y"
-            Case 110 : Return "%m-%d-%Y"
-            Case 11 : Return "%y/%m/%d"
-            Case 111 : Return "%Y/%m/%d"
-            Case 12 : Return "%y%m%d"
-            Case 112 : Return "%Y%m%d"
-            Case 13, 113 : Return "%d %b %Y %H:%i:%s.%f"
-            Case 14, 114 : Return "%H:%i:%s.%f"
-            Case 20, 120 : Return "%Y-%m-%d %H:%i:%s"
-            Case 21, 121, 25 : Return "%Y-%m-%d %H:%i:%s.%f"
-            Case 23 : Return "%Y-%m-%d"
-            Case 126, 127 : Return "%Y-%m-%dT%H:%i:%s.%f"
-            Case Else : Return Nothing
-        End Select
-    End Function
-
     Private Function Cast(x As ScalarExpression, t As SqlType, styleExpr As ScalarExpression) As String
         Dim src = TypeClass(x)
-        Dim style As Integer = -1
-        If styleExpr IsNot Nothing Then style = Convert.ToInt32(E.Eval(styleExpr))
+        If styleExpr IsNot Nothing Then Throw New TSqlError(50000, "CONVERT with a style is not supported by the stand-in.")
         Dim v = F(x)
         Select Case t.Cls
             Case "s"c
-                If src = "d"c OrElse (style >= 0 AndAlso src = "u"c AndAlso StyleFormat(style) IsNot Nothing) Then
-                    Dim fmt = If(style >= 0, StyleFormat(style), Nothing)
-                    Dim text As String
-                    If fmt Is Nothing Then
-                        text = $"CONCAT(DATE_FORMAT({v}, '%b '), LPAD(DAY({v}), 2, ' '), DATE_FORMAT({v}, ' %Y '), LPAD(DATE_FORMAT({v}, '%l:%i'), 5, ' '), DATE_FORMAT({v}, '%p'))"
-                    Else
-                        text = $"DATE_FORMAT({v}, {Catalog.Lit(fmt)})"
-                        If fmt.EndsWith("%f") Then text = $"LEFT({text}, CHAR_LENGTH({text}) - 3)"
-                    End If
+                If src = "d"c Then
+                    Dim text = $"CONCAT(DATE_FORMAT({v}, '%b '), LPAD(DAY({v}), 2, ' '), DATE_FORMAT({v}, ' %Y '), LPAD(DATE_FORMAT({v}, '%l:%i'), 5, ' '), DATE_FORMAT({v}, '%p'))"
                     Return If(t.Length > 0, $"LEFT({text}, {t.Length})", text)
                 End If
                 If src = "n"c AndAlso (x.GetType() Is GetType(NumericLiteral) OrElse TypeOf x Is ColumnReferenceExpression) Then
@@ -795,9 +644,6 @@ Public Class Emitter
                 End If
                 Return $"CAST({v} AS {t.CastTarget()})"
             Case "d"c
-                If src = "s"c AndAlso style >= 0 AndAlso StyleFormat(style) IsNot Nothing Then
-                    Return $"CAST(STR_TO_DATE({v}, {Catalog.Lit(StyleFormat(style).Replace(".%f", ""))}) AS {t.CastTarget()})"
-                End If
                 If TypeOf x Is StringLiteral Then Return $"CAST({DateOperand(x, True)} AS {t.CastTarget()})"
                 Return $"CAST({v} AS {t.CastTarget()})"
             Case "i"c

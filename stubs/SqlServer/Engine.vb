@@ -40,14 +40,6 @@ Public Class ReturnSignal
     End Sub
 End Class
 
-Public Class BreakSignal
-    Inherits Exception
-End Class
-
-Public Class ContinueSignal
-    Inherits Exception
-End Class
-
 Partial Public Class Engine
     Public Const Unnamed As String = "__unnamed_"
     Public ReadOnly S As Session
@@ -193,7 +185,7 @@ Partial Public Class Engine
     Private Shared ReadOnly StatementErrors As New HashSet(Of Integer) From {2627, 2601, 547, 515, 544, 545, 8101, 8152, 3701, 245, 8134, 1754, 4924, 3728, 2714, 1801, 50000}
 
     Private Shared Function IsStatementError(ex As Exception) As Boolean
-        If TypeOf ex Is ReturnSignal OrElse TypeOf ex Is BreakSignal OrElse TypeOf ex Is ContinueSignal Then Return False
+        If TypeOf ex Is ReturnSignal Then Return False
         If Not (TypeOf ex Is TSqlError OrElse TypeOf ex Is MySqlException) Then Return False
         Dim e = ToTSqlError(ex)
         Return e.Severity <= 16 AndAlso StatementErrors.Contains(e.Number)
@@ -216,10 +208,6 @@ Partial Public Class Engine
             Case TypeOf st Is DeclareTableVariableStatement : DeclareTableVariable(DirectCast(st, DeclareTableVariableStatement))
             Case TypeOf st Is SetVariableStatement
                 Dim sv = DirectCast(st, SetVariableStatement)
-                If sv.CursorDefinition IsNot Nothing Then
-                    Sc.Cursors(sv.Variable.Name) = New CursorState With {.Query = sv.CursorDefinition.Select}
-                    Return
-                End If
                 Assign(sv.Variable.Name, sv.AssignmentKind, Eval(sv.Expression))
             Case TypeOf st Is IfStatement
                 Dim i = DirectCast(st, IfStatement)
@@ -231,16 +219,9 @@ Partial Public Class Engine
             Case TypeOf st Is WhileStatement
                 Dim w = DirectCast(st, WhileStatement)
                 While Test(w.Predicate)
-                    Try
-                        ExecStmt(w.Statement)
-                    Catch b As BreakSignal
-                        Exit While
-                    Catch c As ContinueSignal
-                    End Try
+                    ExecStmt(w.Statement)
                 End While
             Case TypeOf st Is BeginEndBlockStatement : ExecList(DirectCast(st, BeginEndBlockStatement).StatementList.Statements)
-            Case TypeOf st Is BreakStatement : Throw New BreakSignal()
-            Case TypeOf st Is ContinueStatement : Throw New ContinueSignal()
             Case TypeOf st Is ReturnStatement
                 Dim r = DirectCast(st, ReturnStatement)
                 Throw New ReturnSignal(If(r.Expression Is Nothing, 0, Convert.ToInt32(Eval(r.Expression))))
@@ -253,14 +234,13 @@ Partial Public Class Engine
                     Finally
                         S.TryDepth -= 1
                     End Try
-                Catch ex As Exception When Not (TypeOf ex Is ReturnSignal OrElse TypeOf ex Is BreakSignal OrElse TypeOf ex Is ContinueSignal)
+                Catch ex As Exception When Not TypeOf ex Is ReturnSignal
                     Sc.ErrorInfo = ToTSqlError(ex)
                     S.LastError = Sc.ErrorInfo.Number
                     ExecList(tc.CatchStatements.Statements)
                 End Try
             Case TypeOf st Is PrintStatement
                 W.Message(False, 0, 1, 0, TdsType.ToText(Eval(DirectCast(st, PrintStatement).Expression)), Sc.ProcName, 1)
-            Case TypeOf st Is RaiseErrorStatement : RaiseError(DirectCast(st, RaiseErrorStatement))
             Case TypeOf st Is ThrowStatement
                 Dim t = DirectCast(st, ThrowStatement)
                 If t.ErrorNumber Is Nothing Then
@@ -280,26 +260,11 @@ Partial Public Class Engine
                         S.DateFormat = Convert.ToString(If(TypeOf g.Parameter Is ColumnReferenceExpression, DirectCast(g.Parameter, ColumnReferenceExpression).MultiPartIdentifier.Identifiers(0).Value, Eval(g.Parameter))).ToLowerInvariant()
                     End If
                 Next
-            Case TypeOf st Is SetTransactionIsolationLevelStatement
-                Dim lvl = DirectCast(st, SetTransactionIsolationLevelStatement).Level
-                Dim name = If(lvl = IsolationLevel.ReadUncommitted, "READ UNCOMMITTED", If(lvl = IsolationLevel.RepeatableRead, "REPEATABLE READ", If(lvl = IsolationLevel.Serializable, "SERIALIZABLE", "READ COMMITTED")))
-                S.Exec("SET SESSION TRANSACTION ISOLATION LEVEL " & name)
-            Case TypeOf st Is SetIdentityInsertStatement : SetIdentityInsert(DirectCast(st, SetIdentityInsertStatement))
-            Case TypeOf st Is SetOnOffStatement, TypeOf st Is SetRowCountStatement, TypeOf st Is SetTextSizeStatement
             Case TypeOf st Is UseStatement : S.UseDatabase(DirectCast(st, UseStatement).DatabaseName.Value)
             Case TypeOf st Is BeginTransactionStatement : S.BeginTran()
             Case TypeOf st Is CommitTransactionStatement : S.CommitTran()
             Case TypeOf st Is RollbackTransactionStatement
-                Dim rb = DirectCast(st, RollbackTransactionStatement)
-                If rb.Name IsNot Nothing AndAlso S.TranCount > 0 AndAlso _savepoints.Contains(rb.Name.Value) Then
-                    S.Exec("ROLLBACK TO SAVEPOINT " & Catalog.Q(rb.Name.Value))
-                Else
-                    S.RollbackTran()
-                End If
-            Case TypeOf st Is SaveTransactionStatement
-                Dim n = DirectCast(st, SaveTransactionStatement).Name.Value
-                S.Exec("SAVEPOINT " & Catalog.Q(n))
-                _savepoints.Add(n)
+                S.RollbackTran()
             Case TypeOf st Is ExecuteStatement : ExecExecute(DirectCast(st, ExecuteStatement))
             Case TypeOf st Is DeclareCursorStatement
                 Dim dc = DirectCast(st, DeclareCursorStatement)
@@ -309,38 +274,12 @@ Partial Public Class Engine
             Case TypeOf st Is CloseCursorStatement, TypeOf st Is DeallocateCursorStatement
                 Dim name = DirectCast(st, CursorStatement).Cursor.Name.Value
                 If TypeOf st Is DeallocateCursorStatement Then Sc.Cursors.Remove(name) Else If Sc.Cursors.ContainsKey(name) Then Sc.Cursors(name).Rows = Nothing
-            Case TypeOf st Is WaitForStatement
-                Dim wf = DirectCast(st, WaitForStatement)
-                Dim span As TimeSpan
-                If wf.WaitForOption = WaitForOption.Delay AndAlso TimeSpan.TryParse(TdsType.ToText(Eval(wf.Parameter)), span) Then Threading.Thread.Sleep(span)
             Case TypeOf st Is DbccStatement, TypeOf st Is CheckpointStatement, TypeOf st Is BackupTransactionLogStatement, TypeOf st Is AlterDatabaseStatement,
-                 TypeOf st Is GrantStatement, TypeOf st Is RevokeStatement, TypeOf st Is DenyStatement,
-                 TypeOf st Is CreateUserStatement, TypeOf st Is CreateLoginStatement, TypeOf st Is AlterTableConstraintModificationStatement,
-                 TypeOf st Is AlterTableSetStatement, TypeOf st Is AlterTableTriggerModificationStatement, TypeOf st Is AlterTableRebuildStatement,
-                 TypeOf st Is UpdateStatisticsStatement, TypeOf st Is KillStatement, TypeOf st Is GoToStatement,
-                 TypeOf st Is LabelStatement, TypeOf st Is ReconfigureStatement, TypeOf st Is AlterIndexStatement
+                 TypeOf st Is AlterTableTriggerModificationStatement
                 ' nothing to do on MariaDB
             Case Else
                 ExecDdl(st)
         End Select
-    End Sub
-
-    Private ReadOnly _savepoints As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
-
-    Private Sub RaiseError(r As RaiseErrorStatement)
-        Dim msgVal = Eval(r.FirstParameter)
-        Dim sev = Convert.ToInt32(Eval(r.SecondParameter))
-        Dim state = Convert.ToInt32(Eval(r.ThirdParameter))
-        Dim msg = TdsType.ToText(msgVal)
-        Dim args = r.OptionalParameters.Select(Function(p) Eval(p)).ToList()
-        Dim ai = 0
-        msg = RegularExpressions.Regex.Replace(msg, "%[-+ 0#]*\d*(\.\d+)?(l|h|I64)?[sdiuoxX]", Function(m)
-                                                                                         If ai >= args.Count Then Return "(null)"
-                                                                                         ai += 1
-                                                                                         Return TdsType.ToText(args(ai - 1))
-                                                                                     End Function)
-        If sev >= 11 Then Throw New TSqlError(50000, msg, sev, state)
-        W.Message(False, 50000, state, sev, msg, Sc.ProcName, 1)
     End Sub
 
     ' ------------------------------------------------------------------ variables
@@ -774,15 +713,11 @@ Partial Public Class Engine
         If cols IsNot Nothing Then
             Dim shown = If(TypeOf spec.Target Is NamedTableReference, DirectCast(spec.Target, NamedTableReference).SchemaObject.BaseIdentifier.Value, target.Alias)
             Dim idCol = cols.Values.FirstOrDefault(Function(c) c.IsIdentity)
-            Dim explicitOn = idCol IsNot Nothing AndAlso S.IdentityInsert = IdentityKey(target)
             If colNames.Count = 0 Then
-                If explicitOn Then Throw New TSqlError(8101, $"An explicit value for the identity column in table '{shown}' can only be specified when a column list is used and IDENTITY_INSERT is ON.")
                 ' Without a column list the values go to the columns other than the IDENTITY and computed ones, in order.
                 If cols.Values.Any(Function(c) c.IsIdentity OrElse c.IsComputed) Then colNames = cols.Values.Where(Function(c) Not c.IsIdentity AndAlso Not c.IsComputed).Select(Function(c) c.Name).ToList()
             ElseIf idCol IsNot Nothing AndAlso colNames.Contains(idCol.Name, StringComparer.OrdinalIgnoreCase) Then
-                If Not explicitOn Then Throw New TSqlError(544, $"Cannot insert explicit value for identity column in table '{shown}' when IDENTITY_INSERT is set to OFF.")
-            ElseIf explicitOn Then
-                Throw New TSqlError(545, $"Explicit value must be specified for identity column in table '{shown}' either when IDENTITY_INSERT is set to ON or when a replication user is inserting into a NOT FOR REPLICATION identity column.")
+                Throw New TSqlError(544, $"Cannot insert explicit value for identity column in table '{shown}' when IDENTITY_INSERT is set to OFF.")
             End If
         End If
         If colNames.Count > 0 Then sb.Append(" (" & String.Join(", ", colNames.Select(Function(c) Catalog.Q(c))) & ")")
@@ -827,27 +762,6 @@ Partial Public Class Engine
         Dim tname = If(target.Table.StartsWith("#"), Catalog.Q(target.Table), Catalog.Q(target.Db) & "." & Catalog.Q(target.Table))
         Dim cols = String.Join(", ", spec.OutputClause.SelectColumns.Select(Function(c) sel.F(c)))
         RunQuery(sel, $"SELECT {cols} FROM {tname} AS `INSERTED` WHERE {Catalog.Q(idCol.Name)} BETWEEN {first} AND {first + n - 1} ORDER BY {Catalog.Q(idCol.Name)}")
-    End Sub
-
-    ''' <summary>The key of a table in Session.IdentityInsert: MariaDB database and table, in lower case.</summary>
-    Private Shared Function IdentityKey(t As Emitter.TableRef) As String
-        Return If(t.Table.StartsWith("#"), t.Table, t.Db & "." & t.Table).ToLowerInvariant()
-    End Function
-
-    ''' <summary>SET IDENTITY_INSERT: one table of the session at a time takes explicit IDENTITY values.</summary>
-    Private Sub SetIdentityInsert(st As SetIdentityInsertStatement)
-        Dim t = New Emitter(Me).RefOf(st.Table, Nothing)
-        Dim name = $"{If(st.Table.DatabaseIdentifier?.Value, S.Database)}.{If(st.Table.SchemaIdentifier?.Value, "dbo")}.{st.Table.BaseIdentifier.Value}"
-        If Not Catalog.Columns(S.Db, t.Db, t.Table).Values.Any(Function(c) c.IsIdentity) Then
-            Throw New TSqlError(8106, $"Table '{name}' does not have the identity property. Cannot perform SET operation.")
-        End If
-        If Not st.IsOn Then
-            If S.IdentityInsert = IdentityKey(t) Then S.IdentityInsert = Nothing
-        ElseIf S.IdentityInsert IsNot Nothing AndAlso S.IdentityInsert <> IdentityKey(t) Then
-            Throw New TSqlError(8107, $"IDENTITY_INSERT is already ON for table '{S.IdentityInsertName}'. Cannot perform SET operation for table '{name}'.")
-        Else
-            S.IdentityInsert = IdentityKey(t) : S.IdentityInsertName = name
-        End If
     End Sub
 
     Private Sub InsertExec(em As Emitter, spec As InsertSpecification, exec As ExecuteInsertSource)
@@ -907,7 +821,7 @@ Partial Public Class Engine
         End Try
     End Function
 
-    ' ------------------------------------------------------------------ cursors
+    ' ------------------------------------------------------------------ cursors (BDCurrentVersion.sql's MINETRA_CORE_CFG_DOCS_DIC_DATOS)
 
     Private Sub OpenCursor(name As String)
         Dim c As CursorState = Nothing
@@ -920,14 +834,8 @@ Partial Public Class Engine
     Private Sub FetchCursor(f As FetchCursorStatement)
         Dim c As CursorState = Nothing
         If Not Sc.Cursors.TryGetValue(f.Cursor.Name.Value, c) OrElse c.Rows Is Nothing Then Throw New TSqlError(16917, $"Cursor is not open.")
-        Dim orient = If(f.FetchType Is Nothing, FetchOrientation.Next, f.FetchType.Orientation)
-        Select Case orient
-            Case FetchOrientation.First : c.Position = 0
-            Case FetchOrientation.Last : c.Position = c.Rows.Count - 1
-            Case FetchOrientation.Prior : c.Position -= 1
-            Case Else : c.Position += 1
-        End Select
-        If c.Position < 0 OrElse c.Position >= c.Rows.Count Then
+        c.Position += 1
+        If c.Position >= c.Rows.Count Then
             Sc.FetchStatus = -1
             Return
         End If

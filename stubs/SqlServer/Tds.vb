@@ -344,18 +344,6 @@ Public Class TdsType
         If TypeOf v Is Boolean Then Return If(CBool(v), "1", "0")
         Return Convert.ToString(v, Globalization.CultureInfo.InvariantCulture)
     End Function
-
-    ''' <summary>The T-SQL name of the type, as DECLARE would write it.</summary>
-    Public Function SqlName() As String
-        Select Case Kind
-            Case "decimal" : Return $"decimal({Precision},{Scale})"
-            Case "nvarchar" : Return If(Length < 0 OrElse Length > 4000, "nvarchar(max)", $"nvarchar({Math.Max(Length, 1)})")
-            Case "varbinary" : Return If(Length < 0 OrElse Length > 8000, "varbinary(max)", $"varbinary({Math.Max(Length, 1)})")
-            Case "guid" : Return "uniqueidentifier"
-            Case "datetime2", "time" : Return $"{Kind}({Scale})"
-            Case Else : Return Kind
-        End Select
-    End Function
 End Class
 
 ''' <summary>Reads request payloads: parameters of RPC calls with their TYPE_INFO.</summary>
@@ -536,8 +524,10 @@ Public Class TdsReader
             Dim days = U16(), mins = U16()
             Return New DateTime(1900, 1, 1).AddDays(days).AddMinutes(mins)
         End If
+        ' A datetime counts 1/300 s; MariaDB keeps DATETIME(3), so the value is taken to the millisecond it is stored
+        ' as: read back and sent again (a data adapter's original values), it is the same 1/300 s and compares equal.
         Dim d = I32(), t = I32()
-        Return New DateTime(1900, 1, 1).AddDays(d).AddTicks(CLng(Math.Round(t * 10000000.0 / 300)))
+        Return New DateTime(1900, 1, 1).AddDays(d).AddMilliseconds(Math.Round(t * 10.0 / 3))
     End Function
 
     Private Function ReadMoney(len As Integer) As Decimal
