@@ -4,6 +4,7 @@ Imports LORVAVEX.EVRERA.DataAccess
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects
+Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks
 
 Public Class EbookBooksTests
 
@@ -37,6 +38,7 @@ Public Class EbookBooksTests
     ' verify, while the clients book looks for its book and fails without one.
     <Fact>
     Public Sub DefaultBookHelpsAreVerifiedOnlyForTheNamedBook()
+        ProjectDatabases.Prepare("helps")
         Dim Books As New CLS_Book
         Books.VerifyDefaultBookHelps("ePresupuesto")
         Dim Failure As Exception = Assert.ThrowsAny(Of Exception)(Sub() Books.VerifyDefaultBookHelps(" eclient "))
@@ -48,6 +50,22 @@ Public Class EbookBooksTests
     Private Shared Function Scalar(Sql As String) As Object
         Return SqlHelper.ExecuteScalar(Sql, [GLOBAL].CONFIG.SystemConnectionString)
     End Function
+
+    Private Shared InstalledConfig As LORVAVEX.EVRERA.BusinessLayer.CLS_Config99
+
+    ''' <summary>
+    ''' A project whose internal books the installer has installed as Program.Iniciar does (made on first use, then
+    ''' shared by the book-family tests); [GLOBAL].CONFIG points at it.
+    ''' </summary>
+    Private Shared Sub InstalledBooks()
+        [GLOBAL].gUsuario = New CLS_USUARIO With {.Login = "admin", .Iniciales = "ADM", .Nombre = "Administrador"}
+        If InstalledConfig Is Nothing Then
+            ProjectDatabases.Prepare("books")
+            Call New CLS_InternalBook_StructVerification With {.ProgressTable = New Data.GeneralTables.ProgressTableDataTable}.ExecuteBookVerification()
+            InstalledConfig = [GLOBAL].CONFIG
+        End If
+        [GLOBAL].CONFIG = InstalledConfig
+    End Sub
 
     ' Job 1: the internal-book installation finds every book class and creates the template (text fields in DOC_GRL01,
     ' numbers in Doc_Num03), the CL_LIBROS row and the tables named after the book with a column for every field. Every
@@ -93,6 +111,334 @@ Public Class EbookBooksTests
         Dim FieldCount As Integer = CInt(Scalar(Saved))
         Installer.ExecuteBookVerification()
         Assert.Equal(FieldCount, CInt(Scalar(Saved)))
+    End Sub
+
+    ' ---- One job per book family, on the project whose internal books are installed (InstalledBooks) ----
+
+    ''' <summary>Two rows in the header table of a book that has no data code of its own, through the engine's book dataset.</summary>
+    Private Shared Sub AddRows(Book As String, Field As String, ParamArray Values() As Object)
+        Dim Data As New CLS_BookDataset(Book)
+        For Each Value As Object In Values
+            Dim Row As DataRow = Data.HeaderTable.NewRow()
+            Row(Field) = Value
+            Data.HeaderTable.Rows.Add(Row)
+        Next
+        Data.Update()
+    End Sub
+
+    ' HR books describe only their template: their rows are stored and found through the engine by the book's name.
+    <Fact>
+    Public Sub HumanResourcesBookStoresAndFindsItsRows()
+        InstalledBooks()
+        AddRows(CLS_RH_Idiomas.m_BookName, "RH_Idiomas_Sist", "Inglés", "Francés")
+        Dim Read As New CLS_BookDataset(CLS_RH_Idiomas.m_BookName, "RH_Idiomas_Sist = 'Francés'")
+        Assert.Equal(1, Read.HeaderTable.Rows.Count)
+        Assert.Equal("Francés", Read.HeaderTable.Rows(0)("RH_Idiomas_Sist").ToString().Trim())
+    End Sub
+
+    ' Indicator books likewise; each row is tied to its book.
+    <Fact>
+    Public Sub IndicatorBookStoresAndFindsItsRows()
+        InstalledBooks()
+        AddRows(CLS_IND_METASEM.m_BookName, "IND_CLAVE", "S01", "S02")
+        Dim Read As New CLS_BookDataset(CLS_IND_METASEM.m_BookName, "IND_CLAVE = 'S02'")
+        Assert.Equal(1, Read.HeaderTable.Rows.Count)
+        Assert.Equal(New CLS_Book().GetBook(CLS_IND_METASEM.m_BookName).Id, CInt(Read.HeaderTable.Rows(0)("CVE_BLOQ")))
+    End Sub
+
+    ' Signature cycle: the signers of a group are saved, listed by group and read back by Id or initials.
+    <Fact>
+    Public Sub SignersAreSavedListedByGroupAndReadBack()
+        InstalledBooks()
+        Dim Signers As New CLS_UsuariosFirmantesBAL
+        Dim First As Integer = Signers.Save(New CLS_UsuariosFirmantesInfo With {.IdUsuario = 7, .Iniciales = "LVG", .Nombre = "Laura Vega", .IdGrupo = 3})
+        Signers.Save(New CLS_UsuariosFirmantesInfo With {.IdUsuario = 8, .Iniciales = "OBR", .Nombre = "Ana O'Brien", .IdGrupo = 4})
+        Assert.Equal(1, Signers.GetEntityObjects(3).Rows.Count)
+        Dim Read As CLS_UsuariosFirmantesInfo = Signers.GetEntityObject(First)
+        Assert.Equal("Laura Vega", Read.Nombre)
+        Assert.Equal(7, Read.IdUsuario)
+        Assert.Equal(First, Read.Id)
+    End Sub
+
+    ' Schedule: an appointment (type Llamada, user, date) is saved, found among the system schedule's appointments, read
+    ' back and sent by mail to the SMTP sink; one without an activity type is refused.
+    <Fact>
+    Public Sub AppointmentIsSavedFoundReadBackAndMailed()
+        InstalledBooks()
+        Dim Schedule As New CLS_ScheduleAppointment
+        Dim Comment As String = "Llamar a O'Brien " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim Appointment As New CLS_ScheduleAppointmentInfo With {.ActivityTypeName = "Llamada", .AssignedUser = "LVG", .Comment = Comment,
+            .StartDate = New Date(2026, 3, 9, 10, 0, 0), .StartHour = 10, .ScheduleConfigCode = CLS_ScheduleAppointment.m_BookName}
+        Dim Id As Integer = Schedule.Save(Appointment)
+        Schedule.Save(New CLS_ScheduleAppointmentInfo With {.ActivityTypeName = "Visita", .AssignedUser = "OBR", .ScheduleConfigCode = CLS_ScheduleAppointment.m_BookName})
+        Dim Found As CLS_ScheduleAppointmentInfo = Schedule.FindBy(New CLS_ScheduleAppointmentInfo With {.AssignedUser = "LVG"}).Single()
+        Assert.Equal(Id, CInt(Found.Id))
+        Dim Read As CLS_ScheduleAppointmentInfo = Schedule.GetEntityObject(Id)
+        Assert.Equal("Llamada", Read.ActivityTypeName)
+        Assert.Equal(Comment, Read.Comment)
+        Assert.Equal(New Date(2026, 3, 9), Read.StartDate.Date)
+        Assert.Contains("tipo de actividad", Assert.ThrowsAny(Of Exception)(Function() Schedule.Save(New CLS_ScheduleAppointmentInfo With {.AssignedUser = "LVG"})).Message)
+
+        Dim Address As String = "lvg" & Id & Guid.NewGuid().ToString("N").Substring(0, 6) & "@minetra.test"
+        Schedule.SendActivityByEmail(Read, New LORVAVEX.MINETRA.CoreFoundation.ABCP.EntityObjects.CLS_UserInfo With {.Email = Address, .UseMail = True},
+            New LORVAVEX.MINETRA.CoreFoundation.Welravia.EntityObjects.CLS_WelraviaConfigurationInfo With {.SmtpServer = "127.0.0.1",
+                .SmtpPort = CInt(Environment.GetEnvironmentVariable("LORVAVEX_SMTP_PORT")), .SmtpLogin = "agenda@minetra.test", .SmtpPass = "x"})
+        Dim Mail As String = IO.Directory.GetFiles(IO.Path.Combine(Environment.GetEnvironmentVariable("LORVAVEX_SERVERS_DIR"), "mail", "new")).
+            Select(Function(f) IO.File.ReadAllText(f)).Single(Function(m) m.Contains("X-RcptTo: " & Address))
+        Assert.Contains("Subject: Recordatorio Agenda APROVE", Mail)
+    End Sub
+
+    ' Policies and accounts: project variables (the policy series SINF/POLIZAS/SERIE) are saved, found by program,
+    ' section and name and read back by Id; a variable without a name is refused; the accounting systems and the policy
+    ' capture configurations are listed and read back.
+    <Fact>
+    Public Sub ProjectVariablesAndAccountingSystemsAreSavedAndReadBack()
+        InstalledBooks()
+        Dim Variables As New CLS_ProjectVariableBAL
+        Dim Id As Integer = Variables.Save(New CLS_ProjectVariableInfo With {.ProgramName = "SINF", .SectionName = "POLIZAS", .VariableName = "SERIE", .TextoValue = "PD-O'B", .NumeroValue = 12})
+        Variables.Save(New CLS_ProjectVariableInfo With {.ProgramName = "SINF", .SectionName = "POLIZAS", .VariableName = "FOLIO", .NumeroValue = 7})
+        Dim Found As CLS_ProjectVariableInfo = Variables.GetProjectVariable("SINF", "POLIZAS", "SERIE")
+        Assert.Equal(Id, Found.Id)
+        Assert.Equal("PD-O'B", Variables.GetProjectVariable(Id).TextoValue)
+        Assert.Equal(12.0, Variables.GetProjectVariable(Id).NumeroValue)
+        Assert.Contains("nombre de la variable", Assert.ThrowsAny(Of Exception)(Function() Variables.Save(New CLS_ProjectVariableInfo With {.ProgramName = "SINF", .VariableName = Nothing})).Message)
+
+        Dim Systems As New CLS_AccountingSystemBAL
+        Dim SystemId As Integer = Systems.Save(New CLS_AccountingSystemInfo With {.Clave = "SC1", .Nombre = "Contabilidad general", .IdCatalogoCuentas = 4})
+        Systems.Save(New CLS_AccountingSystemInfo With {.Clave = "SC2", .Nombre = "Consolidada"})
+        Assert.Equal(2, Systems.GetEntityObjects().Count)
+        Assert.Equal(SystemId, Systems.GetEntityObjects("SC1").Id)
+        Assert.Equal(4, Systems.GetEntityObjects(SystemId).IdCatalogoCuentas)
+
+        ' Policy capture configurations (their fields' configuration is hidden, so they are written by the data layer).
+        Dim Policies As New CLS_PolicyBAL
+        Dim PolicyId As Integer = New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.InternalBooks.CLS_PolicyDAL().Insert(
+            New CLS_PolicyConfigInfo With {.Code = "PD", .Name = "Diario de O'Brien", .AccountingSystemId = SystemId})
+        Call New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.InternalBooks.CLS_PolicyDAL().Insert(New CLS_PolicyConfigInfo With {.Code = "PE", .Name = "Egresos"})
+        Assert.Equal(2, Policies.GetAllConfigurations().Count)
+        Assert.Equal(PolicyId, Policies.GetPolicyInfo("PD").Id)
+        Assert.Equal("Diario de O'Brien", Policies.GetPolicyInfo(PolicyId).Name)
+    End Sub
+
+    ' Facturak: the general configuration and the series are read by their own data layer from the books the installer
+    ' made (the invoices module writes them; here the engine does).
+    <Fact>
+    Public Sub FacturakConfigurationAndPaymentSeriesAreRead()
+        InstalledBooks()
+        Dim Data As New CLS_BookDataset(LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.Facturak.CLS_GeneralConfigBook.m_BookName)
+        Dim Row As DataRow = Data.HeaderTable.NewRow()
+        Row("ID_CONFIG") = 5
+        Row("MOSTRARFHAGENERARCFD") = 1
+        Row("MODOAGENCIASAUTO") = 0
+        Row("CHKFECONTABILIZACION") = 0
+        Row("EN_PRODUCCION") = 1
+        Row("REGIMEN_FISCAL") = "601"
+        Data.HeaderTable.Rows.Add(Row)
+        Data.Update()
+        Dim Config = New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.Facturak.CLS_GeneralConfigDAL().GetGeneralConfiguracion()
+        Assert.Equal(5, Config.Id)
+        Assert.True(Config.MostrarFhaGenerarCFD)
+        Assert.True(Config.CFDIEnProduccion)
+        Assert.Equal("601", Config.RegimenFiscal)
+        AddRows("Series_0", "Id", 1, 2)
+        AddRows("Asignacion_0", "serie", 2, 2)
+        Dim Series As DataTable = New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.Facturak.CLS_SerieDAL().GetSeriesPAG()
+        Assert.Equal(2, Series.Rows.Count)
+        Assert.Equal(2, CInt(Series.Rows(0)("Id")))
+        Assert.Equal(2, New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.Facturak.CLS_SerieDAL().GetSeriesBookIds().Count)
+    End Sub
+
+    ' SQL triggers: two definitions are saved and read back by code and by Id.
+    <Fact>
+    Public Sub TriggerDefinitionsAreSavedAndReadBack()
+        InstalledBooks()
+        Dim Triggers As New CLS_TriggersSQL_BAL
+        Dim Id As Integer = Triggers.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_TriggersSQL_Info With {
+            .Code = "TRG1", .Name = "Bitácora de O'Brien", .BookNameTrigger = "CONTRATOS", .TriggerScript = "SELECT 1", .IsTriggerInserted = True})
+        Triggers.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_TriggersSQL_Info With {.Code = "TRG2", .Name = "Otro", .BookNameTrigger = "VENTAS"})
+        Dim Read = Triggers.GetEntityObjectsByCode("TRG1")
+        Assert.Equal(Id, Read.Id)
+        Assert.Equal("Bitácora de O'Brien", Read.Name)
+        Assert.True(Read.IsTriggerInserted)
+        Assert.Equal("VENTAS", Triggers.GetEntityObjects(Triggers.GetEntityObjectsByCode("TRG2").Id).BookNameTrigger)
+    End Sub
+
+    ' OLAP cube: two field settings are saved, found by cube and read back; one without a caption is refused.
+    <Fact>
+    Public Sub CubeFieldSettingsAreSavedFoundAndReadBack()
+        InstalledBooks()
+        Dim Id As Integer = CLS_OLAPCubeFieldCfg.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_OLAPCubeFieldsCfgInfo With {
+            .OLAPCubeId = 2, .FieldName = "Importe", .Caption = "Importe total"})
+        CLS_OLAPCubeFieldCfg.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_OLAPCubeFieldsCfgInfo With {.OLAPCubeId = 3, .FieldName = "Cliente", .Caption = "Cliente"})
+        Dim Found = New CLS_OLAPCubeFieldCfg().FindBy(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_OLAPCubeFieldsCfgInfo With {.OLAPCubeId = 2}).Single()
+        Assert.Equal(Id, Found.Id)
+        Assert.Equal("Importe total", CLS_OLAPCubeFieldCfg.GetEntityObject(Id).Caption)
+        Assert.Contains("descripción del campo", Assert.ThrowsAny(Of Exception)(Function() CLS_OLAPCubeFieldCfg.Save(
+            New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_OLAPCubeFieldsCfgInfo With {.OLAPCubeId = 2, .FieldName = "X"})).Message)
+    End Sub
+
+    ' e-layouts: two layouts are inserted and read back by their Id; an empty one is refused.
+    <Fact>
+    Public Sub LayoutsAreInsertedAndReadBack()
+        InstalledBooks()
+        Dim Layouts As New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.InternalBooks.CLS_eLayoutConfig_DAL
+        Dim Id As Integer = Layouts.Insert(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_eLayoutConfig_Info With {
+            .Name = "Nómina", .Description = "Layout de O'Brien", .FileExtention = "csv", .SeparationType = 1, .Separator = ",", .EndLine = "CRLF", .DecimalSeparator = "."})
+        Dim Other As Integer = Layouts.Insert(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_eLayoutConfig_Info With {.Name = "Bancos", .FileExtention = "txt", .SeparationType = 2})
+        Dim Read = Layouts.GetEntityObject(Id)
+        Assert.Equal(Id, Read.Id)
+        Assert.Equal("Layout de O'Brien", Read.Description)
+        Assert.Equal(1, Read.SeparationType)
+        Assert.Equal("txt", Layouts.GetEntityObject(Other).FileExtention)
+        Assert.Contains("ObjetoEntidad", Assert.ThrowsAny(Of Exception)(Function() Layouts.Insert(Nothing)).Message)
+    End Sub
+
+    ' Contact directory: two directories are saved, found by code and read back by Id; a second one with a code already
+    ' taken is refused.
+    <Fact>
+    Public Sub ContactDirectoriesAreSavedFoundAndReadBack()
+        InstalledBooks()
+        Dim Directories As New CLS_ContactDirectoryConfigBAL
+        Dim Id As Integer = Directories.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ContactDirectoryConfigInfo With {
+            .Code = "PROV", .Name = "Proveedores de O'Brien", .BookId = 4, .IsPublic = True})
+        Directories.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ContactDirectoryConfigInfo With {.Code = "CLI", .Name = "Clientes", .BookId = 5})
+        Assert.Equal(Id, Directories.GetId("PROV"))
+        Dim Read = Directories.GetDirectoryConfig(Id)
+        Assert.Equal("Proveedores de O'Brien", Read.Name)
+        Assert.True(Read.IsPublic)
+        Assert.Equal(5, Directories.GetDirectoryConfig("CLI").BookId)
+        Assert.Contains("Ya existe", Assert.ThrowsAny(Of Exception)(Function() Directories.Save(
+            New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ContactDirectoryConfigInfo With {.Code = "PROV", .Name = "Otro", .BookId = 4})).Message)
+    End Sub
+
+    ' Buttons: two process buttons are saved, found by program, section and prompt and read back; one without a
+    ' program is refused.
+    <Fact>
+    Public Sub ProcessButtonsAreSavedFoundAndReadBack()
+        InstalledBooks()
+        Dim Buttons As New CLS_Button
+        Dim Id As Integer = Buttons.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ButtonInfo With {
+            .ProgramName = "CONTRATOS", .ProgramSectionName = "Alta", .Prompt = "Imprimir", .Description = "Imprime el contrato de O'Brien", .StoredProcedure = "sp_imprime"})
+        Buttons.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ButtonInfo With {.ProgramName = "CONTRATOS", .ProgramSectionName = "Alta", .Prompt = "Enviar"})
+        Dim Found = Buttons.GetEntityObject("CONTRATOS", "Alta", "Imprimir")
+        Assert.Equal(Id, Found.Id)
+        Assert.Equal("Imprime el contrato de O'Brien", Buttons.GetEntityObject(Id).Description)
+        Assert.Equal(2, Buttons.FindBy(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ButtonInfo With {.ProgramName = "CONTRATOS"}).Count)
+        Assert.ThrowsAny(Of Exception)(Function() Buttons.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ButtonInfo With {.ProgramSectionName = "Alta", .Prompt = "X"}))
+    End Sub
+
+    ' Dashboards: two dashboards are saved, found by name and read back by Id; one without a name is refused.
+    <Fact>
+    Public Sub DashboardsAreSavedFoundAndReadBack()
+        InstalledBooks()
+        Dim Dashboards As New CLS_DashboardBAL
+        Dim Id As Integer = Dashboards.Save(New CLS_DashboardInfo With {.Name = "Ventas de O'Brien", .Description = "Ventas", .XMLName = "ventas.xml", .XMLContent = "<tablero/>"}, Nothing)
+        Dashboards.Save(New CLS_DashboardInfo With {.Name = "Compras", .XMLName = "compras.xml", .XMLContent = "<tablero/>"}, Nothing)
+        Assert.Equal(Id, Dashboards.GetId("Ventas de O'Brien"))
+        Assert.Equal("<tablero/>", Dashboards.GetEntityObject(Id).XMLContent)
+        Assert.Contains("nombre del Tablero", Assert.ThrowsAny(Of Exception)(Function() Dashboards.Save(New CLS_DashboardInfo With {.XMLName = "x.xml", .XMLContent = "<t/>"}, Nothing)).Message)
+    End Sub
+
+    ' Integrator subsets: the subsets of two integrators are saved, found by integrator and read back by Id.
+    <Fact>
+    Public Sub IntegratorSubsetsAreSavedFoundAndReadBack()
+        InstalledBooks()
+        Dim Subsets As New CLS_SubConjuntosIntegradorBAL
+        Dim Id As Integer = Subsets.Save(New CLS_SubConjuntosIntegradorInfo With {.IntegradorId = 3, .SubconjuntoId = 9, .SubconjuntoName = "Clientes de O'Brien"})
+        Subsets.Save(New CLS_SubConjuntosIntegradorInfo With {.IntegradorId = 4, .SubconjuntoId = 9, .SubconjuntoName = "Otros"})
+        Assert.Equal(Id, Subsets.GetIdRelacion_IntegradorIdSubConjuntoId(3, 9))
+        Assert.Equal(3, Subsets.GetEntityObject(Id).IntegradorId)
+        Assert.Equal(1, Subsets.FindBy(New CLS_SubConjuntosIntegradorInfo With {.IntegradorId = 4}).Count)
+    End Sub
+
+    ''' <summary>The installed project with a module's default book verified through CLS_Book, as the module installers do.</summary>
+    Private Shared Sub InstalledDefaultBook(Book As Func(Of CLS_BookStructure))
+        InstalledBooks()
+        Dim Created As Boolean
+        Assert.True(New CLS_Book().VerifyBookStruct(Book(), Created) > 0)
+    End Sub
+
+    ' Clients: two clients are saved, found by RFC and read back by Id; an empty client is refused.
+    <Fact>
+    Public Sub ClientsAreSavedFoundAndReadBack()
+        InstalledDefaultBook(Function() New DefaultBooks.Client().GetClientsBookStructure("CRM"))
+        Dim Clients As New DefaultBooks.Client
+        Dim Id As Integer = Clients.Save(New DefaultBooks.CLS_ClientInfo With {.Clave = "C01", .RFC = "VNO010101AB1", .RazonSocial = "Viajes O'Brien", .CodigoPostal = "64000"})
+        Clients.Save(New DefaultBooks.CLS_ClientInfo With {.Clave = "C02", .RFC = "TNO020202CD2", .RazonSocial = "Turismo Norte"})
+        Dim Found As DefaultBooks.CLS_ClientInfo = Clients.GetClient("VNO010101AB1")
+        Assert.Equal(Id, Found.Id)
+        Assert.Equal("Viajes O'Brien", Clients.GetClient(CLng(Id)).RazonSocial)
+        Assert.Equal("64000", Found.CodigoPostal)
+        Assert.Contains("vacío", Assert.ThrowsAny(Of Exception)(Function() Clients.Save(Nothing)).Message)
+    End Sub
+
+    ' Suppliers: two suppliers are saved, found by RFC and read back by Id.
+    <Fact>
+    Public Sub SuppliersAreSavedFoundAndReadBack()
+        InstalledDefaultBook(Function() New DefaultBooks.CLS_SupplierBAL().GetBookStructure("CRM"))
+        Dim Suppliers As New DefaultBooks.CLS_SupplierBAL
+        Dim Id As Integer = Suppliers.Save(New DefaultBooks.CLS_SupplierInfo With {.Clave = "P01", .RFC = "PAP010101AB1", .RazonSocial = "Papelera O'Brien", .CveCtaContableExtra = "2101"})
+        Suppliers.Save(New DefaultBooks.CLS_SupplierInfo With {.Clave = "P02", .RFC = "TRA020202CD2", .RazonSocial = "Transportes"})
+        Assert.Equal(Id, Suppliers.GetEntityObjectByRfc("PAP010101AB1").Id)
+        Dim Read As DefaultBooks.CLS_SupplierInfo = Suppliers.GetSupplier(Id)
+        Assert.Equal("Papelera O'Brien", Read.RazonSocial)
+        Assert.Equal("2101", Read.CveCtaContableExtra)
+        Assert.Equal(2, Suppliers.GetSuppliers().Count)
+    End Sub
+
+    ' Employees: two employees are saved, found by RFC and by number and read back by Id; an empty one is refused.
+    <Fact>
+    Public Sub EmployeesAreSavedFoundAndReadBack()
+        InstalledDefaultBook(Function() New DefaultBooks.CLS_EmployeeBAL().GetEmployeeBookStructure("Nomina"))
+        Dim Employees As New DefaultBooks.CLS_EmployeeBAL
+        Dim Id As Integer = Employees.Save(New DefaultBooks.CLS_EmployeeInfo With {.RFC = "VEGL800101AB1", .Nombre = "Laura O'Brien", .NumEmpleado = "101", .Puesto = "Contadora", .FechaInicioRelLaboral = New Date(2020, 1, 6)})
+        Employees.Save(New DefaultBooks.CLS_EmployeeInfo With {.RFC = "PEAN810202CD2", .Nombre = "Andrés Pérez", .NumEmpleado = "102", .FechaInicioRelLaboral = New Date(2021, 3, 1)})
+        Assert.Equal(Id, Employees.GetEmployee("VEGL800101AB1").Id)
+        Assert.Equal("Andrés Pérez", Employees.GetEmployeeByNumEmpleado("102").Nombre)
+        Assert.Equal("Contadora", Employees.GetEmployee(CLng(Id)).Puesto)
+        Assert.ThrowsAny(Of Exception)(Function() Employees.Save(Nothing))
+    End Sub
+
+    ' Company: the company record is saved and read back with its fiscal address; a second record is numbered after it.
+    <Fact>
+    Public Sub CompanyIsSavedAndReadBack()
+        InstalledDefaultBook(Function() New DefaultBooks.CLS_CompaniaBAL().GetCompanyInfoBookStructure("Facturak"))
+        Dim Company As New DefaultBooks.CLS_CompaniaBAL
+        Dim Info As New DefaultBooks.CLS_CompaniaInfo With {.Rfc = "AAA010101AAA", .RazonSocial = "Hoteles O'Brien", .Telefono = "8181818181"}
+        Info.DomicilioFical.Calle = "Hidalgo"
+        Info.DomicilioFical.CodigoPostal = "64000"
+        Dim Id As Integer = Company.Save(Info)
+        Dim Second As Integer = Company.Save(New DefaultBooks.CLS_CompaniaInfo With {.Rfc = "BBB020202BBB", .RazonSocial = "Otra"})
+        Dim Read As DefaultBooks.CLS_CompaniaInfo = Company.GetCompaniaInfo()
+        Assert.Equal(Id, Read.Id)
+        Assert.Equal("Hoteles O'Brien", Read.RazonSocial)
+        Assert.Equal("Hidalgo", Read.DomicilioFical.Calle)
+        Assert.Equal(Second, Company.GetDocumentNumber())
+    End Sub
+
+    ' Products: two products are inserted, found by code and read back by Id.
+    <Fact>
+    Public Sub ProductsAreInsertedFoundAndReadBack()
+        InstalledBooks()
+        Dim Products As New LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.DefaultBooks.CLS_ProductDAO
+        Dim Id As Integer = Products.Insert(New DefaultBooks.CLS_ProductInfo With {.Code = "P01", .Name = "Café de O'Brien", .Price = 35.5D})
+        Products.Insert(New DefaultBooks.CLS_ProductInfo With {.Code = "P02", .Name = "Té"})
+        Assert.Equal(Id, CInt(Products.GetEntityObject("P01").Id))
+        Dim Read As DefaultBooks.CLS_ProductInfo = Products.GetEntityObject(CLng(Id))
+        Assert.Equal("Café de O'Brien", Read.Name)
+        Assert.Equal(2, Products.FindBy(New DefaultBooks.CLS_ProductInfo()).Count)
+    End Sub
+
+    ' Workers: the workers' book is created through its structure with its table, whose columns are its template's fields
+    ' (verifying the book's helps finds its number fields by name).
+    <Fact>
+    Public Sub WorkersBookIsCreatedWithItsTable()
+        InstalledDefaultBook(Function() New DefaultBooks.Trabajador().GetClientsBookStructure("Nomina"))
+        Dim Table As String = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.Functions.GetHeaderTableName(DefaultBooks.Trabajador.BookName)
+        Dim Columns As DataColumnCollection = SqlHelper.GetTableWithNoData(Table, [GLOBAL].CONFIG.SystemConnectionString).Columns
+        For Each Field As CLS_Template_Fields In DefaultBooks.Trabajador.ClientsFieldCollection()
+            Assert.True(Columns.Contains(Field.FieldName), Field.FieldName)
+        Next
     End Sub
 
     ' Job 2: a module's default book is verified through CLS_Book: the first time it is created (template, CL_LIBROS

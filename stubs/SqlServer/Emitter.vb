@@ -134,12 +134,6 @@ Public Class Emitter
             Case TypeOf x Is TryCastCall
                 Dim c = DirectCast(x, TryCastCall)
                 Return Cast(c.Parameter, SqlType.FromRef(c.DataType), Nothing)
-            Case TypeOf x Is TryConvertCall
-                Dim c = DirectCast(x, TryConvertCall)
-                Return Cast(c.Parameter, SqlType.FromRef(c.DataType), c.Style)
-            Case TypeOf x Is IIfCall
-                Dim c = DirectCast(x, IIfCall)
-                Return $"IF({Pred(c.Predicate)}, {F(c.ThenExpression)}, {F(c.ElseExpression)})"
             Case TypeOf x Is ParameterlessCall
                 Select Case DirectCast(x, ParameterlessCall).ParameterlessCallType
                     Case ParameterlessCallType.CurrentTimestamp : Return "NOW(3)"
@@ -206,10 +200,6 @@ Public Class Emitter
         End While
         If i >= 0 AndAlso toks(i).TokenType = TSqlTokenType.Exists Then sql = "EXISTS " & sql
         Return sql
-    End Function
-
-    Public Function Expr(x As ScalarExpression) As String
-        Return F(x)
     End Function
 
     ' ------------------------------------------------------------------ names
@@ -405,7 +395,6 @@ Public Class Emitter
             Case TypeOf x Is CastCall : Return SqlType.FromRef(DirectCast(x, CastCall).DataType).Cls
             Case TypeOf x Is ConvertCall : Return SqlType.FromRef(DirectCast(x, ConvertCall).DataType).Cls
             Case TypeOf x Is TryCastCall : Return SqlType.FromRef(DirectCast(x, TryCastCall).DataType).Cls
-            Case TypeOf x Is TryConvertCall : Return SqlType.FromRef(DirectCast(x, TryConvertCall).DataType).Cls
             Case TypeOf x Is ParenthesisExpression : Return TypeClass(DirectCast(x, ParenthesisExpression).Expression)
             Case TypeOf x Is UnaryExpression : Return TypeClass(DirectCast(x, UnaryExpression).Expression)
             Case TypeOf x Is LeftFunctionCall, TypeOf x Is RightFunctionCall : Return "s"c
@@ -440,9 +429,6 @@ Public Class Emitter
                 Next
                 Return "u"c
             Case TypeOf x Is NullIfExpression : Return TypeClass(DirectCast(x, NullIfExpression).FirstExpression)
-            Case TypeOf x Is IIfCall
-                Dim t = TypeClass(DirectCast(x, IIfCall).ThenExpression)
-                Return If(t <> "u"c, t, TypeClass(DirectCast(x, IIfCall).ElseExpression))
             Case TypeOf x Is ScalarSubquery
                 Dim q = TryCast(DirectCast(x, ScalarSubquery).QueryExpression, QuerySpecification)
                 If q Is Nothing OrElse q.SelectElements.Count = 0 Then Return "u"c
@@ -457,12 +443,12 @@ Public Class Emitter
             Case TypeOf x Is FunctionCall
                 Dim fc = DirectCast(x, FunctionCall)
                 Select Case fc.FunctionName.Value.ToUpperInvariant()
-                    Case "LTRIM", "RTRIM", "TRIM", "UPPER", "LOWER", "SUBSTRING", "REPLACE", "SPACE", "STR", "CHAR", "NCHAR", "QUOTENAME",
-                         "CONCAT", "REVERSE", "FORMAT", "OBJECT_NAME", "OBJECT_SCHEMA_NAME", "SERVERPROPERTY", "LEFT", "RIGHT", "OBJECT_DEFINITION"
+                    Case "LTRIM", "RTRIM", "TRIM", "UPPER", "LOWER", "SUBSTRING", "REPLACE", "CHAR", "NCHAR", "QUOTENAME",
+                         "OBJECT_NAME", "OBJECT_SCHEMA_NAME", "SERVERPROPERTY", "LEFT", "OBJECT_DEFINITION"
                         Return "s"c
-                    Case "LEN", "CHARINDEX", "DATEDIFF", "YEAR", "MONTH", "COUNT", "ROW_NUMBER", "RANK", "DENSE_RANK", "OBJECT_ID", "DB_ID", "ISNUMERIC", "ISDATE"
+                    Case "LEN", "CHARINDEX", "DATEDIFF", "YEAR", "MONTH", "COUNT", "OBJECT_ID", "DB_ID"
                         Return "i"c
-                    Case "SUM", "AVG", "ABS", "ROUND", "CEILING", "SQRT", "LOG", "SCOPE_IDENTITY"
+                    Case "SUM", "ABS", "SCOPE_IDENTITY"
                         If fc.FunctionName.Value.ToUpperInvariant() = "SUM" AndAlso fc.Parameters.Count > 0 AndAlso TypeClass(fc.Parameters(0)) = "i"c Then Return "i"c
                         Return "n"c
                     Case "GETDATE", "GETUTCDATE", "SYSDATETIME", "DATEADD"
@@ -584,9 +570,6 @@ Public Class Emitter
             Case "SYSDATETIME" : Return "NOW(6)"
             Case "LEN" : Return $"master._tds_int(CHAR_LENGTH(RTRIM({arg(0)})))"
             Case "CHARINDEX" : Return If(a.Count > 2, $"master._tds_int(LOCATE({arg(0)}, {arg(1)}, {arg(2)}))", $"master._tds_int(LOCATE({arg(0)}, {arg(1)}))")
-            Case "STR"
-                Dim len = If(a.Count > 1, arg(1), "10"), dec = If(a.Count > 2, arg(2), "0")
-                Return $"LPAD(CAST(ROUND({arg(0)}, {dec}) AS CHAR), {len}, ' ')"
             Case "CHAR", "NCHAR" : Return $"CHAR({arg(0)} USING utf8mb4)"
             Case "QUOTENAME"
                 Dim q = If(a.Count > 1, CStr(E.Eval(a(1))), "[")
@@ -603,7 +586,6 @@ Public Class Emitter
             Case "COUNT"
                 Dim d = If(fc.UniqueRowFilter = UniqueRowFilter.Distinct, "DISTINCT ", "")
                 Return $"master._tds_int(COUNT({d}{args()}){over})"
-            Case "ROW_NUMBER", "RANK", "DENSE_RANK" : Return $"master._tds_int({name}({args()}){over})"
         End Select
         Return Func2(fc, name, a, arg, args, over)
     End Function
@@ -628,9 +610,6 @@ Public Class Emitter
     Private Function Func2(fc As FunctionCall, name As String, a As IList(Of ScalarExpression), arg As Func(Of Integer, String), args As Func(Of String), over As String) As String
         Select Case name
             Case "YEAR", "MONTH" : Return $"master._tds_int({name}({DateOperand(a(0), True)}))"
-            Case "ISDATE" : Return $"IF(CAST({arg(0)} AS DATETIME) IS NULL, 0, 1)"
-            Case "ISNUMERIC"
-                Return $"IF(CAST({arg(0)} AS CHAR) REGEXP '^[[:space:]]*[-+]?([0-9]+[.]?[0-9]*|[.][0-9]+)([eE][-+]?[0-9]+)?[[:space:]]*$', 1, 0)"
             Case "SCOPE_IDENTITY" : Return $"CAST({Param(E.Sc.ScopeIdentity)} AS DECIMAL(38,0))"
             Case "OBJECT_ID"
                 If E.IsConstant(a(0)) Then
@@ -644,68 +623,20 @@ Public Class Emitter
                 Return $"(SELECT r.definition FROM {Catalog.Q(Catalog.MariaName(S.Database))}.{Catalog.Q(Catalog.Registry)} r WHERE master._tds_oid({Catalog.Lit(Catalog.MariaName(S.Database))}, CONCAT('proc/', r.mname)) = {arg(0)} OR master._tds_oid({Catalog.Lit(Catalog.MariaName(S.Database))}, r.mname) = {arg(0)} LIMIT 1)"
             Case "DB_ID" : Return If(a.Count = 0, $"master._tds_dbid({Param(S.Database)})", $"(SELECT d.database_id FROM {Catalog.View("sys", "databases", S.Database)} d WHERE d.name = {arg(0)})")
             Case "SERVERPROPERTY" : Return Param(E.ServerProperty(CStr(E.Eval(a(0)))))
-            Case "LOG" : If a.Count > 1 Then Return $"LOG({arg(1)}, {arg(0)})"
-            Case "ROUND" : If a.Count > 2 Then Return $"IF({arg(2)} = 0, ROUND({arg(0)}, {arg(1)}), TRUNCATE({arg(0)}, {arg(1)}))"
-            Case "FORMAT" : Return $"DATE_FORMAT({arg(0)}, {Catalog.Lit(NetToMariaFormat(CStr(E.Eval(a(1)))))})"
         End Select
         If E.IsUserFunction(Nothing, fc.FunctionName.Value) Then Return E.UserFunctionCall(Me, Nothing, fc)
         Dim distinct = If(fc.UniqueRowFilter = UniqueRowFilter.Distinct, "DISTINCT ", "")
         Return $"{name}({distinct}{args()}){over}"
     End Function
 
-    Private Shared Function NetToMariaFormat(fmt As String) As String
-        Return fmt.Replace("yyyy", "%Y").Replace("yy", "%y").Replace("MM", "%m").Replace("dd", "%d").Replace("HH", "%H").Replace("hh", "%h").Replace("mm", "%i").Replace("ss", "%s")
-    End Function
-
-    Private Shared Function StyleFormat(style As Integer) As String
-        Select Case style
-            Case 1 : Return "%m/%d/%y"
-            Case 101 : Return "%m/%d/%Y"
-            Case 2 : Return "%y.%m.%d"
-            Case 102 : Return "%Y.%m.%d"
-            Case 3 : Return "%d/%m/%y"
-            Case 103 : Return "%d/%m/%Y"
-            Case 4 : Return "%d.%m.%y"
-            Case 104 : Return "%d.%m.%Y"
-            Case 5 : Return "%d-%m-%y"
-            Case 105 : Return "%d-%m-%Y"
-            Case 6 : Return "%d %b %y"
-            Case 106 : Return "%d %b %Y"
-            Case 7 : Return "%b %d, %y"
-            Case 107 : Return "%b %d, %Y"
-            Case 8, 108, 24 : Return "%H:%i:%s"
-            Case 10 : Return "%m-%d-%y"
-            Case 110 : Return "%m-%d-%Y"
-            Case 11 : Return "%y/%m/%d"
-            Case 111 : Return "%Y/%m/%d"
-            Case 12 : Return "%y%m%d"
-            Case 112 : Return "%Y%m%d"
-            Case 13, 113 : Return "%d %b %Y %H:%i:%s.%f"
-            Case 14, 114 : Return "%H:%i:%s.%f"
-            Case 20, 120 : Return "%Y-%m-%d %H:%i:%s"
-            Case 21, 121, 25 : Return "%Y-%m-%d %H:%i:%s.%f"
-            Case 23 : Return "%Y-%m-%d"
-            Case 126, 127 : Return "%Y-%m-%dT%H:%i:%s.%f"
-            Case Else : Return Nothing
-        End Select
-    End Function
-
     Private Function Cast(x As ScalarExpression, t As SqlType, styleExpr As ScalarExpression) As String
         Dim src = TypeClass(x)
-        Dim style As Integer = -1
-        If styleExpr IsNot Nothing Then style = Convert.ToInt32(E.Eval(styleExpr))
+        If styleExpr IsNot Nothing Then Throw New TSqlError(50000, "CONVERT with a style is not supported by the stand-in.")
         Dim v = F(x)
         Select Case t.Cls
             Case "s"c
-                If src = "d"c OrElse (style >= 0 AndAlso src = "u"c AndAlso StyleFormat(style) IsNot Nothing) Then
-                    Dim fmt = If(style >= 0, StyleFormat(style), Nothing)
-                    Dim text As String
-                    If fmt Is Nothing Then
-                        text = $"CONCAT(DATE_FORMAT({v}, '%b '), LPAD(DAY({v}), 2, ' '), DATE_FORMAT({v}, ' %Y '), LPAD(DATE_FORMAT({v}, '%l:%i'), 5, ' '), DATE_FORMAT({v}, '%p'))"
-                    Else
-                        text = $"DATE_FORMAT({v}, {Catalog.Lit(fmt)})"
-                        If fmt.EndsWith("%f") Then text = $"LEFT({text}, CHAR_LENGTH({text}) - 3)"
-                    End If
+                If src = "d"c Then
+                    Dim text = $"CONCAT(DATE_FORMAT({v}, '%b '), LPAD(DAY({v}), 2, ' '), DATE_FORMAT({v}, ' %Y '), LPAD(DATE_FORMAT({v}, '%l:%i'), 5, ' '), DATE_FORMAT({v}, '%p'))"
                     Return If(t.Length > 0, $"LEFT({text}, {t.Length})", text)
                 End If
                 If src = "n"c AndAlso (x.GetType() Is GetType(NumericLiteral) OrElse TypeOf x Is ColumnReferenceExpression) Then
@@ -713,9 +644,6 @@ Public Class Emitter
                 End If
                 Return $"CAST({v} AS {t.CastTarget()})"
             Case "d"c
-                If src = "s"c AndAlso style >= 0 AndAlso StyleFormat(style) IsNot Nothing Then
-                    Return $"CAST(STR_TO_DATE({v}, {Catalog.Lit(StyleFormat(style).Replace(".%f", ""))}) AS {t.CastTarget()})"
-                End If
                 If TypeOf x Is StringLiteral Then Return $"CAST({DateOperand(x, True)} AS {t.CastTarget()})"
                 Return $"CAST({v} AS {t.CastTarget()})"
             Case "i"c

@@ -595,7 +595,8 @@ Namespace eBOOK.DataLayer.InternalBooks
 
                     If (Not String.IsNullOrEmpty(tableName)) Then
                         ' Crea la instancia para operar contra la entidad
-                        dmaScheduleAppointmentEntity = New CLS_ScheduleAppointmentInfo
+                        ' ModificationDate defaults to the moment an object is made, so the two defaults differ and are no filter.
+                        dmaScheduleAppointmentEntity = New CLS_ScheduleAppointmentInfo With {.ModificationDate = ScheduleAppointment.ModificationDate}
                         filter = New StringBuilder()
 
                         ' Actividad
@@ -796,7 +797,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                         End If
 
                         ' Añade el filtro de código de libro
-                        filter.Append(String.Format("{0}.{1}='{2}'", FieldNames.eBookDebug.ID, FieldNames.ScheduleAppointment.SCHEDULECONFIG, codeBook))
+                        filter.Append(String.Format("{0}.{1}='{2}'", tableName, FieldNames.ScheduleAppointment.SCHEDULECONFIG, codeBook))
 
                         ' Construye la sentencia
                         simpleSQLSentence = String.Format("SELECT * FROM {0} WHERE {1}",

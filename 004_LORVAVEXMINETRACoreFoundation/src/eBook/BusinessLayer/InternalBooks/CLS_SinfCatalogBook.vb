@@ -4,13 +4,22 @@ Namespace eBook.BusinessLayer.InternalBooks
     ''' <summary>
     ''' What the Sinf catalogue books (account types, months, years, search keys, movement types,
     ''' dashboard helps) share: their text fields, the seeding of their default rows and the help
-    ''' that lists them.
+    ''' that lists them. The books defined for their data layers take their fields from here too.
     ''' </summary>
     Friend Module CLS_SinfCatalogBook
 
         ''' <summary>One mandatory text field per name, in one column, in the header section.</summary>
         Friend Function TextFields(ByVal ParamArray FieldNames() As String) As CLS_Template_Field_Collection
+            Return BookFields(FieldNames, New String() {})
+        End Function
+
+        ''' <summary>
+        ''' The text fields (TEXTO, mandatory), then the number fields (NUMERO) and the date fields
+        ''' (FECHA), in one column, in the header section.
+        ''' </summary>
+        Friend Function BookFields(ByVal TextNames() As String, ByVal NumberNames() As String, Optional ByVal DateNames() As String = Nothing) As CLS_Template_Field_Collection
             Dim result As New CLS_Template_Field_Collection
+            Dim FieldNames() As String = TextNames.Concat(NumberNames).Concat(If(DateNames, New String() {})).ToArray()
             For idx As Integer = 0 To FieldNames.Length - 1
                 Dim fld As New CLS_Template_Fields
                 With fld
@@ -19,8 +28,8 @@ Namespace eBook.BusinessLayer.InternalBooks
                     .Coord_Y = 5 + 20 * idx
                     .Description = FieldNames(idx)
                     .FieldName = FieldNames(idx)
-                    .FieldType = "TEXTO"
-                    .isMandatory = True
+                    .FieldType = If(idx < TextNames.Length, "TEXTO", If(idx < TextNames.Length + NumberNames.Length, "NUMERO", "FECHA"))
+                    .isMandatory = idx < TextNames.Length
                     .Length = 250
                     .Letter = String.Empty
                     .Read_Only = False
@@ -30,6 +39,25 @@ Namespace eBook.BusinessLayer.InternalBooks
                 result.Add(fld)
             Next
             Return result
+        End Function
+
+        ''' <summary>
+        ''' Adds to Fields, below a book's own fields, the optional columns (no base field) its data layer
+        ''' writes and reads besides them; a name the book already has is left as it is.
+        ''' </summary>
+        Friend Function AddFields(ByVal Fields As CLS_Template_Field_Collection, ByVal TextNames() As String, ByVal NumberNames() As String, Optional ByVal DateNames() As String = Nothing) As CLS_Template_Field_Collection
+            Dim Names As New List(Of String)
+            For Each fld As CLS_Template_Fields In Fields
+                Names.Add(fld.FieldName.Trim.ToUpper)
+            Next
+            For Each fld As CLS_Template_Fields In BookFields(TextNames, NumberNames, DateNames)
+                If Names.Contains(fld.FieldName.ToUpper) Then Continue For
+                fld.BaseField = 0
+                fld.isMandatory = False
+                fld.Coord_Y += 20 * Fields.Count
+                Fields.Add(fld)
+            Next
+            Return Fields
         End Function
 
         ''' <summary>
