@@ -172,7 +172,7 @@ Public Class EbookEngineTests
     End Sub
 
     ' Job 14: a virtual book fed from an Excel file is created with its template (Clave the key, Nombre a text), its
-    ' CL_LIBROS row marked virtual and its key column; no book, no update.
+    ' CL_LIBROS row marked virtual and its key column, which the book loads again; no book, no update.
     <Fact>
     Public Sub VirtualBookIsCreatedFromItsFileColumns()
         ProjectDatabases.Prepare("vbook")
@@ -186,6 +186,9 @@ Public Class EbookEngineTests
         Assert.True(Created.IsVirtualBook)
         Assert.Equal(TemplateId, Created.TemplateId)
         Assert.Equal("Clave", SqlHelper.ExecuteScalar("SELECT LlaveTablaOrigen FROM CPR.CatConexionesVirtuales WHERE cve_bloq = " & Created.Id, [GLOBAL].CONFIG.SystemConnectionString))
+        Dim Loaded As New DataLayer.CLS_BookVirtual(Created.Id)
+        Assert.Equal({"Clave"}, Loaded.KeyCols.Select(Function(k) k.UKeyCol).ToArray())
+        Assert.Equal("clientes.xlsx", Loaded.KeyCols(0).FileName)
         Assert.ThrowsAny(Of Exception)(Function() CLS_BookVirtual.UpdateVirtualBook(0))
     End Sub
 

@@ -578,7 +578,7 @@ Namespace eBOOK.DataLayer
 
 
                     If sqlAND.Trim() <> String.Empty Then
-                        sqlAND = " WHERE " + sqlAND
+                        sqlAND = " WHERE 1 = 1" + sqlAND
                     End If
 
                     ' Results are ordered by cve_bloq, so the returned array follows block order.
