@@ -185,6 +185,7 @@ Public Class EbookEngineTests
         Dim Created As CLS_BookInfo = New CLS_Book().GetBook(New CLS_Book().GetId("CLIENTES_XLS"))
         Assert.True(Created.IsVirtualBook)
         Assert.Equal(TemplateId, Created.TemplateId)
+        Assert.Equal(2, CInt(SqlHelper.ExecuteScalar("SELECT COUNT(*) FROM DOC_CVE02 WHERE TemplateID = " & TemplateId, [GLOBAL].CONFIG.SystemConnectionString)))
         Assert.Equal("Clave", SqlHelper.ExecuteScalar("SELECT LlaveTablaOrigen FROM CPR.CatConexionesVirtuales WHERE cve_bloq = " & Created.Id, [GLOBAL].CONFIG.SystemConnectionString))
         Dim Loaded As New DataLayer.CLS_BookVirtual(Created.Id)
         Assert.Equal({"Clave"}, Loaded.KeyCols.Select(Function(k) k.UKeyCol).ToArray())

@@ -249,9 +249,9 @@ Public Class CLS_BookVirtual
                         Stru.Id_Doc = Me.FieldConfigurations(i).TemplateId
 
                         If Me.FieldConfigurations(i).IncludeColumn Then
-                            Stru.Inc_Col = "S"
+                            Stru.Inc_Col = "SI"
                         Else
-                            Stru.Inc_Col = "N"
+                            Stru.Inc_Col = "NO"
                         End If
 
                         If CBool(Me.FieldConfigurations(i).IsKeyColumn) Then
@@ -267,13 +267,13 @@ Public Class CLS_BookVirtual
                         ' The outer Select admits only these four types, so Tip_Col is always set.
                         Select Case Me.FieldConfigurations(i).ColumnType
                             Case CLS_Template_Fields.eFieldTypes.Clave
-                                Stru.Tip_Col = "CVE"
+                                Stru.Tip_Col = "CARACTER"
                             Case CLS_Template_Fields.eFieldTypes.Fecha
-                                Stru.Tip_Col = "FEC"
+                                Stru.Tip_Col = "FECHA"
                             Case CLS_Template_Fields.eFieldTypes.Numero
-                                Stru.Tip_Col = "N"
+                                Stru.Tip_Col = "NUMERO"
                             Case CLS_Template_Fields.eFieldTypes.Texto
-                                Stru.Tip_Col = "V"
+                                Stru.Tip_Col = "CARACTER"
                         End Select
 
                         Stru.Ult_Archivo = Me.FieldConfigurations(i).LastFileName
