@@ -212,7 +212,7 @@ Namespace eBOOK.DataLayer
             End If
             ' A book's own Id field (declared Autoincrementable) that the values leave empty takes the new record's number.
             Dim IdentityField As String = GetIdentityField(HeaderTable, ConnectionString)
-            Dim NumberId As Boolean = Not String.Equals(IdentityField, ModEnums.Fields.Id, StringComparison.OrdinalIgnoreCase) AndAlso getTableSchema(HeaderTable, ConnectionString).Columns.Contains(ModEnums.Fields.Id) AndAlso
+            Dim NumberId As Boolean = Not String.Equals(IdentityField, ModEnums.Fields.Id, StringComparison.OrdinalIgnoreCase) AndAlso getTableSchema("[" & HeaderTable & "]", ConnectionString).Columns.Contains(ModEnums.Fields.Id) AndAlso
                 Not Values.Exists(Function(v) v IsNot Nothing AndAlso String.Equals(v.FieldName, ModEnums.Fields.Id, StringComparison.OrdinalIgnoreCase) AndAlso Val(v.Value) <> 0)
 
             Using cn As New SqlConnection(ConnectionString)
@@ -229,7 +229,7 @@ Namespace eBOOK.DataLayer
                         NewId = CInt(cmd.ExecuteScalar())
                     End Using
                     If NumberId Then
-                        Using cmd As New SqlCommand(String.Format("UPDATE {0} SET [{1}] = @Id WHERE [{2}] = @Id", HeaderTable, ModEnums.Fields.Id, IdentityField), cn, tr)
+                        Using cmd As New SqlCommand(String.Format("UPDATE [{0}] SET [{1}] = @Id WHERE [{2}] = @Id", HeaderTable, ModEnums.Fields.Id, IdentityField), cn, tr)
                             cmd.Parameters.AddWithValue("@Id", NewId)
                             cmd.ExecuteNonQuery()
                         End Using
