@@ -451,7 +451,12 @@ Namespace eBook.BusinessLayer.InternalBooks
             End With
             TemplateFieldStructCollection.Add(TemplateFieldStruct)
 
-            Return TemplateFieldStructCollection
+            ' The columns the default row (UserCode) and CLS_ScheduleUserBookConfigurationDAL write and read.
+            Return CLS_SinfCatalogBook.AddFields(TemplateFieldStructCollection,
+                New String() {"UserCode", "NOMBRE", "APT_CURCFG_HRL", "APT_CURCFG_HRF", "APT_CURCFG_TIMESPAN", "APT_CURCFG_ANTDAY", "APT_CURCFG_VISEXP",
+                              "D_DU", "T_DU", "B_GR", "D_CO", "T_CO", "B_CO", "D_PR", "T_PR", "B_PR", "D_GR", "T_GR", "APT_CURCFG_COLORBACKGROUNDCA",
+                              "D_FI", "T_FI", "B_FI"},
+                New String() {"PCG_TYPE", "ACTIVE_VIEW_TYPE"})
         End Function
 
         ''' <summary>
