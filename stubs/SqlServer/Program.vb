@@ -89,7 +89,7 @@ Public Module Program
         Dim psi As New ProcessStartInfo(FindTool("mariadbd"),
             $"--no-defaults --datadir=""{dbDir}"" --socket=""{SocketPath}"" --skip-networking --tmpdir=""{DataDir}"" --pid-file=""{Path.Combine(DataDir, "mariadbd.pid")}"" " &
             $"--log-error=""{Path.Combine(DataDir, "mariadbd.err")}"" --lower_case_table_names=1 --skip-grant-tables " &
-            "--character-set-server=utf8mb4 --collation-server=utf8mb4_general_ci --innodb-buffer-pool-size=128M --max-connections=500" &
+            "--character-set-server=utf8mb4 --collation-server=utf8mb4_general_ci --innodb-buffer-pool-size=128M --max-connections=4000" &
             If(isRoot, " --user=root", ""))
         psi.UseShellExecute = False
         _mariadbd = Process.Start(psi)
