@@ -25,7 +25,8 @@ Public Class EbookEngineTests
         Assert.Null(CLS_View.FindBy(New CLS_View With {.Description = "NOTA DE CREDITO"}))
     End Sub
 
-    ' Job 13: a dashboard is stored in CONF20 with its name and configuration file and read back by its new id.
+    ' Job 13: a dashboard is stored in CONF20 with its name and configuration file, read back by its new id and found
+    ' by its name; a search needs its example.
     <Fact>
     Public Sub DashboardIsStoredAndReadBackById()
         ProjectDatabases.Prepare("dash")
@@ -44,6 +45,8 @@ Public Class EbookEngineTests
         Dim Costs As New LORVAVEX.MINETRA.CoreFoundation.eBook.CLS_TABLEROCONTROL(CostsId)
         Costs.getConfTablero()
         Assert.Equal("Costos", Costs.NOMBRE)
+        Assert.Equal(SalesId, DataLayer.CLS_EFCONF20.FindBy(New DataLayer.CLS_EFCONF20 With {.Nombre20 = "Ventas de O'Brien"}).Single().Id)
+        Assert.ThrowsAny(Of Exception)(Function() DataLayer.CLS_EFCONF20.FindBy(Nothing))
     End Sub
 
     ' Job 16: notes on a document's fields are stored with their new id, found by book and document, changed, and a
@@ -115,7 +118,8 @@ Public Class EbookEngineTests
     End Sub
 
     ' Job 17: the first ten values of a help over CL_LIBROS and over a book's own header table, whose rows are not
-    ' deleted; no help, no table.
+    ' deleted (a record deleted through CLS_Book_Document drops out); no help, no table. The book's last document
+    ' number is the highest saved, 0 while it is empty.
     <Fact>
     Public Sub TopTenHelpListsBooksAndRecords()
         ProjectDatabases.Prepare("help10")
@@ -131,15 +135,21 @@ Public Class EbookEngineTests
         Dim BookList As DataTable = Helps.GetTop10HelpTable(New CLS_TabEstInfo With {.TableName = "CL_LIBROS", .Field1 = "Nombre", .Field2 = "Descripcion"})
         Assert.Equal("Contratos", BookList.Select("Nombre = 'CONTRATOS'").Single()("Descripcion").ToString())
 
+        Assert.Equal(0, New CLS_Book().GetLastAssignedDocumentNumber(BookId))
+        Dim Numbers As New List(Of Integer)
         For Each Contract As String In {"C-2", "C-1"}
             Dim Doc As New CLS_Book_Document(New CLS_Book().GetBook(BookId))
             Dim Row As DataRow = Doc.dtEnc.NewRow()
             Row("Contrato") = Contract
             Doc.dtEnc.Rows.Add(Row)
-            Doc.Save()
+            Numbers.Add(Doc.Save())
         Next
+        Assert.Equal(Numbers.Max(), New CLS_Book().GetLastAssignedDocumentNumber(BookId))
+        Dim Deleted As New CLS_Book_Document(New CLS_Book().GetBook(BookId))
+        Deleted.SetNumDocto(Numbers(0))
+        Deleted.Delete()
         Dim Contracts As DataTable = Helps.GetTop10HelpTable(New CLS_TabEstInfo With {.TableName = "CONTRATOS", .Field1 = "Contrato"})
-        Assert.Equal({"C-1", "C-2"}, Contracts.Rows.Cast(Of DataRow).Select(Function(r) r("Contrato").ToString().Trim()).ToArray())
+        Assert.Equal({"C-1"}, Contracts.Rows.Cast(Of DataRow).Select(Function(r) r("Contrato").ToString().Trim()).ToArray())
         Assert.Null(Helps.GetTop10HelpTable(Nothing))
     End Sub
 

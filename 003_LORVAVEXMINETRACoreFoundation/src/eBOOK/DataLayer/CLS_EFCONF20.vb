@@ -818,9 +818,9 @@ Partial Public Class CLS_EFCONF20
                 '----Columna ColNumDoc20
                 If QDF Then
                     If sb.ToString.Trim = String.Empty Then
-                        sb.Append("  WHERE " & " BDColNumDoc20 like " & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.ColNumDoc20) & "")
+                        sb.Append("  WHERE " & " BDColNumDoc20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.ColNumDoc20) & "'")
                     Else
-                        sb.Append(" AND " & " BDColNumDoc20 like " & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.ColNumDoc20) & "")
+                        sb.Append(" AND " & " BDColNumDoc20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.ColNumDoc20) & "'")
                     End If
                 End If
                 '----Fin Columna ColNumDoc20
@@ -859,9 +859,9 @@ Partial Public Class CLS_EFCONF20
             'Revisa si viene el estatus
             If TableroComp.Estatus.Trim.ToUpper <> CONF20.Estatus.Trim.ToUpper Then
                 If sb.ToString.Trim = String.Empty Then
-                    sb.Append("  WHERE " & " BDEstatus like " & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.Estatus) & "")
+                    sb.Append("  WHERE " & " BDEstatus like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.Estatus) & "'")
                 Else
-                    sb.Append(" AND " & " BDEstatus like " & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.Estatus) & "")
+                    sb.Append(" AND " & " BDEstatus like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.Estatus) & "'")
                 End If
             End If
             '----Fin Estatus
@@ -869,9 +869,9 @@ Partial Public Class CLS_EFCONF20
             'Revisa si viene ForRep20
             If TableroComp.ForRep20.Trim.ToUpper <> CONF20.ForRep20.Trim.ToUpper Then
                     If sb.ToString.Trim = String.Empty Then
-                        sb.Append("  WHERE " & " BDForRep20 like " & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.ForRep20) & "")
+                        sb.Append("  WHERE " & " BDForRep20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.ForRep20) & "'")
                     Else
-                        sb.Append(" AND " & " BDForRep20 like " & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.ForRep20) & "")
+                        sb.Append(" AND " & " BDForRep20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.ForRep20) & "'")
                     End If
                 End If
                 '----Fin ForRep20
@@ -899,9 +899,9 @@ Partial Public Class CLS_EFCONF20
                 'Revisa si viene Nombre20
             If TableroComp.Nombre20.Trim.ToUpper <> CONF20.Nombre20.Trim.ToUpper Then
                     If sb.ToString.Trim = String.Empty Then
-                        sb.Append("  WHERE " & " BDNombre20 like " & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.Nombre20) & "")
+                        sb.Append("  WHERE " & " BDNombre20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.Nombre20) & "'")
                     Else
-                        sb.Append(" AND " & " BDNombre20 like " & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.Nombre20) & "")
+                        sb.Append(" AND " & " BDNombre20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.Nombre20) & "'")
                     End If
                 End If
                 '----Fin Nombre20
@@ -909,9 +909,9 @@ Partial Public Class CLS_EFCONF20
                 'Revisa si viene NomRep20
             If TableroComp.NomRep20.Trim.ToUpper <> CONF20.NomRep20.Trim.ToUpper Then
                     If sb.ToString.Trim = String.Empty Then
-                        sb.Append("  WHERE " & " BDNomRep20 like " & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.NomRep20) & "")
+                        sb.Append("  WHERE " & " BDNomRep20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.NomRep20) & "'")
                     Else
-                        sb.Append(" AND " & " BDNomRep20 like " & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.NomRep20) & "")
+                        sb.Append(" AND " & " BDNomRep20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.NomRep20) & "'")
                     End If
                 End If
                 '----Fin NomRep20
@@ -929,9 +929,9 @@ Partial Public Class CLS_EFCONF20
                 'Revisa si viene Procedure20
             If TableroComp.Procedure20.Trim.ToUpper <> CONF20.Procedure20.Trim.ToUpper Then
                     If sb.ToString.Trim = String.Empty Then
-                        sb.Append("  WHERE " & " BDProcedure20 like " & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.Procedure20) & "")
+                        sb.Append("  WHERE " & " BDProcedure20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.Procedure20) & "'")
                     Else
-                        sb.Append(" AND " & " BDProcedure20 like " & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.Procedure20) & "")
+                        sb.Append(" AND " & " BDProcedure20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.Procedure20) & "'")
                     End If
                 End If
                 '----Fin Procedure20
@@ -939,9 +939,9 @@ Partial Public Class CLS_EFCONF20
                 'Revisa si viene RutaXls20
             If TableroComp.RutaXls20.Trim.ToUpper <> CONF20.RutaXls20.Trim.ToUpper Then
                     If sb.ToString.Trim = String.Empty Then
-                        sb.Append("  WHERE " & " BDRutaXls20 like " & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.RutaXls20) & "")
+                        sb.Append("  WHERE " & " BDRutaXls20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.RutaXls20) & "'")
                     Else
-                        sb.Append(" AND " & " BDRutaXls20 like " & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.RutaXls20) & "")
+                        sb.Append(" AND " & " BDRutaXls20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.RutaXls20) & "'")
                     End If
                 End If
                 '----Fin RutaXls20
@@ -959,14 +959,14 @@ Partial Public Class CLS_EFCONF20
                 'Revisa si viene XlsFormateado20
             If TableroComp.XlsFormateado20.Trim.ToUpper <> CONF20.XlsFormateado20.Trim.ToUpper Then
                     If sb.ToString.Trim = String.Empty Then
-                        sb.Append("  WHERE " & " BDXlsFormateado20 like " & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.XlsFormateado20) & "")
+                        sb.Append("  WHERE " & " BDXlsFormateado20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.XlsFormateado20) & "'")
                     Else
-                        sb.Append(" AND " & " BDXlsFormateado20 like " & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.XlsFormateado20) & "")
+                        sb.Append(" AND " & " BDXlsFormateado20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.XlsFormateado20) & "'")
                     End If
                 End If
                 '----Fin XlsFormateado20
 
-                If sb.ToString.Trim <> String.Empty Then Temp1.Append(" (" & sb.ToString & ") ")
+                If sb.ToString.Trim <> String.Empty Then Temp1.Append(sb.ToString)
                 strQuery = " Select * from CONF20 " & Temp1.ToString()
                 dtResult = LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteDatatable(strQuery, CONFIG.SystemConnectionString)
 

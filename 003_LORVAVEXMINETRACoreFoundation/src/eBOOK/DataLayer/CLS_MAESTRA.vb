@@ -25,7 +25,8 @@ Namespace eBOOK.DataLayer
         & "FHA_BAJA datetime, " _
         & "USR_BAJA nvarchar(50), " _
         & "Deleted bit DEFAULT (0), " _
-        & "DeletedAt datetime "
+        & "DeletedAt AS (FHA_BAJA), " _
+        & "ConsecNumber AS (NUM_DOC) "
 #End Region
 
 
