@@ -141,14 +141,14 @@ Public Class SchemaTests
 
     ' Job: a project database is backed up by SQLFunctions.BackupDatabase to a bare file name (the server's backup
     ' folder) and restored under another name by CLS_Project.RestoreBDD_SQL with its views: the restored book catalogue
-    ' still names the CFDI book's header table.
+    ' still names the CFDI book's header table, and the restore answers True.
     <Fact>
     Public Sub ProjectDatabaseIsBackedUpAndRestoredWithItsViews()
         Dim Info As CLS_ProjectInfo = ProjectDatabases.Prepare("bak")
         Dim BackupFile As String = Info.EbookDatabase & ".bak"
         LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLFunctions.BackupDatabase(BackupFile, ProjectDatabases.Server, ProjectDatabases.User, ProjectDatabases.Password, Info.EbookDatabase)
         Dim Restored As String = Info.EbookDatabase & "_r"
-        Call New ProjectBAL().RestoreBDD_SQL(Restored, BackupFile, IO.Path.GetTempPath())
+        Assert.True(New ProjectBAL().RestoreBDD_SQL(Restored, BackupFile, IO.Path.GetTempPath()))
 
         Assert.Equal("bloqenc_gComprobantes", New LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.CLS_MAESTRA With {.ConnectionString = Cs(Restored)}.GetHeaderTableName("gComprobantes"))
     End Sub

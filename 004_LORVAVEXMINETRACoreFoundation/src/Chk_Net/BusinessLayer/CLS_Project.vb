@@ -1177,13 +1177,14 @@ Namespace Chk_Net.BusinessLayer
         Public Function RestoreBDD_SQL(ByVal nombreBase As String, ByVal archivoBAK As String, ByVal directRestauro As String) As Boolean
 
             Try
-                ' The backup file's contents are read first. No restore runs when that table is
-                ' Nothing or empty; otherwise the table is passed on to the restore call.
+                ' The backup file's contents are read first. No restore runs (False) when that table is
+                ' Nothing or empty; otherwise the table is passed on to the restore call, whose answer is returned.
                 Dim tabla As DataTable = Me.InfoBackUpToRestore(archivoBAK)
                 Dim exist As Boolean = If(tabla IsNot Nothing, tabla.Rows.Count > 0, False)
                 If exist Then
-                    LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLFunctions.RestoreDatabase(nombreBase, archivoBAK, directRestauro, tabla)
+                    Return LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLFunctions.RestoreDatabase(nombreBase, archivoBAK, directRestauro, tabla)
                 End If
+                Return False
 
             Catch ex As Exception
                 Dim msg As String = String.Format(p.a(1344406758), ex.Message)
