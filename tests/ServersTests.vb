@@ -169,6 +169,11 @@ Public Class ServersTests
         Dim hotel As New LORVAVEX.MINETRA.CoreFoundation.CRM.EntityObjects.CLS_HotelInfo With {.Name = "Hotel Centro", .Server = Host, .Port = CInt(Setting("HOTEL_PORT"))}
         Dim name As String = Unique("VIAJES NORTE ").ToUpper()
         Dim company As New LORVAVEX.MINETRA.CoreFoundation.CRM.EntityObjects.CLS_HotelCompanyInfo With {.CveCia = "C1", .NomCia = name, .RFC = "VNO010101AB1", .Ciudad = "Monterrey"}
+        ' A long business name and an address make the TabCia record one byte more than a multiple of the server's 1024-byte
+        ' reads, so its closing Chr(20) pair comes split over two reads: it is still one frame, acknowledged once.
+        company.RazonS = New String("R"c, 200)
+        Dim length As Integer = LORVAVEX.MINETRA.CoreFoundation.CRM.BusinessLayer.CLS_HotelBAL.AvoidInvalidCharacters(LORVAVEX.MINETRA.CoreFoundation.CRM.BusinessLayer.CLS_HotelCompanyBAL.GetTabCiaChain(company)).Length
+        company.Direcc = New String("X"c, (1025 - length Mod 1024) Mod 1024)
 
         LORVAVEX.MINETRA.CoreFoundation.CRM.BusinessLayer.CLS_HotelBAL.VerifyConnection(hotel)
         Assert.Equal("Verificacion Correcta", hotel.ConnectionStatus)
@@ -182,7 +187,8 @@ Public Class ServersTests
         Assert.Contains("TabCia~", frames(1))
         Assert.Contains("VNO010101AB1", frames(1))
         Assert.Contains("MONTERREY", frames(1))
-        Assert.EndsWith(Chr(20), frames(1))
+        Assert.EndsWith(Chr(20) & Chr(20), frames(1))
+        Assert.Equal(1, frames(1).Length Mod 1024)
     End Sub
 
     <Fact>
