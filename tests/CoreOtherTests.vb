@@ -176,12 +176,86 @@ Public Class CoreOtherDatabaseTests
         Assert.Equal(0, Menu.GetTreeMenuTable().Rows.Count)
     End Sub
 
+    ''' <summary>
+    ''' Menu option files saved by CLS_MENU_FILE on an empty table are numbered 1, 2, ... and found by their menu; a menu
+    ''' with no option is refused with its message.
+    ''' </summary>
     <Fact>
-    Public Sub RibbonPageIsCreatedForAProgram()
+    Public Sub MenuOptionFilesAreNumberedFromOneAndFoundByTheirMenu()
+        ProjectDatabases.Prepare("menu")
+        Dim Files As New Welravia.BusinessLayer.CLS_MENU_FILE
+        Files.Save(New Welravia.EntityObjects.CLS_MenuOptionInfo With {.MenuId = 4, .ItemType = 1, .ShortDescription = "Clientes", .FileFullPath = "clientes.exe", .ProgramCode = "VTA"})
+        Files.Save(New Welravia.EntityObjects.CLS_MenuOptionInfo With {.MenuId = 5, .ItemType = 1, .ShortDescription = "Facturas d'Oaxaca", .FileFullPath = "facturas.exe", .ProgramCode = "VTA"})
+        Assert.Equal(1, Files.GetMenuOption(4).Id)
+        Dim Found As Welravia.EntityObjects.CLS_MenuOptionInfo = Files.GetMenuOption(5)
+        Assert.Equal(2, Found.Id)
+        Assert.Equal("Facturas d'Oaxaca", Found.ShortDescription)
+        Assert.Contains("No existe la opción de menu", Assert.Throws(Of Exception)(Sub() Files.GetMenuOption(6)).Message)
+    End Sub
+
+    ''' <summary>
+    ''' The menu entries of a DbMinetra user: those granted to him, to his position and to his groups (a user in no group
+    ''' is in the readers' default group AD), not those of another group.
+    ''' </summary>
+    <Fact>
+    Public Sub MenuPermissionsOfAUserComeFromHimHisPositionAndHisGroups()
+        Dim Project As CLS_ProjectInfo = ProjectDatabases.Prepare("menu")
+        Try
+            UseDbMinetra(Project)
+            Dim Relation As New DataTable
+            Relation.Columns.Add("Fecha_Admision", GetType(Date))
+            Relation.Columns.Add("Numero_Empleado", GetType(String))
+            Dim Usuario As New Classes.CLS_USUARIO With {.Iniciales = "ALO", .Nombre = "Ana López", .Login = "alopez", .Password = "Clave#1", .ClavePuesto = "CAJ"}
+            Assert.True(Usuario.ImportToDbMinetra(Relation.Rows.Add(Today, "E01"), "SERIE-01") > 0)
+            Dim Menu As New Welravia.BusinessLayer.CLS_MENU
+            DataAccess.SqlHelper.CHKConnections = New Clases.CLS_CHKConnections
+            Try
+                DataAccess.SqlHelper.CHKConnections.StartConnectionsAndTransactions()
+                For Each Name In {"Clientes", "Facturas", "Cobranza", "Compras"}
+                    Menu.CreateMenuItem(0, Name, Name, "VTA")
+                Next
+                DataAccess.SqlHelper.CHKConnections.CloseWithCommit()
+            Finally
+                DataAccess.SqlHelper.CHKConnections = Nothing
+            End Try
+            Dim Permits As New Welravia.BusinessLayer.CLS_MenuPermitions
+            Permits.SaveMenuPermition("ALO", 1, True)
+            Permits.SavePositionMenuPermition("CAJ", 2, True)
+            Permits.SaveGroupMenuPermition("AD", 3, True)
+            Permits.SaveGroupMenuPermition("CMP", 4, True)
+            Dim Granted = Permits.GetAllUserPermitions("ALO", "CAJ", String.Empty).Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("OPTIONCODE")))
+            Assert.Equal({1, 2, 3}, Granted.OrderBy(Function(i) i).ToArray())
+        Finally
+            [GLOBAL].CONFIG_CORP = New CLS_ConfigCorp()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Ribbon pages made by CreateRibbonPageOptions from the options the ribbon already links (a catalogue page made by
+    ''' RibbonAddPage, RibbonAddGroup and RibbonAddItems): each page once under ParentId 0, its group under it and the
+    ''' links to the options it names under the group; a name no option has is skipped, and a page that exists is left
+    ''' as it is.
+    ''' </summary>
+    <Fact>
+    Public Sub RibbonPagesAreCreatedForAProgramWithTheirGroupAndOptions()
         ProjectDatabases.Prepare("ribbon")
         Dim Ribbon As New Welravia.BusinessLayer.CLS_RibbonConfiguration
-        Assert.True(Ribbon.CreateRibbonPageOptions("Ventas", New List(Of String) From {"Clientes"}, "VTA"))
-        Assert.True(Ribbon.PageAlreadyExists("Ventas"))
+        Dim Catalogo As Integer = Ribbon.RibbonAddGroup(Ribbon.RibbonAddPage("Catálogo", "CAT"), 0, "Opciones", "CAT")
+        Ribbon.RibbonAddItems(Catalogo, New List(Of String) From {"Clientes", "Facturas", "Proveedores"}, "CAT")
+        Assert.True(Ribbon.CreateRibbonPageOptions("Ventas", New List(Of String) From {"Clientes", "Cobranza", "Facturas"}, "VTA"))
+        Assert.True(Ribbon.CreateRibbonPageOptions("Compras", New List(Of String) From {"Proveedores"}, "CMP"))
+        Assert.True(Ribbon.CreateRibbonPageOptions("Ventas", New List(Of String) From {"Proveedores"}, "VTA"))
+        Dim Data As New Welravia.DataLayer.CLS_RibbonConfiguration
+        For Each Page In {("Ventas", "VTA", {"Clientes", "Facturas"}), ("Compras", "CMP", {"Proveedores"})}
+            Dim Read As DataTable = Ribbon.GetPageConfiguration(Page.Item1, Page.Item2)
+            Assert.Equal(1, Read.Rows.Count)
+            Dim PageId As Integer = CInt(Read.Rows(0)("Id"))
+            Assert.Equal(0, CInt(Read.Rows(0)("ParentId")))
+            Dim GroupId As Integer = CInt(Data.RibbonGetElementId(Page.Item2, 2, Page.Item1, PageId))
+            Dim Links = Ribbon.GetOptionMenu().Select("ParentId=" & GroupId, "Orden")
+            Assert.Equal(Page.Item3, Links.Select(Function(r) r("Descripcion").ToString()).ToArray())
+            Assert.Equal(Page.Item3.Select(Function(o) CInt(Data.RibbonGetElementId("CAT", 5, o, Catalogo))).ToArray(), Links.Select(Function(r) CInt(r("MenuOptionId"))).ToArray())
+        Next
     End Sub
 
     <Fact>

@@ -27,7 +27,7 @@ Public Class CLS_FILE01
                         & " FECHA_ARCHIVO, TAMANO_ARCHIVO, URL_DOCUMENTACION, SOURCE_CODE" _
                         & IIf(.Icon IsNot Nothing, ", icono", String.Empty) & String.Empty _
                         & IIf(.FileData IsNot Nothing, ", file_data", String.Empty) & ")" _
-                        & " values ((select max(Id)+1 from Opciones_Menu), " & .MenuId & ", " & .ItemType & ", '" _
+                        & " values ((SELECT ISNULL(MAX(Id), 0) + 1 FROM Opciones_Menu), " & .MenuId & ", " & .ItemType & ", '" _
                         & Funciones.sqlEscape(.FileFullPath) & "', '" _
                         & Funciones.sqlEscape(.ShortDescription) & "', '" _
                         & Funciones.sqlEscape(.LongDescription) & "', '" _

@@ -110,7 +110,8 @@ Public Class CLS_MenuPermitions
 
         Dim dtGrp As DataTable
         ' With blank Initials the groups come from GroupCode. Otherwise they come from the user's
-        ' own groups, and GroupCode is ignored.
+        ' own groups (the group codes both user readers fill; a user in no group is in their default
+        ' group AD, so the list is never empty), and GroupCode is ignored.
         If String.IsNullOrWhiteSpace(Initials) Then
             sqlstr = $"SELECT * FROM VW_UserMenuPermitions WHERE nms_groupcode='{SqlText(GroupCode)}'"
         Else
@@ -119,8 +120,8 @@ Public Class CLS_MenuPermitions
             ' For groups A and B this builds "WHere nms_groupcode IN ('A','B') ". TrimEnd removes
             ' the comma left after the last item.
             Dim lstGrp = "WHere nms_groupcode IN ("
-            For Each itg As CLS_GROUP In usuarios.GroupsInfo
-                lstGrp &= $"'{SqlText(itg.Clave)}',"
+            For Each itg As String In usuarios.GroupsNames
+                lstGrp &= $"'{SqlText(itg)}',"
             Next
             lstGrp = lstGrp.TrimEnd(",")
             lstGrp &= ") "

@@ -73,15 +73,7 @@ Public Class CLS_RibbonConfiguration
                                         Rb_ConfigurationFields.ParentId,
                                         0))
 
-    ' A new page's Orden is one past the highest Orden among ParentId 0 rows. For example, with 1,
-    ' 2 and 3 it becomes 4, and with no rows it becomes 1.
-    sqlCommand.AppendLine(String.Format("IF NOT EXISTS (SELECT 1 FROM WELRAVIA_RIBBON_CONFIGURATION WHERE {0}=1 AND Descripcion='{1}' AND {2}={3}) " +
-                                        "INSERT INTO WELRAVIA_RIBBON_CONFIGURATION (ItemType, Descripcion, Orden, ParentId) VALUES (1,'{1}',(SELECT ISNULL(MAX(ISNULL(Orden, 0)),0)+1 FROM WELRAVIA_RIBBON_CONFIGURATION WHERE {2}=0 ),{3}); " +
-                                        "SELECT SCOPE_IDENTITY()",
-                                        Rb_ConfigurationFields.ItemType,
-                                        Replace(PageName, "'", "''"),
-                                        Rb_ConfigurationFields.ParentId,
-                                        0))
+    ' Only looks the page up: CreateRibbonPageOptions inserts a new page itself (InsertParent), as it needs its Id.
     tValue = LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(sqlCommand.ToString, ConnectionString)
     ' Only a positive numeric scalar counts as an existing page; the 0 from the ELSE branch, or
     ' Nothing, gives False.
@@ -122,7 +114,8 @@ Public Class CLS_RibbonConfiguration
                 "[ItemType], " &
                 "[ProgramCode] " &
                 ") VALUES " &
-                String.Format("({0}, '{1}', {2}, {3}, {4}, '{5}')", .ParentId, Replace(.Descripcion, "'", "''"), .MenuOptionId, .Order, .ItemType, Replace(.ProgramCode, "'", "''"))
+                String.Format("({0}, '{1}', {2}, {3}, {4}, '{5}')", .ParentId, Replace(.Descripcion, "'", "''"), .MenuOptionId, .Order, .ItemType, Replace(.ProgramCode, "'", "''")) &
+                "; SELECT CAST(SCOPE_IDENTITY() AS INT)"
 
         inserted = ((LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(query, Me.ConnectionString)))
 
@@ -151,7 +144,8 @@ Public Class CLS_RibbonConfiguration
                 "[ItemType], " &
                 "[ProgramCode] " &
                 ") VALUES " &
-                String.Format("({0}, '{1}', {2}, {3}, '{4}')", .ParentId, Replace(.Descripcion, "'", "''"), .Order, .ItemType, Replace(.ProgramCode, "'", "''"))
+                String.Format("({0}, '{1}', {2}, {3}, '{4}')", .ParentId, Replace(.Descripcion, "'", "''"), .Order, .ItemType, Replace(.ProgramCode, "'", "''")) &
+                "; SELECT CAST(SCOPE_IDENTITY() AS INT)"
 
         inserted = ((LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(query, Me.ConnectionString)))
 
@@ -196,11 +190,11 @@ Public Class CLS_RibbonConfiguration
 
 
       sqlCommand = String.Empty
-      sqlCommand += String.Format("WITH DATA ", "WELRAVIA_RIBBON_CONFIGURATION")
-      sqlCommand += String.Format("(SELECT Id FROM {2} WHERE ItemType=1 AND Descripcion='{0}' {1}) ", Replace(PageName, "'", "''"), filterPage, "WELRAVIA_RIBBON_CONFIGURATION")
-      sqlCommand += String.Format(",GROUPSET (SELECT Id FROM {0} ) ", "WELRAVIA_RIBBON_CONFIGURATION")
-      sqlCommand += String.Format(",OPTIONSET (SELECT Id FROM {0} ) ", "WELRAVIA_RIBBON_CONFIGURATION")
-      sqlCommand += String.Format(",OPTIONPARENTASSIGNED (SELECT Id,ISNULL(ParentId,0) as ParentId FROM {0} ) ", "WELRAVIA_RIBBON_CONFIGURATION")
+      sqlCommand += String.Format("WITH DATA AS ", "WELRAVIA_RIBBON_CONFIGURATION")
+      sqlCommand += String.Format("(SELECT Id,ParentId FROM {2} WHERE ItemType=1 AND Descripcion='{0}' {1}) ", Replace(PageName, "'", "''"), filterPage, "WELRAVIA_RIBBON_CONFIGURATION")
+      sqlCommand += String.Format(",GROUPSET AS (SELECT Id,ParentId FROM {0} ) ", "WELRAVIA_RIBBON_CONFIGURATION")
+      sqlCommand += String.Format(",OPTIONSET AS (SELECT Id FROM {0} ) ", "WELRAVIA_RIBBON_CONFIGURATION")
+      sqlCommand += String.Format(",OPTIONPARENTASSIGNED AS (SELECT Id,ISNULL(ParentId,0) as ParentId,MenuOptionId,ProgramCode FROM {0} ) ", "WELRAVIA_RIBBON_CONFIGURATION")
       sqlCommand += "SELECT RC.*,tgs.Id as Page,tgs.ParentId as PageParentId, tos.Id as Group_, tops.Id as Action_, toas.Id, toas.ParentId as ActionParentId ,toas.MenuOptionId as ActionOption,toas.ProgramCode as ActionProgramCode " &
                     "FROM (SELECT Id,ParentId,Orden,MenuOptionId,ItemType,Descripcion,ProgramCode FROM WELRAVIA_RIBBON_CONFIGURATION) RC " &
                     "INNER JOIN DATA tgs ON tgs.Id = RC.Id " &

@@ -51,11 +51,12 @@ CREATE TABLE WELRAVIA_PRODUCT (
     WelraviaVersion nvarchar(50) NULL
 );
 
--- Welravia DataLayer CLS_RibbonConfiguration: ItemType 1 page, 2 group, 5 menu-option link.
+-- Welravia DataLayer CLS_RibbonConfiguration: ItemType 1 page, 2 group, 5 menu-option link. Descripcion is the second
+-- column: the business layer's GetMenuOptionId finds an option's name in Columns(1) of SELECT *.
 CREATE TABLE WELRAVIA_RIBBON_CONFIGURATION (
     Id           int IDENTITY(1,1) PRIMARY KEY,
-    ParentId     int NULL,
     Descripcion  nvarchar(200) NULL,
+    ParentId     int NULL,
     MenuOptionId int NULL,
     Orden        int NULL,
     ItemType     int NULL,
