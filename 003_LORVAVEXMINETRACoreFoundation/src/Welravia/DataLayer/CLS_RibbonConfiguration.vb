@@ -197,7 +197,7 @@ Public Class CLS_RibbonConfiguration
       sqlCommand += String.Format(",OPTIONPARENTASSIGNED AS (SELECT Id,ISNULL(ParentId,0) as ParentId,MenuOptionId,ProgramCode FROM {0} ) ", "WELRAVIA_RIBBON_CONFIGURATION")
       sqlCommand += "SELECT RC.*,tgs.Id as Page,tgs.ParentId as PageParentId, tos.Id as Group_, tops.Id as Action_, toas.Id, toas.ParentId as ActionParentId ,toas.MenuOptionId as ActionOption,toas.ProgramCode as ActionProgramCode " &
                     "FROM (SELECT Id,ParentId,Orden,MenuOptionId,ItemType,Descripcion,ProgramCode FROM WELRAVIA_RIBBON_CONFIGURATION) RC " &
-                    "INNER JOIN DATA tgs ON tgs.Id = RC.Id " &
+                    "INNER JOIN DATA tgs ON tgs.Id = RC.Id OR tgs.Id = RC.ParentId OR tgs.Id = (SELECT g.ParentId FROM GROUPSET g WHERE g.Id = RC.ParentId) " &
                     "LEFT JOIN GROUPSET tos ON tos.Id = RC.Id OR tos.Id = RC.ParentId " &
                     "LEFT JOIN OPTIONSET tops ON tops.Id=RC.Id " &
                     "LEFT JOIN OPTIONPARENTASSIGNED toas ON toas.Id=tops.Id " &
