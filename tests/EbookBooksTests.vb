@@ -160,6 +160,29 @@ Public Class EbookBooksTests
         Assert.Equal(First, Read.Id)
     End Sub
 
+    ' Signature history: a seen signature (with its cycle, book and step) and a cancelled one are saved without the dates
+    ' they leave unset, listed by group and read back by Id; a code that is not a number is refused.
+    <Fact>
+    Public Sub SignatureHistoryIsSavedListedByGroupAndReadBack()
+        InstalledBooks()
+        Dim History As New CLS_HistorialDeFirmasBAL
+        Dim Seen As CLS_HistorialDeFirmasInfo = History.CreateRegistroHistorialFirmasWF(5, 3, 10, "LVG", 0, 0, 2, 41)
+        Seen.OrdenPaso = 4
+        Dim Id As Integer = History.Save(Seen)
+        Dim Cancelled As Integer = History.Save(History.CreateFirma(5, 4, 11, "OBR", 1, 0))
+        Assert.Equal(1, History.GetEntityObjectByGroup(3).Rows.Count)
+        Dim Read As CLS_HistorialDeFirmasInfo = History.GetEntityObject(Id)
+        Assert.Equal("LVG", Read.Iniciales)
+        Assert.Equal(5, Read.Ciclo)
+        Assert.Equal(41, Read.DocumentoBookId)
+        Assert.Equal(4, Read.OrdenPaso)
+        Assert.Equal(Date.Today, Read.FechaVisto.Date)
+        Assert.Equal(Date.MinValue, Read.FechaCancelacion)
+        Assert.Equal(1, History.GetEntityObject(Cancelled).Cancelada)
+        Assert.Equal(Date.MinValue, History.GetEntityObject(Cancelled).FechaVisto)
+        Assert.ThrowsAny(Of InvalidCastException)(Function() History.GetEntityObject("LVG"))
+    End Sub
+
     ' Schedule: an appointment (type Llamada, user, date) is saved, found among the system schedule's appointments, read
     ' back and sent by mail to the SMTP sink; one without an activity type is refused.
     <Fact>
@@ -351,6 +374,22 @@ Public Class EbookBooksTests
         Assert.Equal(1, Subsets.FindBy(New CLS_SubConjuntosIntegradorInfo With {.IntegradorId = 4}).Count)
     End Sub
 
+    ' Integrator tabs: the tabs of an integrator are saved, found by integrator and name and read back by Id; a tab that is
+    ' not given is refused.
+    <Fact>
+    Public Sub IntegratorTabsAreSavedFoundAndReadBack()
+        InstalledBooks()
+        Dim Tabs As New CLS_IntegradorPestanasBAL
+        Dim Id As Integer = Tabs.Save(New CLS_IntegradorPestanasInfo With {.IdConfiguracion = 3, .PageName = "contactos", .PageDescription = "Contactos de O'Brien", .RelationFieldName = "Clave", .OrderIndex = 2, .BookId = 9})
+        Tabs.Save(New CLS_IntegradorPestanasInfo With {.IdConfiguracion = 3, .PageName = "notas", .OrderIndex = 1})
+        Assert.Equal(Id, Tabs.GetTabId_ByIntregadorIdAndTabName(3, "contactos"))
+        Dim Read As CLS_IntegradorPestanasInfo = Tabs.GetEntityObject(Id)
+        Assert.Equal("Contactos de O'Brien", Read.PageDescription)
+        Assert.Equal(9, Read.BookId)
+        Assert.Equal({"notas", "contactos"}, Tabs.FindBy(New CLS_IntegradorPestanasInfo With {.IdConfiguracion = 3}).Select(Function(t) t.PageName))
+        Assert.Contains("objeto no nulo", Assert.ThrowsAny(Of Exception)(Function() Tabs.Save(Nothing)).Message)
+    End Sub
+
     ''' <summary>The installed project with a module's default book verified through CLS_Book, as the module installers do.</summary>
     Private Shared Sub InstalledDefaultBook(Book As Func(Of CLS_BookStructure))
         InstalledBooks()
@@ -416,6 +455,25 @@ Public Class EbookBooksTests
         Assert.Equal(Second, Company.GetDocumentNumber())
     End Sub
 
+    ' Chart of accounts: an account and its subaccount are saved with their levels and read back by key and by Id; an
+    ' account that is not given is refused.
+    <Fact>
+    Public Sub AccountsAreSavedWithTheirLevelsAndReadBack()
+        InstalledDefaultBook(Function() New DefaultBooks.CLS_CuentaContableBAL().GetBookStructure("Sinf"))
+        Dim Accounts As New DefaultBooks.CLS_CuentaContableBAL
+        Dim Major As New DefaultBooks.CLS_CuentaContableInfo With {.CveCtaContable = "1120000000", .Descripcion = "Bancos de O'Brien", .NivelSum = 1, .CategoriaCuenta = "A"}
+        Major.Id = Accounts.Save(Major, Nothing)
+        Dim Id As Integer = Accounts.Save(New DefaultBooks.CLS_CuentaContableInfo With {.CveCtaContable = "1120000001", .Descripcion = "Banco Norte", .NivelSum = 2, .EsDolares = True}, Major)
+        Dim Read As DefaultBooks.CLS_CuentaContableInfo = Accounts.GetCuentaInfo("1120000001")
+        Assert.Equal(Id, Read.Id)
+        Assert.Equal(Major.Id, Read.IdCuentaPadre)
+        Assert.Equal("1120000000", Read.Nivel1)
+        Assert.Equal("Banco Norte", Read.TextoNivel2)
+        Assert.True(Read.EsDolares)
+        Assert.Equal("Bancos de O'Brien", Accounts.GetCuentaInfo(Major.Id).Descripcion)
+        Assert.Contains("No se encontró el registro", Assert.ThrowsAny(Of Exception)(Function() Accounts.Save(Nothing, Nothing)).Message)
+    End Sub
+
     ' Products: two products are inserted, found by code and read back by Id.
     <Fact>
     Public Sub ProductsAreInsertedFoundAndReadBack()
@@ -429,16 +487,18 @@ Public Class EbookBooksTests
         Assert.Equal(2, Products.FindBy(New DefaultBooks.CLS_ProductInfo()).Count)
     End Sub
 
-    ' Workers: the workers' book is created through its structure with its table, whose columns are its template's fields
-    ' (verifying the book's helps finds its number fields by name).
+    ' Workers: two workers are saved and read back by Id; an empty worker is refused.
     <Fact>
-    Public Sub WorkersBookIsCreatedWithItsTable()
+    Public Sub WorkersAreSavedAndReadBack()
         InstalledDefaultBook(Function() New DefaultBooks.Trabajador().GetClientsBookStructure("Nomina"))
-        Dim Table As String = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.Functions.GetHeaderTableName(DefaultBooks.Trabajador.BookName)
-        Dim Columns As DataColumnCollection = SqlHelper.GetTableWithNoData(Table, [GLOBAL].CONFIG.SystemConnectionString).Columns
-        For Each Field As CLS_Template_Fields In DefaultBooks.Trabajador.ClientsFieldCollection()
-            Assert.True(Columns.Contains(Field.FieldName), Field.FieldName)
-        Next
+        Dim Workers As New DefaultBooks.Trabajador
+        Dim Id As Integer = Workers.Save(New DefaultBooks.CLS_ClientInfo With {.Clave = "T01", .RFC = "VEGL800101AB1", .NombreComercial = "Laura O'Brien", .Email = "lvg@minetra.test", .IsActive = True})
+        Workers.Save(New DefaultBooks.CLS_ClientInfo With {.Clave = "T02", .RFC = "PEAN810202CD2", .NombreComercial = "Andrés Pérez"})
+        Dim Read As DefaultBooks.CLS_ClientInfo = Workers.GetTrabajador(Id)
+        Assert.Equal("Laura O'Brien", Read.NombreComercial)
+        Assert.Equal("lvg@minetra.test", Read.Email)
+        Assert.True(Read.IsActive)
+        Assert.Contains("no ha sido inicializado", Assert.ThrowsAny(Of Exception)(Function() Workers.Save(Nothing)).Message)
     End Sub
 
     ' Job 2: a module's default book is verified through CLS_Book: the first time it is created (template, CL_LIBROS

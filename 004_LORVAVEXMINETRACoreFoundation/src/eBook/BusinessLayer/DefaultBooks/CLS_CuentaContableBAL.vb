@@ -703,7 +703,12 @@ Namespace eBook.BusinessLayer.DefaultBooks
             End With
             Reslt.Add(Fields)
 
-            Return Reslt
+            ' Below the form's fields, the columns CLS_CuentaContableDAL writes and reads (CamposCuenta, FillInfo).
+            Return InternalBooks.CLS_SinfCatalogBook.AddFields(Reslt,
+                New String() {"Descripcion", "CategoriaCuenta", "CveCtaEquivalencia", "CodAgrupacionSAT", "CodigoBancoSAT", "CtaBeneficiario",
+                              "Nivel1", "Nivel2", "Nivel3", "Nivel4", "Nivel5", "Nivel6", "Nivel7", "Nivel8", "TextoNivel1", "TextoNivel2",
+                              "TextoNivel3", "TextoNivel4", "TextoNivel5", "TextoNivel6", "TextoNivel7", "TextoNivel8", "CveCtaComplementaria"},
+                New String() {"Id", "NivelSum", "IdCuentaPadre", "EsMonedaExtranjera"})
         End Function
 
         ''' <summary>

@@ -1022,8 +1022,9 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 _Collection.Add(_Field)
 
                 ' Built fresh on every call, so each caller gets a new collection and new field
-                ' objects.
-                Return _Collection
+                ' objects. Below the form's fields, the other columns CLS_TrabajadorDAL writes and reads.
+                Return CLS_SinfCatalogBook.AddFields(_Collection, New String() {"NombreComercial", "Referencia", "Email", "Web"},
+                    New String() {"Id", "ParentId", "IsActive", "RFCType", "CoreBusinessId", "ExecutiveId", "MarketSegmentId", "StatusId", "DiasCredito"})
             Catch ex As Exception
                 Dim _Message As String = String.Format("Ocurrio un error al tratar de inicializar la coleccion de campos para la plantilla de clientes. Descripcion:{0}", ex.Message)
                 Console.WriteLine(_Message)

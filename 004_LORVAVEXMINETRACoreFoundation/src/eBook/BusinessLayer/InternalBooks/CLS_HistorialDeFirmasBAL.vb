@@ -339,7 +339,10 @@ Namespace eBook.BusinessLayer.InternalBooks
             Fields.Add(Field)
             '******************************************************************************************************
 
-            Return Fields
+            ' The other columns CLS_HistorialDeFirmasDAL writes and reads.
+            Return CLS_SinfCatalogBook.AddFields(Fields, New String() {},
+                New String() {CLS_HistorialDeFirmasInfo.FieldName.GrupoFirmante, CLS_HistorialDeFirmasInfo.FieldName.Ciclo, CLS_HistorialDeFirmasInfo.FieldName.DocumentoBookId,
+                              CLS_HistorialDeFirmasInfo.FieldName.OrdenPaso, CLS_HistorialDeFirmasInfo.FieldName.Devuelto})
         End Function
 
         ''' <summary>

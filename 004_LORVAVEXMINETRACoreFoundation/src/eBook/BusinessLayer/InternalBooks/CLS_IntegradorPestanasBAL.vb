@@ -287,7 +287,9 @@ Namespace eBook.BusinessLayer.InternalBooks
                 End With
                 mResult.Add(Field)
 
-                Return mResult
+                ' Below them, the columns CLS_IntegradorPestanasDAL writes and reads.
+                Return CLS_SinfCatalogBook.AddFields(mResult, New String() {"PageDescription", "PageName", "RelationFieldName", "CampoPadreRelacional"},
+                                                     New String() {"Id", "conbook_eb_iIntegradorPestanas", "RelationType", "idConfiguracion", "ViewId", "OrderIndex"})
 
             Catch ex As Exception
                 ' The log text is "IntegradorPestanas" followed directly by the message. Throw ex
