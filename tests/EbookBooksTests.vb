@@ -390,6 +390,26 @@ Public Class EbookBooksTests
         Assert.Contains("objeto no nulo", Assert.ThrowsAny(Of Exception)(Function() Tabs.Save(Nothing)).Message)
     End Sub
 
+    ' Complementary template controls: a control's insert takes the administrator, the project's first user, from the
+    ' users of the project (its login marks the control, its initials the link); on a project without users it is
+    ' refused. The statement itself is then refused by the server (README: its text values go unquoted, with Oracle's
+    ' SYSDATE).
+    <Fact>
+    Public Sub ComplementaryControlTakesTheAdministratorFromTheProjectUsers()
+        ProjectDatabases.Prepare("compctl")
+        [GLOBAL].gUsuario = New CLS_USUARIO With {.Login = "lvega", .Iniciales = "LVG"}
+        Dim Controls As New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.InternalBooks.CLS_ComplementaryTemplateControls
+        Dim Control As New CLS_ComplementaryTemplateControlInfo With {.Name = "btnCliente", .TemplateId = 4,
+            .Relations = New List(Of CLS_ComplementaryTemplateControlRelationInfo) From {New CLS_ComplementaryTemplateControlRelationInfo("Clave", "@Cliente")}}
+        Assert.Contains("No hay Usuario", Assert.ThrowsAny(Of Exception)(Function() Controls.Insert(Control)).Message)
+        Call New CLS_USUARIO With {.Iniciales = "ADM", .Nombre = "Administrador", .Login = "admin", .Password = "Clave#1"}.InsertUser()
+        Call New CLS_USUARIO With {.Iniciales = "OBR", .Nombre = "Ana O'Brien", .Login = "aobrien", .Password = "Clave#2"}.InsertUser()
+        Dim Sent As String = Assert.ThrowsAny(Of Exception)(Function() Controls.Insert(Control)).Message
+        Assert.Contains("INSERT INTO coen_compcontrols_bd", Sent)
+        Assert.Contains("VALUES (''admin'', SYSDATE, ''LVG''", Sent)
+        Assert.Contains("VALUES (''ADM'', SYSDATE", Sent)
+    End Sub
+
     ''' <summary>The installed project with a module's default book verified through CLS_Book, as the module installers do.</summary>
     Private Shared Sub InstalledDefaultBook(Book As Func(Of CLS_BookStructure))
         InstalledBooks()
