@@ -416,7 +416,7 @@ Public Class EbookBooksTests
         Assert.Equal(Second, Company.GetDocumentNumber())
     End Sub
 
-    ' Products: two products are inserted, found by code and read back by Id.
+    ' Products: two products are inserted, found by code and read back by Id (the price with its cents).
     <Fact>
     Public Sub ProductsAreInsertedFoundAndReadBack()
         InstalledBooks()
@@ -426,6 +426,7 @@ Public Class EbookBooksTests
         Assert.Equal(Id, CInt(Products.GetEntityObject("P01").Id))
         Dim Read As DefaultBooks.CLS_ProductInfo = Products.GetEntityObject(CLng(Id))
         Assert.Equal("Café de O'Brien", Read.Name)
+        Assert.Equal(35.5D, Read.Price)
         Assert.Equal(2, Products.FindBy(New DefaultBooks.CLS_ProductInfo()).Count)
     End Sub
 

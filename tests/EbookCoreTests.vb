@@ -49,8 +49,8 @@ Public Class EbookCoreTests
     End Function
 
     ''' <summary>
-    ''' A book "VENTAS" created through CLS_Book.CreateBook: header fields Cliente (text), Importe (number) and Fecha (date),
-    ''' detail field Partida (text).
+    ''' A book "VENTAS" created through CLS_Book.CreateBook: header fields Cliente (text), Importe (number), Fecha (date)
+    ''' and Total (decimal), detail field Partida (text).
     ''' </summary>
     Private Shared Function NewSalesBook() As CLS_BookInfo
         NewEbookDatabase()
@@ -58,6 +58,7 @@ Public Class EbookCoreTests
             New Books.CLS_Template_Fields With {.FieldName = "Cliente", .Description = "Cliente", .FieldType = "TEXTO", .SectionType = "E"c, .Length = 60},
             New Books.CLS_Template_Fields With {.FieldName = "Importe", .Description = "Importe", .FieldType = "NUMERO", .SectionType = "E"c, .Letter = "A"},
             New Books.CLS_Template_Fields With {.FieldName = "Fecha", .Description = "Fecha", .FieldType = "FECHA", .SectionType = "E"c},
+            New Books.CLS_Template_Fields With {.FieldName = "Total", .Description = "Total", .FieldType = "DECIMAL", .SectionType = "E"c},
             New Books.CLS_Template_Fields With {.FieldName = "Partida", .Description = "Partida", .FieldType = "TEXTO", .SectionType = "D"c, .Length = 20}}
         Dim Template As New Books.CLS_Template With {.Description = "VENTAS", .Version = "1.0", .TemplateType = CLS_TemplateInfo.eType.classic, .Fields = Fields}
         Dim Book As New CLS_BookInfo With {.Name = "VENTAS", .Description = "Ventas", .HeaderTableName = "VENTAS", .DetailTableName = "VENTAS_Detalle", .InitialFolio = 1, .ActualFolio = 1, .LastUser = "admin"}
@@ -102,16 +103,17 @@ Public Class EbookCoreTests
         Assert.Equal(CLS_TemplateInfo.eType.classic, Loaded.Tipo_Doc)
     End Sub
 
-    ' Job 5: a record with two lines is saved in a book made through CLS_Book.CreateBook, read back by its number,
-    ' changed and deleted (the header row keeps its number negated, the lines go with it).
+    ' Job 5: a record with two lines is saved in a book made through CLS_Book.CreateBook, read back by its number (the
+    ' number and decimal fields with their cents), changed and deleted (the header row keeps its number negated, the lines go with it).
     <Fact>
     Public Sub RecordIsSavedChangedAndReadBackInItsBook()
         Dim Book As CLS_BookInfo = NewSalesBook()
         Dim Doc As New Books.CLS_Book_Document(Book)
         Dim Header As DataRow = Doc.dtEnc.NewRow()
         Header("Cliente") = "Ana O'Neil"
-        Header("Importe") = 150
+        Header("Importe") = 150.5D
         Header("Fecha") = New Date(2024, 3, 1)
+        Header("Total") = 1234567.89
         Doc.dtEnc.Rows.Add(Header)
         For Each Partida As String In {"A", "B"}
             Dim Line As DataRow = Doc.dtDet.NewRow()
@@ -124,7 +126,8 @@ Public Class EbookCoreTests
         Dim Read As New Books.CLS_Book_Document(Book)
         Read.SetNumDocto(Number)
         Assert.Equal("Ana O'Neil", Read.dtEnc.Rows(0)("Cliente").ToString.Trim)
-        Assert.Equal(150D, CDec(Read.dtEnc.Rows(0)("Importe")))
+        Assert.Equal(150.5D, CDec(Read.dtEnc.Rows(0)("Importe")))
+        Assert.Equal(1234567.89, CDbl(Read.dtEnc.Rows(0)("Total")))
         Assert.Equal(New Date(2024, 3, 1), CDate(Read.dtEnc.Rows(0)("Fecha")))
         Assert.Equal(2, Read.dtDet.Rows.Count)
         Read.dtEnc.Rows(0)("Importe") = 99
@@ -174,7 +177,7 @@ Public Class EbookCoreTests
     Public Sub TemplateFieldsAreReadBackWithTheirTypes()
         Dim Book As CLS_BookInfo = NewSalesBook()
         Dim Fields As List(Of Books.CLS_Template_Fields) = Books.CLS_Template_Fields.GetFields(Book.TemplateId)
-        Assert.Equal({"Cliente", "Fecha", "Importe", "Partida"}, Fields.Select(Function(f) f.FieldName).OrderBy(Function(n) n).ToArray())
+        Assert.Equal({"Cliente", "Fecha", "Importe", "Partida", "Total"}, Fields.Select(Function(f) f.FieldName).OrderBy(Function(n) n).ToArray())
         Dim Importe As New Books.CLS_Template_Fields(Books.CLS_Template_Fields.eFieldTypes.Numero.ToString, Fields.Single(Function(f) f.FieldName = "Importe").Id)
         Assert.Equal("A", Importe.Letter)
     End Sub

@@ -111,8 +111,8 @@ Namespace eBOOK.DataLayer
                             Select Case oRow("tipo_col").ToString.Trim.ToUpper
                                 Case "N"
                                     sqlFields &= IIf(sqlFields.Trim = String.Empty, _
-                                                     String.Format("{0} numeric", oRow("nom_col").ToString.Trim), _
-                                                     String.Format(",{0} numeric", oRow("nom_col").ToString.Trim))
+                                                     String.Format("{0} numeric(18,4)", oRow("nom_col").ToString.Trim), _
+                                                     String.Format(",{0} numeric(18,4)", oRow("nom_col").ToString.Trim))
 
                                 Case "C", "V"
                                     sqlFields &= IIf(sqlFields.Trim = String.Empty, _
@@ -131,8 +131,8 @@ Namespace eBOOK.DataLayer
 
                                 Case "R"
                                     sqlFields &= IIf(sqlFields.Trim = String.Empty, _
-                                                     String.Format("{0} real", oRow("nom_col").ToString.Trim), _
-                                                     String.Format(",{0} real", oRow("nom_col").ToString.Trim))
+                                                     String.Format("{0} float", oRow("nom_col").ToString.Trim), _
+                                                     String.Format(",{0} float", oRow("nom_col").ToString.Trim))
                                 Case Else
 
                             End Select
@@ -229,8 +229,8 @@ Namespace eBOOK.DataLayer
                             Select Case oRow("tipo_col").ToString.Trim.ToUpper
                                 Case "N"
                                     sqlFields &= IIf(sqlFields.Trim = String.Empty, _
-                                                     String.Format("{0} numeric", oRow("nom_col").ToString.Trim), _
-                                                     "," & oRow("nom_col").ToString.Trim & " numeric")
+                                                     String.Format("{0} numeric(18,4)", oRow("nom_col").ToString.Trim), _
+                                                     "," & oRow("nom_col").ToString.Trim & " numeric(18,4)")
 
                                 Case "C", "V"
                                     sqlFields &= IIf(sqlFields.Trim = String.Empty, _
@@ -249,8 +249,8 @@ Namespace eBOOK.DataLayer
 
                                 Case "R"
                                     sqlFields &= IIf(sqlFields.Trim = String.Empty, _
-                                                     String.Format("{0} real", oRow("nom_col").ToString.Trim), _
-                                                     "," & oRow("nom_col").ToString.Trim & " real")
+                                                     String.Format("{0} float", oRow("nom_col").ToString.Trim), _
+                                                     "," & oRow("nom_col").ToString.Trim & " float")
                                 Case Else
 
                             End Select
