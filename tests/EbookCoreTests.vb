@@ -210,6 +210,34 @@ Public Class EbookCoreTests
         Assert.Null(Files.GetFileAttach(Id, False).FileData)
     End Sub
 
+    ' A file is attached to each of two fields of a record through CLS_FileFieldAttachmentBAL, read back by its key and
+    ' replaced by a new one; a file without content is refused.
+    <Fact>
+    Public Sub FieldAttachmentIsStoredReadBackAndReplaced()
+        Dim ConnectionString As String = NewEbookDatabase()
+        Dim Files As New Books.CLS_FileFieldAttachmentBAL With {.ConnectionString = ConnectionString}
+        Dim Invoice As Byte() = System.Text.Encoding.UTF8.GetBytes("factura de O'Brien")
+        Dim Id As Integer = Files.Save(New CLS_FileFieldAttachInfo With {.BookId = 3, .SectionType = "E", .RowId = 7, .FieldName = "Factura", .FileName = "factura.pdf",
+                                                                        .FileSize = Invoice.Length, .FileData = Invoice, .ContentType = ".pdf", .UserInitials = "ADM"})
+        Dim Contract As Byte() = System.Text.Encoding.UTF8.GetBytes("contrato")
+        Dim ContractId As Integer = Files.Save(New CLS_FileFieldAttachInfo With {.BookId = 3, .SectionType = "E", .RowId = 7, .FieldName = "Contrato", .FileName = "contrato.txt",
+                                                                                .FileSize = Contract.Length, .FileData = Contract, .ContentType = ".txt", .UserInitials = "ADM"})
+        Assert.True(Id > 0)
+        Assert.NotEqual(Id, ContractId)
+        Assert.Equal("factura.pdf", Files.GetFileName(3, "E", 7, "Factura"))
+        Assert.Equal(Invoice, Files.GetFileData(3, "E", 7, "Factura"))
+
+        Dim Signed As Byte() = System.Text.Encoding.UTF8.GetBytes("factura firmada")
+        Assert.Equal(Id, Files.Save(New CLS_FileFieldAttachInfo With {.Id = Id, .BookId = 3, .SectionType = "E", .RowId = 7, .FieldName = "Factura", .FileName = "firmada.pdf",
+                                                                     .FileSize = Signed.Length, .FileData = Signed, .ContentType = ".pdf", .UserInitials = "ADM"}))
+        Assert.Equal("firmada.pdf", Files.GetFileName(3, "E", 7, "Factura"))
+        Assert.Equal(Signed, Files.GetFileData(3, "E", 7, "Factura"))
+        Assert.Equal(Contract, Files.GetFileData(3, "E", 7, "Contrato"))
+        Assert.ThrowsAny(Of Exception)(Function() Files.Save(New CLS_FileFieldAttachInfo With {.BookId = 3, .SectionType = "E", .RowId = 8, .FieldName = "Factura", .FileName = "vacio.pdf",
+                                                                                            .FileSize = 1, .FileData = New Byte() {}, .ContentType = ".pdf", .UserInitials = "ADM"}))
+        Assert.Equal(String.Empty, Files.GetFileName(3, "E", 8, "Factura"))
+    End Sub
+
     ' Every text, image and file read through the Designer properties of CoreFoundation's My.Resources modules
     ' (My.Resources, My.Resources.Imagenes, CRM.My.Resources, Front.My.Resources and their nested classes) has a value.
     ' Left out by name: the resource names the code itself hides, and the database scripts of the schema.

@@ -42,6 +42,7 @@ Namespace eBook.DataLayer
                     .Command.Connection = .Connection
                     .Command.Connection.Open()
                     .Command.CommandText = "[Proc_CGA_EBK_File_Field_Attachment_Insert]"
+                    .Command.CommandType = CommandType.StoredProcedure
                     .Command.Parameters.Add(New SqlParameter("@FileName", SqlDbType.NVarChar, 255, "FileName"))
                     .Command.Parameters.Add(New SqlParameter("@FileSize", SqlDbType.Real, 4, "FileSize"))
                     ' 2147483647 is Int32.MaxValue, which lets the file content use the full
@@ -98,8 +99,8 @@ Namespace eBook.DataLayer
                     ' Only the file columns change. The four key values go into the statement
                     ' text, and each single quote in SectionType and FieldName is doubled, so
                     ' O'Brien becomes O''Brien inside the literal. Every row that matches all four
-                    ' keys is updated.
-                    .Command.CommandText = String.Format("Update EBK_File_Field_Attachment SET FileName = @FileName, FileSize = @FileSize, FileData = @FileData, ContentType = @ContentType WHERE  BookId  = {0}   AND  SectionType  = '{1}'   AND  RowId  = {2}   AND  FieldName  = '{3}' ; SELECT Id = CONVERT(INT, SCOPE_IDENTITY())", FileFieldInfo.BookId, Replace(FileFieldInfo.SectionType, "'", "''"), FileFieldInfo.RowId, Replace(FileFieldInfo.FieldName, "'", "''"))
+                    ' keys is updated, and their number comes back.
+                    .Command.CommandText = String.Format("Update EBK_File_Field_Attachment SET FileName = @FileName, FileSize = @FileSize, FileData = @FileData, ContentType = @ContentType WHERE  BookId  = {0}   AND  SectionType  = '{1}'   AND  RowId  = {2}   AND  FieldName  = '{3}' ; SELECT @@ROWCOUNT", FileFieldInfo.BookId, Replace(FileFieldInfo.SectionType, "'", "''"), FileFieldInfo.RowId, Replace(FileFieldInfo.FieldName, "'", "''"))
                     .Command.Parameters.Add(New SqlParameter("@FileName", SqlDbType.NVarChar, 255, "FileName"))
                     .Command.Parameters.Add(New SqlParameter("@FileSize", SqlDbType.Real, 4, "FileSize"))
                     .Command.Parameters.Add(New SqlParameter("@FileData", SqlDbType.VarBinary, 2147483647, "FileData"))
