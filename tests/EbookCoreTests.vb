@@ -194,6 +194,44 @@ Public Class EbookCoreTests
         Assert.Equal("Pedidos O'Hara", New CLS_PLANTILLA(Id).DESC_DOC)
     End Sub
 
+    ' Job 4: first-generation blocks of a layout are inserted with their new keys (a name already stored gives its
+    ' block's key); a block without a layout is not inserted.
+    <Fact>
+    Public Sub FirstGenerationBlocksAreInsertedWithTheirNewKeys()
+        NewEbookDatabase()
+        Dim Layout As Integer = New CLS_PLANTILLA With {.DESC_DOC = "Pedidos", .ULT_PASW = "admin", .ESTATUS = "A"c}.Save()
+        Dim Orders, Returns, Again, Unbound As Integer
+        Assert.Equal(0, EvreraProjectTests.CerrandoAvisos(
+            Sub()
+                Orders = New CLS_BLOQUE With {.CVE_DOC = Layout, .DES_BLOQ = "Pedidos O'Hara"}.insert()
+                Returns = New CLS_BLOQUE With {.CVE_DOC = Layout, .DES_BLOQ = "Devoluciones"}.insert()
+                Again = New CLS_BLOQUE With {.CVE_DOC = Layout, .DES_BLOQ = "Pedidos O'Hara"}.insert()
+                Unbound = New CLS_BLOQUE With {.DES_BLOQ = "Sin plantilla"}.insert()
+            End Sub))
+        Assert.True(Orders > 0)
+        Assert.NotEqual(Orders, Returns)
+        Assert.Equal(Orders, Again)
+        Assert.Equal(0, Unbound)
+        Assert.Equal("Pedidos O'Hara", New CLS_BLOQUE(Orders).DES_BLOQ.Trim)
+        Assert.Equal(Layout, New CLS_BLOQUE(Returns).CVE_DOC)
+    End Sub
+
+    ' Job 4: deleting a first-generation layout's log removes its pages from TEMPLATEENCPAGES and keeps another
+    ' layout's; with no layout selected it says so.
+    <Fact>
+    Public Sub FirstGenerationLayoutLogTakesItsPages()
+        Dim ConnectionString As String = NewEbookDatabase()
+        Dim Orders As New CLS_PLANTILLA With {.DESC_DOC = "Pedidos", .ULT_PASW = "admin", .ESTATUS = "A"c}
+        Dim Returns As Integer = New CLS_PLANTILLA With {.DESC_DOC = "Devoluciones", .ULT_PASW = "admin", .ESTATUS = "A"c}.Save()
+        Orders.Save()
+        LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteNonQuery(String.Format("INSERT INTO TEMPLATEENCPAGES (TEMPLATEID, Page_Name, Page_Order) VALUES ({0}, 'General', 1), ({0}, 'Entrega', 2), ({1}, 'General', 1)", Orders.CVE_DOC, Returns), ConnectionString)
+        Assert.Equal(0, EvreraProjectTests.CerrandoAvisos(Sub() Orders.deletelog()))
+        Dim Pages As String = "SELECT COUNT(*) FROM TEMPLATEENCPAGES WHERE TEMPLATEID = "
+        Assert.Equal(0, CInt(LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(Pages & Orders.CVE_DOC, ConnectionString)))
+        Assert.Equal(1, CInt(LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(Pages & Returns, ConnectionString)))
+        Assert.Equal(1, EvreraProjectTests.CerrandoAvisos(Sub() Call New CLS_PLANTILLA().deletelog()))
+    End Sub
+
     ' Job 15: a file is attached to a record and read back with its data, by section and by Id.
     <Fact>
     Public Sub AttachedFileIsReadBackBySectionAndId()

@@ -900,9 +900,10 @@ ErrBloque:
             Try
                 If Me._DES_BLOQ.Trim <> String.Empty AndAlso _CVE_DOC > 0 Then
                     sqlSB =
-                           "(SELECT * FROM BLOQUE WHERE DES_BLOQ='" & Replace(Me._DES_BLOQ, "'", "''") & "')" &
+                           "DECLARE @CVE_BLOQ int SELECT @CVE_BLOQ = CVE_BLOQ FROM BLOQUE WHERE DES_BLOQ='" & Replace(Me._DES_BLOQ, "'", "''") & "'" &
                            " IF @@ROWCOUNT=0 BEGIN" &
-                           " INSERT INTO BLOQUE" &
+                           " INSERT INTO BLOQUE (DES_BLOQ, CVE_DOC, FOL_INIT, FOL_ACT, ESTATUS, ULT_PASW, REPORTE, BLQXMES, REPBLQ, PROOPC, PAROPC, PROOBG, PAROBG, BOOKVIRTUAL," &
+                           " AREATRABAJO, INTERNO, EXCEL, partialName1, partialName2, partialName3, partialName4, partialName5, List_id1, List_id2, dirFolder)" &
                            " values('" & Replace(Me._DES_BLOQ, "'", "''") & "'," & Me._CVE_DOC & "," & Me._FOL_INIT & "," &
                            Me._FOL_ACT & ",'" & Me._ESTATUS & "','" & Replace(Me._ULT_PASW, "'", "''") & "','" &
                            Replace(Me._REPORTE, "'", "''") & "','" & Replace(Me._BLQXMES, "'", "''") & "','" &
@@ -918,7 +919,7 @@ ErrBloque:
                            Replace(Me._partialName5, "'", "''") & "'," &
                            Me._list_id1 & "," &
                            Me._list_id2 & ",'" &
-                           Replace(Me._dirFolder, "'", "''") & "')" & " END"
+                           Replace(Me._dirFolder, "'", "''") & "')" & " SET @CVE_BLOQ = SCOPE_IDENTITY() END SELECT @CVE_BLOQ"
 
                     Result = SqlHelper.ExecuteScalar(sqlSB, CONFIG.CONN_STRING_BOOK)
                 End If

@@ -678,7 +678,7 @@ CREATE TABLE Satellite (
 
 -- ============================================================ first-generation books (eBook CLS_BLOQUE, CLS_PLANTILLA,
 -- CLS_GridColumnBase, CLS_INTERNALBOOKSTRUCT, CLS_Reportes, CLS_SESS_VARS, CLS_SESS_WS, CLS_TAB_EST, CLS_TEMPLATEFILTERS,
--- CLS_CONFIGIMPORTEXCEL, CTRL_PNLBOOKPROMPTS). CLS_BLOQUE inserts into BLOQUE without a column list, in this order.
+-- CLS_CONFIGIMPORTEXCEL, CTRL_PNLBOOKPROMPTS). CLS_BLOQUE inserts into BLOQUE the columns up to dirFolder.
 CREATE TABLE BLOQUE (
     CVE_BLOQ     int IDENTITY(1,1) PRIMARY KEY,
     DES_BLOQ     nvarchar(100) NULL,
@@ -820,12 +820,14 @@ CREATE TABLE TEMPLATECONF (
     CVE_DOC         AS (CLAVE_DOC)
 );
 EXEC(N'CREATE VIEW ENCABEZADO AS SELECT CVE_DOC, DESC_DOC, TIPO_DOC, COMMON_TEMPLATE FROM TEMPLATECONF');
+-- CVE_DOC: the template, as CLS_PLANTILLA.deletelog reads it.
 CREATE TABLE TEMPLATEENCPAGES (
     Page_ID          int IDENTITY(1,1) PRIMARY KEY,
     TEMPLATEID       int NULL,
     Page_Name        nvarchar(50) NULL,
     Page_Description nvarchar(500) NULL,
-    Page_Order       int NULL
+    Page_Order       int NULL,
+    CVE_DOC          AS (TEMPLATEID)
 );
 CREATE TABLE HELPFIELD (
     Id         int IDENTITY(1,1) PRIMARY KEY,
