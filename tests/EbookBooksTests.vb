@@ -494,7 +494,7 @@ Public Class EbookBooksTests
         Assert.Contains("No se encontró el registro", Assert.ThrowsAny(Of Exception)(Function() Accounts.Save(Nothing, Nothing)).Message)
     End Sub
 
-    ' Products: two products are inserted, found by code and read back by Id.
+    ' Products: two products are inserted, found by code and read back by Id (the price with its cents).
     <Fact>
     Public Sub ProductsAreInsertedFoundAndReadBack()
         InstalledBooks()
@@ -504,6 +504,7 @@ Public Class EbookBooksTests
         Assert.Equal(Id, CInt(Products.GetEntityObject("P01").Id))
         Dim Read As DefaultBooks.CLS_ProductInfo = Products.GetEntityObject(CLng(Id))
         Assert.Equal("Café de O'Brien", Read.Name)
+        Assert.Equal(35.5D, Read.Price)
         Assert.Equal(2, Products.FindBy(New DefaultBooks.CLS_ProductInfo()).Count)
     End Sub
 

@@ -49,8 +49,8 @@ Public Class EbookCoreTests
     End Function
 
     ''' <summary>
-    ''' A book "VENTAS" created through CLS_Book.CreateBook: header fields Cliente (text), Importe (number) and Fecha (date),
-    ''' detail field Partida (text).
+    ''' A book "VENTAS" created through CLS_Book.CreateBook: header fields Cliente (text), Importe (number), Fecha (date)
+    ''' and Total (decimal), detail field Partida (text).
     ''' </summary>
     Private Shared Function NewSalesBook() As CLS_BookInfo
         NewEbookDatabase()
@@ -58,6 +58,7 @@ Public Class EbookCoreTests
             New Books.CLS_Template_Fields With {.FieldName = "Cliente", .Description = "Cliente", .FieldType = "TEXTO", .SectionType = "E"c, .Length = 60},
             New Books.CLS_Template_Fields With {.FieldName = "Importe", .Description = "Importe", .FieldType = "NUMERO", .SectionType = "E"c, .Letter = "A"},
             New Books.CLS_Template_Fields With {.FieldName = "Fecha", .Description = "Fecha", .FieldType = "FECHA", .SectionType = "E"c},
+            New Books.CLS_Template_Fields With {.FieldName = "Total", .Description = "Total", .FieldType = "DECIMAL", .SectionType = "E"c},
             New Books.CLS_Template_Fields With {.FieldName = "Partida", .Description = "Partida", .FieldType = "TEXTO", .SectionType = "D"c, .Length = 20}}
         Dim Template As New Books.CLS_Template With {.Description = "VENTAS", .Version = "1.0", .TemplateType = CLS_TemplateInfo.eType.classic, .Fields = Fields}
         Dim Book As New CLS_BookInfo With {.Name = "VENTAS", .Description = "Ventas", .HeaderTableName = "VENTAS", .DetailTableName = "VENTAS_Detalle", .InitialFolio = 1, .ActualFolio = 1, .LastUser = "admin"}
@@ -102,16 +103,17 @@ Public Class EbookCoreTests
         Assert.Equal(CLS_TemplateInfo.eType.classic, Loaded.Tipo_Doc)
     End Sub
 
-    ' Job 5: a record with two lines is saved in a book made through CLS_Book.CreateBook, read back by its number,
-    ' changed and deleted (the header row keeps its number negated, the lines go with it).
+    ' Job 5: a record with two lines is saved in a book made through CLS_Book.CreateBook, read back by its number (the
+    ' number and decimal fields with their cents), changed and deleted (the header row keeps its number negated, the lines go with it).
     <Fact>
     Public Sub RecordIsSavedChangedAndReadBackInItsBook()
         Dim Book As CLS_BookInfo = NewSalesBook()
         Dim Doc As New Books.CLS_Book_Document(Book)
         Dim Header As DataRow = Doc.dtEnc.NewRow()
         Header("Cliente") = "Ana O'Neil"
-        Header("Importe") = 150
+        Header("Importe") = 150.5D
         Header("Fecha") = New Date(2024, 3, 1)
+        Header("Total") = 1234567.89
         Doc.dtEnc.Rows.Add(Header)
         For Each Partida As String In {"A", "B"}
             Dim Line As DataRow = Doc.dtDet.NewRow()
@@ -124,7 +126,8 @@ Public Class EbookCoreTests
         Dim Read As New Books.CLS_Book_Document(Book)
         Read.SetNumDocto(Number)
         Assert.Equal("Ana O'Neil", Read.dtEnc.Rows(0)("Cliente").ToString.Trim)
-        Assert.Equal(150D, CDec(Read.dtEnc.Rows(0)("Importe")))
+        Assert.Equal(150.5D, CDec(Read.dtEnc.Rows(0)("Importe")))
+        Assert.Equal(1234567.89, CDbl(Read.dtEnc.Rows(0)("Total")))
         Assert.Equal(New Date(2024, 3, 1), CDate(Read.dtEnc.Rows(0)("Fecha")))
         Assert.Equal(2, Read.dtDet.Rows.Count)
         Read.dtEnc.Rows(0)("Importe") = 99
@@ -174,7 +177,7 @@ Public Class EbookCoreTests
     Public Sub TemplateFieldsAreReadBackWithTheirTypes()
         Dim Book As CLS_BookInfo = NewSalesBook()
         Dim Fields As List(Of Books.CLS_Template_Fields) = Books.CLS_Template_Fields.GetFields(Book.TemplateId)
-        Assert.Equal({"Cliente", "Fecha", "Importe", "Partida"}, Fields.Select(Function(f) f.FieldName).OrderBy(Function(n) n).ToArray())
+        Assert.Equal({"Cliente", "Fecha", "Importe", "Partida", "Total"}, Fields.Select(Function(f) f.FieldName).OrderBy(Function(n) n).ToArray())
         Dim Importe As New Books.CLS_Template_Fields(Books.CLS_Template_Fields.eFieldTypes.Numero.ToString, Fields.Single(Function(f) f.FieldName = "Importe").Id)
         Assert.Equal("A", Importe.Letter)
     End Sub
@@ -191,6 +194,44 @@ Public Class EbookCoreTests
         Assert.Equal("Pedidos O'Hara", New CLS_PLANTILLA(Id).DESC_DOC)
     End Sub
 
+    ' Job 4: first-generation blocks of a layout are inserted with their new keys (a name already stored gives its
+    ' block's key); a block without a layout is not inserted.
+    <Fact>
+    Public Sub FirstGenerationBlocksAreInsertedWithTheirNewKeys()
+        NewEbookDatabase()
+        Dim Layout As Integer = New CLS_PLANTILLA With {.DESC_DOC = "Pedidos", .ULT_PASW = "admin", .ESTATUS = "A"c}.Save()
+        Dim Orders, Returns, Again, Unbound As Integer
+        Assert.Equal(0, EvreraProjectTests.CerrandoAvisos(
+            Sub()
+                Orders = New CLS_BLOQUE With {.CVE_DOC = Layout, .DES_BLOQ = "Pedidos O'Hara"}.insert()
+                Returns = New CLS_BLOQUE With {.CVE_DOC = Layout, .DES_BLOQ = "Devoluciones"}.insert()
+                Again = New CLS_BLOQUE With {.CVE_DOC = Layout, .DES_BLOQ = "Pedidos O'Hara"}.insert()
+                Unbound = New CLS_BLOQUE With {.DES_BLOQ = "Sin plantilla"}.insert()
+            End Sub))
+        Assert.True(Orders > 0)
+        Assert.NotEqual(Orders, Returns)
+        Assert.Equal(Orders, Again)
+        Assert.Equal(0, Unbound)
+        Assert.Equal("Pedidos O'Hara", New CLS_BLOQUE(Orders).DES_BLOQ.Trim)
+        Assert.Equal(Layout, New CLS_BLOQUE(Returns).CVE_DOC)
+    End Sub
+
+    ' Job 4: deleting a first-generation layout's log removes its pages from TEMPLATEENCPAGES and keeps another
+    ' layout's; with no layout selected it says so.
+    <Fact>
+    Public Sub FirstGenerationLayoutLogTakesItsPages()
+        Dim ConnectionString As String = NewEbookDatabase()
+        Dim Orders As New CLS_PLANTILLA With {.DESC_DOC = "Pedidos", .ULT_PASW = "admin", .ESTATUS = "A"c}
+        Dim Returns As Integer = New CLS_PLANTILLA With {.DESC_DOC = "Devoluciones", .ULT_PASW = "admin", .ESTATUS = "A"c}.Save()
+        Orders.Save()
+        LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteNonQuery(String.Format("INSERT INTO TEMPLATEENCPAGES (TEMPLATEID, Page_Name, Page_Order) VALUES ({0}, 'General', 1), ({0}, 'Entrega', 2), ({1}, 'General', 1)", Orders.CVE_DOC, Returns), ConnectionString)
+        Assert.Equal(0, EvreraProjectTests.CerrandoAvisos(Sub() Orders.deletelog()))
+        Dim Pages As String = "SELECT COUNT(*) FROM TEMPLATEENCPAGES WHERE TEMPLATEID = "
+        Assert.Equal(0, CInt(LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(Pages & Orders.CVE_DOC, ConnectionString)))
+        Assert.Equal(1, CInt(LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(Pages & Returns, ConnectionString)))
+        Assert.Equal(1, EvreraProjectTests.CerrandoAvisos(Sub() Call New CLS_PLANTILLA().deletelog()))
+    End Sub
+
     ' Job 15: a file is attached to a record and read back with its data, by section and by Id.
     <Fact>
     Public Sub AttachedFileIsReadBackBySectionAndId()
@@ -205,6 +246,34 @@ Public Class EbookCoreTests
         Assert.Equal(Data, Found.FileData)
         Assert.Equal(Data, Files.GetFileData(Id))
         Assert.Null(Files.GetFileAttach(Id, False).FileData)
+    End Sub
+
+    ' A file is attached to each of two fields of a record through CLS_FileFieldAttachmentBAL, read back by its key and
+    ' replaced by a new one; a file without content is refused.
+    <Fact>
+    Public Sub FieldAttachmentIsStoredReadBackAndReplaced()
+        Dim ConnectionString As String = NewEbookDatabase()
+        Dim Files As New Books.CLS_FileFieldAttachmentBAL With {.ConnectionString = ConnectionString}
+        Dim Invoice As Byte() = System.Text.Encoding.UTF8.GetBytes("factura de O'Brien")
+        Dim Id As Integer = Files.Save(New CLS_FileFieldAttachInfo With {.BookId = 3, .SectionType = "E", .RowId = 7, .FieldName = "Factura", .FileName = "factura.pdf",
+                                                                        .FileSize = Invoice.Length, .FileData = Invoice, .ContentType = ".pdf", .UserInitials = "ADM"})
+        Dim Contract As Byte() = System.Text.Encoding.UTF8.GetBytes("contrato")
+        Dim ContractId As Integer = Files.Save(New CLS_FileFieldAttachInfo With {.BookId = 3, .SectionType = "E", .RowId = 7, .FieldName = "Contrato", .FileName = "contrato.txt",
+                                                                                .FileSize = Contract.Length, .FileData = Contract, .ContentType = ".txt", .UserInitials = "ADM"})
+        Assert.True(Id > 0)
+        Assert.NotEqual(Id, ContractId)
+        Assert.Equal("factura.pdf", Files.GetFileName(3, "E", 7, "Factura"))
+        Assert.Equal(Invoice, Files.GetFileData(3, "E", 7, "Factura"))
+
+        Dim Signed As Byte() = System.Text.Encoding.UTF8.GetBytes("factura firmada")
+        Assert.Equal(Id, Files.Save(New CLS_FileFieldAttachInfo With {.Id = Id, .BookId = 3, .SectionType = "E", .RowId = 7, .FieldName = "Factura", .FileName = "firmada.pdf",
+                                                                     .FileSize = Signed.Length, .FileData = Signed, .ContentType = ".pdf", .UserInitials = "ADM"}))
+        Assert.Equal("firmada.pdf", Files.GetFileName(3, "E", 7, "Factura"))
+        Assert.Equal(Signed, Files.GetFileData(3, "E", 7, "Factura"))
+        Assert.Equal(Contract, Files.GetFileData(3, "E", 7, "Contrato"))
+        Assert.ThrowsAny(Of Exception)(Function() Files.Save(New CLS_FileFieldAttachInfo With {.BookId = 3, .SectionType = "E", .RowId = 8, .FieldName = "Factura", .FileName = "vacio.pdf",
+                                                                                            .FileSize = 1, .FileData = New Byte() {}, .ContentType = ".pdf", .UserInitials = "ADM"}))
+        Assert.Equal(String.Empty, Files.GetFileName(3, "E", 8, "Factura"))
     End Sub
 
     ' Every text, image and file read through the Designer properties of CoreFoundation's My.Resources modules
