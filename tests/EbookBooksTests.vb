@@ -539,7 +539,7 @@ Public Class EbookBooksTests
     End Sub
 
     ''' <summary>A book "CONTRATOS" with its own header and detail tables, created through CLS_Book.</summary>
-    Private Shared Function NewContractsBook() As Integer
+    Friend Shared Function NewContractsBook() As Integer
         ProjectDatabases.Prepare("record")
         [GLOBAL].gUsuario = New CLS_USUARIO With {.Login = "admin", .Iniciales = "ADM"}
         Dim Fields As New CLS_Template_Field_Collection

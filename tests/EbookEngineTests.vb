@@ -122,14 +122,7 @@ Public Class EbookEngineTests
     ' number is the highest saved, 0 while it is empty.
     <Fact>
     Public Sub TopTenHelpListsBooksAndRecords()
-        ProjectDatabases.Prepare("help10")
-        [GLOBAL].gUsuario = New CLS_USUARIO With {.Login = "admin", .Iniciales = "ADM"}
-        Dim Fields As New CLS_Template_Field_Collection
-        Fields.Add(New CLS_Template_Fields With {.FieldName = "Contrato", .Description = "Contrato", .FieldType = "TEXTO", .SectionType = "E"c, .Length = 50})
-        Dim Template As New CLS_Template With {.Description = "CONTRATOS", .Version = "1.0", .TemplateType = CLS_TemplateInfo.eType.classic, .Fields = Fields}
-        Dim Book As New CLS_BookInfo With {.Name = "CONTRATOS", .Description = "Contratos", .HeaderTableName = "CONTRATOS", .DetailTableName = "CONTRATOS_Detalle",
-                                           .InitialFolio = 1, .ActualFolio = 1, .LastUser = "admin"}
-        Dim BookId As Integer = New CLS_Book().CreateBook(New CLS_BookStructure("CONTRATOS", Book, String.Empty, Template))
+        Dim BookId As Integer = EbookBooksTests.NewContractsBook()
 
         Dim Helps As New CLS_HELP
         Dim BookList As DataTable = Helps.GetTop10HelpTable(New CLS_TabEstInfo With {.TableName = "CL_LIBROS", .Field1 = "Nombre", .Field2 = "Descripcion"})
