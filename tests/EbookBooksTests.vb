@@ -494,7 +494,7 @@ Public Class EbookBooksTests
         Assert.Contains("No se encontró el registro", Assert.ThrowsAny(Of Exception)(Function() Accounts.Save(Nothing, Nothing)).Message)
     End Sub
 
-    ' Products: two products are inserted, found by code and read back by Id (the price with its cents).
+    ' Products: two products are inserted, found by code and read back by Id (the price, a decimal field, with its cents).
     <Fact>
     Public Sub ProductsAreInsertedFoundAndReadBack()
         InstalledBooks()

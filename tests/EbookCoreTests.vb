@@ -104,16 +104,16 @@ Public Class EbookCoreTests
     End Sub
 
     ' Job 5: a record with two lines is saved in a book made through CLS_Book.CreateBook, read back by its number (the
-    ' number and decimal fields with their cents), changed and deleted (the header row keeps its number negated, the lines go with it).
+    ' number field a whole number, the decimal field with its cents), changed and deleted (the header row keeps its number negated, the lines go with it).
     <Fact>
     Public Sub RecordIsSavedChangedAndReadBackInItsBook()
         Dim Book As CLS_BookInfo = NewSalesBook()
         Dim Doc As New Books.CLS_Book_Document(Book)
         Dim Header As DataRow = Doc.dtEnc.NewRow()
         Header("Cliente") = "Ana O'Neil"
-        Header("Importe") = 150.5D
+        Header("Importe") = 3
         Header("Fecha") = New Date(2024, 3, 1)
-        Header("Total") = 1234567.89
+        Header("Total") = 150.5
         Doc.dtEnc.Rows.Add(Header)
         For Each Partida As String In {"A", "B"}
             Dim Line As DataRow = Doc.dtDet.NewRow()
@@ -126,17 +126,19 @@ Public Class EbookCoreTests
         Dim Read As New Books.CLS_Book_Document(Book)
         Read.SetNumDocto(Number)
         Assert.Equal("Ana O'Neil", Read.dtEnc.Rows(0)("Cliente").ToString.Trim)
-        Assert.Equal(150.5D, CDec(Read.dtEnc.Rows(0)("Importe")))
-        Assert.Equal(1234567.89, CDbl(Read.dtEnc.Rows(0)("Total")))
+        Assert.Equal("3", Read.dtEnc.Rows(0)("Importe").ToString)
+        Assert.Equal(150.5, CDbl(Read.dtEnc.Rows(0)("Total")))
         Assert.Equal(New Date(2024, 3, 1), CDate(Read.dtEnc.Rows(0)("Fecha")))
         Assert.Equal(2, Read.dtDet.Rows.Count)
         Read.dtEnc.Rows(0)("Importe") = 99
+        Read.dtEnc.Rows(0)("Total") = 1234567.89
         Read.dtDet.Rows(1)("Partida") = "C"
         Read.Update()
 
         Dim Changed As New Books.CLS_Book_Document(Book)
         Changed.SetNumDocto(Number)
         Assert.Equal(99D, CDec(Changed.dtEnc.Rows(0)("Importe")))
+        Assert.Equal(1234567.89, CDbl(Changed.dtEnc.Rows(0)("Total")))
         Assert.Equal({"A", "C"}, Changed.dtDet.Rows.Cast(Of DataRow).Select(Function(r) r("Partida").ToString.Trim).OrderBy(Function(p) p).ToArray())
         Changed.Delete()
 

@@ -795,8 +795,9 @@ Namespace eBook.BusinessLayer.DefaultBooks
                                   "CLAVE_SUCURSAL", "CUENTA_BANCARIA", "DEPARTAMENTO", "METODO_PAGO", "NOMBRE", "NUMERO_CURP", "NUMERO_RFC", "NUMERO_RFC_EMPRESA",
                                   "NUMERO_SEG_SOCIAL", "NUMERO_TRABAJADOR", "PERIODICIDAD_PAGO", "PUESTO", "RAZON_SOCIAL", "REGISTRO_PATRONAL", "RIESGO_PUESTO",
                                   "SINDICALIZADO", "TIPO_CONTRATO", "TIPO_JORNADA", "TIPO_REGIMEN"},
-                    New String() {"ESTATUS_EMPLEADO", "SALARIO_BASE_COT_APOR", "SALARIO_DIARIO_INTEGRADO"},
-                    New String() {"FECHA_INICIO_REL_LAB"})
+                    New String() {"ESTATUS_EMPLEADO"},
+                    New String() {"FECHA_INICIO_REL_LAB"},
+                    New String() {"SALARIO_BASE_COT_APOR", "SALARIO_DIARIO_INTEGRADO"})
 
             Catch Ex As Exception
                 Dim Msg As String = String.Format(My.Resources.NE_GEN_EMPLOYEE_TEMPLATE_FIELDS_ERR, Ex.Message)

@@ -41,7 +41,8 @@ Namespace eBook.BusinessLayer.DefaultBooks
         Public Function GetTemplateFieldStruct() As CLS_Template_Field_Collection Implements IInternalBook.GetTemplateFieldStruct
             Return CLS_SinfCatalogBook.BookFields(New String() {"Clave", "Descripcion", "DescripcionLarga", "CveCtaContable", "CodigoProducto", "Medida", "factor_con",
                                                                 "Cve_Ingred", "AfectaExistencia", "ClaveProdServ", "ClaveUnidad", "Descuento"},
-                                                  New String() {"IdCategoria", "ValorUnitario", "Impuesto", "IdMoneda", "PrecioMinimo", "PrecioMaximo", "IEPS", "ValidaCtaContable"})
+                                                  New String() {"IdCategoria", "IdMoneda", "ValidaCtaContable"}, Nothing,
+                                                  New String() {"ValorUnitario", "Impuesto", "PrecioMinimo", "PrecioMaximo", "IEPS"})
         End Function
     End Class
 End Namespace

@@ -14,12 +14,14 @@ Namespace eBook.BusinessLayer.InternalBooks
         End Function
 
         ''' <summary>
-        ''' The text fields (TEXTO, mandatory), then the number fields (NUMERO) and the date fields
-        ''' (FECHA), in one column, in the header section.
+        ''' The text fields (TEXTO, mandatory), then the number fields (NUMERO, whole numbers), the date
+        ''' fields (FECHA) and the decimal fields (DECIMAL, amounts), in one column, in the header section.
         ''' </summary>
-        Friend Function BookFields(ByVal TextNames() As String, ByVal NumberNames() As String, Optional ByVal DateNames() As String = Nothing) As CLS_Template_Field_Collection
+        Friend Function BookFields(ByVal TextNames() As String, ByVal NumberNames() As String, Optional ByVal DateNames() As String = Nothing, Optional ByVal DecimalNames() As String = Nothing) As CLS_Template_Field_Collection
             Dim result As New CLS_Template_Field_Collection
             Dim FieldNames() As String = TextNames.Concat(NumberNames).Concat(If(DateNames, New String() {})).ToArray()
+            Dim FirstDecimal As Integer = FieldNames.Length
+            FieldNames = FieldNames.Concat(If(DecimalNames, New String() {})).ToArray()
             For idx As Integer = 0 To FieldNames.Length - 1
                 Dim fld As New CLS_Template_Fields
                 With fld
@@ -28,7 +30,7 @@ Namespace eBook.BusinessLayer.InternalBooks
                     .Coord_Y = 5 + 20 * idx
                     .Description = FieldNames(idx)
                     .FieldName = FieldNames(idx)
-                    .FieldType = If(idx < TextNames.Length, "TEXTO", If(idx < TextNames.Length + NumberNames.Length, "NUMERO", "FECHA"))
+                    .FieldType = If(idx < TextNames.Length, "TEXTO", If(idx < TextNames.Length + NumberNames.Length, "NUMERO", If(idx < FirstDecimal, "FECHA", "DECIMAL")))
                     .isMandatory = idx < TextNames.Length
                     .Length = 250
                     .Letter = String.Empty
@@ -45,12 +47,12 @@ Namespace eBook.BusinessLayer.InternalBooks
         ''' Adds to Fields, below a book's own fields, the optional columns (no base field) its data layer
         ''' writes and reads besides them; a name the book already has is left as it is.
         ''' </summary>
-        Friend Function AddFields(ByVal Fields As CLS_Template_Field_Collection, ByVal TextNames() As String, ByVal NumberNames() As String, Optional ByVal DateNames() As String = Nothing) As CLS_Template_Field_Collection
+        Friend Function AddFields(ByVal Fields As CLS_Template_Field_Collection, ByVal TextNames() As String, ByVal NumberNames() As String, Optional ByVal DateNames() As String = Nothing, Optional ByVal DecimalNames() As String = Nothing) As CLS_Template_Field_Collection
             Dim Names As New List(Of String)
             For Each fld As CLS_Template_Fields In Fields
                 Names.Add(fld.FieldName.Trim.ToUpper)
             Next
-            For Each fld As CLS_Template_Fields In BookFields(TextNames, NumberNames, DateNames)
+            For Each fld As CLS_Template_Fields In BookFields(TextNames, NumberNames, DateNames, DecimalNames)
                 If Names.Contains(fld.FieldName.ToUpper) Then Continue For
                 fld.BaseField = 0
                 fld.isMandatory = False
