@@ -112,8 +112,8 @@ Namespace eBOOK.DataLayer
                             Select Case oRow("tipo_col").ToString.Trim.ToUpper
                                 Case "N"
                                     sqlFields &= IIf(sqlFields.Trim = String.Empty, _
-                                                     String.Format("{0} numeric(18,4)", oRow("nom_col").ToString.Trim), _
-                                                     String.Format(",{0} numeric(18,4)", oRow("nom_col").ToString.Trim))
+                                                     String.Format("{0} numeric", oRow("nom_col").ToString.Trim), _
+                                                     String.Format(",{0} numeric", oRow("nom_col").ToString.Trim))
 
                                 Case "C", "V"
                                     sqlFields &= IIf(sqlFields.Trim = String.Empty, _
@@ -230,8 +230,8 @@ Namespace eBOOK.DataLayer
                             Select Case oRow("tipo_col").ToString.Trim.ToUpper
                                 Case "N"
                                     sqlFields &= IIf(sqlFields.Trim = String.Empty, _
-                                                     String.Format("{0} numeric(18,4)", oRow("nom_col").ToString.Trim), _
-                                                     "," & oRow("nom_col").ToString.Trim & " numeric(18,4)")
+                                                     String.Format("{0} numeric", oRow("nom_col").ToString.Trim), _
+                                                     "," & oRow("nom_col").ToString.Trim & " numeric")
 
                                 Case "C", "V"
                                     sqlFields &= IIf(sqlFields.Trim = String.Empty, _

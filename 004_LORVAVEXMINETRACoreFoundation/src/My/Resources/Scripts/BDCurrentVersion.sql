@@ -32,7 +32,7 @@ BEGIN
     DECLARE @Table nvarchar(128), @Column nvarchar(260), @Type nvarchar(30), @Sql nvarchar(max);
     DECLARE Columnas CURSOR LOCAL FOR
         SELECT t.nombre, d.nom_col,
-               CASE d.tipo_col WHEN ''N'' THEN N''numeric(18,4)'' WHEN ''I'' THEN N''int'' WHEN ''D'' THEN N''datetime'' WHEN ''R'' THEN N''float''
+               CASE d.tipo_col WHEN ''N'' THEN N''numeric'' WHEN ''I'' THEN N''int'' WHEN ''D'' THEN N''datetime'' WHEN ''R'' THEN N''float''
                     ELSE N''char('' + CAST(CASE WHEN d.tamano > 4000 THEN 4000 ELSE d.tamano END AS nvarchar(10)) + N'')'' END
           FROM (SELECT e.nombre FROM ebook_documentos_capturados_enc e JOIN CL_LIBROS l ON l.Id = e.id WHERE l.ConfPlantillasId = @Cve_Doc
                 UNION SELECT e.nombre FROM ebook_documentos_capturados_details e JOIN CL_LIBROS l ON l.Id = e.id WHERE l.ConfPlantillasId = @Cve_Doc) t
