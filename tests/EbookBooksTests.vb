@@ -522,6 +522,73 @@ Public Class EbookBooksTests
         Assert.Contains("no ha sido inicializado", Assert.ThrowsAny(Of Exception)(Function() Workers.Save(Nothing)).Message)
     End Sub
 
+    ''' <summary>A book the user makes (its header table named after it) with the given fields (name, type), through CLS_Book.</summary>
+    Private Shared Function UserBook(Name As String, ParamArray Fields As String()()) As Integer
+        Dim Template As New CLS_Template With {.Description = Name, .Version = "1.0", .TemplateType = CLS_TemplateInfo.eType.classic, .Fields = New CLS_Template_Field_Collection}
+        For Each Field As String() In Fields
+            Template.Fields.Add(New CLS_Template_Fields With {.FieldName = Field(0), .Description = Field(0), .FieldType = Field(1), .SectionType = "E"c, .Length = 50})
+        Next
+        Dim Book As New CLS_BookInfo With {.Name = Name, .Description = Name, .HeaderTableName = Name, .DetailTableName = Name & "_Detalle", .InitialFolio = 1, .ActualFolio = 1, .LastUser = "admin"}
+        Return New CLS_Book().CreateBook(New CLS_BookStructure(Name, Book, String.Empty, Template))
+    End Function
+
+    ''' <summary>Records in a book's header table (values in the order of the fields), through the engine's book dataset.</summary>
+    Private Shared Sub AddRecords(Book As String, Fields As String(), ParamArray Records As Object()())
+        Dim Data As New CLS_BookDataset(Book)
+        For Each Record As Object() In Records
+            Dim Row As DataRow = Data.HeaderTable.NewRow()
+            For i As Integer = 0 To Fields.Length - 1
+                Row(Fields(i)) = Record(i)
+            Next
+            Data.HeaderTable.Rows.Add(Row)
+        Next
+        Data.Update()
+    End Sub
+
+    ' Front general configuration and statistics: the configuration saved with Insert reads back with its Id (the record's
+    ' key, IdReg) and book ids and Update changes it; with the books it names, the workers' statistics report returns its
+    ' rows for two statistics codes, and the front's report finds the first code's column, then stops at its hidden
+    ' statement (README); an empty first code is refused by both.
+    <Fact>
+    Public Sub FrontConfigurationIsSavedAndTheStatisticsReportsRead()
+        ProjectDatabases.Prepare("stats")
+        [GLOBAL].gUsuario = New CLS_USUARIO With {.Login = "admin", .Iniciales = "ADM"}
+        Dim Created As Boolean
+        Call New CLS_Book().VerifyBookStruct(LORVAVEX.MINETRA.CoreFoundation.Front.BusinessLayer.CLS_GeneralConfigBAL.GetBookStructure("CRM"), Created)
+        Call New CLS_Book().VerifyBookStruct(New DefaultBooks.Trabajador().GetClientsBookStructure("Nomina"), Created)
+        Dim Config As New LORVAVEX.MINETRA.CoreFoundation.Front.EntityObjects.CLS_GeneralConfigInfo With {
+            .TabConfBookId = UserBook("ESTADISTICAS", {"Clave", "TEXTO"}, {"StatCode", "TEXTO"}, {"HotelId", "NUMERO"}, {"Estab", "NUMERO"}, {"estIndex", "NUMERO"}, {"Venta", "NUMERO"}),
+            .FR240010BookId = UserBook("EMPRESAS", {"Id", "NUMERO"}, {"Clave", "TEXTO"}, {"NombreComercial", "TEXTO"}, {"NumHab", "NUMERO"}, {"IdCadenaHotelera", "NUMERO"},
+                                       {"Fecha", "FECHA"}, {"estadistica1", "TEXTO"}, {"estadistica2", "TEXTO"})}
+        Dim Id As Integer = LORVAVEX.MINETRA.CoreFoundation.Front.DataLayer.CLS_GeneralConfigDAL.Insert(Config)
+        Dim Read As LORVAVEX.MINETRA.CoreFoundation.Front.EntityObjects.CLS_GeneralConfigInfo = LORVAVEX.MINETRA.CoreFoundation.Front.DataLayer.CLS_GeneralConfigDAL.GetEntityObject()
+        Assert.Equal(Id, Read.Id)
+        Assert.Equal(Config.FR240010BookId, Read.FR240010BookId)
+        Read.Tab_EstBookId = UserBook("TABEST", {"Clave", "TEXTO"}, {"IdHotel", "NUMERO"})
+        LORVAVEX.MINETRA.CoreFoundation.Front.DataLayer.CLS_GeneralConfigDAL.Update(Read)
+        Assert.Equal(Read.Tab_EstBookId, LORVAVEX.MINETRA.CoreFoundation.Front.DataLayer.CLS_GeneralConfigDAL.GetEntityObject().Tab_EstBookId)
+
+        UserBook("eHistorial", {"Id", "NUMERO"}, {"IdHotel", "NUMERO"}, {"Valor", "NUMERO"})
+        UserBook("eVentasTransaccion", {"Id", "NUMERO"}, {"IdHotel", "NUMERO"}, {"VentaSinIva", "NUMERO"})
+        Dim Workers As New DefaultBooks.Trabajador
+        Dim Hotel As Integer = Workers.Save(New DefaultBooks.CLS_ClientInfo With {.Clave = "T01", .RFC = "VEGL800101AB1", .NombreComercial = "Laura O'Brien"})
+        AddRecords("ESTADISTICAS", {"Clave", "StatCode", "HotelId", "Estab", "estIndex", "Venta"}, {"OCC", "OCC", Hotel, Hotel, 1, 7}, {"ADR", "ADR", Hotel, Hotel, 2, 8})
+        AddRecords("EMPRESAS", {"Id", "Clave", "NombreComercial", "NumHab", "Fecha", "estadistica1", "estadistica2"}, {Hotel, "H01", "Hotel O'Brien", 120, New Date(2026, 3, 2), "S1", "S2"})
+        AddRecords("TABEST", {"Clave", "IdHotel"}, {"S1", Hotel}, {"S2", Hotel})
+        AddRecords("eHistorial", {"Id", "IdHotel", "Valor"}, {1, Hotel, 80})
+        AddRecords("eVentasTransaccion", {"Id", "IdHotel", "VentaSinIva"}, {1, Hotel, 1500}, {2, Hotel, 900})
+
+        Dim CloseDate As New Date(2026, 3, 9)
+        Dim Report As DataTable = Workers.GetStatisticReport(CloseDate, Hotel, "OCC", "ADR")
+        Assert.Equal({1500D, 900D}, Report.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("VENTA"))))
+        Assert.Equal("S1", Report.Rows(0)("IDCORE").ToString.Trim)
+        Assert.Equal("Hotel O'Brien", Report.Rows(0)("HOTEL").ToString.Trim)
+        Assert.Contains("codigo ID estadistica 1", Assert.ThrowsAny(Of Exception)(Function() Workers.GetStatisticReport(CloseDate, Hotel, "", "ADR")).Message)
+        Assert.Contains("Invalid arguments", Assert.ThrowsAny(Of Exception)(Function() LORVAVEX.MINETRA.CoreFoundation.Front.DataLayer.CLS_StatisticReportsDAL.GetStatisticReport(CloseDate, Hotel, "OCC", "ADR")).Message)
+        Assert.Contains("GuestShows", Assert.ThrowsAny(Of Exception)(Function() LORVAVEX.MINETRA.CoreFoundation.Front.DataLayer.CLS_StatisticReportsDAL.GetStatisticReport(CloseDate, Hotel, "RevPAR", "ADR")).Message)
+        Assert.Contains("cannont be empty", Assert.ThrowsAny(Of Exception)(Function() LORVAVEX.MINETRA.CoreFoundation.Front.DataLayer.CLS_StatisticReportsDAL.GetStatisticReport(CloseDate, Hotel, "", "ADR")).Message)
+    End Sub
+
     ' Job 2: a module's default book is verified through CLS_Book: the first time it is created (template, CL_LIBROS
     ' row, tables) and its default book verifies its helps; the second time the existing book is found.
     <Fact>

@@ -24,6 +24,7 @@ Namespace eBOOK.DataLayer
         & "ELIMINADO bit DEFAULT (0), " _
         & "FHA_BAJA datetime, " _
         & "USR_BAJA nvarchar(50), " _
+        & "IdReg AS (CVE_ENC), " _
         & "Deleted bit DEFAULT (0), " _
         & "DeletedAt AS (FHA_BAJA), " _
         & "ConsecNumber AS (NUM_DOC) "

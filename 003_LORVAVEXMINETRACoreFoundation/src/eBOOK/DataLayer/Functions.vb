@@ -22,7 +22,7 @@ Namespace eBOOK.DataLayer
         ''' <summary>
         ''' Columnas fijas de las tablas de los libros (CLS_MAESTRA.sqlEncCreateFields / sqlDetCreateFields).
         ''' </summary>
-        Public ReadOnly ReservedNames As String() = {"CVE_ENC", "CVE_BLOQ", "NUM_DOC", "FHA_ALTA", "FHA_CAMBIO", "USUARIO", "ULTIMOUSR",
+        Public ReadOnly ReservedNames As String() = {"CVE_ENC", "IdReg", "CVE_BLOQ", "NUM_DOC", "FHA_ALTA", "FHA_CAMBIO", "USUARIO", "ULTIMOUSR",
                                                       "ACTUALIZADO", "NUMDOCPADRE", "BLQPADRE", "CONT_ENC", "ELIMINADO", "FHA_BAJA", "USR_BAJA",
                                                       "Deleted", "DeletedAt", "ConsecNumber", "idDet", "CONT_DET"}
 
@@ -288,7 +288,8 @@ Namespace eBOOK.DataLayer
                     If Values IsNot Nothing AndAlso Values.Count > 0 Then
                         Using cmd As New SqlCommand(String.Empty, cn, tr)
                             Dim Names As New List(Of String), Params As New List(Of String)
-                            AddFieldParameters(cmd, Values.Where(Function(f) f IsNot Nothing AndAlso String.Compare(Trim(f.FieldName), IdField, True) <> 0).ToList(), Names, Params)
+                            ' Neither the key nor IdReg, the header's computed copy of it, is written.
+                            AddFieldParameters(cmd, Values.Where(Function(f) f IsNot Nothing AndAlso String.Compare(Trim(f.FieldName), IdField, True) <> 0 AndAlso String.Compare(Trim(f.FieldName), "IdReg", True) <> 0).ToList(), Names, Params)
                             Dim Sets As New List(Of String)
                             For i As Integer = 0 To Names.Count - 1
                                 Sets.Add(Names(i) & " = " & Params(i))
