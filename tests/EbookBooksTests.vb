@@ -161,7 +161,8 @@ Public Class EbookBooksTests
     End Sub
 
     ' Signature history: a seen signature (with its cycle, book and step) and a cancelled one are saved without the dates
-    ' they leave unset, listed by group and read back by Id; a code that is not a number is refused.
+    ' they leave unset, listed by group and read back by Id; the seen one, cancelled and then no longer, reads back without
+    ' a cancel date; a code that is not a number is refused.
     <Fact>
     Public Sub SignatureHistoryIsSavedListedByGroupAndReadBack()
         InstalledBooks()
@@ -180,6 +181,11 @@ Public Class EbookBooksTests
         Assert.Equal(Date.MinValue, Read.FechaCancelacion)
         Assert.Equal(1, History.GetEntityObject(Cancelled).Cancelada)
         Assert.Equal(Date.MinValue, History.GetEntityObject(Cancelled).FechaVisto)
+        History.Save(History.UpdateRegistroHistorialFirmasWF(5, 3, 10, "LVG", 1, Id, 2, 41, Read.FechaVisto))
+        Assert.Equal(Date.Today, History.GetEntityObject(Id).FechaCancelacion.Date)
+        History.Save(History.UpdateRegistroHistorialFirmasWF(5, 3, 10, "LVG", 0, Id, 2, 41, Read.FechaVisto))
+        Assert.Equal(0, History.GetEntityObject(Id).Cancelada)
+        Assert.Equal(Date.MinValue, History.GetEntityObject(Id).FechaCancelacion)
         Assert.ThrowsAny(Of InvalidCastException)(Function() History.GetEntityObject("LVG"))
     End Sub
 

@@ -68,15 +68,15 @@ Namespace eBook.DataLayer.InternalBooks
 
         Private Function FieldValues(ByVal Info As CLS_HistorialDeFirmasInfo) As List(Of CLS_FieldValues)
             Dim Values As New List(Of CLS_FieldValues)
-            ' Only the dates that are set: an unset one (0001-01-01) is out of the database's range.
-            If Info.FechaVisto > New Date(1901, 1, 1) Then Values.Add(New CLS_FieldValues(CLS_HistorialDeFirmasInfo.FieldName.FechaVisto, Info.FechaVisto, ModEnums.FieldType.Fecha))
+            ' An unset date (0001-01-01, out of the database's range) is written as no date (NULL).
+            Values.Add(New CLS_FieldValues(CLS_HistorialDeFirmasInfo.FieldName.FechaVisto, If(Info.FechaVisto > New Date(1901, 1, 1), CObj(Info.FechaVisto), Nothing), ModEnums.FieldType.Fecha))
             Values.Add(New CLS_FieldValues(CLS_HistorialDeFirmasInfo.FieldName.Iniciales, Info.Iniciales, ModEnums.FieldType.Texto))
             Values.Add(New CLS_FieldValues(CLS_HistorialDeFirmasInfo.FieldName.GrupoFirmante, Info.GrupoFirmante, ModEnums.FieldType.Numero))
             Values.Add(New CLS_FieldValues(CLS_HistorialDeFirmasInfo.FieldName.docId, Info.DocId, ModEnums.FieldType.Numero))
             Values.Add(New CLS_FieldValues(CLS_HistorialDeFirmasInfo.FieldName.Ciclo, Info.Ciclo, ModEnums.FieldType.Numero))
             Values.Add(New CLS_FieldValues(CLS_HistorialDeFirmasInfo.FieldName.FirmaEncriptada, Info.FirmaEncriptada, ModEnums.FieldType.Texto))
             Values.Add(New CLS_FieldValues(CLS_HistorialDeFirmasInfo.FieldName.Cancelada, Info.Cancelada, ModEnums.FieldType.Numero))
-            If Info.FechaCancelacion > New Date(1901, 1, 1) Then Values.Add(New CLS_FieldValues(CLS_HistorialDeFirmasInfo.FieldName.FechaCancelacion, Info.FechaCancelacion, ModEnums.FieldType.Fecha))
+            Values.Add(New CLS_FieldValues(CLS_HistorialDeFirmasInfo.FieldName.FechaCancelacion, If(Info.FechaCancelacion > New Date(1901, 1, 1), CObj(Info.FechaCancelacion), Nothing), ModEnums.FieldType.Fecha))
             Values.Add(New CLS_FieldValues(CLS_HistorialDeFirmasInfo.FieldName.GrupoOrden, Info.GrupoOrden, ModEnums.FieldType.Numero))
             Values.Add(New CLS_FieldValues(CLS_HistorialDeFirmasInfo.FieldName.DocumentoBookId, Info.DocumentoBookId, ModEnums.FieldType.Numero))
             Values.Add(New CLS_FieldValues(CLS_HistorialDeFirmasInfo.FieldName.OrdenPaso, Info.OrdenPaso, ModEnums.FieldType.Numero))
