@@ -177,15 +177,19 @@ Public Class CoreOtherDatabaseTests
     End Sub
 
     ''' <summary>
-    ''' Menu option files saved by CLS_MENU_FILE on an empty table are numbered 1, 2, ... and found by their menu; a menu
-    ''' with no option is refused with its message.
+    ''' Menu option files saved by CLS_MENU_FILE on an empty table are numbered 1, 2, ..., Save answers that number, their
+    ''' icon and file read back by it, and they are found by their menu; a menu with no option is refused with its message.
     ''' </summary>
     <Fact>
     Public Sub MenuOptionFilesAreNumberedFromOneAndFoundByTheirMenu()
         ProjectDatabases.Prepare("menu")
         Dim Files As New Welravia.BusinessLayer.CLS_MENU_FILE
-        Files.Save(New Welravia.EntityObjects.CLS_MenuOptionInfo With {.MenuId = 4, .ItemType = 1, .ShortDescription = "Clientes", .FileFullPath = "clientes.exe", .ProgramCode = "VTA"})
-        Files.Save(New Welravia.EntityObjects.CLS_MenuOptionInfo With {.MenuId = 5, .ItemType = 1, .ShortDescription = "Facturas d'Oaxaca", .FileFullPath = "facturas.exe", .ProgramCode = "VTA"})
+        Assert.Equal(1, Files.Save(New Welravia.EntityObjects.CLS_MenuOptionInfo With {.MenuId = 4, .ItemType = 1, .ShortDescription = "Clientes", .FileFullPath = "clientes.exe", .ProgramCode = "VTA", .Icon = {1, 2, 3}, .FileData = {77, 90, 1}}))
+        Assert.Equal(2, Files.Save(New Welravia.EntityObjects.CLS_MenuOptionInfo With {.MenuId = 5, .ItemType = 1, .ShortDescription = "Facturas d'Oaxaca", .FileFullPath = "facturas.exe", .ProgramCode = "VTA", .Icon = {9, 8}, .FileData = {77, 90, 2}}))
+        Assert.Equal(New Byte() {1, 2, 3}, Files.GetEntityObject(1, True).Icon)
+        Assert.Equal(New Byte() {77, 90, 1}, Files.GetEntityObject(1, True).FileData)
+        Assert.Equal(New Byte() {9, 8}, Files.GetEntityObject(2, True).Icon)
+        Assert.Equal(New Byte() {77, 90, 2}, Files.GetEntityObject(2, True).FileData)
         Assert.Equal(1, Files.GetMenuOption(4).Id)
         Dim Found As Welravia.EntityObjects.CLS_MenuOptionInfo = Files.GetMenuOption(5)
         Assert.Equal(2, Found.Id)

@@ -26,13 +26,14 @@ Public Class EbookEngineTests
     End Sub
 
     ' Job 13: a dashboard is stored in CONF20 with its name and configuration file, read back by its new id and found
-    ' by its name; a search needs its example.
+    ' by its name, status, workspace, parent menu, Excel paths and document column (no dashboard is stored with a menu
+    ' type, so a search by one finds none); a search needs its example.
     <Fact>
     Public Sub DashboardIsStoredAndReadBackById()
         ProjectDatabases.Prepare("dash")
-        Dim Sales As New LORVAVEX.MINETRA.CoreFoundation.eBook.CLS_TABLEROCONTROL(0) With {.NOMBRE = "Ventas de O'Brien", .ARCHIVOCONFIGURACION = "cfg_ventas", .STOREDPROCEDURE = "usp_DASHBOARD_1"}
+        Dim Sales As New LORVAVEX.MINETRA.CoreFoundation.eBook.CLS_TABLEROCONTROL(0) With {.NOMBRE = "Ventas de O'Brien", .ARCHIVOCONFIGURACION = "cfg_ventas", .STOREDPROCEDURE = "usp_DASHBOARD_1", .MENU = 3, .RUTAXLS = "ventas_o'brien.xls", .XLSFORMATEADO = "ventas_fmt.xls", .COLUMNANUMDOC = "NumDoc"}
         Dim SalesId As Integer = Sales.Insert()
-        Dim CostsId As Integer = New LORVAVEX.MINETRA.CoreFoundation.eBook.CLS_TABLEROCONTROL(0) With {.NOMBRE = "Costos", .ARCHIVOCONFIGURACION = "cfg_costos"}.Insert()
+        Dim CostsId As Integer = New LORVAVEX.MINETRA.CoreFoundation.eBook.CLS_TABLEROCONTROL(0) With {.NOMBRE = "Costos", .ARCHIVOCONFIGURACION = "cfg_costos", .ESTATUS = "C", .CVEAREATRABAJO = 8, .MENU = 4, .RUTAXLS = "costos.xls", .XLSFORMATEADO = "costos_fmt.xls", .COLUMNANUMDOC = "Folio"}.Insert()
         Assert.True(SalesId > 0)
         Assert.NotEqual(SalesId, CostsId)
         Assert.Equal(SalesId, Sales.Id)
@@ -42,10 +43,13 @@ Public Class EbookEngineTests
         Assert.Equal("cfg_ventas", Read.ARCHIVOCONFIGURACION)
         Assert.Equal("usp_DASHBOARD_1", Read.STOREDPROCEDURE)
         Assert.Equal("ACTIVO", Read.ESTATUS)
-        Dim Costs As New LORVAVEX.MINETRA.CoreFoundation.eBook.CLS_TABLEROCONTROL(CostsId)
-        Costs.getConfTablero()
-        Assert.Equal("Costos", Costs.NOMBRE)
         Assert.Equal(SalesId, DataLayer.CLS_EFCONF20.FindBy(New DataLayer.CLS_EFCONF20 With {.Nombre20 = "Ventas de O'Brien"}).Single().Id)
+        Assert.Equal("Costos", CLS_DashBoard.FindBy(New CLS_DashBoard With {.Status = CLS_DashBoard.eStatus.Deleted}).Single().Name)
+        Assert.Equal(CostsId, CLS_DashBoard.FindBy(New CLS_DashBoard With {.WorkSpaceId = 8}).Single().Id)
+        Assert.Equal(CostsId, CLS_DashBoard.FindBy(New CLS_DashBoard With {.ParentId = 4}).Single().Id)
+        Assert.Equal(SalesId, CLS_DashBoard.FindBy(New CLS_DashBoard With {.ExcelPath = "ventas_o'brien.xls", .FormattedXlsFullPath = "ventas_fmt.xls", .DocumentIdColumnName = "NumDoc"}).Single().Id)
+        Assert.Equal(CostsId, CLS_DashBoard.FindBy(New CLS_DashBoard With {.DocumentIdColumnName = "Folio"}).Single().Id)
+        Assert.Null(CLS_DashBoard.FindBy(New CLS_DashBoard With {.MenuType = CLS_DashBoard.eMenuType.DashBoard}))
         Assert.ThrowsAny(Of Exception)(Function() DataLayer.CLS_EFCONF20.FindBy(Nothing))
     End Sub
 

@@ -53,7 +53,7 @@ Public Class CLS_FILE01
             With MenuOption
                 Dim sqlInsert = GetInsertString(MenuOption)
 
-                Dim OptionId As Integer = SQLDisconectedSchema.ExecuteScalar(sqlInsert, ConnectionString)
+                Dim OptionId As Integer = SQLDisconectedSchema.ExecuteScalar(sqlInsert & " SELECT MAX(Id) FROM Opciones_Menu", ConnectionString)
                 SaveFileAndIconData(OptionId, .Icon, .FileData)
 
                 Return OptionId

@@ -818,9 +818,9 @@ Partial Public Class CLS_EFCONF20
                 '----Columna ColNumDoc20
                 If QDF Then
                     If sb.ToString.Trim = String.Empty Then
-                        sb.Append("  WHERE " & " BDColNumDoc20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.ColNumDoc20) & "'")
+                        sb.Append("  WHERE " & " ColNumDoc20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.ColNumDoc20) & "'")
                     Else
-                        sb.Append(" AND " & " BDColNumDoc20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.ColNumDoc20) & "'")
+                        sb.Append(" AND " & " ColNumDoc20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.ColNumDoc20) & "'")
                     End If
                 End If
                 '----Fin Columna ColNumDoc20
@@ -829,9 +829,9 @@ Partial Public Class CLS_EFCONF20
                 'Revisa si viene CveBloq20
                 If (TableroComp.Cvebloq20 <> CONF20.Cvebloq20) Then
                     If sb.ToString.Trim = String.Empty Then
-                        sb.Append("  WHERE " & " BDCveBloq20 = " & TableroComp.Cvebloq20)
+                        sb.Append("  WHERE " & " Cvebloq20 = " & TableroComp.Cvebloq20)
                     Else
-                        sb.Append(" AND " & " BDCveBloq20 = " & TableroComp.Cvebloq20)
+                        sb.Append(" AND " & " Cvebloq20 = " & TableroComp.Cvebloq20)
                     End If
                 End If
                 '----Fin CveBloq20
@@ -859,9 +859,9 @@ Partial Public Class CLS_EFCONF20
             'Revisa si viene el estatus
             If TableroComp.Estatus.Trim.ToUpper <> CONF20.Estatus.Trim.ToUpper Then
                 If sb.ToString.Trim = String.Empty Then
-                    sb.Append("  WHERE " & " BDEstatus like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.Estatus) & "'")
+                    sb.Append("  WHERE " & " Estatus like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.Estatus) & "'")
                 Else
-                    sb.Append(" AND " & " BDEstatus like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.Estatus) & "'")
+                    sb.Append(" AND " & " Estatus like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.Estatus) & "'")
                 End If
             End If
             '----Fin Estatus
@@ -869,9 +869,9 @@ Partial Public Class CLS_EFCONF20
             'Revisa si viene ForRep20
             If TableroComp.ForRep20.Trim.ToUpper <> CONF20.ForRep20.Trim.ToUpper Then
                     If sb.ToString.Trim = String.Empty Then
-                        sb.Append("  WHERE " & " BDForRep20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.ForRep20) & "'")
+                        sb.Append("  WHERE " & " ForRep20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.ForRep20) & "'")
                     Else
-                        sb.Append(" AND " & " BDForRep20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.ForRep20) & "'")
+                        sb.Append(" AND " & " ForRep20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.ForRep20) & "'")
                     End If
                 End If
                 '----Fin ForRep20
@@ -889,9 +889,9 @@ Partial Public Class CLS_EFCONF20
                 'Revisa si viene Menu20
                 If TableroComp.Menu20 <> CONF20.Menu20 Then
                     If sb.ToString.Trim = String.Empty Then
-                        sb.Append("  WHERE " & " BDMenu20 = " & TableroComp.Menu20)
+                        sb.Append("  WHERE " & " Menu20 = " & TableroComp.Menu20)
                     Else
-                        sb.Append(" AND " & " BDMenu20 = " & TableroComp.Menu20)
+                        sb.Append(" AND " & " Menu20 = " & TableroComp.Menu20)
                     End If
                 End If
                 '----Fin Menu20
@@ -939,9 +939,9 @@ Partial Public Class CLS_EFCONF20
                 'Revisa si viene RutaXls20
             If TableroComp.RutaXls20.Trim.ToUpper <> CONF20.RutaXls20.Trim.ToUpper Then
                     If sb.ToString.Trim = String.Empty Then
-                        sb.Append("  WHERE " & " BDRutaXls20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.RutaXls20) & "'")
+                        sb.Append("  WHERE " & " RutaXls20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.RutaXls20) & "'")
                     Else
-                        sb.Append(" AND " & " BDRutaXls20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.RutaXls20) & "'")
+                        sb.Append(" AND " & " RutaXls20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.RutaXls20) & "'")
                     End If
                 End If
                 '----Fin RutaXls20
@@ -959,9 +959,9 @@ Partial Public Class CLS_EFCONF20
                 'Revisa si viene XlsFormateado20
             If TableroComp.XlsFormateado20.Trim.ToUpper <> CONF20.XlsFormateado20.Trim.ToUpper Then
                     If sb.ToString.Trim = String.Empty Then
-                        sb.Append("  WHERE " & " BDXlsFormateado20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.XlsFormateado20) & "'")
+                        sb.Append("  WHERE " & " XlsFormateado20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.XlsFormateado20) & "'")
                     Else
-                        sb.Append(" AND " & " BDXlsFormateado20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.XlsFormateado20) & "'")
+                        sb.Append(" AND " & " XlsFormateado20 like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(TableroComp.XlsFormateado20) & "'")
                     End If
                 End If
                 '----Fin XlsFormateado20
