@@ -565,7 +565,8 @@ Public Class Emitter
         Dim over = If(fc.OverClause IsNot Nothing, " " & F(fc.OverClause), "")
         Select Case name
             Case "ISNULL" : Return $"IFNULL({arg(0)}, {arg(1)})"
-            Case "GETDATE" : Return "NOW(3)"
+            ' A datetime counts 1/300 s: the millisecond kept is the one a client sends back for it (Tds.ReadDateTime).
+            Case "GETDATE" : Return "CAST(NOW(3) + INTERVAL (ROUND(ROUND(MICROSECOND(NOW(3)) * 0.0003) / 0.3) * 1000 - MICROSECOND(NOW(3))) MICROSECOND AS DATETIME(3))"
             Case "GETUTCDATE" : Return "UTC_TIMESTAMP(3)"
             Case "SYSDATETIME" : Return "NOW(6)"
             Case "LEN" : Return $"master._tds_int(CHAR_LENGTH(RTRIM({arg(0)})))"
