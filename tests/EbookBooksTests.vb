@@ -508,17 +508,53 @@ Public Class EbookBooksTests
         Assert.Equal(2, Products.FindBy(New DefaultBooks.CLS_ProductInfo()).Count)
     End Sub
 
-    ' Workers: two workers are saved and read back by Id; an empty worker is refused.
+    ''' <summary>A book the user makes (number fields Numbers, then text fields Texts), created through CLS_Book.</summary>
+    Private Shared Sub UserBook(Name As String, Numbers() As String, ParamArray Texts() As String)
+        Dim Fields As New CLS_Template_Field_Collection
+        For Each Field As String In Numbers.Concat(Texts)
+            Fields.Add(New CLS_Template_Fields With {.FieldName = Field, .Description = Field, .FieldType = If(Texts.Contains(Field), "TEXTO", "NUMERO"), .SectionType = "E"c, .Length = 50})
+        Next
+        Dim Book As New CLS_BookInfo With {.Name = Name, .Description = Name, .InitialFolio = 1, .ActualFolio = 1, .LastUser = "admin"}
+        Call New CLS_Book().CreateBook(New CLS_BookStructure(Name, Book, String.Empty, New CLS_Template With {.Description = Name, .Version = "1.0", .TemplateType = CLS_TemplateInfo.eType.classic, .Fields = Fields}))
+    End Sub
+
+    ' Workers: two workers (the second inactive, under the first) are saved and read back by Id; with the books the search
+    ' and the tree join, both are listed by name and one by the start of its name, and the tree's root is the active one.
+    ' Found by country both are live; once the second is deleted as the engine deletes records, only the first. An empty
+    ' worker is refused.
     <Fact>
-    Public Sub WorkersAreSavedAndReadBack()
+    Public Sub WorkersAreSavedSearchedAndReported()
         InstalledDefaultBook(Function() New DefaultBooks.Trabajador().GetClientsBookStructure("Nomina"))
+        For Each Joined As String In {"eTrabajadorCampain", "eVentasTransaccion", "eApunte", "eTrabajadorTree", "eTrabajador_Contacto"}
+            UserBook(Joined, {"Id"})
+        Next
+        UserBook("eEmpresa", {"Id", "EmpresaId"})
+        UserBook("eRSV_CentroConsumo", {"Id"}, "Name05")
+        UserBook("eEstate", {"Id"}, "Name05")
         Dim Workers As New DefaultBooks.Trabajador
-        Dim Id As Integer = Workers.Save(New DefaultBooks.CLS_ClientInfo With {.Clave = "T01", .RFC = "VEGL800101AB1", .NombreComercial = "Laura O'Brien", .Email = "lvg@minetra.test", .IsActive = True})
-        Workers.Save(New DefaultBooks.CLS_ClientInfo With {.Clave = "T02", .RFC = "PEAN810202CD2", .NombreComercial = "Andrés Pérez"})
+        Dim Id As Integer = Workers.Save(New DefaultBooks.CLS_ClientInfo With {.Clave = "T01", .RFC = "VEGL800101AB1", .NombreComercial = "Laura O'Brien", .Pais = "México", .Email = "lvg@minetra.test", .IsActive = True})
+        Dim Second As Integer = Workers.Save(New DefaultBooks.CLS_ClientInfo With {.Clave = "T02", .RFC = "PEAN810202CD2", .NombreComercial = "Andrés Pérez", .Pais = "México", .EmpresaPadre = Id})
         Dim Read As DefaultBooks.CLS_ClientInfo = Workers.GetTrabajador(Id)
         Assert.Equal("Laura O'Brien", Read.NombreComercial)
         Assert.Equal("lvg@minetra.test", Read.Email)
         Assert.True(Read.IsActive)
+
+        Dim Names As Func(Of DataTable, String()) = Function(t) t.Rows.Cast(Of DataRow).Select(Function(r) r("NombreComercial").ToString().Trim()).ToArray()
+        Assert.Equal({"Andrés Pérez", "Laura O'Brien"}, Names(Workers.GetSimpleSearchTable("", "", "", 0, 0, 0, 0, "", 0, 0, "", 0)))
+        Assert.Equal({"Laura O'Brien"}, Names(Workers.GetSimpleSearchTable("Lau", "", "", 0, 0, 0, 0, "", 0, 0, "", 0)))
+        Dim Root As DataRow = Workers.GetSimpleTreeReport().Rows.Cast(Of DataRow).Single()
+        Assert.Equal(Id, CInt(Root("TrabajadorId")))
+        Assert.Equal(0, CInt(Root("ParentId")))
+
+        Dim Country As New DefaultBooks.CLS_ClientInfo With {.Pais = "México"}
+        Assert.Equal(2, Workers.FindBy(Country).Count)
+        ' The book is made without a table name, so its CL_LIBROS row names none: the engine's name for it is given.
+        Dim Book As CLS_BookInfo = New CLS_Book().GetBook(DefaultBooks.Trabajador.BookName)
+        Book.HeaderTableName = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.Functions.GetHeaderTableName(Book.Id)
+        Dim Deleted As New CLS_Book_Document(Book)
+        Deleted.SetNumDocto(Second)
+        Deleted.Delete()
+        Assert.Equal(Id, Workers.FindBy(Country).Single().Id)
         Assert.Contains("no ha sido inicializado", Assert.ThrowsAny(Of Exception)(Function() Workers.Save(Nothing)).Message)
     End Sub
 

@@ -26,6 +26,7 @@ Namespace eBOOK.DataLayer
         & "USR_BAJA nvarchar(50), " _
         & "Deleted bit DEFAULT (0), " _
         & "DeletedAt AS (FHA_BAJA), " _
+        & "CLS_deleted AS (CASE WHEN Deleted = 0 AND FHA_BAJA IS NULL THEN 0 ELSE 1 END), " _
         & "ConsecNumber AS (NUM_DOC) "
 #End Region
 

@@ -24,7 +24,7 @@ Namespace eBOOK.DataLayer
         ''' </summary>
         Public ReadOnly ReservedNames As String() = {"CVE_ENC", "CVE_BLOQ", "NUM_DOC", "FHA_ALTA", "FHA_CAMBIO", "USUARIO", "ULTIMOUSR",
                                                       "ACTUALIZADO", "NUMDOCPADRE", "BLQPADRE", "CONT_ENC", "ELIMINADO", "FHA_BAJA", "USR_BAJA",
-                                                      "Deleted", "DeletedAt", "ConsecNumber", "idDet", "CONT_DET"}
+                                                      "Deleted", "DeletedAt", "CLS_deleted", "ConsecNumber", "idDet", "CONT_DET"}
 
         Public Function isReservedName(ByVal FieldName As String) As Boolean
             For Each ReservedName As String In ReservedNames

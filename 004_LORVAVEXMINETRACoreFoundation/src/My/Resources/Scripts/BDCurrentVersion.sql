@@ -24,7 +24,7 @@ BEGIN
             UNION ALL SELECT LTRIM(RTRIM(FieldName)), ''C'', 50 FROM DOC_CVE02 WHERE TemplateID = @Cve_Doc) f
      WHERE ISNULL(f.Nombre, N'''') <> N''''
        AND f.Nombre NOT IN (N''CVE_ENC'', N''CVE_BLOQ'', N''NUM_DOC'', N''FHA_ALTA'', N''FHA_CAMBIO'', N''USUARIO'', N''ULTIMOUSR'', N''ACTUALIZADO'',
-                            N''NUMDOCPADRE'', N''BLQPADRE'', N''CONT_ENC'', N''ELIMINADO'', N''FHA_BAJA'', N''USR_BAJA'', N''Deleted'', N''DeletedAt'', N''ConsecNumber'',
+                            N''NUMDOCPADRE'', N''BLQPADRE'', N''CONT_ENC'', N''ELIMINADO'', N''FHA_BAJA'', N''USR_BAJA'', N''Deleted'', N''DeletedAt'', N''CLS_deleted'', N''ConsecNumber'',
                             N''idDet'', N''CONT_DET'')
        AND NOT EXISTS (SELECT 1 FROM catalogos.dbo.dic_datos d WHERE d.id_ref = @Cve_Doc AND d.nom_tabla = @Ref AND d.nom_col = QUOTENAME(f.Nombre))
      GROUP BY f.Nombre;

@@ -1023,7 +1023,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
 
                 ' Built fresh on every call, so each caller gets a new collection and new field
                 ' objects. Below the form's fields, the other columns CLS_TrabajadorDAL writes and reads.
-                Return CLS_SinfCatalogBook.AddFields(_Collection, New String() {"NombreComercial", "Referencia", "Email", "Web"},
+                Return CLS_SinfCatalogBook.AddFields(_Collection, New String() {"NombreComercial", "Referencia", "Email", "Web", "NombreSecundario", "Valor"},
                     New String() {"Id", "ParentId", "IsActive", "RFCType", "CoreBusinessId", "ExecutiveId", "MarketSegmentId", "StatusId", "DiasCredito"})
             Catch ex As Exception
                 Dim _Message As String = String.Format("Ocurrio un error al tratar de inicializar la coleccion de campos para la plantilla de clientes. Descripcion:{0}", ex.Message)
