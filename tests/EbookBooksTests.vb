@@ -514,16 +514,6 @@ Public Class EbookBooksTests
         Assert.Equal(2, Products.FindBy(New DefaultBooks.CLS_ProductInfo()).Count)
     End Sub
 
-    ''' <summary>A book the user makes (number fields Numbers, then text fields Texts), created through CLS_Book.</summary>
-    Private Shared Sub UserBook(Name As String, Numbers() As String, ParamArray Texts() As String)
-        Dim Fields As New CLS_Template_Field_Collection
-        For Each Field As String In Numbers.Concat(Texts)
-            Fields.Add(New CLS_Template_Fields With {.FieldName = Field, .Description = Field, .FieldType = If(Texts.Contains(Field), "TEXTO", "NUMERO"), .SectionType = "E"c, .Length = 50})
-        Next
-        Dim Book As New CLS_BookInfo With {.Name = Name, .Description = Name, .InitialFolio = 1, .ActualFolio = 1, .LastUser = "admin"}
-        Call New CLS_Book().CreateBook(New CLS_BookStructure(Name, Book, String.Empty, New CLS_Template With {.Description = Name, .Version = "1.0", .TemplateType = CLS_TemplateInfo.eType.classic, .Fields = Fields}))
-    End Sub
-
     ' Workers: two workers (the second inactive, under the first) are saved and read back by Id; with the books the search
     ' and the tree join, both are listed by name and one by the start of its name, and the tree's root is the active one.
     ' Found by country both are live; once the second is deleted as the engine deletes records, only the first. An empty
@@ -532,11 +522,11 @@ Public Class EbookBooksTests
     Public Sub WorkersAreSavedSearchedAndReported()
         InstalledDefaultBook(Function() New DefaultBooks.Trabajador().GetClientsBookStructure("Nomina"))
         For Each Joined As String In {"eTrabajadorCampain", "eVentasTransaccion", "eApunte", "eTrabajadorTree", "eTrabajador_Contacto"}
-            UserBook(Joined, {"Id"})
+            UserBook(Joined, {"Id", "NUMERO"})
         Next
-        UserBook("eEmpresa", {"Id", "EmpresaId"})
-        UserBook("eRSV_CentroConsumo", {"Id"}, "Name05")
-        UserBook("eEstate", {"Id"}, "Name05")
+        UserBook("eEmpresa", {"Id", "NUMERO"}, {"EmpresaId", "NUMERO"})
+        UserBook("eRSV_CentroConsumo", {"Id", "NUMERO"}, {"Name05", "TEXTO"})
+        UserBook("eEstate", {"Id", "NUMERO"}, {"Name05", "TEXTO"})
         Dim Workers As New DefaultBooks.Trabajador
         Dim Id As Integer = Workers.Save(New DefaultBooks.CLS_ClientInfo With {.Clave = "T01", .RFC = "VEGL800101AB1", .NombreComercial = "Laura O'Brien", .Pais = "México", .Email = "lvg@minetra.test", .IsActive = True})
         Dim Second As Integer = Workers.Save(New DefaultBooks.CLS_ClientInfo With {.Clave = "T02", .RFC = "PEAN810202CD2", .NombreComercial = "Andrés Pérez", .Pais = "México", .EmpresaPadre = Id})
@@ -554,10 +544,7 @@ Public Class EbookBooksTests
 
         Dim Country As New DefaultBooks.CLS_ClientInfo With {.Pais = "México"}
         Assert.Equal(2, Workers.FindBy(Country).Count)
-        ' The book is made without a table name, so its CL_LIBROS row names none: the engine's name for it is given.
-        Dim Book As CLS_BookInfo = New CLS_Book().GetBook(DefaultBooks.Trabajador.BookName)
-        Book.HeaderTableName = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.Functions.GetHeaderTableName(Book.Id)
-        Dim Deleted As New CLS_Book_Document(Book)
+        Dim Deleted As New CLS_Book_Document(New CLS_Book().GetBook(DefaultBooks.Trabajador.BookName))
         Deleted.SetNumDocto(Second)
         Deleted.Delete()
         Assert.Equal(Id, Workers.FindBy(Country).Single().Id)

@@ -65,6 +65,9 @@ Public Class CLS_Book_Document
     Private Sub InitializeHelper_Book_Document(ByVal BookInfo As CLS_BookInfo, ByVal ConnectionString As String)
         Dim ObjUs As String
         Me.ei = BookInfo
+        ' A book made without table names has the engine's (CLS_Book.CreateNormalBookTables: bloqenc_<Id>, bloqdet_<Id>).
+        If String.IsNullOrEmpty(ei.HeaderTableName) AndAlso ei.Id > 0 Then ei.HeaderTableName = Functions.GetHeaderTableName(ei.Id, ConnectionString)
+        If String.IsNullOrEmpty(ei.DetailTableName) AndAlso ei.Id > 0 Then ei.DetailTableName = Functions.GetDetailTableName(ei.Id, ConnectionString)
         If ei.HeaderTableName IsNot Nothing AndAlso ei.HeaderTableName.Trim <> String.Empty Then
             Me.enc = New eBOOK.DataLayer.CLS_Book_Document(ei.HeaderTableName, ConnectionString)
         End If
