@@ -115,22 +115,11 @@ Public Class EbookBooksTests
 
     ' ---- One job per book family, on the project whose internal books are installed (InstalledBooks) ----
 
-    ''' <summary>Two rows in the header table of a book that has no data code of its own, through the engine's book dataset.</summary>
-    Private Shared Sub AddRows(Book As String, Field As String, ParamArray Values() As Object)
-        Dim Data As New CLS_BookDataset(Book)
-        For Each Value As Object In Values
-            Dim Row As DataRow = Data.HeaderTable.NewRow()
-            Row(Field) = Value
-            Data.HeaderTable.Rows.Add(Row)
-        Next
-        Data.Update()
-    End Sub
-
     ' HR books describe only their template: their rows are stored and found through the engine by the book's name.
     <Fact>
     Public Sub HumanResourcesBookStoresAndFindsItsRows()
         InstalledBooks()
-        AddRows(CLS_RH_Idiomas.m_BookName, "RH_Idiomas_Sist", "Inglés", "Francés")
+        AddRecords(CLS_RH_Idiomas.m_BookName, {"RH_Idiomas_Sist"}, {"Inglés"}, {"Francés"})
         Dim Read As New CLS_BookDataset(CLS_RH_Idiomas.m_BookName, "RH_Idiomas_Sist = 'Francés'")
         Assert.Equal(1, Read.HeaderTable.Rows.Count)
         Assert.Equal("Francés", Read.HeaderTable.Rows(0)("RH_Idiomas_Sist").ToString().Trim())
@@ -140,7 +129,7 @@ Public Class EbookBooksTests
     <Fact>
     Public Sub IndicatorBookStoresAndFindsItsRows()
         InstalledBooks()
-        AddRows(CLS_IND_METASEM.m_BookName, "IND_CLAVE", "S01", "S02")
+        AddRecords(CLS_IND_METASEM.m_BookName, {"IND_CLAVE"}, {"S01"}, {"S02"})
         Dim Read As New CLS_BookDataset(CLS_IND_METASEM.m_BookName, "IND_CLAVE = 'S02'")
         Assert.Equal(1, Read.HeaderTable.Rows.Count)
         Assert.Equal(New CLS_Book().GetBook(CLS_IND_METASEM.m_BookName).Id, CInt(Read.HeaderTable.Rows(0)("CVE_BLOQ")))
@@ -269,8 +258,8 @@ Public Class EbookBooksTests
         Assert.True(Config.MostrarFhaGenerarCFD)
         Assert.True(Config.CFDIEnProduccion)
         Assert.Equal("601", Config.RegimenFiscal)
-        AddRows("Series_0", "Id", 1, 2)
-        AddRows("Asignacion_0", "serie", 2, 2)
+        AddRecords("Series_0", {"Id"}, {1}, {2})
+        AddRecords("Asignacion_0", {"serie"}, {2}, {2})
         Dim Series As DataTable = New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.Facturak.CLS_SerieDAL().GetSeriesPAG()
         Assert.Equal(2, Series.Rows.Count)
         Assert.Equal(2, CInt(Series.Rows(0)("Id")))
