@@ -77,13 +77,14 @@ Public Class SchemaTests
     End Sub
 
     ' The verification of databases that already exist (the upgrade path): the structures find their tables in place,
-    ' the upgrade scripts run again, and no row is lost.
+    ' the upgrade scripts run again, and no row is lost; a column an older database lacks (Project's activeRecord) is added.
     <Fact>
     Public Sub ExistingDatabasesVerifyAgain()
         Dim Info As CLS_ProjectInfo = ProjectDatabases.Prepare("again")
         Dim Project As New ProjectBAL
         Assert.True(Project.VerifyEbookDatabaseSchema(Info))
         Assert.True(Project.VerifyPasswordsDatabaseSchema(Info))
+        SqlHelper.ExecuteNonQuery("ALTER TABLE Project DROP COLUMN activeRecord", Cs(Info.WelraviaDatabase))
         Assert.True(Project.VerifyWelraviaDatabaseSchema(Info))
         Assert.Equal(1, CInt(SqlHelper.ExecuteScalar("SELECT COUNT(*) FROM TB_SISTEMA", Cs(Info.PasswordDatabase))))
         Assert.Equal(5, CInt(SqlHelper.ExecuteScalar("SELECT COUNT(*) FROM dtic_sec_tpl", Cs(Info.EbookDatabase))))

@@ -49,7 +49,7 @@ Public Class CLS_TableStruct
 
                 task = .NewRow()
                 task.FieldName = "nombre"
-                task.SQLTypeName = "bigint"
+                task.SQLTypeName = "nvarchar(50)"
                 task.DefaultValue = String.Empty
                 task.AllowNull = True
                 task.IsIdentity = False
@@ -202,7 +202,7 @@ Public Class CLS_TableStruct
                 ' NULL. This query gives those rows the default value 1, so old and new rows
                 ' agree. The same pairing of default and backfill is used for the columns below
                 ' that have both.
-                task.InitializeQuery = "UPDATE tblData SET Nivel = 1 WHERE Nivel IS NULL"
+                task.InitializeQuery = "UPDATE Data SET Nivel = 1 WHERE Nivel IS NULL"
                 .Rows.Add(task)
                 task = .NewRow()
                 task.FieldName = "Formato"
@@ -229,7 +229,7 @@ Public Class CLS_TableStruct
                 task.DefaultValue = "0"
                 task.AllowNull = True
                 task.IsIdentity = False
-                task.InitializeQuery = "UPDATE tblData SET Visible = 0 WHERE Visible IS NULL"
+                task.InitializeQuery = "UPDATE Data SET Visible = 0 WHERE Visible IS NULL"
                 .Rows.Add(task)
                 task = .NewRow()
                 task.FieldName = "Factor"
@@ -239,7 +239,7 @@ Public Class CLS_TableStruct
                 task.IsIdentity = False
                 ' Factor has no DefaultValue. Only rows that are NULL when this query runs become
                 ' 1. Rows inserted afterwards without a Factor stay NULL.
-                task.InitializeQuery = "UPDATE tblData SET Factor = 1 WHERE Factor IS NULL"
+                task.InitializeQuery = "UPDATE Data SET Factor = 1 WHERE Factor IS NULL"
                 .Rows.Add(task)
                 task = .NewRow()
                 task.FieldName = "Decimales"
@@ -249,7 +249,7 @@ Public Class CLS_TableStruct
                 task.DefaultValue = "-1"
                 task.AllowNull = True
                 task.IsIdentity = False
-                task.InitializeQuery = "UPDATE tblData SET Decimales = -1 WHERE Decimales IS NULL"
+                task.InitializeQuery = "UPDATE Data SET Decimales = -1 WHERE Decimales IS NULL"
                 .Rows.Add(task)
                 task = .NewRow()
                 task.FieldName = "TipoDato"
@@ -257,7 +257,7 @@ Public Class CLS_TableStruct
                 task.DefaultValue = "2"
                 task.AllowNull = True
                 task.IsIdentity = False
-                task.InitializeQuery = "UPDATE tblData SET TipoDato = 2 WHERE TipoDato IS NULL"
+                task.InitializeQuery = "UPDATE Data SET TipoDato = 2 WHERE TipoDato IS NULL"
                 .Rows.Add(task)
                 task = .NewRow()
                 task.FieldName = "RutaArchivo"
@@ -273,7 +273,7 @@ Public Class CLS_TableStruct
                 task.IsIdentity = False
                 ' The backfill uses the same directory and the same quote doubling as the default,
                 ' so old rows and new rows get the same path.
-                task.InitializeQuery = String.Format("UPDATE tblData SET RutaArchivo = '{0}' WHERE RutaArchivo IS NULL", Environment.CurrentDirectory.Replace("'", "''"))
+                task.InitializeQuery = String.Format("UPDATE Data SET RutaArchivo = '{0}' WHERE RutaArchivo IS NULL", Environment.CurrentDirectory.Replace("'", "''"))
                 .Rows.Add(task)
                 task = .NewRow()
                 task.FieldName = "Posicion"
@@ -281,7 +281,7 @@ Public Class CLS_TableStruct
                 task.DefaultValue = "-1"
                 task.AllowNull = True
                 task.IsIdentity = False
-                task.InitializeQuery = "UPDATE tblData SET Posicion = -1 WHERE Posicion IS NULL"
+                task.InitializeQuery = "UPDATE Data SET Posicion = -1 WHERE Posicion IS NULL"
                 .Rows.Add(task)
                 task = .NewRow()
                 task.FieldName = "Expresion"
@@ -292,7 +292,7 @@ Public Class CLS_TableStruct
                 ' Formats to UPDATE tblData SET Expresion = N'' WHERE Expresion IS NULL. N'' is a
                 ' Unicode empty string, so backfilled rows hold empty text rather than NULL. New
                 ' rows still get NULL, because the column has no default.
-                task.InitializeQuery = String.Format("UPDATE tblData SET {0} = {1} WHERE {0} IS NULL", "Expresion", "N''")
+                task.InitializeQuery = String.Format("UPDATE Data SET {0} = {1} WHERE {0} IS NULL", "Expresion", "N''")
                 .Rows.Add(task)
                 task = .NewRow()
                 task.FieldName = "Maximo"
@@ -308,7 +308,7 @@ Public Class CLS_TableStruct
                 task.DefaultValue = "0"
                 task.AllowNull = True
                 task.IsIdentity = False
-                task.InitializeQuery = "UPDATE tblData SET Acumulado = 0 WHERE Acumulado IS NULL"
+                task.InitializeQuery = "UPDATE Data SET Acumulado = 0 WHERE Acumulado IS NULL"
                 .Rows.Add(task)
                 task = .NewRow()
                 task.FieldName = "Leyenda"
@@ -324,7 +324,7 @@ Public Class CLS_TableStruct
                 task.DefaultValue = "1"
                 task.AllowNull = True
                 task.IsIdentity = False
-                task.InitializeQuery = "UPDATE tblData SET Categoria = 1 WHERE Categoria IS NULL"
+                task.InitializeQuery = "UPDATE Data SET Categoria = 1 WHERE Categoria IS NULL"
                 .Rows.Add(task)
                 task = .NewRow()
                 task.FieldName = "Etiqueta"
@@ -356,7 +356,7 @@ Public Class CLS_TableStruct
                 task.DefaultValue = "0"
                 task.AllowNull = True
                 task.IsIdentity = False
-                task.InitializeQuery = "UPDATE tblData SET Bloqueado = 0 WHERE Bloqueado IS NULL"
+                task.InitializeQuery = "UPDATE Data SET Bloqueado = 0 WHERE Bloqueado IS NULL"
                 .Rows.Add(task)
                 task = .NewRow()
                 task.FieldName = "Ancho"
@@ -364,7 +364,7 @@ Public Class CLS_TableStruct
                 task.DefaultValue = "0"
                 task.AllowNull = True
                 task.IsIdentity = False
-                task.InitializeQuery = "UPDATE tblData SET Ancho = 0 WHERE Ancho IS NULL"
+                task.InitializeQuery = "UPDATE Data SET Ancho = 0 WHERE Ancho IS NULL"
                 .Rows.Add(task)
                 task = .NewRow()
                 task.FieldName = "Alto"
@@ -372,7 +372,7 @@ Public Class CLS_TableStruct
                 task.DefaultValue = "0"
                 task.AllowNull = True
                 task.IsIdentity = False
-                task.InitializeQuery = "UPDATE tblData SET Alto = 0 WHERE Alto IS NULL"
+                task.InitializeQuery = "UPDATE Data SET Alto = 0 WHERE Alto IS NULL"
                 .Rows.Add(task)
                 task = .NewRow()
                 task.FieldName = "Observacion"
@@ -612,7 +612,7 @@ Public Class CLS_TableStruct
 
                 ' The statement has no WHERE clause, so every existing row of tblDetData gets
                 ' activeRecord = 0 whenever this query runs, not only rows holding NULL.
-                task.InitializeQuery = "UPDATE tblDetData set activeRecord = 0 "
+                task.InitializeQuery = "UPDATE DetData set activeRecord = 0 "
 
                 .Rows.Add(task)
 
@@ -731,7 +731,7 @@ Public Class CLS_TableStruct
                 task.DefaultValue = "((0))"
                 task.AllowNull = True
                 task.IsIdentity = False
-                task.InitializeQuery = "UPDATE tblMetodos set InitializeQuery=@initializeQuery where id = @id "
+                task.InitializeQuery = "UPDATE Project SET activeRecord = 0 WHERE activeRecord IS NULL"
 
                 .Rows.Add(task)
             End With
@@ -872,7 +872,7 @@ Public Class CLS_TableStruct
 
                 ' With no WHERE clause, every row of tblHidro is set to activeRecord = 0 each time
                 ' this runs.
-                task.InitializeQuery = "UPDATE tblHidro set activeRecord = 0 "
+                task.InitializeQuery = "UPDATE Hidro set activeRecord = 0 "
 
                 .Rows.Add(task)
 
@@ -974,7 +974,7 @@ Public Class CLS_TableStruct
 
                 ' Resets activeRecord to 0 on every row of tblCondiciones, since there is no WHERE
                 ' clause.
-                task.InitializeQuery = "UPDATE tblCondiciones set activeRecord = 0 "
+                task.InitializeQuery = "UPDATE Condiciones set activeRecord = 0 "
 
                 .Rows.Add(task)
 
