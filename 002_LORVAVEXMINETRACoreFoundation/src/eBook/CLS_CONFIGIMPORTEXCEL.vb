@@ -69,6 +69,12 @@ Public Class CLS_CONFIGIMPORTEXCEL
                 Return -1
             End If
 
+            ' ListOrder is an Integer, so the text is converted implicitly. Non-numeric text
+            ' throws here, before deleteConfig removes the old rows.
+            Dim ordenes(dt.Rows.Count - 1) As Integer
+            For i = 1 To dt.Rows.Count
+                ordenes(i - 1) = dt.Rows(i - 1)("liststring").ToString.Trim
+            Next
             ' Only a negative result stops the replace. deleteConfig also gives 0 when no book id
             ' is found, because that path falls through without a Return.
             Dim resultadosBorrar As Integer = deleteConfig(templateId)
@@ -82,10 +88,8 @@ Public Class CLS_CONFIGIMPORTEXCEL
                 config.TemplateId = templateId
                 config.HelpId = dt.Rows(i - 1)("helpid").ToString.Trim
                 config.prompt = dt.Rows(i - 1)("prompt").ToString.Trim
-                ' ListOrder is an Integer, so the text is converted implicitly. Non-numeric text
-                ' throws here, after deleteConfig has already removed the old rows and earlier
-                ' rows are inserted.
-                config.ListOrder = dt.Rows(i - 1)("liststring").ToString.Trim
+                ' ListOrder takes the value already converted before the delete.
+                config.ListOrder = ordenes(i - 1)
                 config.insert()
             Next
             Return 0
