@@ -84,7 +84,7 @@ Partial Public Class CLS_EBOOKSTRUCT
                 row = CType(.NewRow, DatabaseSchemaRow)
                 With row
                     .FieldName = c_DESCRIPTION
-                    .SQLTypeName = c_DToSql_Int
+                    .SQLTypeName = c_DToSql_Text
                     .DefaultValue = String.Empty
                     .AllowNull = True
                     .IsIdentity = False
@@ -95,7 +95,7 @@ Partial Public Class CLS_EBOOKSTRUCT
                 row = CType(.NewRow, DatabaseSchemaRow)
                 With row
                     .FieldName = c_NAME
-                    .SQLTypeName = c_DToSql_Date
+                    .SQLTypeName = c_DToSql_String
                     .DefaultValue = String.Empty
                     .AllowNull = True
                     .IsIdentity = False
