@@ -30,7 +30,7 @@ Partial Public Class CLS_EBOOKSTRUCT
                 .Rows.Add(SchemaRow)
                 SchemaRow = .NewRow
                 SchemaRow.FieldName = "IndexTitle"
-                SchemaRow.SQLTypeName = "COUNTER"
+                SchemaRow.SQLTypeName = "TEXT"
                 SchemaRow.DefaultValue = String.Empty
                 SchemaRow.AllowNull = True
                 SchemaRow.IsIdentity = False
