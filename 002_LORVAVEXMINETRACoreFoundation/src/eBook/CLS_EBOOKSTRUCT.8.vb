@@ -23,14 +23,13 @@ Partial Public Class CLS_EBOOKSTRUCT
                 ' the cast would throw InvalidCastException and end in the Catch below.
                 Dim tbl As DataTable = _DatabaseSchema
                 _DatabaseSchemaRow = tbl.NewRow
-                ' Id here is bigint, not nullable and not an identity, so this description
-                ' generates no value for it and every insert has to supply one. The other three
-                ' tables use an int identity Id instead.
+                ' Id here is a non-nullable int identity, as in the other three tables, so
+                ' inserts leave it out and the int foreign keys that point at it match its type.
                 _DatabaseSchemaRow.FieldName = "Id"
-                _DatabaseSchemaRow.SQLTypeName = "bigint"
+                _DatabaseSchemaRow.SQLTypeName = "int"
                 _DatabaseSchemaRow.DefaultValue = String.Empty
                 _DatabaseSchemaRow.AllowNull = False
-                _DatabaseSchemaRow.IsIdentity = False
+                _DatabaseSchemaRow.IsIdentity = True
                 _DatabaseSchemaRow.InitializeQuery = String.Empty
                 ' NewRow only creates a detached row. A row not passed to Rows.Add is lost when
                 ' the variable is reused for the next column.
