@@ -24,9 +24,10 @@ Public Class CLS_IDRELACIONAL
             SP_eBOOK.Parameters.AddWithValue("NUM_DOC", NUM_DOC)
             SP_eBOOK.ExecuteNonQuery()
         Catch ex As Exception
-            ' Errors are shown to the user and not rethrown, so callers cannot tell whether the
+            ' Errors are shown to the user and then rethrown, so callers can tell whether the
             ' save succeeded.
             MessageBox.Show("BOOK_ERROR" + ex.Message)
+            Throw
         Finally
             ' Either object is still Nothing if the constructor or Open threw, hence the checks.
             If CONN_eBOOK IsNot Nothing Then CONN_eBOOK.Close()
@@ -55,6 +56,7 @@ Public Class CLS_IDRELACIONAL
             SP_eBOOK.ExecuteNonQuery()
         Catch ex As Exception
             MessageBox.Show("BOOK_ERROR" + ex.Message)
+            Throw
         Finally
             If CONN_eBOOK IsNot Nothing Then CONN_eBOOK.Close()
             If SP_eBOOK IsNot Nothing Then SP_eBOOK.Dispose()
