@@ -227,7 +227,7 @@ Public Class EbookCoreTests
         Dim Returns As Integer = New CLS_PLANTILLA With {.DESC_DOC = "Devoluciones", .ULT_PASW = "admin", .ESTATUS = "A"c}.Save()
         Orders.Save()
         LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteNonQuery(String.Format("INSERT INTO TEMPLATEENCPAGES (TEMPLATEID, Page_Name, Page_Order) VALUES ({0}, 'General', 1), ({0}, 'Entrega', 2), ({1}, 'General', 1)", Orders.CVE_DOC, Returns), ConnectionString)
-        Assert.Equal(0, EvreraProjectTests.CerrandoAvisos(Sub() Orders.deletelog()))
+        Assert.Equal(0, EvreraProjectTests.CerrandoAvisos(Sub() Assert.Equal(2, Orders.deletelog())))
         Dim Pages As String = "SELECT COUNT(*) FROM TEMPLATEENCPAGES WHERE TEMPLATEID = "
         Assert.Equal(0, CInt(LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(Pages & Orders.CVE_DOC, ConnectionString)))
         Assert.Equal(1, CInt(LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(Pages & Returns, ConnectionString)))

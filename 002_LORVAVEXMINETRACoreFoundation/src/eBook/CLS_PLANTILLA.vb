@@ -194,7 +194,7 @@ Public Class CLS_PLANTILLA
                 intSave = Update()
             End If
 
-            If intSave >= 0 Then
+            If intSave >= 0 AndAlso _CVE_DOC <> 0 Then
                 ' Save reads the field, not the property, so it never triggers the lazy load. Only
                 ' pages already read or assigned are saved, and a template whose pages were never
                 ' touched keeps its stored pages.
@@ -285,7 +285,7 @@ Public Class CLS_PLANTILLA
             strSqlText = "UPDATE TEMPLATECONF SET DESC_DOC = '" & Replace(_DESC_DOC, "'", "''") & "',ALTO_PNLENC =" & _ALTO_PNLENC &
                 " WHERE clave_doc = " & _CVE_DOC & ""
 
-            Results = CInt(SqlHelper.ExecuteScalar(strSqlText, CONFIG.CONN_STRING_BOOK))
+            Results = SqlHelper.ExecuteNonQuery(strSqlText, CONFIG.CONN_STRING_BOOK)
 
             Return Results
 
@@ -302,7 +302,7 @@ Public Class CLS_PLANTILLA
                 ' configuration is removed first. The TEMPLATECONF row itself is not deleted here.
                 Dim strSqlText As String = "DELETE FROM TEMPLATEENCPAGES WHERE TEMPLATEID =" & _CVE_DOC & " or " &
                     "CVE_DOC = '" & _CVE_DOC & "'"
-                Dim results As Integer = SqlHelper.ExecuteScalar(strSqlText, CONFIG.CONN_STRING_BOOK)
+                Dim results As Integer = SqlHelper.ExecuteNonQuery(strSqlText, CONFIG.CONN_STRING_BOOK)
 
                 Return results
             Else
@@ -320,7 +320,7 @@ Public Class CLS_PLANTILLA
         Dim strSqlText As String
         Dim dt As New DataTable
         Dim dt_result As DataTable = Nothing
-        Dim cnninfo As SqlConnection
+        Dim cnninfo As SqlConnection = Nothing
 
         Try
             strSqlText = "SELECT * from " & TemplateConfTable.tblName & " WHERE " & TemplateConfTable.fldFormID & "=" & CVE_DOC
@@ -336,6 +336,8 @@ Public Class CLS_PLANTILLA
             dt_result = dt
         Catch ex As Exception
             MessageBox.Show("Exception in " & ex.TargetSite.Name & vbCrLf & ex.Message, STR_APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If Not cnninfo Is Nothing Then cnninfo.Close()
         End Try
         ' On failure the result is Nothing, not an empty table.
         Return dt_result
@@ -346,7 +348,7 @@ Public Class CLS_PLANTILLA
         Dim strSqlText As String
         Dim dts As New DataSet
         Dim dt_result As DataSet = Nothing
-        Dim cnninfo As SqlConnection
+        Dim cnninfo As SqlConnection = Nothing
 
         Try
             cnninfo = New SqlConnection(CONFIG.CONN_STRING_BOOK)
@@ -374,6 +376,8 @@ Public Class CLS_PLANTILLA
             dt_result = dts
         Catch ex As Exception
             MessageBox.Show("Exception in " & ex.TargetSite.Name & vbCrLf & ex.Message, STR_APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If Not cnninfo Is Nothing Then cnninfo.Close()
         End Try
         Return dt_result
     End Function
@@ -383,7 +387,7 @@ Public Class CLS_PLANTILLA
         Dim strSqlText As String
         Dim ds As New DataSet
         Dim dt_result As DataSet = Nothing
-        Dim cnninfo As SqlConnection
+        Dim cnninfo As SqlConnection = Nothing
 
         Try
             cnninfo = New SqlConnection(CONFIG.CONN_STRING_BOOK)
@@ -412,6 +416,8 @@ Public Class CLS_PLANTILLA
             dt_result = ds
         Catch ex As Exception
             MessageBox.Show("Exception in " & ex.TargetSite.Name & vbCrLf & ex.Message, STR_APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If Not cnninfo Is Nothing Then cnninfo.Close()
         End Try
         Return dt_result
     End Function
@@ -421,7 +427,7 @@ Public Class CLS_PLANTILLA
         Dim strSqlText As String
         Dim dt As New DataTable
         Dim dt_result As DataTable = Nothing
-        Dim cnninfo As SqlConnection
+        Dim cnninfo As SqlConnection = Nothing
 
         Try
             ' With the LEFT JOIN, templates listed in ENCABEZADO without a TEMPLATECONF row still
@@ -439,6 +445,8 @@ Public Class CLS_PLANTILLA
             dt_result = dt
         Catch ex As Exception
             MessageBox.Show("Exception in " & ex.TargetSite.Name & vbCrLf & ex.Message, STR_APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If Not cnninfo Is Nothing Then cnninfo.Close()
         End Try
         Return dt_result
     End Function
@@ -448,7 +456,7 @@ Public Class CLS_PLANTILLA
         Dim strSqlText As String
         Dim dt As New DataTable
         Dim dt_result As DataTable = Nothing
-        Dim cnninfo As SqlConnection
+        Dim cnninfo As SqlConnection = Nothing
 
         Try
             strSqlText = "SELECT DESC_DOC FROM ENCABEZADO"
@@ -463,6 +471,8 @@ Public Class CLS_PLANTILLA
             dt_result = dt
         Catch ex As Exception
             MessageBox.Show("Exception in " & ex.TargetSite.Name & vbCrLf & ex.Message, STR_APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If Not cnninfo Is Nothing Then cnninfo.Close()
         End Try
         Return dt_result
     End Function
@@ -473,12 +483,13 @@ Public Class CLS_PLANTILLA
             "=@fieldName"
         Dim dt As New DataTable
         Dim strResults As String
+        Dim cnninfo As SqlConnection = Nothing
 
         Try
             ' tabId is reset first, so the caller sees 0 when there is no help row or when the
             ' lookup fails.
             tabId = 0
-            Dim cnninfo As New SqlConnection(CONFIG.CONN_STRING_BOOK)
+            cnninfo = New SqlConnection(CONFIG.CONN_STRING_BOOK)
             cnninfo.Open()
             Dim cmdi As New SqlCommand
             cmdi.Connection = cnninfo
@@ -501,6 +512,8 @@ Public Class CLS_PLANTILLA
         Catch ex As Exception
             MessageBox.Show("Exception in " & ex.TargetSite.Name & vbCrLf & ex.Message, STR_APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
             strResults = String.Empty
+        Finally
+            If Not cnninfo Is Nothing Then cnninfo.Close()
         End Try
         Return strResults
     End Function
@@ -511,9 +524,10 @@ Public Class CLS_PLANTILLA
             " WHERE " & HELPFIELDTABLE.fldTemplateID & "=" & templateCode & " AND " & HELPFIELDTABLE.fldFieldName &
             "=@fieldName"
         Dim dt As New DataTable
+        Dim cnn As SqlConnection = Nothing
 
         Try
-            Dim cnn As New SqlConnection(CONFIG.CONN_STRING_BOOK)
+            cnn = New SqlConnection(CONFIG.CONN_STRING_BOOK)
             cnn.Open()
             Dim cmd As New SqlCommand
             cmd.Connection = cnn
@@ -528,6 +542,8 @@ Public Class CLS_PLANTILLA
         Catch ex As Exception
             MessageBox.Show("Exception in " & ex.TargetSite.Name & vbCrLf & ex.Message, STR_APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
+        Finally
+            If Not cnn Is Nothing Then cnn.Close()
         End Try
     End Function
 
@@ -542,9 +558,10 @@ Public Class CLS_PLANTILLA
         Dim dt As New DataTable
         Dim dr As DataRow
         Dim tablename, fieldname As String
+        Dim cnn As SqlConnection = Nothing
 
         Try
-            Dim cnn As New SqlConnection(CONFIG.CONN_STRING_BOOK)
+            cnn = New SqlConnection(CONFIG.CONN_STRING_BOOK)
             cnn.Open()
             cmd = New SqlCommand
             cmd.Connection = cnn
@@ -584,6 +601,8 @@ Public Class CLS_PLANTILLA
         Catch ex As Exception
             MessageBox.Show("Exception in " & ex.TargetSite.Name & vbCrLf & ex.Message, STR_APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
+        Finally
+            If Not cnn Is Nothing Then cnn.Close()
         End Try
 
     End Function
@@ -595,7 +614,7 @@ Public Class CLS_PLANTILLA
         Dim cmdi As SqlCommand
         Dim da As SqlDataAdapter
         Dim strSqlText As String = String.Empty
-        Dim cnninfo As SqlConnection
+        Dim cnninfo As SqlConnection = Nothing
 
         Try
             strSqlText = "SELECT * FROM " & TemplateConfVistaTable.tblName & " WHERE " & TemplateConfVistaTable.fldFormID & "=" & TemplateID
@@ -611,6 +630,8 @@ Public Class CLS_PLANTILLA
             dt_res = dt
         Catch ex As Exception
             MessageBox.Show("Exception in " & ex.TargetSite.Name & vbCrLf & ex.Message, STR_APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If Not cnninfo Is Nothing Then cnninfo.Close()
         End Try
 
         ' Returns every grid field row of the template, or Nothing on failure.
