@@ -112,7 +112,7 @@ Public Class CLS_Reportes
             Dim hasData = If(data IsNot Nothing, data.Rows.Count > 0, False)
             If hasData Then
                 Me.nombreStr = data.Rows(0)("nombre").ToString.Trim
-                Me.Cadena = data.Rows(0)("consulta_1").ToString.Trim + data.Rows(0)("consulta_2").ToString.Trim + data.Rows(0)("consulta_3").ToString.Trim
+                Me.Cadena = (data.Rows(0)("consulta_1").ToString + data.Rows(0)("consulta_2").ToString + data.Rows(0)("consulta_3").ToString).Trim
                 Me.Basicc = IIf(If(IsDBNull(data.Rows(0)("basico")), True, data.Rows(0)("basico") = 0), False, True)
                 Me.sentenciaSqlStr = data.Rows(0)("query_Sel").ToString() + data.Rows(0)("query_from").ToString + data.Rows(0)("query_where").ToString
 
@@ -173,6 +173,7 @@ Public Class CLS_Reportes
                     ",'" & sqlEscape(w1) & "','" & sqlEscape(w2) & "','" & sqlEscape(w3) & "'," &
                     esReporteX.ToString & "," &
                     esTablero.ToString & ",'" &
+                    sqlEscape(storedProcedureStr) & "','" & sqlEscape(estatusX) & "','" &
                     IIf(Me.commonTemplateBool, 1, 0) &
                     "'); " & vbCrLf &
                     "SELECT SCOPE_IDENTITY();" & vbCrLf
@@ -208,11 +209,14 @@ Public Class CLS_Reportes
 
                 Dim scriptstr As String =
                     "UPDATE adm_reportes " +
-                    "Set consulta_1 = '" + sqlEscape(v1) + "', consulta_2 = '" + sqlEscape(v2) + "', consulta_3 = '" + sqlEscape(v3) + "', " +
-                    "query_Sel = '" + sqlEscape(w1) + "', query_From = '" + sqlEscape(w2) + "', query_Where = '" + sqlEscape(w3) + "' " +
+                    "Set nombre = '" + sqlEscape(nombreStr) + "', consulta_1 = '" + sqlEscape(v1) + "', consulta_2 = '" + sqlEscape(v2) + "', consulta_3 = '" + sqlEscape(v3) + "', " +
+                    "query_Sel = '" + sqlEscape(w1) + "', query_From = '" + sqlEscape(w2) + "', query_Where = '" + sqlEscape(w3) + "', " +
+                    "basico = " + If(Basicc, "1", "0") + ", esReporteX = " + esReporteX.ToString + ", es_tablero = " + esTablero.ToString + ", " +
+                    "sp_name = '" + sqlEscape(storedProcedureStr) + "', estatus = '" + sqlEscape(estatusX) + "', common_template = '" + If(commonTemplateBool, "1", "0") + "' " +
                     "WHERE id = " + idReporteInt.ToString + ";"
 
-                id = SqlHelper.ExecuteScalar(scriptstr, LORVAVEX.EVRERA.GLOBAL.CONFIG.CONN_STRING_BOOK)
+                SqlHelper.ExecuteNonQuery(scriptstr, LORVAVEX.EVRERA.GLOBAL.CONFIG.CONN_STRING_BOOK)
+                id = idReporteInt
             End If
         Catch ex As Exception
             MessageBox.Show("Exception in " + ex.TargetSite.Name + vbCrLf + ex.Message, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -224,7 +228,7 @@ Public Class CLS_Reportes
     Public Function deletelog() As Integer
         Try
             If idReporteInt > 0 Then
-                deletelog(idReporteInt)
+                Return CLS_Reportes.deletelog(idReporteInt)
             Else
                 MessageBox.Show("Report is not found", "Reports", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
@@ -258,15 +262,18 @@ Public Class CLS_Reportes
             'Proceso de consulta
             Dim consulta As String = "select * from adm_reportes where id=" + IdReporte.ToString
 
-            Dim dataCnx As New SqlClient.SqlConnection(LORVAVEX.EVRERA.GLOBAL.CONFIG.CONN_STRING_BOOK)
-            dataCnx.Open()
-            Dim dataCmd As New SqlClient.SqlCommand
-            dataCmd.Connection = dataCnx
-            dataCmd.CommandType = CommandType.Text
-            dataCmd.CommandText = consulta
+            Using dataCnx As New SqlClient.SqlConnection(LORVAVEX.EVRERA.GLOBAL.CONFIG.CONN_STRING_BOOK)
+                dataCnx.Open()
+                Using dataCmd As New SqlClient.SqlCommand
+                    dataCmd.Connection = dataCnx
+                    dataCmd.CommandType = CommandType.Text
+                    dataCmd.CommandText = consulta
 
-            Dim dataDb As New SqlClient.SqlDataAdapter(dataCmd)
-            dataDb.Fill(dt)
+                    Using dataDb As New SqlClient.SqlDataAdapter(dataCmd)
+                        dataDb.Fill(dt)
+                    End Using
+                End Using
+            End Using
 
             getReportConf = dt
 
@@ -284,15 +291,18 @@ Public Class CLS_Reportes
             'Proceso de consulta
             Dim consulta As String = "select * from adm_reportes "
 
-            Dim dataCnx As New SqlClient.SqlConnection(LORVAVEX.EVRERA.GLOBAL.CONFIG.CONN_STRING_BOOK)
-            dataCnx.Open()
-            Dim dataCmd As New SqlClient.SqlCommand
-            dataCmd.Connection = dataCnx
-            dataCmd.CommandType = CommandType.Text
-            dataCmd.CommandText = consulta
+            Using dataCnx As New SqlClient.SqlConnection(LORVAVEX.EVRERA.GLOBAL.CONFIG.CONN_STRING_BOOK)
+                dataCnx.Open()
+                Using dataCmd As New SqlClient.SqlCommand
+                    dataCmd.Connection = dataCnx
+                    dataCmd.CommandType = CommandType.Text
+                    dataCmd.CommandText = consulta
 
-            Dim dataDb As New SqlClient.SqlDataAdapter(dataCmd)
-            dataDb.Fill(dt)
+                    Using dataDb As New SqlClient.SqlDataAdapter(dataCmd)
+                        dataDb.Fill(dt)
+                    End Using
+                End Using
+            End Using
 
             getAllReports = dt
 
@@ -305,7 +315,7 @@ Public Class CLS_Reportes
         Try
             If idReporte > 0 Then
                 Dim script As String = "DELETE FROM adm_reportes WHERE id=" + idReporte.ToString + ";"
-                deletelog = SqlHelper.ExecuteScalar(script, LORVAVEX.EVRERA.GLOBAL.CONFIG.CONN_STRING_BOOK)
+                deletelog = SqlHelper.ExecuteNonQuery(script, LORVAVEX.EVRERA.GLOBAL.CONFIG.CONN_STRING_BOOK)
             Else
                 MessageBox.Show("Report is not found", "Reports", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
@@ -331,7 +341,7 @@ Public Class CLS_Reportes
                 newStoredprocedure = newStoredprocedure + "_" + Login.Trim
             End If
 
-            Dim sentence As String = Replace(ReportQuery.Trim, vbCrLf, String.Empty)
+            Dim sentence As String = Replace(ReportQuery.Trim, vbCrLf, vbLf)
             Dim WhereSent As String = String.Empty
 
             scriptobject = "DECLARE @object_id_name as NVARCHAR(200) = '" + sqlEscape(newStoredprocedure) + "' "
