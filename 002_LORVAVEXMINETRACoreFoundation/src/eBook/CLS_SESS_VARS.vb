@@ -162,8 +162,10 @@ Public Class CLS_SESS_VARS
 
         Try
             SqlHelper.ExecuteNonQuery(sSql, ConnectionString)
+            Return True
         Catch _x As Exception
             MessageBox.Show("Error en la asignación de una variable de sesión: " & _x.Message)
+            Return False
 
         End Try
 
