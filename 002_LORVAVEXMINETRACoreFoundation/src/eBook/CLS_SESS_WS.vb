@@ -162,11 +162,11 @@ Public Class CLS_SESS_WS
             ' Only the first matching row is read.
             If Not r Is Nothing AndAlso r.Rows.Count > 0 Then
                 Me._id = CInt(r.Rows(0)("Id"))
-                ' Each piece is trimmed before the pieces are joined in order 1, 2, 3. Spaces at a
-                ' 4000-character boundary are therefore lost. For example, 9000 characters are
+                ' The pieces are joined in order 1, 2, 3 and only the joined text is trimmed, so
+                ' spaces at a 4000-character boundary are kept. For example, 9000 characters are
                 ' stored as 4000 + 4000 + 1000 and read back as one string.
-                Me._chain = r.Rows(0)("SQLFilter1").ToString.Trim & r.Rows(0)("SQLFilter2").ToString.Trim & r.Rows(0)("SQLFilter3").ToString.Trim
-                Me._sqlStatement = r.Rows(0)("SQLStmt1").ToString.Trim & r.Rows(0)("SQLStmt2").ToString.Trim & r.Rows(0)("SQLStmt3").ToString.Trim
+                Me._chain = (r.Rows(0)("SQLFilter1").ToString & r.Rows(0)("SQLFilter2").ToString & r.Rows(0)("SQLFilter3").ToString).Trim
+                Me._sqlStatement = (r.Rows(0)("SQLStmt1").ToString & r.Rows(0)("SQLStmt2").ToString & r.Rows(0)("SQLStmt3").ToString).Trim
                 Me._actualPrompts = r.Rows(0)("ActualPrompts").ToString.Trim
                 Me._filterSelection = r.Rows(0)("FilterSelection").ToString.Trim
                 Me._aditionalInfo1 = r.Rows(0)("AditionalInfo1").ToString.Trim
