@@ -696,6 +696,12 @@ Public Class EbookBooksTests
         Assert.Equal("CONTRATOS", Table.Rows(0)("Nombre").ToString())
         Assert.True(Helps.ChkifExistsinHelp(Help, "CONTRATOS"))
         Assert.False(Helps.ChkifExistsinHelp(Help, "VENTAS"))
+        ' The first designer's help (bck_tab_est) is read back with its key and tells which values exist.
+        Dim FirstHelp As New LORVAVEX.MINETRA.CoreFoundation.eBook.CLS_TAB_EST With {.CLAVE = "LIBROS", .DESCRIP = "Libros", .TABNOM = "CL_LIBROS", .CAMPO1 = "Nombre"}
+        Dim FirstRead As New LORVAVEX.MINETRA.CoreFoundation.eBook.CLS_TAB_EST(FirstHelp.insert())
+        Assert.Equal("LIBROS", FirstRead.CLAVE)
+        Assert.True(FirstRead.ExisteenAyuda("CONTRATOS"))
+        Assert.False(FirstRead.ExisteenAyuda("VENTAS"))
     End Sub
 
     ' Job 4: a note on a book's document is saved, read back by table and number, and changed.

@@ -256,7 +256,7 @@ Public Class CLS_TAB_EST
             Dim ab As Boolean = _TAB_ID > 0
             If ab Then
                 Dim strsql As String = "select * from bck_tab_est (nolock) where tab_id=" & _TAB_ID
-                Dim cn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+                Using cn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
                 cn.Open()
                 Dim comm As New SqlCommand
                 With comm
@@ -271,7 +271,9 @@ Public Class CLS_TAB_EST
                     CIMPLE = dt.Rows(0)
                     ' DBNull.ToString() gives an empty string, so null columns load as "" and not
                     ' Nothing.
+                    _CLAVE = CIMPLE("CLAVE").ToString().Trim()
                     _DESCRIP = CIMPLE("DESCRIP").ToString().Trim()
+                    _STATUS = CIMPLE("STATUS").ToString().Trim()
                     _TABNOM = CIMPLE("TABNOM").ToString().Trim()
                     _CAMPO1 = CIMPLE("CAMPO1").ToString().Trim()
                     _CAMPO2 = CIMPLE("CAMPO2").ToString().Trim()
@@ -290,6 +292,7 @@ Public Class CLS_TAB_EST
                 Else
                     Return False
                 End If
+                End Using
             End If
         Catch ex As Exception
             MessageBox.Show("[" & ex.TargetSite.Name & "]-" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -312,7 +315,7 @@ Public Class CLS_TAB_EST
                     ' This first query is used to read the column's data type from the filled
                     ' DataTable before the filter is built.
                     Dim strsql As String = "select " & campo & " from " & tabla & " (nolock)"
-                    Dim cn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+                    Using cn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
                     cn.Open()
                     Dim comm As New SqlCommand
                     With comm
@@ -330,8 +333,8 @@ Public Class CLS_TAB_EST
                     End If
 
                     If existeTabnom Then
-                        ' String and DateTime columns get the value as text, and other types get
-                        ' the object as passed.
+                        ' String columns get the value as text, DateTime columns get it as a date,
+                        ' and other types get the object as passed.
                         Dim campo1IsTypeString As Boolean = GetType(String).Equals(dt.Columns(_CAMPO1).DataType)
                         If campo1IsTypeString Then
                             strsql = "select " & campo & " from " & tabla & " (nolock) where " & campo & "=@Value"
@@ -340,7 +343,7 @@ Public Class CLS_TAB_EST
                             Dim campo1IsTypeDate As Boolean = GetType(DateTime).Equals(dt.Columns(_CAMPO1).DataType)
                             If campo1IsTypeDate Then
                                 strsql = "select " & campo & " from " & tabla & " (nolock) where " & campo & "=@Value"
-                                comm.Parameters.AddWithValue("@Value", Convert.ToString(Value))
+                                comm.Parameters.AddWithValue("@Value", Convert.ToDateTime(Value))
                             Else
                                 strsql = "select " & campo & " from " & tabla & " (nolock) where " & campo & "=@Value"
                                 comm.Parameters.AddWithValue("@Value", Value)
@@ -348,12 +351,14 @@ Public Class CLS_TAB_EST
                         End If
                         comm.CommandText = strsql
                         data = New SqlDataAdapter(comm)
+                        dt.Clear()
                         data.Fill(dt)
                         Dim find As Boolean = dt.Rows.Count > 0
                         If find Then
                             Return True
                         End If
                     End If
+                    End Using
                 Else
                     MessageBox.Show("Faltan datos en la inforamación básica de la ayuda.", "Búsqueda.", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
@@ -456,7 +461,7 @@ Public Class CLS_TAB_EST
         Dim dt As New DataTable
         Try
             Dim strsql As String = "select * from bck_tab_est (nolock)"
-            Dim cn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+            Using cn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
             cn.Open()
             Dim comm As New SqlCommand
             With comm
@@ -467,6 +472,7 @@ Public Class CLS_TAB_EST
             Dim data As New SqlDataAdapter(comm)
             data.Fill(dt)
             Return dt
+            End Using
         Catch ex As Exception
             MessageBox.Show("[" & ex.TargetSite.Name & "]-" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -481,7 +487,7 @@ Public Class CLS_TAB_EST
         Try
             Dim ab As Boolean = idAyuda > 0
             If ab Then
-                Dim cn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+                Using cn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
                 cn.Open()
                 Dim comm As New SqlCommand
                 comm.Connection = cn
@@ -497,6 +503,7 @@ Public Class CLS_TAB_EST
                 data = New SqlDataAdapter(comm)
                 data.Fill(dt)
                 Return dt
+                End Using
             End If
         Catch ex As Exception
             MessageBox.Show("[" & ex.TargetSite.Name & "]-" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
