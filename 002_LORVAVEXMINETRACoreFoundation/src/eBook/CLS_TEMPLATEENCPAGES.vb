@@ -171,7 +171,7 @@ Public Class CLS_TEMPLATEENCPAGES
                             ' The second id is Math.Abs(m_pageId), so a negative id is written
                             ' there as its positive value, e.g. -7 as 7. The trailing DeleteUser
                             ' filter keeps soft-deleted rows from being changed.
-                            query = query & "update " & databasename & My.Resources.updatePageTableSQLSTR & userName & "', UpdateDate=getdate(),Template_ID=" & m_pageId.ToString() & ", Page_Name=" & Funciones.sqlEscape(Mid(Me.m_pageName, 1, 50)) & ", Page_Description=" & Funciones.sqlEscape(Mid(Me.m_pageDescription, 1, 500)) & ", Page_Order=" & Me.m_pageOrder.ToString() & My.Resources.getEncSQLSTR1 & Math.Abs(m_pageId).ToString() & " and DeleteUser is null "
+                            query = query & "update " & databasename & My.Resources.updatePageTableSQLSTR & userName & "', UpdateDate=getdate(),Template_ID=" & m_templateId.ToString() & ", Page_Name=" & Funciones.sqlEscape(Mid(Me.m_pageName, 1, 50)) & ", Page_Description=" & Funciones.sqlEscape(Mid(Me.m_pageDescription, 1, 500)) & ", Page_Order=" & Me.m_pageOrder.ToString() & My.Resources.getEncSQLSTR1 & Math.Abs(m_pageId).ToString() & " and DeleteUser is null "
                             ' @@rowcount is read straight after the update, before any other
                             ' statement can reset it. The result is the number of rows changed,
                             ' which is 0 when the page is missing or already deleted.
