@@ -569,7 +569,7 @@ Public Class CLS_TABLEROCONTROL
         Dim dtResp As DataTable = Nothing
         getConfigTable()
         If Me.dtConfigTable IsNot Nothing Then
-            Me.ValidateData()
+            If Not Me.ValidateData() Then Return dtResp
             Me.CreateReportTemp()
             Me.CreateConsolaPresentation()
             Me.CreateDataSource()
@@ -588,7 +588,7 @@ Public Class CLS_TABLEROCONTROL
         Me.dtDataSource = SourcePrincipal
         getConfigTable()
         If Not Me.dtConfigTable Is Nothing Then
-            ValidateData()
+            If Not ValidateData() Then Return dtResp
             CreateReportTemp()
             CreateConsolaPresentation()
             CreateDataSource()
@@ -621,6 +621,7 @@ Public Class CLS_TABLEROCONTROL
                 End If
 
             End If
+            Return True
 
         Catch ex As Exception
             MessageBox.Show("Error en: " & ex.TargetSite.Name.Trim & ":" & ex.Message, CATbErrortitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -967,7 +968,7 @@ Public Class CLS_TABLEROCONTROL
                     Me.dsVariables.Tables.Add(dtCopia)
                 Else
                     Me.dsVariables.Tables(sVariable).Rows.Clear()
-                    For Each drValor As DataRow In Me.dsReportTemp.Tables(0).Rows
+                    For Each drValor As DataRow In dtValores.Rows
                         Me.dsVariables.Tables(sVariable).ImportRow(drValor)
                     Next
                 End If
@@ -1033,6 +1034,7 @@ Public Class CLS_TABLEROCONTROL
                             Try
                                 drNew(dc.ColumnName.Trim) = Me.dtConsolaPresDet.Compute("" & dc.ColumnName.Trim & "", sFiltro)
                             Catch ex As Exception
+                                MessageBox.Show("" & ex.TargetSite.Name & ":" & ex.Message, CATbErrortitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                             End Try
                         Next
                         dtSegmento.Rows.Add(drNew)
@@ -1103,7 +1105,7 @@ Public Class CLS_TABLEROCONTROL
                 For Each dc In dtValores.Columns
                     Try
                         drRow(dc.ColumnName.Trim) = IIf(Not IsDBNull(dtValores.Rows(0)(dc.ColumnName.Trim)) AndAlso Not Double.IsNaN(CDbl(dtValores.Rows(0)(dc.ColumnName.Trim))), dtValores.Rows(0)(dc.ColumnName.Trim), 0)
-                        If Not IsDBNull(dtValores.Rows(0)(dc.ColumnName.Trim)) AndAlso IsNumeric(dtValores.Rows(0)(dc.ColumnName.Trim)) AndAlso dtBase IsNot Nothing AndAlso dtBase.Rows.Count > 0 AndAlso Not IsDBNull(dtBase.Rows(0)(dc.ColumnName.Trim)) AndAlso IsNumeric(dtBase.Rows(0)(dc.ColumnName.Trim)) AndAlso CInt(dtBase.Rows(0)(dc.ColumnName.Trim)) <> 0 Then
+                        If Not IsDBNull(dtValores.Rows(0)(dc.ColumnName.Trim)) AndAlso IsNumeric(dtValores.Rows(0)(dc.ColumnName.Trim)) AndAlso dtBase IsNot Nothing AndAlso dtBase.Rows.Count > 0 AndAlso Not IsDBNull(dtBase.Rows(0)(dc.ColumnName.Trim)) AndAlso IsNumeric(dtBase.Rows(0)(dc.ColumnName.Trim)) AndAlso CDbl(dtBase.Rows(0)(dc.ColumnName.Trim)) <> 0 Then
                             drRow(dc.ColumnName.Trim & "") = dtValores.Rows(0)(dc.ColumnName.Trim) / dtBase.Rows(0)(dc.ColumnName.Trim)
                         Else
                             drRow(dc.ColumnName.Trim & "") = 0
@@ -1326,7 +1328,7 @@ Public Class CLS_TABLEROCONTROL
     Public Sub SaveaCopy()
         Dim sSQL As String
         Dim sArchivoConfig As String = String.Empty
-        Dim frmCopia As frmCopiarTablero
+        Dim frmCopia As frmCopiarTablero = Nothing
         Dim dtResultado As DataTable
         Dim bMismoArchivo As Boolean
         Dim iNuevoId As Integer
@@ -1380,9 +1382,12 @@ Public Class CLS_TABLEROCONTROL
                     MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
             End If
+            frmCopia.Dispose()
             frmCopia = Nothing
         Catch ex As Exception
             MessageBox.Show("" & ex.TargetSite.Name & ":" & ex.Message, CATbErrortitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If frmCopia IsNot Nothing Then frmCopia.Dispose()
         End Try
     End Sub
 
