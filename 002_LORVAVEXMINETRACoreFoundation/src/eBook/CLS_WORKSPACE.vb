@@ -109,7 +109,7 @@ Public Class CLS_WORKSPACE
 
             If dtbVariables IsNot Nothing AndAlso dtbVariables.Rows.Count > 0 Then
 
-                Dim Area As New frmFiltros(dtbVariables)
+                Using Area As New frmFiltros(dtbVariables)
                 Area.ShowDialog()
 
                 If Area.SeleccionOK Then
@@ -118,7 +118,7 @@ Public Class CLS_WORKSPACE
 
                     ' obtener parametros segun la cantidad definida en el control flp que contiene los filtros
                     For Each ctrl In Area.pnlAreaTrabajo.Controls
-                        If ctrl.tipoCampo = "CHARACTER" OrElse ctrl.tipoCampo = "DATE" Then
+                        If ctrl.tipoCampo = "DATE" Then
                             sqlstatement = Replace(sqlstatement, ctrl.nomFiltro.Trim.ToUpper,
                                                   "'" & ctrl.dtpFiltro.Value.ToShortDateString & "'")
 
@@ -141,6 +141,7 @@ Public Class CLS_WORKSPACE
                     'el usuario no hizo click en aceptar y se cerró el form por lo que no seguimos en el proceso
                     Return True
                 End If
+                End Using
 
             End If
 
@@ -183,7 +184,7 @@ Public Class CLS_WORKSPACE
     End Function
 
     Public Function ModifyTables(CtrlBookInfo As CTRL_REPORTBOOKSINFO, SessionId As String, Optional ByVal arg1 As String = "", Optional ByVal arg2 As String = "") As Boolean
-        Dim InputReport As frmInputReportQuestions,
+        Dim InputReport As frmInputReportQuestions = Nothing,
             statement As String = String.Empty,
             ctrl As CTRL_SELFILTRO,
             chain As String = String.Empty
@@ -208,7 +209,7 @@ Public Class CLS_WORKSPACE
                         ' obtener parametros segun la cantidad definida en el control flp que contiene los filtros
                         For Each ctrl In InputReport.CTRL_FILTERS.pnlAreaTrabajo.Controls
 
-                            If ctrl.tipoCampo = "CHARACTER" OrElse ctrl.tipoCampo = "DATE" Then
+                            If ctrl.tipoCampo = "DATE" Then
 
 
                                 chain &= IIf(chain = String.Empty, ctrl.ObtenerCampo().Text.Trim & "|" & ctrl.ObtenerCondicion().Text.Trim & "|" & ctrl.dtpFiltro.Value.ToShortDateString, "." & ctrl.ObtenerCampo().Text.Trim & "|" & ctrl.ObtenerCondicion().Text.Trim & "|" & ctrl.dtpFiltro.Value.ToShortDateString)
@@ -257,6 +258,8 @@ Public Class CLS_WORKSPACE
             End If
         Catch ex As Exception
             MessageBox.Show("Se produjo la siguiente excepción al ModifyTables(CtrlBookInfo) en " & ex.TargetSite.Name & ": " & ex.Message, "Atención", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If InputReport IsNot Nothing Then InputReport.Dispose()
         End Try
     End Function
 
@@ -274,12 +277,12 @@ Public Class CLS_WORKSPACE
             new_IdBloq = 0
             Try
                 'obtener el archivo que contiene la información del workspace seleccionado (esto contiene el total de bloques que contiene)
-                Call Me.obtenerBloquesinvolucrados(cadenaWS)
+                If Not Me.obtenerBloquesinvolucrados(cadenaWS) Then Exit Function
 
                 'Código de la obra (FDBObra)
                 '*obtener el código del bloque que se considera obra
                 Cod_FDB_OBRA = obtenerTabla_FDBs(".", IdTab, CInt(idRelForma))
-                If Cod_FDB_OBRA Is Nothing Then
+                If String.IsNullOrEmpty(Cod_FDB_OBRA) Then
                     MessageBox.Show("No se obtuvo el código de la tabla de obra.", String.Empty, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Function
                 Else
@@ -287,7 +290,7 @@ Public Class CLS_WORKSPACE
                     new_IdBloq = ClsBloquelocal.GetBloquebyNombre(Cod_FDB_OBRA)
                     ClsBloquelocal = New CLS_BLOQUE(new_IdBloq)
 
-                    If ClsBloquelocal Is Nothing Then
+                    If new_IdBloq = 0 OrElse ClsBloquelocal Is Nothing Then
                         MessageBox.Show("La tabla " & Cod_FDB_OBRA & " no corresponde a ningún bloque, no se pueden sustituir alias de tablas a través de ella.", String.Empty, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Exit Function
                     Else
@@ -308,7 +311,7 @@ Public Class CLS_WORKSPACE
                     'obtener aquí un nuevo objeto bloque con el id obtenido
                     ClsBloquelocal = New CLS_BLOQUE(new_IdBloq)
 
-                    If ClsBloquelocal Is Nothing Then
+                    If new_IdBloq = 0 OrElse ClsBloquelocal Is Nothing Then
                         MessageBox.Show("La tabla " & Cod_FDB_SISTEMA & " no corresponde a ningún bloque, no se pueden sustituir alias de tablas a través de ella.", String.Empty, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Exit Function
                     Else
@@ -325,7 +328,7 @@ Public Class CLS_WORKSPACE
                 Else
                     new_IdBloq = ClsBloquelocal.GetBloquebyNombre(Cod_FDB_SUBSISTEMA)
                     ClsBloquelocal = New CLS_BLOQUE(new_IdBloq)
-                    If ClsBloquelocal Is Nothing Then
+                    If new_IdBloq = 0 OrElse ClsBloquelocal Is Nothing Then
                         MessageBox.Show("La tabla " & Cod_FDB_SUBSISTEMA & " no corresponde a ningún bloque, no se pueden sustituir alias de tablas a través de ella.", String.Empty, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Exit Function
                     Else
