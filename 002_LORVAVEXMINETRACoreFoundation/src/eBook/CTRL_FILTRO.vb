@@ -217,11 +217,12 @@ Public Class CTRL_FILTRO
 #End Region
 #Region "Private Instances"
     Private Sub txtFiltro_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFiltro.KeyPress
-        ' Only integer fields restrict typing. Any character that is not a number is swallowed.
+        ' Only integer fields restrict typing. Any character that is not a number or a control key
+        ' is swallowed.
         Dim esNbr As Boolean = Me.cTipoCampo = PROCNASA.Funciones.const_tipo_entero
         If esNbr Then
             Dim key As Char = e.KeyChar
-            If Not Char.IsNumber(key) Then
+            If Not Char.IsNumber(key) AndAlso Not Char.IsControl(key) Then
                 e.Handled = True
             End If
         End If
@@ -241,13 +242,17 @@ Public Class CTRL_FILTRO
                     ' reads the detail table.
                     strSQL = STATICS.STR_SELECT & Me.nomCampo & STATICS.STR_FROM & IIf(Me.tipoSec = STATICS.LINE_ENC, Me.Tab_Enc, Me.Tab_Det) & STATICS.STR_WHERE & Me.nomCampo
                     cn = New SqlClient.SqlConnection(PROCNASA.[GLOBAL].CONFIG.CONN_STRING_BOOK)
-                    cn.Open()
-                    Dim cmd As New SqlClient.SqlCommand
-                    cmd.Connection = cn
-                    cmd.CommandType = CommandType.Text
-                    cmd.CommandText = strSQL
-                    Dim da As New SqlClient.SqlDataAdapter(cmd)
-                    da.Fill(dt)
+                    Try
+                        cn.Open()
+                        Dim cmd As New SqlClient.SqlCommand
+                        cmd.Connection = cn
+                        cmd.CommandType = CommandType.Text
+                        cmd.CommandText = strSQL
+                        Dim da As New SqlClient.SqlDataAdapter(cmd)
+                        da.Fill(dt)
+                    Finally
+                        cn.Dispose()
+                    End Try
                     ' The help list opens only when the query returned rows, and the text is
                     ' changed only if a row is picked.
                     If dt.Rows.Count > 0 Then
@@ -264,7 +269,8 @@ Public Class CTRL_FILTRO
                     End If
                 End If
             End If
-        Catch
+        Catch ex As Exception
+            MessageBox.Show("Error al mostrar la ayuda: " & ex.TargetSite.Name & STR_SEPARADOR_DPOINT & ex.Message, FORMS_MESSAGES.MSG_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub btnCerrar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCerrar.Click
