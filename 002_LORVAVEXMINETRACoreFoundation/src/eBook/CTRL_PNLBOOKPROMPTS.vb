@@ -167,6 +167,8 @@ Public Class CTRL_PNLBOOKPROMPTS
         Dim IntBook As Integer
         Try
             TxtBton = String.Empty
+            lstBookInputtedByUser1.Clear()
+            Dim strModifyQuery As String = Me._ModifyQuery
             ' Work on a copy. It reaches CTRL_PNLBOOKINFO only if every prompt passes, because an
             ' early Return skips it.
             Dim dtBooksModify As DataTable = DTBOOKS.Copy
@@ -202,8 +204,8 @@ Public Class CTRL_PNLBOOKPROMPTS
                                         ' swaps every occurrence. Only upper-case table names in
                                         ' the query change. The header table is swapped before the
                                         ' detail table.
-                                        Me._ModifyQuery = Replace(Me._ModifyQuery, CType(drsBook.Item("DTBBLOQ"), CLS_BLOQUE).TAB_ENC.Trim().ToUpper(), objBook.TAB_ENC.Trim().ToUpper())
-                                        Me._ModifyQuery = Replace(Me._ModifyQuery, CType(drsBook.Item("DTBBLOQ"), CLS_BLOQUE).TAB_DET.Trim().ToUpper(), objBook.TAB_DET.Trim().ToUpper())
+                                        strModifyQuery = Replace(strModifyQuery, CType(drsBook.Item("DTBBLOQ"), CLS_BLOQUE).TAB_ENC.Trim().ToUpper(), objBook.TAB_ENC.Trim().ToUpper())
+                                        strModifyQuery = Replace(strModifyQuery, CType(drsBook.Item("DTBBLOQ"), CLS_BLOQUE).TAB_DET.Trim().ToUpper(), objBook.TAB_DET.Trim().ToUpper())
                                         lstBookInputtedByUser1.Add(IntBook)
                                     Else
                                         MessageBox.Show("El libro " + TxtBton + " no es compatible con el libro padre " + drsBook.Item("MIIDESCR").ToString().Trim(), "Bloques", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -224,6 +226,7 @@ Public Class CTRL_PNLBOOKPROMPTS
 
 
             Next
+            Me._ModifyQuery = strModifyQuery
             'GET BOOKS
             If Not CType(Me.FindForm, frmInputReportQuestions).CTRL_PNLBOOKINFO Is Nothing Then
                 CType(Me.FindForm, frmInputReportQuestions).CTRL_PNLBOOKINFO.MODBOOKS = dtBooksModify.Copy
@@ -376,6 +379,9 @@ Public Class CTRL_PNLBOOKPROMPTS
             Dim strQueyPrompt As String
             Dim objTAB_EST As CLS_TAB_EST
             Me._PromptSelected = String.Empty
+            Me._AditionalInfo1 = String.Empty
+            Me._AditionalInfo2 = String.Empty
+            Me._AditionalInfo3 = String.Empty
             Dim continuar As Boolean
             For Each ctrlTipoPrompt As Control In PNLPROMPT.Controls
                 If (GetType(CTRL_REPPROMPT).Equals(ctrlTipoPrompt.GetType())) Then
@@ -401,9 +407,10 @@ Public Class CTRL_PNLBOOKPROMPTS
                                     Dim blnInteger As Boolean
                                     blnInteger = GetType(String).Equals(DtColumnData.Columns(objTAB_EST.CAMPO1).DataType) OrElse GetType(Date).Equals(DtColumnData.Columns(objTAB_EST.CAMPO1).DataType)
                                     If blnInteger Then
-                                        ' String and Date columns get a quoted value with single
-                                        ' quotes doubled.
-                                        sql = " WHERE " + objTAB_EST.CAMPO1 + "='" + ctrlP.txtcontenido.Text.Trim.Replace("'", "''") + "'"
+                                        ' String columns get a quoted value with single quotes
+                                        ' doubled, and Date columns the date read on this client
+                                        ' in the sortable form, which the server reads alike.
+                                        sql = " WHERE " + objTAB_EST.CAMPO1 + "='" + If(GetType(Date).Equals(DtColumnData.Columns(objTAB_EST.CAMPO1).DataType), CDate(ctrlP.txtcontenido.Text.Trim).ToString("s"), ctrlP.txtcontenido.Text.Trim.Replace("'", "''")) + "'"
                                     Else
                                         ' Other types go through Val with invariant formatting:
                                         ' "12abc" becomes 12 and "abc" becomes 0.
@@ -412,6 +419,7 @@ Public Class CTRL_PNLBOOKPROMPTS
                                 End If
                                 strQueyPrompt = SQLDT + sql
                                 dtBookReplace = DataAccess.SqlHelper.ExecuteDatatable(strQueyPrompt, PROCNASA.[GLOBAL].CONFIG.CONN_STRING_BOOK)
+                                strPatialname = String.Empty
                                 If Not dtBookReplace Is Nothing AndAlso dtBookReplace.Rows.Count > 0 Then
                                     strPatialname = String.Empty
                                     ' Caption is CAMPO1 followed by any present CAMPO2 to CAMPO4
@@ -466,7 +474,7 @@ Public Class CTRL_PNLBOOKPROMPTS
                         bookName = String.Empty
                         For Each iddocu As Integer In Me.lstBookInputtedByUser1
                             objBook = New CLS_BLOQUE(iddocu)
-                            blnexisteplantilla = objBook.TAB_ENC
+                            blnexisteplantilla = CLS_BLOQUE.getTemplateFromBook(iddocu)
                             strQueyPrompt = "select top 1 NOMBR from TAB_cf1622 WHERE ID=" + blnexisteplantilla
                             dtBook = DataAccess.SqlHelper.ExecuteDatatable(strQueyPrompt, PROCNASA.[GLOBAL].CONFIG.SystemConnectionString)
                             If Not dtBook Is Nothing AndAlso dtBook.Rows.Count > 0 Then
