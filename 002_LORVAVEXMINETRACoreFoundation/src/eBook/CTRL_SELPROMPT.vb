@@ -102,6 +102,7 @@ Public Class CTRL_SELPROMPT
                 ' the table shows a message and puts focus back in the box.
                 If sender.Text.Trim <> String.Empty AndAlso Not tabla.ExisteenAyuda(sender.Text.Trim) Then
                     MessageBox.Show("No existe ", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    e.Cancel = True
                     sender.focus()
                 Else
                     RaiseEvent My_AffectSonsEvent(Me, e)

@@ -64,7 +64,7 @@ Namespace eBook
             Me.StaBar.Panels.Add(New System.Windows.Forms.StatusBarPanel() With {.AutoSize = System.Windows.Forms.StatusBarPanelAutoSize.Spring})
             Me.pnlComandos = New System.Windows.Forms.Panel() With {.Dock = System.Windows.Forms.DockStyle.Bottom, .Height = 36}
             Me.btnOK = New System.Windows.Forms.Button() With {.Text = "Aceptar", .Location = New System.Drawing.Point(8, 6)}
-            Me.btnCancelar = New System.Windows.Forms.Button() With {.Text = "Cancelar", .Location = New System.Drawing.Point(90, 6), .DialogResult = System.Windows.Forms.DialogResult.Cancel}
+            Me.btnCancelar = New System.Windows.Forms.Button() With {.Text = "Cancelar", .Location = New System.Drawing.Point(90, 6), .DialogResult = System.Windows.Forms.DialogResult.Cancel, .CausesValidation = False}
             Me.SuspendLayout()
             Me.pnlComandos.Controls.Add(Me.btnOK)
             Me.pnlComandos.Controls.Add(Me.btnCancelar)
