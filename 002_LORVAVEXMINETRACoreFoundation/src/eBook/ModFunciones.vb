@@ -80,7 +80,7 @@ Public Module ModFunciones
         Try
 
             Dim strsql As String
-            strsql = "SELECT count(1) FROM INFORMATION_SCHEMA.TABLES Where TABLE_NAME Like '%" & sqlEscape(table_name) & "%'"
+            strsql = "SELECT count(1) FROM INFORMATION_SCHEMA.TABLES Where TABLE_NAME = '" & sqlEscape(table_name) & "'"
             Dim Count As Integer = SqlHelper.ExecuteScalar(strsql, CONFIG.CONN_STRING_BOOK)
             If Count > 0 Then
                 Return True
@@ -89,6 +89,7 @@ Public Module ModFunciones
             End If
         Catch ex As Exception
             MessageBox.Show("Error en: " & ex.TargetSite.Name & vbCrLf & ex.Message, "Error del Sistema", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Throw
         End Try
     End Function
 
@@ -98,6 +99,7 @@ Public Module ModFunciones
     Public Function reconstructEnc(ByVal sqlstatement As String, ByVal table_name As String, ByVal Book As CLS_BLOQUE) As Boolean
         ' Detecta las columnas del reporte
         Dim dtEnc As New DataTable
+        Dim Cn As SqlClient.SqlConnection = Nothing
         Try
             Dim SQL As String
             Dim Dcmd As SqlClient.SqlCommand
@@ -112,7 +114,7 @@ Public Module ModFunciones
 
             ' Detecta las columnas del reporte
             Try
-                Dim Cn As New SqlClient.SqlConnection(CONFIG.CONN_STRING_BOOK)
+                Cn = New SqlClient.SqlConnection(CONFIG.CONN_STRING_BOOK)
                 Cn.Open()
                 Dcmd = New SqlClient.SqlCommand
                 Dcmd.Connection = Cn
@@ -171,6 +173,8 @@ Public Module ModFunciones
         Catch ex As Exception
             MessageBox.Show("Error en: " & ex.TargetSite.Name & vbCrLf & ex.Message, "Error del Sistema", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
+        Finally
+            If Cn IsNot Nothing Then Cn.Dispose()
         End Try
     End Function
 
@@ -200,6 +204,8 @@ Public Module ModFunciones
             End If
         Catch ex As Exception
             MessageBox.Show("Error en: " & ex.TargetSite.Name & vbCrLf & ex.Message, "Error del Sistema", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            _frm.Dispose()
         End Try
         Return strQueryResult
     End Function
