@@ -108,7 +108,7 @@ Public Class CLS_Message
                     If Not IsDBNull(row.Item(p.a(112634017))) Then .FinalDate = row.Item(p.a(112634017))
                     If Not IsDBNull(row.Item(p.a(112634033))) Then .InitialDate = row.Item(p.a(112634033))
                     If Not IsDBNull(row.Item(p.a(112633921))) Then .Id = row.Item(p.a(112633921))
-                    .Message = String.Format(p.a(112633928), row.Item(p.a(112633950)))
+                    .Message = String.Format(p.a(112633928), row.Item(p.a(112633950)).ToString & row.Item(p.a(112634319)).ToString & row.Item(p.a(112634350)).ToString)
                     ' An empty type text makes GetActionTypeFromString throw, so every row needs a
                     ' type value.
                     .MessageType = Me.GetActionTypeFromString(row.Item(p.a(112633966)).ToString)
@@ -116,9 +116,9 @@ Public Class CLS_Message
                     If Not IsDBNull(row.Item(p.a(112633869))) Then .SenderId = row.Item(p.a(112633869))
                     .SenderName = row.Item(p.a(112633885)).ToString
                     .Status = Me.GetMessageStatusFromString(row.Item(p.a(112633901)).ToString)
-                    ' Subject and location are each joined from two columns.
-                    .Asunto = row.Item(p.a(112633917)) + row.Item(p.a(112634319)).ToString
-                    .Ubicacion = row.Item(p.a(112634335)) + row.Item(p.a(112634350)).ToString
+                    ' Subject and location are each read from a single column.
+                    .Asunto = row.Item(p.a(112633917)).ToString
+                    .Ubicacion = row.Item(p.a(112634335)).ToString
                     .ScheduleCode = row.Item(p.a(112634366)).ToString
                     If Not IsDBNull(row.Item(p.a(112634251))) Then .HTMLField = row.Item(p.a(112634251))
                     If Not IsDBNull(row.Item(p.a(112634267))) Then .ActivityId = row.Item(p.a(112634267))
