@@ -46,7 +46,7 @@ Public Class CLS_ProjectPermitGroup
             End If
             Return ht
         Catch ex As Exception
-            Throw New Exception(String.Format("Error when try to load Permissions by project", ex.Message))
+            Throw New Exception(String.Format("Error when try to load Permissions by project: {0}", ex.Message), ex)
         End Try
     End Function
 
