@@ -297,7 +297,7 @@ Namespace ABCP.DataLayer
 
                 If RelGroupUser Is Nothing = False Then
 
-                    Script = String.Format("{0}", GetUpdateScript(RelGroupUser))
+                    Script = String.Format("{0}" & vbCrLf & "SELECT @@ROWCOUNT", GetUpdateScript(RelGroupUser))
                     Return CInt(SqlHelper.ExecuteScalar(Script, Me.ConnectionString))
 
                 Else
