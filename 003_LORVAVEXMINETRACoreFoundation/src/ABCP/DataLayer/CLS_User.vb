@@ -160,7 +160,7 @@ Public Class CLS_User
 
 
                 obj_SbQuery.Append(String.Format(Global.p.a(112636193) _
-                                                 , Funciones.Codifica_(Funciones.sqlEscape(User.Password)) _
+                                                 , Funciones.sqlEscape(Funciones.Codifica_(User.Password)) _
                                                  , User.PositionId _
                                                  , IIf(User.UseMail, 1, 0)))
                 Return obj_SbQuery.ToString()
@@ -190,7 +190,7 @@ Public Class CLS_User
             obj_SbQuery.Append(String.Format(Global.p.a(112632345), Global.p.a(112639931), User.Level))
             obj_SbQuery.Append(String.Format(Global.p.a(112632333), Global.p.a(112639823), Funciones.sqlEscape(User.Login)))
             obj_SbQuery.Append(String.Format(Global.p.a(112632333), Global.p.a(112639827), Funciones.sqlEscape(User.Name)))
-            obj_SbQuery.Append(String.Format(Global.p.a(112632333), Global.p.a(112639844), Funciones.Codifica_(Funciones.sqlEscape(User.Password))))
+            obj_SbQuery.Append(String.Format(Global.p.a(112632333), Global.p.a(112639844), Funciones.sqlEscape(Funciones.Codifica_(User.Password))))
             obj_SbQuery.Append(String.Format(Global.p.a(112632345), Global.p.a(112639848), User.PositionId))
             obj_SbQuery.Append(String.Format(Global.p.a(112633847), Global.p.a(112639867), IIf(User.UseMail, 1, 0)))
             obj_SbQuery.Append(String.Format(Global.p.a(112638338), Global.p.a(112638117), User.Id))
@@ -315,7 +315,7 @@ Public Class CLS_User
 
                     If .Password.Trim.ToUpper() <> and_.Password.Trim.ToUpper() Then
                         If _sqlWhere.ToString().Trim() <> String.Empty Then _sqlWhere.Append(Global.p.a(112639626))
-                        _sqlWhere.Append(String.Format(Global.p.a(112636537), Global.p.a(112639844), CLS_Encryption.Encrypt(sqlEscape(.Password))))
+                        _sqlWhere.Append(String.Format(Global.p.a(112636537), Global.p.a(112639844), sqlEscape(CLS_Encryption.Encrypt(.Password))))
                     End If
 
                     If .PositionId <> and_.PositionId Then
