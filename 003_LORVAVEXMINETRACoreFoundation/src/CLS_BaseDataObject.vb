@@ -27,6 +27,7 @@ Public Class CLS_BaseDataObject
         con.Open()
 
         Dim cmd As New SqlCommand(CommandText, con)
+        Try
         ' Non-query and scalar calls allow 120 seconds, and table reads allow 480.
         cmd.CommandTimeout = 120
 
@@ -36,6 +37,7 @@ Public Class CLS_BaseDataObject
         End If
 
         rowsAffected = cmd.ExecuteNonQuery()
+        Finally
         con.Close()
         If con IsNot Nothing Then
             con.Dispose()
@@ -43,6 +45,7 @@ Public Class CLS_BaseDataObject
         If cmd IsNot Nothing Then
             cmd.Dispose()
         End If
+        End Try
 
 
         Return rowsAffected
@@ -56,6 +59,7 @@ Public Class CLS_BaseDataObject
         con.Open()
 
         Dim cmd As New SqlCommand(CommandText, con)
+        Try
         cmd.CommandTimeout = 120
         If ParamNames IsNot Nothing Then
             AddParametersToCommand(cmd, ParamNames, ParamValues)
@@ -63,6 +67,7 @@ Public Class CLS_BaseDataObject
 
         ' Returns Nothing when the query yields no rows, and DBNull when the first value is NULL.
         obj = cmd.ExecuteScalar()
+        Finally
         con.Close()
         If con IsNot Nothing Then
             con.Dispose()
@@ -70,6 +75,7 @@ Public Class CLS_BaseDataObject
         If cmd IsNot Nothing Then
             cmd.Dispose()
         End If
+        End Try
         Return obj
     End Function
 
@@ -90,7 +96,9 @@ Public Class CLS_BaseDataObject
         End If
 
         Dim da As New SqlDataAdapter(cmd)
+        Try
         da.Fill(dt)
+        Finally
         con.Close()
         If con IsNot Nothing Then
             con.Dispose()
@@ -101,6 +109,7 @@ Public Class CLS_BaseDataObject
         If da IsNot Nothing Then
             da.Dispose()
         End If
+        End Try
         Return dt
     End Function
 
