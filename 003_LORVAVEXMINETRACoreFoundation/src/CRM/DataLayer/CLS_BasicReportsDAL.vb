@@ -63,7 +63,7 @@ Namespace CRM.DataLayer
                 Dim Sql As New System.Text.StringBuilder
                 With Sql
                     .AppendLine("SELECT *")
-                    .AppendLine(String.Format("FROM {0}", tblCompany))
+                    .AppendLine(String.Format("FROM {0}", tblActivity))
                     .AppendLine("ORDER BY REAL_DATEB DESC")
                 End With
                 Return Sql.ToString
