@@ -350,7 +350,7 @@ Public Class CLS_ClientSubsetDAL
                 SelectDefaultViewQuery = New System.Text.StringBuilder()
                 SelectDefaultViewQuery.AppendFormat("{1}.{0}, {1}.{2}", eBOOK.DataLayer.FieldsNames.ID, "CS", "NOMBRE")
                 SelectDefaultViewQuery.AppendFormat(", {0}.{1}, {0}.{2}", "C", "NOMBRE", "CODIGO")
-                SelectDefaultViewQuery.AppendFormat(",{0} CS", ClientSubsetTable)
+                SelectDefaultViewQuery.AppendFormat(" FROM {0} CS", ClientSubsetTable)
                 ' LEFT JOINs keep groups that have no detail rows; their customer columns come
                 ' back null. The result has one row per group and customer pair.
                 SelectDefaultViewQuery.AppendFormat(" LEFT JOIN {0} D ON D.{1} = CS.ID", ClientSubsetDetailTable, "ID_ClientSubset")
