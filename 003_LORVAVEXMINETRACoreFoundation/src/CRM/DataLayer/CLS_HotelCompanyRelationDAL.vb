@@ -141,7 +141,7 @@ Public Class CLS_HotelCompanyRelationDAL
                         If Not String.IsNullOrEmpty(SBQuery.ToString.Trim) Then
                             SBQuery.Append($" AND ")
                         End If
-                        SBQuery.Append($"IdEmpresa={.HotelId}")
+                        SBQuery.Append($"{eBOOK.DataLayer.FieldId}={.Id}")
                     End If
                 End With
 
