@@ -73,9 +73,13 @@ Namespace Common.DataLayer.DataAccess
             Dim _ReturnValue As DataTable = Nothing
             Try
                 Dim _ResultTable As DataTable
-                ' The row count reuses everything from the first FROM onward. For example, "SELECT
-                ' A, B FROM T WHERE X=1" becomes "SELECT COUNT(*) FROM T WHERE X=1".
-                Dim _PlainCountQuery As String = "SELECT COUNT(*) " & Mid(Query, InStr(Query.Trim().ToUpper(), "FROM"))
+                ' The row count reuses everything from the first FROM onward, less a closing ORDER
+                ' BY. For example, "SELECT A, B FROM T WHERE X=1 ORDER BY A" becomes "SELECT
+                ' COUNT(*) FROM T WHERE X=1".
+                Dim _FromPart As String = Mid(Query, InStr(Query.ToUpper(), "FROM"))
+                Dim _OrderPos As Integer = InStrRev(_FromPart.ToUpper(), "ORDER BY")
+                If _OrderPos > 0 Then _FromPart = Left(_FromPart, _OrderPos - 1)
+                Dim _PlainCountQuery As String = "SELECT COUNT(*) " & _FromPart
 
                 ' The total is counted before reading, so the progress bar has a fixed end while
                 ' rows stream in.
@@ -83,7 +87,7 @@ Namespace Common.DataLayer.DataAccess
                 ProgressValue = 0
 
                 Using _Command As New OleDbCommand(Query, Connection)
-                    Dim _DataReader As OleDbDataReader = _Command.ExecuteReader()
+                    Using _DataReader As OleDbDataReader = _Command.ExecuteReader()
 
 
                     Dim _SchemaTable As DataTable = _DataReader.GetSchemaTable()
@@ -115,6 +119,7 @@ Namespace Common.DataLayer.DataAccess
                         Loop
                     End If
                     _DataReader.Close()
+                    End Using
                 End Using
                 _ReturnValue = _ResultTable
             Catch ex As Exception
@@ -190,8 +195,9 @@ Namespace Common.DataLayer.DataAccess
             Dim _ReturnValue As DataTable = Nothing
             Try
                 Using _Command As New OleDbCommand(Query, Connection)
-                    Dim _Datareader As OleDbDataReader = _Command.ExecuteReader
-                    _ReturnValue = _Datareader.GetSchemaTable
+                    Using _Datareader As OleDbDataReader = _Command.ExecuteReader
+                        _ReturnValue = _Datareader.GetSchemaTable
+                    End Using
                 End Using
             Catch ex As Exception
                 Dim _Message As String = String.Format("Error while Skema in DBF : {0}", ex.Message)
