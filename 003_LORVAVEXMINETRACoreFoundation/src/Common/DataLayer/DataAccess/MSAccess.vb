@@ -111,7 +111,7 @@ Namespace Common.DataLayer.DataAccess
 
                     ' Closing brackets in the name are doubled so the name stays one bracketed
                     ' identifier. For example, "a]b" becomes "[a]]b]".
-                    Dim _SQLString As String = "SELECT * FROM [" & TableName.Replace("]", "]]") & "]"
+                    Dim _SQLString As String = "SELECT TOP 100 * FROM [" & TableName.Replace("]", "]]") & "]"
 
                     Using _Command As New OleDbCommand(_SQLString, _Connection)
                         ' CloseConnection makes closing the reader close the connection as well.
@@ -187,7 +187,7 @@ Namespace Common.DataLayer.DataAccess
                 Try
                     ' Everything from the first FROM onward is reused. For example, "SELECT * FROM
                     ' T" becomes "SELECT COUNT(*) FROM T".
-                    Dim _PlainCountQuery As String = String.Format("SELECT COUNT(*) {0}", Mid(Query, InStr(Query.Trim().ToUpper(), "FROM")))
+                    Dim _PlainCountQuery As String = String.Format("SELECT COUNT(*) {0}", Mid(Query, InStr(Query.ToUpper(), "FROM")))
 
                     ProgressMaximum = ExecuteScalar(Connection, _PlainCountQuery)
                     ProgressValue = 0
@@ -196,7 +196,7 @@ Namespace Common.DataLayer.DataAccess
 
 
                 Using _Command As New OleDbCommand(Query, Connection)
-                    Dim _DataReader As OleDbDataReader = _Command.ExecuteReader()
+                    Using _DataReader As OleDbDataReader = _Command.ExecuteReader()
                     Dim _SchemaTable As DataTable = _DataReader.GetSchemaTable()
                     Dim _NewRow As DataRow
                     Dim _RowValues() As Object
@@ -224,6 +224,7 @@ Namespace Common.DataLayer.DataAccess
                         Loop
                     End If
                     _DataReader.Close()
+                    End Using
                 End Using
                 _ReturnValue = _ResultTable
             Catch ex As Exception
