@@ -19,7 +19,7 @@ Namespace Common.DataLayer.DataAccess.SQL
                 If Not SelectStatement Is Nothing AndAlso SelectStatement.Trim() <> String.Empty AndAlso _
                   Not ConnectionString Is Nothing AndAlso ConnectionString.Trim() <> String.Empty Then
 
-                    Dim Connection As SqlConnection = New SqlConnection(ConnectionString)
+                    Using Connection As SqlConnection = New SqlConnection(ConnectionString)
                     Connection.Open()
                     Dim Command As New SqlCommand(SelectStatement, Connection)
                     Dim Datareader As SqlDataReader = Command.ExecuteReader()
@@ -32,7 +32,7 @@ Namespace Common.DataLayer.DataAccess.SQL
                     If Not dtSchema Is Nothing AndAlso dtSchema.Rows.Count > 0 Then
                         dtreturn = New DataTable
                         For Each rowSchema In dtSchema.Rows
-                            dtreturn.Columns.Add(rowSchema("ColumnName").ToString(), System.Type.GetType(rowSchema("DataType").ToString()))
+                            dtreturn.Columns.Add(If(dtreturn.Columns.Cast(Of DataColumn)().Any(Function(c) c.ColumnName = rowSchema("ColumnName").ToString()), String.Empty, rowSchema("ColumnName").ToString()), System.Type.GetType(rowSchema("DataType").ToString()))
                         Next
                     Else
                         Throw New Exception("LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteDatatable: The schema table retrieved does not contains any field definitions")
@@ -54,6 +54,7 @@ Namespace Common.DataLayer.DataAccess.SQL
                     Connection.Dispose()
 
                     Return dtreturn
+                    End Using
 
                 Else
                     Throw New Exception("Invalid arguments")
@@ -78,11 +79,16 @@ Namespace Common.DataLayer.DataAccess.SQL
                 If Not SelectStatement Is Nothing AndAlso SelectStatement.Trim() <> String.Empty AndAlso _
                   Not ConnectionString Is Nothing AndAlso ConnectionString.Trim() <> String.Empty Then
 
-                    Dim Connection As SqlConnection = New SqlConnection(ConnectionString)
+                    Using Connection As SqlConnection = New SqlConnection(ConnectionString)
                     Connection.Open()
-                    Dim Command As New SqlCommand("SELECT COUNT (*)" & Mid(SelectStatement.Trim, InStr(SelectStatement.Trim.ToUpper, "FROM")), Connection)
+                    Dim Command As New SqlCommand(SelectStatement, Connection)
 
-                    ProgressMaximum = Command.ExecuteScalar()
+                    ProgressMaximum = 0
+                    Using CountReader As SqlDataReader = Command.ExecuteReader()
+                        While CountReader.Read()
+                            ProgressMaximum += 1
+                        End While
+                    End Using
                     ProgressValue = 0
                     Command = New SqlCommand(SelectStatement, Connection)
                     Dim Datareader As SqlDataReader = Command.ExecuteReader()
@@ -95,7 +101,7 @@ Namespace Common.DataLayer.DataAccess.SQL
                     If Not dtSchema Is Nothing AndAlso dtSchema.Rows.Count > 0 Then
                         dtreturn = New DataTable
                         For Each rowSchema In dtSchema.Rows
-                            dtreturn.Columns.Add(rowSchema("ColumnName").ToString(), System.Type.GetType(rowSchema("DataType").ToString()))
+                            dtreturn.Columns.Add(If(dtreturn.Columns.Cast(Of DataColumn)().Any(Function(c) c.ColumnName = rowSchema("ColumnName").ToString()), String.Empty, rowSchema("ColumnName").ToString()), System.Type.GetType(rowSchema("DataType").ToString()))
                         Next
                     Else
                         Throw New Exception("LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteDatatable: The schema table retrieved does not contains any field definitions")
@@ -121,6 +127,7 @@ Namespace Common.DataLayer.DataAccess.SQL
                     Connection.Dispose()
 
                     Return dtreturn
+                    End Using
 
                 Else
                     Throw New Exception("Invalid arguments")
@@ -295,7 +302,7 @@ Namespace Common.DataLayer.DataAccess.SQL
 
                 If (Not String.IsNullOrEmpty(SPName)) AndAlso (Not String.IsNullOrEmpty(ConnectionString)) Then
 
-                    Dim Connection As SqlConnection = New SqlConnection(ConnectionString)
+                    Using Connection As SqlConnection = New SqlConnection(ConnectionString)
                     Connection.Open()
                     Dim Command As SqlCommand = New SqlCommand(SPName, Connection)
                     Command.CommandType = CommandType.StoredProcedure
@@ -320,7 +327,7 @@ Namespace Common.DataLayer.DataAccess.SQL
                     If (IsValidReader) Then
                         dtreturn = New DataTable
                         For Each rowSchema As DataRow In dt.Rows
-                            dtreturn.Columns.Add(rowSchema("ColumnName").ToString(), System.Type.GetType(rowSchema("DataType").ToString()))
+                            dtreturn.Columns.Add(If(dtreturn.Columns.Cast(Of DataColumn)().Any(Function(c) c.ColumnName = rowSchema("ColumnName").ToString()), String.Empty, rowSchema("ColumnName").ToString()), System.Type.GetType(rowSchema("DataType").ToString()))
                         Next
                     Else
                         Throw New Exception("LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteDatatable: The schema table retrieved does not contains any field definitions")
@@ -341,6 +348,7 @@ Namespace Common.DataLayer.DataAccess.SQL
                     Connection.Dispose()
 
                     Return dtreturn
+                    End Using
 
                 Else
                     Throw New Exception("Invalid arguments")
@@ -363,7 +371,7 @@ Namespace Common.DataLayer.DataAccess.SQL
             Try
                 If (Not String.IsNullOrEmpty(SPName)) AndAlso (Not String.IsNullOrEmpty(ConnectionString)) Then
 
-                    Dim Connection As SqlConnection = New SqlConnection(ConnectionString)
+                    Using Connection As SqlConnection = New SqlConnection(ConnectionString)
                     Connection.Open()
 
                     Dim Command As SqlCommand = New SqlCommand(SPName, Connection)
@@ -387,6 +395,7 @@ Namespace Common.DataLayer.DataAccess.SQL
                     Connection.Close()
                     Connection.Dispose()
                     Return Result
+                    End Using
 
                 Else
                     Throw New Exception("Invalid arguments")
@@ -410,7 +419,7 @@ Namespace Common.DataLayer.DataAccess.SQL
 
                 'Takes the current DB from ConnectionString
 
-                Query.AppendFormat("SELECT COUNT(Name) FROM dbo.SysObjects WHERE Name = '{0}'", Replace(Tablename, "'", "''"))
+                Query.AppendFormat("SELECT COUNT(Name) FROM dbo.SysObjects WHERE Name = '{0}' AND xtype = 'U'", Replace(Tablename, "'", "''"))
 
                 Dim Result As Integer = ExecuteScalar(Query.ToString, ConnectionString)
                 Dim HasValue As Boolean = (Result > 0)
