@@ -46,9 +46,9 @@ Namespace Common.DataLayer
         Public Function GetDataTable(ByVal SQLStatement As String, ByVal ConnectionString As String, _
                                         ByRef ProgressValue As Integer, ByRef ProgressMaximum As Integer) As DataTable
 
-            Dim cn As SqlClient.SqlConnection
+            Dim cn As SqlClient.SqlConnection = Nothing
             Dim cmd As SqlClient.SqlCommand
-            Dim dr As SqlClient.SqlDataReader
+            Dim dr As SqlClient.SqlDataReader = Nothing
             Dim result As DataTable = Nothing
             Dim filteredResult As DataTable
             Dim drResult As DataTable
@@ -61,7 +61,9 @@ Namespace Common.DataLayer
 
                     cn = New SqlClient.SqlConnection(ConnectionString)
                     cn.Open()
-                    cmd = New SqlClient.SqlCommand("SELECT COUNT (*) FROM" & Mid(SQLStatement, InStr(SQLStatement.Trim.ToUpper, "FROM") + 4), cn)
+                    Dim FromPart As String = SQLStatement.Substring(System.Text.RegularExpressions.Regex.Match(SQLStatement, "\bFROM\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Index + 4)
+                    If InStrRev(FromPart.ToUpper, "ORDER BY") > 0 Then FromPart = Left(FromPart, InStrRev(FromPart.ToUpper, "ORDER BY") - 1)
+                    cmd = New SqlClient.SqlCommand("SELECT COUNT (*) FROM" & FromPart, cn)
                     ProgressMaximum = CInt(cmd.ExecuteScalar)
                     ProgressValue = 0
                     cmd = New SqlClient.SqlCommand(SQLStatement, cn)
@@ -71,7 +73,7 @@ Namespace Common.DataLayer
                     If drResult IsNot Nothing AndAlso drResult.Rows.Count > 0 Then
                         filteredResult = New DataTable
                         For Each dataRowColumn As DataRow In drResult.Rows
-                            filteredResult.Columns.Add(dataRowColumn("ColumnName").ToString, System.Type.GetType(dataRowColumn("DataType").ToString))
+                            filteredResult.Columns.Add(If(filteredResult.Columns.Cast(Of DataColumn)().Any(Function(c) c.ColumnName = dataRowColumn("ColumnName").ToString), String.Empty, dataRowColumn("ColumnName").ToString), System.Type.GetType(dataRowColumn("DataType").ToString))
                         Next
                     Else
                         Throw New Exception("The result don't have columns information")
@@ -96,6 +98,9 @@ Namespace Common.DataLayer
             Catch ex As Exception
                 Console.WriteLine("[Error] GetDataTable " & ex.Message)
                 Throw ex
+            Finally
+                If dr IsNot Nothing Then dr.Close()
+                If cn IsNot Nothing Then cn.Dispose()
             End Try
 
             Return result
@@ -105,9 +110,9 @@ Namespace Common.DataLayer
 
         Public Function GetDataTable(ByVal SQLStatement As String, ByVal ConnectionString As String) As DataTable
 
-            Dim cn As SqlClient.SqlConnection
+            Dim cn As SqlClient.SqlConnection = Nothing
             Dim cmd As SqlClient.SqlCommand
-            Dim dr As SqlClient.SqlDataReader
+            Dim dr As SqlClient.SqlDataReader = Nothing
             Dim result As DataTable = Nothing
             Dim filteredResult As DataTable
             Dim drResult As DataTable
@@ -127,7 +132,7 @@ Namespace Common.DataLayer
                     If drResult IsNot Nothing AndAlso drResult.Rows.Count > 0 Then
                         filteredResult = New DataTable
                         For Each dataRowColumn As DataRow In drResult.Rows
-                            filteredResult.Columns.Add(dataRowColumn("ColumnName").ToString, System.Type.GetType(dataRowColumn("DataType").ToString))
+                            filteredResult.Columns.Add(If(filteredResult.Columns.Cast(Of DataColumn)().Any(Function(c) c.ColumnName = dataRowColumn("ColumnName").ToString), String.Empty, dataRowColumn("ColumnName").ToString), System.Type.GetType(dataRowColumn("DataType").ToString))
                         Next
                     Else
                         Throw New Exception("The result don't have columns information")
@@ -150,6 +155,9 @@ Namespace Common.DataLayer
             Catch ex As Exception
                 Console.WriteLine("[Error] GetDataTable " & ex.Message)
                 Throw ex
+            Finally
+                If dr IsNot Nothing Then dr.Close()
+                If cn IsNot Nothing Then cn.Dispose()
             End Try
 
             Return result
