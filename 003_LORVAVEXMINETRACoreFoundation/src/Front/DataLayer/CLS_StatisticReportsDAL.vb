@@ -50,13 +50,13 @@ Public Class CLS_StatisticReportsDAL
                                 YearTot = String.Format("[{0}]", TotalRooms)
                             End If
 
-                            Dim CurTotFld As String = String.Format("CAST({0} AS numeric(30,2)) AS {0}", StatTabName, CurTot)
+                            Dim CurTotFld As String = String.Format("CAST({0}.{1} AS numeric(30,2)) AS {1}", StatTabName, CurTot)
                             Dim CurYearTot As String = String.Empty
                             Dim Sql As New Text.StringBuilder(String.Format("SELECT {0}", CurTotFld))
-                            Dim SqlYear As New Text.StringBuilder(String.Format("CAST({0} AS numeric(30,2)) AS {0}", StatTabName, CurTot))
+                            Dim SqlYear As New Text.StringBuilder(String.Format("CAST({0}.{1} AS numeric(30,2)) AS {1}", StatTabName, CurTot))
 
                             If Not String.IsNullOrEmpty(YearTot) Then
-                                CurYearTot = String.Format("CAST({0} AS numeric(30,2)) AS {0}", StatTabName, YearTot)
+                                CurYearTot = String.Format("CAST({0}.{1} AS numeric(30,2)) AS {1}", StatTabName, YearTot)
                                 Sql.Append(String.Format(", {0}", CurYearTot))
                                 SqlYear.Append(String.Format("", StatTabName, YearTot))
                             End If
