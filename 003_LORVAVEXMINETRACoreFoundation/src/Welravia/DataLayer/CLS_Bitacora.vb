@@ -30,7 +30,7 @@ Namespace Welravia.DataLayer
             Dim result As Integer
             Try
 
-                IsDbConnected = SqlHelper.VerifyDatabaseConnection(CONFIG.PassConnectionString)
+                IsDbConnected = SqlHelper.VerifyDatabaseConnection(ConnectionString)
                 If IsDbConnected Then
 
                     SqlSentence = New Text.StringBuilder("--INSERT BITACORA")
