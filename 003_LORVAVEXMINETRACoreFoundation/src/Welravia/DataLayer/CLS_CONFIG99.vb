@@ -240,7 +240,7 @@ Namespace Welravia.DataLayer
                     .Parameters("@ConfigUserName").Value = ConfigurationInfo.UserName
                     .Parameters(String.Format("@{0}", "LogoFileName")).Value = ConfigurationInfo.LogoFileName
                     If ConfigurationInfo.LogoFileData IsNot Nothing Then .Parameters(String.Format("@{0}", "LogoFileData")).Value = ConfigurationInfo.LogoFileData
-                    .ExecuteNonQuery()
+                    Return .ExecuteNonQuery()
                 End With
             Catch ex As Exception
                 ' Failures reach the caller as a plain Exception holding only the prefixed
@@ -334,7 +334,7 @@ Namespace Welravia.DataLayer
                     .Parameters("@ConfigUserName").Value = ConfigurationInfo.UserName
                     .Parameters(String.Format("@{0}", "LogoFileName")).Value = ConfigurationInfo.LogoFileName
                     If ConfigurationInfo.LogoFileData IsNot Nothing Then .Parameters(String.Format("@{0}", "LogoFileData")).Value = ConfigurationInfo.LogoFileData
-                    .ExecuteNonQuery()
+                    Return .ExecuteNonQuery()
 
                 End With
             Catch ex As Exception
@@ -403,6 +403,7 @@ Namespace Welravia.DataLayer
             ' The integer is formatted straight into the text, so no quoting is involved.
             Dim sql = String.Format("UPDATE [" & TABLE_NAME_CONFIG & "] SET [LastProductionProjectId] = {0} WHERE [ConfigurationId] = 1", LastProductionProjectId)
             SqlHelper.ExecuteNonQuery(sql, Me.ConnectionString)
+            Return True
 
         End Function
 
