@@ -125,6 +125,7 @@ Public Class CLS_ProductInfo
 
         strUpdate.Append(String.Format("UPDATE {0} set  {1} = '{2}' ", WelraviaProduct.TableName, WelraviaProduct.WelraviaVersion, LORVAVEX.EVRERA.Funciones.sqlEscape(ProductInfo.WelraviaVersion)))
         strUpdate.Append(String.Format(" where {0}={1} ", WelraviaProduct.Id, ProductInfo.Id))
+        strUpdate.Append("; SELECT @@ROWCOUNT ")
         Return LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(strUpdate.ToString, Me.ConnectionString)
 
       End With
