@@ -336,6 +336,12 @@ Public Class CoreOtherDatabaseTests
         Assert.Equal(1, Variables.GetSimpleHelpTable("S").Rows.Count)
         Variables.Delete(Variable)
         Assert.Null(Variables.findBy(New Welravia.EntityObjects.CLS_ModuleVariablesInfo With {.ModuleName = "NOMINA"}))
+        Dim Catalog As New Welravia.DataLayer.CLS_SESS_VARS_CAT With {.Module_Name = "NOMINA", .Var_Name = "DIAS_AGUINALDO", .Var_Desc = "Días de aguinaldo d'ley", .Var_Type = "Entero", .Var_Mode = "S"}
+        Catalog.Insert()
+        Dim Stored As New Welravia.DataLayer.CLS_SESS_VARS_CAT("NOMINA", "DIAS_AGUINALDO")
+        Assert.Equal(1, Catalog.Delete())
+        Assert.Equal("Días de aguinaldo d'ley", Stored.Var_Desc)
+        Assert.Equal(Today, Stored.Create_Date)
     End Sub
 
     <Fact>

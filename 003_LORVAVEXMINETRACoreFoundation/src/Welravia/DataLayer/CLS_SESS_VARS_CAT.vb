@@ -34,7 +34,7 @@ Namespace Welravia.DataLayer
 
         Public Function Insert() As Integer
             Try
-                Dim _qInsert As String = "INSERT INTO SESS_VARS_CAT([Module_Name],[Var_Name],[Var_Desc],[Var_Type],[Create_Date],[Var_Mode]) VALUES(" & sqlEscape(Module_Name) & "," & sqlEscape(Var_Name) & "," & sqlEscape(Var_Desc) & "," & sqlEscape(Var_Type) & "," & Create_Date & "," & sqlEscape(Var_Mode) & ")"
+                Dim _qInsert As String = "INSERT INTO SESS_VARS_CAT([Module_Name],[Var_Name],[Var_Desc],[Var_Type],[Create_Date],[Var_Mode]) VALUES('" & sqlEscape(Module_Name) & "','" & sqlEscape(Var_Name) & "','" & sqlEscape(Var_Desc) & "','" & sqlEscape(Var_Type) & "','" & Create_Date.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & sqlEscape(Var_Mode) & "')"
                 Return CInt(DataAccess.SqlHelper.ExecuteScalar(_qInsert, CONFIG.WelraviaConnectionString))
             Catch ex As Exception
                 Console.WriteLine("DataLayer: Error in Insert: " & ex.TargetSite.Name & " - " & ex.Message)
@@ -44,8 +44,8 @@ Namespace Welravia.DataLayer
 
         Public Function Update() As Integer
             Try
-                Dim _qUpdate As String = "UPDATE SESS_VARS_CAT Set [Module_Name]=" & sqlEscape(Module_Name) & ",[Var_Name]=" & sqlEscape(Var_Name) & ",[Var_Desc]=" & sqlEscape(Var_Desc) & ",[Var_Type]=" & sqlEscape(Var_Type) & ",[Create_Date]=" & Create_Date & ",[Var_Mode]=" & sqlEscape(Var_Mode) & " WHERE [Module_Name]=" & sqlEscape(Module_Name) & " AND [Var_Name]=" & sqlEscape(Var_Name) & ""
-                Return CInt(DataAccess.SqlHelper.ExecuteScalar(_qUpdate, CONFIG.WelraviaConnectionString))
+                Dim _qUpdate As String = "UPDATE SESS_VARS_CAT Set [Module_Name]='" & sqlEscape(Module_Name) & "',[Var_Name]='" & sqlEscape(Var_Name) & "',[Var_Desc]='" & sqlEscape(Var_Desc) & "',[Var_Type]='" & sqlEscape(Var_Type) & "',[Create_Date]='" & Create_Date.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "',[Var_Mode]='" & sqlEscape(Var_Mode) & "' WHERE [Module_Name]='" & sqlEscape(Module_Name) & "' AND [Var_Name]='" & sqlEscape(Var_Name) & "'"
+                Return DataAccess.SqlHelper.ExecuteNonQuery(_qUpdate, CONFIG.WelraviaConnectionString)
             Catch ex As Exception
                 Console.WriteLine("DataLayer: Error in Update: " & ex.TargetSite.Name & " - " & ex.Message)
                 Return -1
@@ -54,8 +54,8 @@ Namespace Welravia.DataLayer
 
         Public Function Delete() As Integer
             Try
-                Dim _qDelete As String = "DELETE FROM SESS_VARS_CAT WHERE [Module_Name]=" & sqlEscape(Module_Name) & " AND [Var_Name]=" & sqlEscape(Var_Name) & ""
-                Return CInt(DataAccess.SqlHelper.ExecuteScalar(_qDelete, CONFIG.WelraviaConnectionString))
+                Dim _qDelete As String = "DELETE FROM SESS_VARS_CAT WHERE [Module_Name]='" & sqlEscape(Module_Name) & "' AND [Var_Name]='" & sqlEscape(Var_Name) & "'"
+                Return DataAccess.SqlHelper.ExecuteNonQuery(_qDelete, CONFIG.WelraviaConnectionString)
             Catch ex As Exception
                 Console.WriteLine("DataLayer: Error in Delete: " & ex.TargetSite.Name & " - " & ex.Message)
                 Return -1
@@ -68,7 +68,7 @@ Namespace Welravia.DataLayer
 
         Private Sub LoadfromDB(mName As String, vName As String)
             Try
-                Dim _qRead As String = "SELECT * FROM SESS_VARS_CAT WHERE [Module_Name]=" & sqlEscape(mName) & " AND [Var_Name]=" & sqlEscape(vName) & ""
+                Dim _qRead As String = "SELECT * FROM SESS_VARS_CAT WHERE [Module_Name]='" & sqlEscape(mName) & "' AND [Var_Name]='" & sqlEscape(vName) & "'"
                 Dim _Tab As DataTable = DataAccess.SqlHelper.ExecuteDatatable(_qRead, CONFIG.WelraviaConnectionString)
                 If _Tab IsNot Nothing AndAlso _Tab.Rows.Count > 0 Then
                     With Me
@@ -82,6 +82,7 @@ Namespace Welravia.DataLayer
                 End If
             Catch ex As Exception
                 Console.WriteLine("Error in LoadFromDB: " & ex.TargetSite.Name & " - " & ex.Message)
+                Throw
             End Try
         End Sub      'LoadfromDB
 
