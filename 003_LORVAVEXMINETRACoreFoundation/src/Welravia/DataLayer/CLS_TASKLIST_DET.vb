@@ -100,7 +100,7 @@ Public Class CLS_TASKLIST_DET
                                         "ExecutionStatus = {9}," & _
                                        "InputVariables = '{10}'," & _
                                         "OutputVariables = '{11}' " & _
-                                     "WHERE TaskListId = {0} and ItemOrder ={5}", _
+                                     "WHERE TaskListId = {0} and ItemOrder ={5}; SELECT @@ROWCOUNT", _
                                      {
                                         Entity.TaskListId, _
                                         Entity.ItemId, _
@@ -138,7 +138,7 @@ Public Class CLS_TASKLIST_DET
     Public Function Delete(ByVal TaskListId As Integer, ByVal ItemOrder As Integer) As Integer
         Dim affected As Integer
         Try
-            Dim sql As String = String.Format("DELETE FROM [dbo].[KL_TASKLIST_DETAILS] WHERE TaskListId = {0} AND ItemOrder={1}", TaskListId, ItemOrder)
+            Dim sql As String = String.Format("DELETE FROM [dbo].[KL_TASKLIST_DETAILS] WHERE TaskListId = {0} AND ItemOrder={1}; SELECT @@ROWCOUNT", TaskListId, ItemOrder)
             affected = SqlHelper.ExecuteScalar(sql, ConnectionString)
 
         Catch ex As Exception
