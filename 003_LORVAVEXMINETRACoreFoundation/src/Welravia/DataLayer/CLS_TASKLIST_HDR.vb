@@ -59,6 +59,7 @@ Namespace Welravia.DataLayer
                         CODE = '{0}', NAME = '{1}', DESCRIPTION = '{2}', ENABLED_STATUS = {3},
                         CREATION_USER = '{4}', CURRENT_STEP = '{5}', IS_SILENCE_MODE = {6}
                         WHERE ID = {7};
+                        SELECT @@ROWCOUNT;
                     ", sqlEscape(.Code), sqlEscape(.Name), sqlEscape(.Description), IIf(.EnabledStatus, 1, 0), sqlEscape(.CreationUser), .CurrentStep, IIf(.IsSilenceMode, 1, 0), .Id)
                     Return SqlHelper.ExecuteScalar(Sql, Me.ConnectionString)
                 End With
@@ -71,7 +72,7 @@ Namespace Welravia.DataLayer
         Public Function Delete(ByVal TaskListId As Integer) As Integer
             Try
                 ' Deletes at most the row whose ID matches.
-                Dim Sql As String = String.Format("DELETE FROM TASKLIST_HDR WHERE ID = {0};", TaskListId)
+                Dim Sql As String = String.Format("DELETE FROM TASKLIST_HDR WHERE ID = {0}; SELECT @@ROWCOUNT;", TaskListId)
                 Dim Ret As Integer = SqlHelper.ExecuteScalar(Sql, Me.ConnectionString)
                 Return Ret
             Catch ex As Exception
