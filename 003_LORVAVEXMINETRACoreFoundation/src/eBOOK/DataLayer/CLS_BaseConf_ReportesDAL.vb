@@ -217,9 +217,9 @@ Public Class CLS_BaseConf_ReportesDAL
 
         talley = CInt(DataAccess.SqlHelper.ExecuteScalar(sqlQuery, Me.ConnectionString))
 
-        ' This returns True only when the count is exactly 1. Any other count falls through to the
+        ' This returns True when the count is at least 1. A count of 0 falls through to the
         ' Boolean default, False.
-        If talley = 1 Then
+        If talley > 0 Then
             Return True
         End If
     End Function
