@@ -100,7 +100,7 @@ Public Class CLS_Bitacora
         Dim SQL As String = String.Empty
         Try
             Dim SB As New StringBuilder
-            SB.Append(String.Format("UPDATE Bitacora SET {0} = '{1}' ", WhatCollection.LogDate, Bitacora.LogDate))
+            SB.Append(String.Format("UPDATE Bitacora SET {0} = '{1}' ", WhatCollection.LogDate, Format(Bitacora.LogDate, DATABASE_DATEFORMAT_FULL)))
             SB.Append(String.Format(", {0} = '{1}' ", WhatCollection.Message, LORVAVEX.EVRERA.Funciones.sqlEscape(Bitacora.Message)))
             SB.Append(String.Format(", {0} = '{1}' ", WhatCollection.LogType, Bitacora.LogType))
             SB.Append(String.Format(", {0} = '{1}' ", WhatCollection.UserId, Bitacora.UserId))
@@ -121,7 +121,7 @@ Public Class CLS_Bitacora
         Try
             If Bitacora IsNot Nothing Then
                 Dim CompleteSQL As String = String.Format("{0} ", GetUpdateScript(Bitacora))
-                Dim NewId As Integer = SQL.SQLDisconectedSchema.ExecuteScalar(CompleteSQL, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
+                Dim NewId As Integer = SQL.SQLDisconectedSchema.ExecuteNonQuery(CompleteSQL, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
 
                 Return NewId
             End If
