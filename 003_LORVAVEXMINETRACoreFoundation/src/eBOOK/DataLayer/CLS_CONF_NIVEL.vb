@@ -76,6 +76,7 @@ Namespace eBOOK.DataLayer
                     Me.Col_Descri = row("Col_Descri").ToString.Trim()
                     ' Tipo is upper-cased but not trimmed, unlike Columna and Col_Descri.
                     Me.Tipo = UCase(row("Tipo").ToString)
+                    Me.Estatus = row("Estatus").ToString.Trim()
 
                     Dim Exist01 As Boolean = Not IsDBNull(row("Orden"))
                     If Exist01 Then
