@@ -92,7 +92,7 @@ Public Class CLS_CONF_REPORTES
                 "           GENERATE_XLS=" & IIf(Me.GenerateXLS, 1, 0) & "," &
                 "           GENERATE_XML=" & IIf(Me.GenerateXML, 1, 0) &
                 "           where ID=" & Me.Id
-            Return SQLDisconectedSchema.ExecuteScalar(sql, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
+            Return SQLDisconectedSchema.ExecuteNonQuery(sql, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
         Catch ex As Exception
             Console.WriteLine("error al actualizar registro en la tabla conf_reportes, en " & ex.TargetSite.Name & ", " & ex.Message)
             Throw ex
@@ -103,7 +103,7 @@ Public Class CLS_CONF_REPORTES
         Try
             ' Removes the row by Me.Id. On an instance that was never loaded, Id is 0.
             Dim sql As String = "delete from conf_reportes where ID=" & Me.Id
-            Return SQLDisconectedSchema.ExecuteScalar(sql, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
+            Return SQLDisconectedSchema.ExecuteNonQuery(sql, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
         Catch ex As Exception
             Console.WriteLine("error al eliminar registro de la tabla CONF_REPORTES, en " & ex.TargetSite.Name & ", " & ex.Message)
             Throw ex
@@ -115,7 +115,7 @@ Public Class CLS_CONF_REPORTES
             ' Keeps the row but sets ESTATUS to ELIMINADO. Default searches filter on ACTIVO, so
             ' the row drops out of their results.
             Dim sql As String = "update conf_reportes set ESTATUS='ELIMINADO' where ID=" & Me.Id
-            Return SQLDisconectedSchema.ExecuteScalar(sql, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
+            Return SQLDisconectedSchema.ExecuteNonQuery(sql, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
         Catch ex As Exception
             Console.WriteLine("error al eliminar registro de la tabla CONF_REPORTES, en " & ex.TargetSite.Name & ", " & ex.Message)
             Throw ex
@@ -132,9 +132,9 @@ Public Class CLS_CONF_REPORTES
                 End If
 
                 Me.Nombre = dr("NOMBRE").ToString.Trim
-                ' Each 4000-character part is trimmed before joining, so spaces at a part boundary
+                ' The 4000-character parts are joined and then trimmed, so only spaces at the start
                 ' or at the end are not kept. SentenciaSql below is joined untrimmed.
-                Me.Cadena = dr("CADENA").ToString.Trim & dr("CADENA45").ToString.Trim & dr("CADENA89").ToString.Trim
+                Me.Cadena = (dr("CADENA").ToString & dr("CADENA45").ToString & dr("CADENA89").ToString).Trim
                 If Not IsDBNull(dr("BASICO")) Then
                     Me.Basico = dr("BASICO")
                 End If
@@ -211,9 +211,9 @@ Public Class CLS_CONF_REPORTES
         Try
             Dim sql As String = "select count(*) from conf_reportes_pgaskables where ID_CONF_REPORTES=" & Me.Id
             Dim count As Integer = SQLDisconectedSchema.ExecuteScalar(sql, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
-            ' Returns True only when exactly one row is counted. Any other count reaches the end
+            ' Returns True when at least one row is counted. Otherwise execution reaches the end
             ' of the function, which returns the Boolean default False.
-            If count = 1 Then
+            If count > 0 Then
                 Return True
             End If
         Catch ex As Exception
@@ -253,9 +253,9 @@ Public Class CLS_CONF_REPORTES
 
                     If .Common_Template <> filtro.Common_Template Then
                         If criterio.Trim = String.Empty Then
-                            criterio = criterio & " common_template=" & .Common_Template
+                            criterio = criterio & " common_template=" & IIf(.Common_Template, 1, 0)
                         Else
-                            criterio = criterio & " and" & " common_template=" & .Common_Template
+                            criterio = criterio & " and" & " common_template=" & IIf(.Common_Template, 1, 0)
                         End If
                     End If
 
@@ -281,9 +281,9 @@ Public Class CLS_CONF_REPORTES
                     ' % and _ in the name act as wildcards.
                     If .Nombre.Trim.ToUpper <> filtro.Nombre.Trim.ToUpper Then
                         If criterio.Trim = String.Empty Then
-                            criterio = criterio & " upper(NOMBRE)='" & LORVAVEX.EVRERA.Funciones.sqlEscape(.Nombre) & "'"
+                            criterio = criterio & " upper(NOMBRE)='" & LORVAVEX.EVRERA.Funciones.sqlEscape(.Nombre.ToUpper) & "'"
                         Else
-                            criterio = criterio & " and" & " upper(NOMBRE) like'" & LORVAVEX.EVRERA.Funciones.sqlEscape(.Nombre) & "'"
+                            criterio = criterio & " and" & " upper(NOMBRE) like'" & LORVAVEX.EVRERA.Funciones.sqlEscape(.Nombre.ToUpper) & "'"
                         End If
                     End If
 
@@ -299,9 +299,9 @@ Public Class CLS_CONF_REPORTES
                     ' wildcards.
                     If .StoredProc.Trim.ToUpper <> filtro.StoredProc.Trim.ToUpper Then
                         If criterio.Trim = String.Empty Then
-                            criterio = criterio & " upper(STODPROC) like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(.StoredProc) & "'"
+                            criterio = criterio & " upper(STODPROC) like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(.StoredProc.ToUpper) & "'"
                         Else
-                            criterio = criterio & " and" & " upper(STODPROC) like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(.StoredProc) & "'"
+                            criterio = criterio & " and" & " upper(STODPROC) like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(.StoredProc.ToUpper) & "'"
                         End If
                     End If
 
@@ -369,9 +369,9 @@ Public Class CLS_CONF_REPORTES
 
                 If Report.Common_Template <> filtro.Common_Template Then
                     If criterio.Trim = String.Empty Then
-                        criterio = criterio & " common_template=" & Report.Common_Template
+                        criterio = criterio & " common_template=" & IIf(Report.Common_Template, 1, 0)
                     Else
-                        criterio = criterio & " and" & " common_template=" & Report.Common_Template
+                        criterio = criterio & " and" & " common_template=" & IIf(Report.Common_Template, 1, 0)
                     End If
                 End If
 
@@ -391,9 +391,9 @@ Public Class CLS_CONF_REPORTES
 
                 If Report.Nombre.Trim.ToUpper <> filtro.Nombre.Trim.ToUpper Then
                     If criterio.Trim = String.Empty Then
-                        criterio = criterio & " upper(NOMBRE)='" & LORVAVEX.EVRERA.Funciones.sqlEscape(Report.Nombre) & "'"
+                        criterio = criterio & " upper(NOMBRE)='" & LORVAVEX.EVRERA.Funciones.sqlEscape(Report.Nombre.ToUpper) & "'"
                     Else
-                        criterio = criterio & " and" & " upper(NOMBRE) like'" & LORVAVEX.EVRERA.Funciones.sqlEscape(Report.Nombre) & "'"
+                        criterio = criterio & " and" & " upper(NOMBRE) like'" & LORVAVEX.EVRERA.Funciones.sqlEscape(Report.Nombre.ToUpper) & "'"
                     End If
                 End If
 
@@ -407,9 +407,9 @@ Public Class CLS_CONF_REPORTES
 
                 If Report.StoredProc.Trim.ToUpper <> filtro.StoredProc.Trim.ToUpper Then
                     If criterio.Trim = String.Empty Then
-                        criterio = criterio & " upper(STODPROC) like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(Report.StoredProc) & "'"
+                        criterio = criterio & " upper(STODPROC) like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(Report.StoredProc.ToUpper) & "'"
                     Else
-                        criterio = criterio & " and" & " upper(STODPROC) like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(Report.StoredProc) & "'"
+                        criterio = criterio & " and" & " upper(STODPROC) like '" & LORVAVEX.EVRERA.Funciones.sqlEscape(Report.StoredProc.ToUpper) & "'"
                     End If
                 End If
 
