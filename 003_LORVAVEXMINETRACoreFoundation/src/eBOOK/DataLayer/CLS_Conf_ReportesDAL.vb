@@ -66,7 +66,7 @@ Namespace eBOOK.DataLayer
         Public Function ClearQuestions(ReportInfo As CLS_ReportInfo) As Integer
             Try
                 Dim SqlFind As String = String.Format("DELETE FROM CNF_PREGUNTAS_REPORTE WHERE Id_Reporte={0}", ReportInfo.Id)
-                Dim Id As Integer = SqlHelper.ExecuteScalar(SqlFind, ConnectionString)
+                Dim Id As Integer = SqlHelper.ExecuteNonQuery(SqlFind, ConnectionString)
                 Return Id
             Catch ex As Exception
                 Throw New Exception(ex.Message)
@@ -156,9 +156,10 @@ Namespace eBOOK.DataLayer
                     Total = cmdUpdate.ExecuteScalar()
                 End Using
                 ReportInfo.StoredProcedure = String.Format("", SPBaseName, ReportInfo.Name.Trim.ToUpper)
+                Result = True
             Finally
                 If SqlHelper.CHKConnections Is Nothing Then
-                    If Total >= 0 Then
+                    If Result AndAlso Total >= 0 Then
                         trn.Commit()
                     Else
                         trn.Rollback()
@@ -188,7 +189,7 @@ Namespace eBOOK.DataLayer
                     SqlFind += " AND REPORTE = '" & SqlLiteral(ReportInfo.Name) & "'"
                 End If
                 If String.Compare(ReportInfo.Description, ObjCLS_ReportInfoDefault.Description, True) <> 0 Then
-                    SqlFind += " AND Descripcion like '%" & Funciones.sqlEscape(ReportInfo.Description) & "'"
+                    SqlFind += " AND Descripcion like '%" & Funciones.sqlEscape(ReportInfo.Description) & "%'"
                 End If
 
                 If ReportInfo.ReportType <> ObjCLS_ReportInfoDefault.ReportType Then
@@ -244,7 +245,7 @@ Namespace eBOOK.DataLayer
                     End If
 
                     If String.Compare(Report.Description, ReportInfoDefataul.Description, True) <> 0 Then
-                        strSQL += " AND Descripcion like '%" & Funciones.sqlEscape(Report.Description) & "'"
+                        strSQL += " AND Descripcion like '%" & Funciones.sqlEscape(Report.Description) & "%'"
                     End If
 
                     If Report.ReportType <> ReportInfoDefataul.ReportType Then
@@ -270,7 +271,7 @@ Namespace eBOOK.DataLayer
                     End If
 
                     If strSQL <> String.Empty Then
-                        strSQL = " AND ( " & strSQL & " ) "
+                        strSQL = " AND ( 1 = 1 " & strSQL & " ) "
                     Else
                         strSQL = " ORDER BY A.REPORTE "
                     End If
@@ -377,7 +378,7 @@ Namespace eBOOK.DataLayer
         Public Function CleanReportFileAttach(IdReport As Integer) As Integer
             Try
                 Dim SqlFind As String = String.Format("DELETE FROM CNF_REPORTES_FILE_ATTACH WHERE Id_Reporte={0}", IdReport)
-                Dim Id As Integer = SqlHelper.ExecuteScalar(SqlFind, ConnectionString)
+                Dim Id As Integer = SqlHelper.ExecuteNonQuery(SqlFind, ConnectionString)
                 Return Id
             Catch ex As Exception
                 Throw New Exception(ex.Message)
