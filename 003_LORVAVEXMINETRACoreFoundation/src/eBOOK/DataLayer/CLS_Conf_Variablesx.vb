@@ -119,11 +119,11 @@ Public Class CLS_Conf_Variablesx
             "HelpId = " & CStr(Me.HelpId) & ", " & _
             "EnvironmentVariable = " & CStr(Me.EnvironmentVariable) & " " & _
             "Where Id = " & CStr(Me.Id) & ""
-            ' On failure the error is only written to the console and the function returns 0
-            ' instead of throwing.
-            Return CType(CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteScalar(sSQL, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString), Integer)
+            ' On failure the error is written to the console and then rethrown.
+            Return CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteNonQuery(sSQL, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
         Catch ex As Exception
             Console.WriteLine("Update: " & ex.Message)
+            Throw ex
         End Try
     End Function
     ''' <summary>
@@ -142,7 +142,7 @@ Public Class CLS_Conf_Variablesx
     Public Function Delete() As Integer
         Try
             Dim sSQL As String = Me.GetDeleteScript & ";"
-            Return CType(CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteScalar(sSQL, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString), Integer)
+            Return CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteNonQuery(sSQL, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
         Catch ex As Exception
             Dim msg As String = "Delete" & ":" & ex.Message
             Console.WriteLine(msg)
