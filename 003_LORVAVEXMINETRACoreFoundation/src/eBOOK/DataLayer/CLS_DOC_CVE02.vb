@@ -34,8 +34,8 @@ Namespace eBOOK.DataLayer
                 With FieldInfo
 
                     GetInsertScript = "INSERT INTO [DOC_CVE02]([TemplateID],[Description],[HelpId],[IsMandatory],[Coord_X],[Coord_Y],[SectionType],[TabIndex],[Width],[FieldName],[ParentField],[FilterField],[BASE01_id],[BindingField],[IsKeyField],[BindingTable],[IsPassword],[Hide],[PasswordTable],[WebService],[Unique],[ReadOnly],[BaseField],[Definitive],[ReportLabel],[Documentation],[SpecialValidation],[SpecialFunction],[AutomaticSpecialFunction],[DefaultValue],[PageIndex],[EnvironmentVariable],[DisplayFormat],[ActualizaChecka],[FunctionInParameters],[FunctionOutParameters])  values(" & .TemplateId & ", ' " & sqlEscape(.Description) & " ', " & .HelpId & ", ' " & IIf(.IsMandatory, "1", "0") & " ', " & .Coord_X & ", " _
-                                    & .Coord_Y & ", ' " & _
-                                     sqlEscape(.SectionType) & " ', " & .TabIndex & ", " & .Width & ", ' " & _
+                                    & .Coord_Y & ", '" & _
+                                     sqlEscape(.SectionType) & "', " & .TabIndex & ", " & .Width & ", ' " & _
                                      sqlEscape(.FieldName) & " ', ' " & _
                                      sqlEscape(.ParentField) & " ', ' " & _
                                      sqlEscape(.FilterField) & " ', " & _
@@ -46,8 +46,8 @@ Namespace eBOOK.DataLayer
                                      .PasswordTable & ", ' " & _
                                      sqlEscape(.WebService) & " ', ' " & IIf(.Unique, "1", "0") & " ', ' " & _
                                      IIf(.ReadOnly, "Si", "No") & " ', ' " & _
-                                     .BaseField & " ', ' " & IIf(.Definitive, "1", "0") & " ', ' " & _
-                                     sqlEscape(.FieldName) & " ', ' " & _
+                                     .BaseField & " ', ' " & IIf(.Definitive, "1", "0") & " ', '" & _
+                                     sqlEscape(.FieldName) & "', ' " & _
                                      sqlEscape(.Documentation) & " ', ' " & _
                                      sqlEscape(.SpecialValidation) & " ', ' " & _
                                      sqlEscape(.SpecialFunction) & " ', ' " & IIf(.AutomaticSpecialFunction, "Si", "No") & " ', ' " & _
@@ -103,7 +103,7 @@ Namespace eBOOK.DataLayer
                                                 "[IsMandatory] = " & IIf(.IsMandatory, 1, 0) & ", " & vbCrLf & _
                                                 "[Coord_X] = " & .Coord_X & ", " & _
                                                 "[Coord_Y] = " & .Coord_Y & ", " & _
-                                                "[SectionType] =' " & sqlEscape(.SectionType) & " ', " & _
+                                                "[SectionType] ='" & sqlEscape(.SectionType) & "', " & _
                                                 "[TabIndex] = " & .TabIndex & "," & _
                                                 "[Width] = " & .Width & "," & _
                                                 "[FieldName] =  ' " & sqlEscape(.FieldName) & " ', " & _
@@ -121,7 +121,7 @@ Namespace eBOOK.DataLayer
                                                  "[ReadOnly] ='" & IIf(.ReadOnly, "Si", "No") & "', " & _
                                                 "[BaseField] =  ' " & .BaseField & " ', " & _
                                                 "[Definitive] = " & IIf(.Definitive, "1", "0") & "," & _
-                                                "[ReportLabel] = ' " & sqlEscape(.FieldName) & " ', " & _
+                                                "[ReportLabel] = '" & sqlEscape(.FieldName) & "', " & _
                                                 "[Documentation] =  ' " & sqlEscape(.Documentation) & "'," & _
                                                 "[SpecialValidation] = ' " & _
                                                 sqlEscape(.SpecialValidation) & " ', " & _
@@ -208,7 +208,7 @@ Namespace eBOOK.DataLayer
                                                 "[IsMandatory] = " & IIf(.IsMandatory, 1, 0) & ", " & vbCrLf & _
                                                 "[Coord_X] = " & .Coord_X & ", " & _
                                                 "[Coord_Y] = " & .Coord_Y & ", " & _
-                                                "[SectionType] =' " & sqlEscape(.SectionType) & " ', " & _
+                                                "[SectionType] ='" & sqlEscape(.SectionType) & "', " & _
                                                 "[TabIndex] = " & .TabIndex & "," & _
                                                 "[Width] = " & .Width & "," & _
                                                 "[FieldName] =  ' " & sqlEscape(.FieldName) & " ', " & _
@@ -226,7 +226,7 @@ Namespace eBOOK.DataLayer
                                                  "[ReadOnly] ='" & IIf(.ReadOnly, "Si", "No") & "', " & _
                                                 "[BaseField] =  ' " & .BaseField & " ', " & _
                                                 "[Definitive] = " & IIf(.Definitive, "1", "0") & "," & _
-                                                "[ReportLabel] = ' " & sqlEscape(.FieldName) & " ', " & _
+                                                "[ReportLabel] = '" & sqlEscape(.FieldName) & "', " & _
                                                 "[Documentation] =  ' " & sqlEscape(.Documentation) & "'," & _
                                                 "[SpecialValidation] = ' " & _
                                                 sqlEscape(.SpecialValidation) & " ', " & _
@@ -301,7 +301,7 @@ Namespace eBOOK.DataLayer
 
                 Dim sqlQuery As String = GetUpdateScript(FieldInfo) & ";"
 
-                Return SqlHelper.ExecuteScalar(sqlQuery, ConnectionString)
+                Return SqlHelper.ExecuteNonQuery(sqlQuery, ConnectionString)
 
             Catch ex As Exception
 
@@ -321,7 +321,7 @@ Namespace eBOOK.DataLayer
 
                 Dim sqlQuery As String = String.Format("DELETE FROM Doc_Cve02 WHERE Id={0}", Id)
 
-                Return SqlHelper.ExecuteScalar(sqlQuery, ConnectionString)
+                Return SqlHelper.ExecuteNonQuery(sqlQuery, ConnectionString)
 
 
             Catch ex As Exception
