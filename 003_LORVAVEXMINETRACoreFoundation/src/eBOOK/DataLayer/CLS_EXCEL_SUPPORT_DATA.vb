@@ -11,7 +11,7 @@ Public Class CLS_EXCEL_SUPPORT_DATA
         ' Each single quote is doubled so the text can sit inside a SQL string literal, e.g.
         ' "O'Brien" becomes "O''Brien".
         Dim pos As Integer = 0, ss As String
-        If IsDBNull(s) Then
+        If s Is Nothing OrElse IsDBNull(s) Then
             Return String.Empty
         Else
             ss = s
@@ -107,7 +107,7 @@ Public Class CLS_EXCEL_SUPPORT_DATA
             End If
 
         Catch ex As Exception
-            Console.WriteLine("Error de conexion " + ex.Message, Application.ProductName)
+            Console.WriteLine("Error de conexion {0} {1}", ex.Message, Application.ProductName)
             Return Nothing
         End Try
 
