@@ -69,6 +69,7 @@ Public Class CLS_FILE_VIRTUAL_CNF_DATA
         ReDim strIncludeColumn(0)
         ReDim strColumnName(0)
         ReDim strColumnType(0)
+        ReDim strKeyColumn(0)
         ReDim strOriginalName(0)
 
         Idbook = -1
@@ -93,10 +94,10 @@ Public Class CLS_FILE_VIRTUAL_CNF_DATA
                 Me.strBookname = dt2Read.Tables("dtReadCampos").Rows(0).Item("book_name").ToString().Trim()
                 Me.Idbook = bookCode
                 Me.Idtemplate = templatecode
-                ' A null date or file name makes CDate or CStr throw. The Catch then shows a
-                ' message and the arrays keep their one-element defaults.
-                Me.Importdate = CDate(dt2Read.Tables("dtReadCampos").Rows(0).Item("last_Import_Date"))
-                Me.ImportfileName = CStr(dt2Read.Tables("dtReadCampos").Rows(0).Item("last_File_Imported"))
+                ' A null date keeps the default date and a null file name becomes an empty
+                ' string.
+                If Not IsDBNull(dt2Read.Tables("dtReadCampos").Rows(0).Item("last_Import_Date")) Then Me.Importdate = CDate(dt2Read.Tables("dtReadCampos").Rows(0).Item("last_Import_Date"))
+                Me.ImportfileName = dt2Read.Tables("dtReadCampos").Rows(0).Item("last_File_Imported").ToString()
                 ReDim strIncludeColumn(totRows - 1)
                 ReDim strColumnName(totRows - 1)
                 ReDim strColumnType(totRows - 1)
@@ -180,9 +181,9 @@ Public Class CLS_FILE_VIRTUAL_CNF_DATA
                 Me.strsheet = dt2Read.Tables("dtReadCampos").Rows(0).Item("workSheet_name").ToString().Trim()
                 Me.strBookname = dt2Read.Tables("dtReadCampos").Rows(0).Item("book_name").ToString().Trim()
                 Me.Idbook = BookId
-                Me.Idtemplate = templateCode
-                Me.Importdate = CDate(dt2Read.Tables("dtReadCampos").Rows(0).Item("last_Import_Date"))
-                Me.ImportfileName = CStr(dt2Read.Tables("dtReadCampos").Rows(0).Item("last_File_Imported"))
+                Me.Idtemplate = CInt(dt2Read.Tables("dtReadCampos").Rows(0).Item("template_id"))
+                If Not IsDBNull(dt2Read.Tables("dtReadCampos").Rows(0).Item("last_Import_Date")) Then Me.Importdate = CDate(dt2Read.Tables("dtReadCampos").Rows(0).Item("last_Import_Date"))
+                Me.ImportfileName = dt2Read.Tables("dtReadCampos").Rows(0).Item("last_File_Imported").ToString()
                 ReDim strIncludeColumn(totRows - 1)
                 ReDim strColumnName(totRows - 1)
                 ReDim strColumnType(totRows - 1)
