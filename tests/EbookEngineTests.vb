@@ -179,7 +179,8 @@ Public Class EbookEngineTests
     End Sub
 
     ' Job 14: a virtual book fed from an Excel file is created with its template (Clave the key, Nombre a text), its
-    ' CL_LIBROS row marked virtual and its key column, which the book loads again; no book, no update.
+    ' CL_LIBROS row marked virtual and its key column, which the book loads again, and its column map, found by its
+    ' template; no book, no update.
     <Fact>
     Public Sub VirtualBookIsCreatedFromItsFileColumns()
         ProjectDatabases.Prepare("vbook")
@@ -197,6 +198,7 @@ Public Class EbookEngineTests
         Dim Loaded As New DataLayer.CLS_BookVirtual(Created.Id)
         Assert.Equal({"Clave"}, Loaded.KeyCols.Select(Function(k) k.UKeyCol).ToArray())
         Assert.Equal("clientes.xlsx", Loaded.KeyCols(0).FileName)
+        Assert.Equal(2, CLS_VirtualBookField.FindBy(New CLS_VirtualBookField With {.TemplateId = TemplateId}).Count)
         Assert.ThrowsAny(Of Exception)(Function() CLS_BookVirtual.UpdateVirtualBook(0))
     End Sub
 

@@ -199,7 +199,7 @@ Public Class CLS_FileVirtualConf
 
                 End With
                 If qry.Trim <> String.Empty Then
-                    qry = $"WHERE {qry}"
+                    qry = $"WHERE {qry})"
                 End If
 
                 qry = $"SELECT * FROM TRA_CAT_FILE_VIRTUAL {qry}"
