@@ -173,7 +173,7 @@ Partial Public Class CLS_HEADERDETAIL_IMPORT
             If ExisteConfiguracion Then
 
                 sql = "UPDATE " & TableNameHeader & " SET Deleted=ABS(Id) WHERE Deleted=0 AND Id=" & Math.Abs(Id) & vbCrLf & "UPDATE " & TableNameDetail & " SET Deleted=ABS(Id) WHERE Deleted=0 AND Id=" & Math.Abs(Id) & " "
-                Return SqlHelper.ExecuteScalar(sql, Global.LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
+                Return SqlHelper.ExecuteNonQuery(sql, Global.LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
             Else
                 Throw New Exception("No se encuentra la configuracion de tablas a utilizar!")
             End If
@@ -205,7 +205,7 @@ Partial Public Class CLS_HEADERDETAIL_IMPORT
                 If TieneTablasCfg Then
 
                     sql = "SELECT H.Id, H.IdHeaderBook, H.IdDetailBook, H.IdImportBook, D.ConfigType, D.SourceField, D.TargetField FROM " & TableHeaderUsuario & " AS H" & vbCrLf & _
-                          "INNER JOIN " & TableHeaderTrabajador & " AS D ON D.Id=H.Id" & vbCrLf & _
+                          "LEFT JOIN " & TableHeaderTrabajador & " AS D ON D.Id=H.Id" & vbCrLf & _
                           "WHERE H.Id=" & Id & " AND H.Deleted=0"
                     dt = SqlHelper.ExecuteDatatable(sql, Global.LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
                     ExisteConfiguracion = Not dt Is Nothing AndAlso dt.Rows.Count > 0
@@ -226,13 +226,15 @@ Partial Public Class CLS_HEADERDETAIL_IMPORT
                         Me.FieldConfig = New List(Of CLS_HeaderDetailImportFieldConfiguration)
 
                         For Each row In dt.Rows
-                            TrabajadorCfg = New CLS_HeaderDetailImportFieldConfiguration()
-                            With TrabajadorCfg
-                                .ConfigType = row.Item("ConfigType").ToString().Trim()
-                                .SourceField = row.Item("SourceField").ToString().Trim()
-                                .TargetField = row.Item("TargetField").ToString().Trim()
-                            End With
-                            Me.FieldConfig.Add(TrabajadorCfg)
+                            If Not IsDBNull(row.Item("ConfigType")) Then
+                                TrabajadorCfg = New CLS_HeaderDetailImportFieldConfiguration()
+                                With TrabajadorCfg
+                                    .ConfigType = row.Item("ConfigType").ToString().Trim()
+                                    .SourceField = row.Item("SourceField").ToString().Trim()
+                                    .TargetField = row.Item("TargetField").ToString().Trim()
+                                End With
+                                Me.FieldConfig.Add(TrabajadorCfg)
+                            End If
                         Next
                     End If
 
@@ -287,14 +289,14 @@ Partial Public Class CLS_HEADERDETAIL_IMPORT
                         End If
 
                         If Campo.ConfigType.Trim.ToUpper = "HDRUPDATEVALUES" Then
-                            QueryHdrUpdate &= If(QueryHdrUpdate.Trim = String.Empty, (TableDetailFrom & "." & Campo.TargetField & "=" & TableHeaderSend & "." & Campo.SourceField & ":string}"), (" AND " & TableDetailFrom & "." & Campo.TargetField & "=" & TableHeaderSend & "." & Campo.SourceField & ":string}"))
+                            QueryHdrUpdate &= If(QueryHdrUpdate.Trim = String.Empty, (TableDetailFrom & "." & Campo.TargetField & "=" & TableHeaderSend & ".{" & Campo.SourceField & ":string}"), (" AND " & TableDetailFrom & "." & Campo.TargetField & "=" & TableHeaderSend & ".{" & Campo.SourceField & ":string}"))
                             LastNumber &= If(LastNumber.Trim = String.Empty, ("{" & Campo.SourceField & ":string} AS F" & Index & " "), (", {" & Campo.SourceField & ":string} AS F" & Index & " "))
                             Index += 1
                         End If
                     End If
                 Next
 
-                QueryHdrUpdate = "(" & QueryHdrUpdate & " AND " & TableDetailFrom & ".Deleted=0)"
+                QueryHdrUpdate = "(" & If(QueryHdrUpdate.Trim = String.Empty, String.Empty, QueryHdrUpdate & " AND ") & TableDetailFrom & ".Deleted=0)"
 
                 If Not TableHeaderFrom Is Nothing AndAlso TableHeaderFrom.Trim <> String.Empty Then
 
@@ -303,7 +305,7 @@ Partial Public Class CLS_HEADERDETAIL_IMPORT
 
                     'Se actualizan los datos del libro completo
                     sql = IIf(TruncateTables, "TRUNCATE TABLE " & TableHeaderSend & ";" & vbCrLf & "TRUNCATE TABLE " & TableDetailSend & ";", String.Empty) & vbCrLf & _
-                          "SELECT " & LastNumber & " INTO #Origen FROM (SELECT " & QueryHdrFrom & " FROM " & TableHeaderFrom & ") AS S" & vbCrLf & _
+                          "SELECT S.*" & If(LastNumber.Trim = String.Empty, String.Empty, ", " & LastNumber) & " INTO #Origen FROM (SELECT " & QueryHdrFrom & " FROM " & TableHeaderFrom & ") AS S" & vbCrLf & _
                           "-- ENCABEZADO" & vbCrLf & _
                           "INSERT INTO " & TableHeaderSend & " (IdImportBook, Usuario, " & QueryHdrSendFields & ")" & vbCrLf & _
                           "SELECT " & ImportBook & ", '" & Replace([GLOBAL].gUsuario.Login, "'", "''") & "', " & QueryHdrFrom & " FROM #Origen" & vbCrLf & _
@@ -311,13 +313,15 @@ Partial Public Class CLS_HEADERDETAIL_IMPORT
 
                     sql &= IIf(QueryHdrInsert.Trim <> String.Empty, "INSERT INTO " & TableDetailSend & " (IdHeader, IdImportBook, FechaRegistro, Usuario, " & QueryHdrInsertFields & ")" & vbCrLf & "SELECT " & TableHeaderSend & ".Id, " & TableHeaderSend & ".IdImportBook, " & TableHeaderSend & ".FechaRegistro, '" & Replace([GLOBAL].gUsuario.Login, "'", "''") & "', " & QueryHdrInsert & " FROM " & TableDetailFrom & " INNER JOIN " & TableHeaderSend & " ON " & QueryHdrUpdate & " WHERE " & TableHeaderSend & ".Deleted=0 AND " & TableHeaderSend & ".Usuario IS NOT NULL;", String.Empty) & vbCrLf & "DROP TABLE #Origen"
 
-                    sql = "SET NOCOUNT ON; BEGIN TRANSACTION; " & sql & ";" & vbCrLf & "COMMIT TRANSACTION;"
+                    sql = "BEGIN TRANSACTION; " & sql & ";" & vbCrLf & "COMMIT TRANSACTION;"
 
                     Funciones.push_bitacora_([GLOBAL].gUsuario, sql, 99)
 
                     Dim Affected As Integer = SqlHelper.ExecuteNonQuery(sql, Global.LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
 
                     Return Affected
+                Else
+                    Throw New Exception("No se encuentra la configuracion de tablas a utilizar!")
                 End If
             Else
                 Throw New Exception("No se cuenta con la configuracion necesaria para actualizar el libro completo.")
