@@ -681,7 +681,8 @@ Public Class EbookBooksTests
         Assert.Equal(2, New CLS_BookDataset("CONTRATOS").HeaderTable.Rows.Count)
     End Sub
 
-    ' Job 4: a help over a book's table is saved, found by its Id, lists the table's values and tells which exist.
+    ' Job 4: a help over a book's table is saved, found by its Id, lists the table's values and tells which exist (also
+    ' a value two records hold).
     <Fact>
     Public Sub HelpIsSavedAndListsItsTable()
         NewContractsBook()
@@ -702,6 +703,11 @@ Public Class EbookBooksTests
         Assert.Equal("LIBROS", FirstRead.CLAVE)
         Assert.True(FirstRead.ExisteenAyuda("CONTRATOS"))
         Assert.False(FirstRead.ExisteenAyuda("VENTAS"))
+        Dim Data As New CLS_BookDataset("CONTRATOS")
+        Data.HeaderTable.Rows.Add(Data.HeaderTable.NewRow())
+        Data.HeaderTable.Rows.Add(Data.HeaderTable.NewRow())
+        Data.Update()
+        Assert.True(Helps.ChkifExistsinHelp(New CLS_TabEstInfo With {.TableName = "CONTRATOS", .Field1 = "USUARIO"}, "admin"))
     End Sub
 
     ' Job 4: a note on a book's document is saved, read back by table and number, and changed.

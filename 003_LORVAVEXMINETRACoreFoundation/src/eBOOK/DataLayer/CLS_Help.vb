@@ -42,7 +42,7 @@ Partial Public Class CLS_HELP
 
                 'ejecutar la consulta
                 Dim i As Integer = DataAccess.SqlHelper.ExecuteScalar(SQL, [GLOBAL].CONFIG.SystemConnectionString)
-                If i = 1 Then Return True
+                If i >= 1 Then Return True
                 Return False
 
             End With
