@@ -152,7 +152,7 @@ Public Class EbookCoreTests
 
     ' Job 1: a book's header and detail tables get the fixed columns and its template's columns (written to
     ' catalogos.dbo.dic_datos where the fields are saved); a field added to the template later gets its column in
-    ' both tables.
+    ' both tables. Made again with only the fixed columns, the header table has no template column.
     <Fact>
     Public Sub BookTablesAreCreatedWithFixedAndTemplateColumns()
         Dim Book As CLS_BookInfo = NewSalesBook()
@@ -171,6 +171,9 @@ Public Class EbookCoreTests
         Added.Save()
         Assert.True(Functions.getTableSchema(Functions.GetHeaderTableName(Book.Id), ConnectionString).Columns.Contains("Vendedor"))
         Assert.True(Functions.getTableSchema(Functions.GetDetailTableName(Book.Id), ConnectionString).Columns.Contains("Vendedor"))
+        Assert.True(New Books.CLS_Book().CreateBookTablesOnlyFixedFields(Book.Id))
+        Header = Functions.getTableSchema(Functions.GetHeaderTableName(Book.Id), ConnectionString)
+        Assert.True(Header.Columns.Contains("CVE_ENC") AndAlso Not Header.Columns.Contains("Cliente"))
     End Sub
 
     ' Job 3: a template's fields are read back with the engine's types (text and dates from DOC_GRL01, numbers from

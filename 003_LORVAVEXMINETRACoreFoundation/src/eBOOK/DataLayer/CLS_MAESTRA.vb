@@ -168,23 +168,23 @@ Namespace eBOOK.DataLayer
             Try
                 Dim Sql As String
 
-                Sql = String.Format("select nombre from ebook_documentos_capturados_details where id = {0} and nom_tabla = '{1}'", BookId, sqlEncCreateFields)
-                Dim EntidadDetailId As Int32 = Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteScalar(Sql, Me.ConnectionString)
+                Sql = String.Format("select nombre from ebook_documentos_capturados_details where id = {0}", BookId)
+                Dim EntidadDetailId As String = Convert.ToString(Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteScalar(Sql, Me.ConnectionString))
 
-                Sql = String.Format("drop table {0} ", BookId)
+                Sql = String.Format("drop table {0}; CREATE TABLE {0} ({1})", SqlName(EntidadDetailId), sqlDetCreateFields)
                 Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteNonQuery(Sql, Me.ConnectionString)
 
 
-                Sql = String.Format("select nombre from ebook_documentos_capturados_enc where id = {0} and nom_tabla = '{1}'", BookId, sqlDetCreateFields)
-                Dim EntidadEncId As Int32 = Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteScalar(Sql, Me.ConnectionString)
+                Sql = String.Format("select nombre from ebook_documentos_capturados_enc where id = {0}", BookId)
+                Dim EntidadEncId As String = Convert.ToString(Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteScalar(Sql, Me.ConnectionString))
 
-                Sql = String.Format("drop table {0} ", BookId)
+                Sql = String.Format("drop table {0}; CREATE TABLE {0} ({1})", SqlName(EntidadEncId), sqlEncCreateFields)
                 Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteNonQuery(Sql, Me.ConnectionString)
 
                 Return True
 
             Catch ex As Exception
-                Dim Message As String = String.Format("No fue posible crear la tabla  {0} del Libro, Proceso de Borrar Tablas. => {0}", ex.Message)
+                Dim Message As String = String.Format("No fue posible crear la tabla  {0} del Libro, Proceso de Borrar Tablas. => {1}", BookId, ex.Message)
                 Console.WriteLine(Message)
                 Throw New Exception(Message)
             End Try
@@ -398,7 +398,7 @@ Namespace eBOOK.DataLayer
                 Dim oCurrentHeaderName As String = GetHeaderTableName(BookId)
 
                 If Not String.IsNullOrWhiteSpace(oCurrentHeaderName) Then
-                    Dim sql As String = String.Format("if exists(select id from sysobjects where name = 'CaratulaLibros') begin drop table {0} end select * into {1} from {0} ", SqlName(oCurrentHeaderName), SqlName(NewBookName))
+                    Dim sql As String = String.Empty
                     Dim sqlExec As String
 
                     sqlExec = String.Format("exec sp_rename '{0}', '{1}'", SqlText(oCurrentHeaderName), SqlText(NewBookName))
@@ -424,7 +424,7 @@ Namespace eBOOK.DataLayer
                 Dim oCurrentHeaderName As String = GetHeaderTableName(BookName)
 
                 If Not String.IsNullOrWhiteSpace(oCurrentHeaderName) Then
-                    Dim sql As String = String.Format("if exists(select id from sysobjects where name = 'CaratulaLibros') begin drop table {0} end select * into {1} from {0} ", SqlName(oCurrentHeaderName), SqlName(NewBookName))
+                    Dim sql As String = String.Empty
                     Dim sqlExec As String
 
                     sqlExec = String.Format("exec sp_rename '{0}', '{1}'", SqlText(oCurrentHeaderName), SqlText(NewBookName))
@@ -477,7 +477,7 @@ Namespace eBOOK.DataLayer
 
                 SQL = String.Empty
 
-                SQL = String.Format("exec dbo.usp_Change_BookId '{0}', '{1}', '{2}'", TABLEENC, campos.Replace("'", "''"), campos.Replace("'", ""), BookName.ToString, NewBookId.ToString)
+                SQL = String.Format("exec dbo.usp_Change_BookId '{0}', '{1}', '{2}', '{3}', '{4}'", TABLEENC, campos.Replace("'", "''"), campos.Replace("'", ""), SqlText(BookName.ToString), NewBookId.ToString)
 
                 RESULT = SqlHelper.ExecuteScalar(SQL, ConnectionString)
 
@@ -495,8 +495,8 @@ Namespace eBOOK.DataLayer
             Dim Result As Boolean = False
             Try
 
-                Dim oCurrentHeaderName As String = New DataLayer.CLS_MAESTRA().GetHeaderTableName(BookName)
-                Dim oCurrentDetailName As String = New DataLayer.CLS_MAESTRA().GetDetailTableName(BookName)
+                Dim oCurrentHeaderName As String = Me.GetHeaderTableName(BookName)
+                Dim oCurrentDetailName As String = Me.GetDetailTableName(BookName)
 
                 If oCurrentHeaderName Is Nothing OrElse String.IsNullOrEmpty(oCurrentHeaderName) Then
                     Result = False
@@ -508,7 +508,7 @@ Namespace eBOOK.DataLayer
                     Result = False
 
                 Else
-                    Dim sql As String = String.Format("exec dbo.usp_Restore_table_Name '{0}', '{1}', '{2}'", oCurrentHeaderName, oCurrentDetailName, NewNameId)
+                    Dim sql As String = String.Format("exec dbo.usp_Restore_table_Name '{0}', '{1}', '{2}'", SqlText(oCurrentHeaderName), SqlText(oCurrentDetailName), NewNameId)
 
                     Result = SqlHelper.ExecuteScalar(sql, ConnectionString)
 
