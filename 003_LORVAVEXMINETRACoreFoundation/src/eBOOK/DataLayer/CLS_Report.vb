@@ -69,13 +69,13 @@ Namespace eBOOK.DataLayer
                     For Each dr In dt.Rows
                         If dr("Param").ToString.Trim <> String.Empty Then
                             Param = dr("Param").ToString.Trim.ToUpper()
-                            If Param = "Param0" Then
+                            If Param = "PARAM0" Then
                                 donde.AppendFormat(" {0} {1}", IIf(donde.ToString.Trim <> String.Empty, "AND", String.Empty), dr("Condicion").ToString.Trim)
-                            ElseIf Param = "Param1A" Then
+                            ElseIf Param = "PARAM1A" Then
                                 donde.AppendFormat(" {0} ({1})", IIf(donde.ToString.Trim <> String.Empty, "AND", String.Empty), dr("Condicion").ToString.Trim)
-                            ElseIf Param = "Param1B" Then
+                            ElseIf Param = "PARAM1B" Then
                                 donde.AppendFormat(" {0} {1} IS NOT NULL", IIf(donde.ToString.Trim <> String.Empty, "AND", String.Empty), dr("Condicion").ToString.Trim)
-                            ElseIf Param = "Param3" Then
+                            ElseIf Param = "PARAM3" Then
                                 donde.AppendFormat(" {0} {1} LIKE '%'", IIf(donde.ToString.Trim <> String.Empty, "AND", String.Empty), dr("Condicion").ToString.Trim)
                             End If
                         End If
@@ -86,18 +86,18 @@ Namespace eBOOK.DataLayer
                 Cuenta = CInt(SQLDisconectedSchema.ExecuteScalar(sql, CONFIG.SystemConnectionString))
                 Exists = Cuenta = 1
                 If Exists Then
-                    FromT = String.Format(" (Aplicacion = '{1}' OR Common = 1) ", SPBaseName, Replace(Nombre.Trim.ToUpper, "'", "''"))
+                    FromT = String.Format(" WHERE (Aplicacion = '{1}' OR Common = 1) ", SPBaseName, Replace(Nombre.Trim.ToUpper, "'", "''"))
                 Else
-                    FromT = String.Format(" (Common = 1) ", SPBaseName, Nombre.Trim.ToUpper)
+                    FromT = String.Format(" WHERE (Common = 1) ", SPBaseName, Nombre.Trim.ToUpper)
                 End If
                 sentencia.AppendLine("Select ")
-                sentencia.AppendLine(String.Format("GETDATE() as 'Report Date',{0} as 'Where',*", Now))
+                sentencia.AppendLine(String.Format("GETDATE() as 'Report Date','{0}' as 'Where',*", Now))
                 sentencia.AppendLine("FROM ")
                 sentencia.AppendLine("dbo.CONF_REPORTES_PRODUCTPROCESS")
                 sentencia.AppendLine(FromT)
 
                 If donde.ToString.Trim <> String.Empty Then
-                    sentencia.AppendLine(donde.ToString)
+                    sentencia.AppendLine("AND " & donde.ToString)
                 End If
                 sentencia.AppendLine("order by 26 desc")
                 sentencia.AppendLine("/* SENTENCIA DEL REPORTE */")
@@ -107,6 +107,7 @@ Namespace eBOOK.DataLayer
                 Using cn As New SqlConnection(CONFIG.SystemConnectionString)
                     cn.Open()
                     trans = cn.BeginTransaction(IsolationLevel.ReadCommitted)
+                    Cuenta = -1
                     Try
                         Using cmd As New SqlCommand(sentencia.ToString, cn, trans)
                             cmd.ExecuteNonQuery()
@@ -351,7 +352,6 @@ Namespace eBOOK.DataLayer
                 nuevoreporte &= "AS "
                 nuevoreporte = nuevoreporte & ReportQuery & vbCrLf
                 nuevoreporte &= vbCrLf
-                nuevoreporte &= "GO"
 
                 SqlHelper.ExecuteNonQuery(nuevoreporte, CONFIG.SystemConnectionString)
 
