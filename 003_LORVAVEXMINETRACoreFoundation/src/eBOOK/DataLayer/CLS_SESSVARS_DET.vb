@@ -118,7 +118,7 @@ Public Class CLS_SESSVARS_DET
                         findString += " AND VAR_VALUE='" & Replace(Variable.Var_Value, "'", "''") & "'"
                     End If
                 End If
-                If (findString.Trim <> String.Empty) Then findString = " WHERE " & findString
+                If (findString.Trim <> String.Empty AndAlso Not findString.TrimStart.StartsWith("WHERE ")) Then findString = " WHERE " & findString
                 Dim sql As String = "SELECT * FROM SESSVARS_DET" & findString
                 Dim dt As DataTable = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(sql, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
                 If (dt IsNot Nothing AndAlso dt.Rows.Count > 0) Then
