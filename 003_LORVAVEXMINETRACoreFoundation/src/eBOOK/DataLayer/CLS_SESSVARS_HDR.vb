@@ -37,7 +37,7 @@ Public Class CLS_SESSVARS_HDR
     ''' </summary>
     Public Function Update() As Integer
         Try
-            Dim updateString As String = "call PKG_eBOOK.SESSVARS_HDR_UPD(" & Create_Date & "," & Session_Status & "," & eBook.ModFunciones.sqlEscape(Create_User) & "," & Session_Id & ")"
+            Dim updateString As String = "call PKG_eBOOK.SESSVARS_HDR_UPD('" & Create_Date & "'," & Session_Status & ",'" & eBook.ModFunciones.sqlEscape(Create_User) & "'," & Session_Id & ")"
             Dim ret = PROCNASA.DataAccess.SqlHelper.ExecuteScalar(updateString, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
             Return ret
         Catch ex As Exception
@@ -65,7 +65,7 @@ Public Class CLS_SESSVARS_HDR
     ''' </summary>
     Private Sub loadRecord(ByVal sessionId As Integer)
         Try
-            Dim sqlString As String = "call PKG_ebook.SESSVARS_HDR_LOD(" & sessionId
+            Dim sqlString As String = "call PKG_ebook.SESSVARS_HDR_LOD(" & sessionId & ")"
             Dim dt As DataTable = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(sqlString, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
             Dim dtColl As Boolean = If(dt IsNot Nothing, dt.Rows.Count > 0, False)
             If (dtColl) Then
@@ -123,7 +123,7 @@ Public Class CLS_SESSVARS_HDR
                         findString += " AND SESSION_STATUS=" & Session.Session_Status
                     End If
                 End If
-                If (findString.Trim <> String.Empty) Then findString = " WHERE " & findString
+                If (findString.Trim <> String.Empty) Then findString = " " & findString.Trim
                 Dim sql As String = "SELECT * FROM SESSVARS_HDR" & findString
                 Dim dt As DataTable = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(sql, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
                 If (dt IsNot Nothing AndAlso dt.Rows.Count > 0) Then
