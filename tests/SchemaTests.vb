@@ -111,7 +111,8 @@ Public Class SchemaTests
     End Sub
 
     ' Job: a book is created through eBook CLS_Book with its template, its row in CL_LIBROS and its header and detail
-    ' tables, which the engine then finds by the book's name; its template saved again changes its key field.
+    ' tables, which the engine then finds by the book's name; its template saved again changes its key field, and
+    ' saved once more adds no second block.
     <Fact>
     Public Sub BookIsCreatedWithItsTables()
         Dim Info As CLS_ProjectInfo = ProjectDatabases.Prepare("book")
@@ -134,6 +135,8 @@ Public Class SchemaTests
         Fields(0).Description = "Cliente final"
         Template.Save(Cs(Info.EbookDatabase))
         Assert.Equal("Cliente final", SqlHelper.ExecuteScalar("SELECT Description FROM DOC_CVE02 WHERE TemplateID = " & Stored.TemplateId, Cs(Info.EbookDatabase)).ToString.Trim)
+        Template.Save(Cs(Info.EbookDatabase))
+        Assert.Equal(1, CInt(SqlHelper.ExecuteScalar("SELECT COUNT(*) FROM dtic_sch_bloq WHERE cve_doc = " & Stored.TemplateId, Cs(Info.EbookDatabase))))
         Dim Header As String = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.Functions.GetHeaderTableName("VENTAS")
         Dim Detail As String = New LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.CLS_MAESTRA().GetDetailTableName("VENTAS")
         Assert.Equal("bloqenc_" & Id, Header)

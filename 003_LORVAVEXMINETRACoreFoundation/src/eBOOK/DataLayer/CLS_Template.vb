@@ -27,7 +27,7 @@ Partial Public Class CLS_Template
             ' hold a number.
             Dim strsql As String = "IF NOT EXISTS (SELECT 1 FROM dtic_sch_doc WHERE cve_doc =" & m_cve_doc & ")" & vbCrLf & _
                 vbTab & "INSERT into dtic_sch_doc values (" & m_cve_doc & ",NULL, NULL)" & vbCrLf & _
-                "IF NOT EXISTS (SELECT 1 FROM dtic_sch_bloq WHERE cve_bloq =(SELECT MIN(cve_bloq)-1 FROM dtic_sch_bloq) and cve_doc =" & m_cve_doc & ")" & vbCrLf & _
+                "IF NOT EXISTS (SELECT 1 FROM dtic_sch_bloq WHERE cve_doc =" & m_cve_doc & ")" & vbCrLf & _
                 vbTab & "INSERT into dtic_sch_bloq values ((SELECT MIN(cve_bloq)-1 FROM dtic_sch_bloq),'GENERAL_TPL','GELAB','Datos Basicos', " & m_cve_doc & " ,NULL,NULL)" & vbCrLf & _
                 "IF NOT EXISTS (SELECT 1 FROM dtic_grl_tpl a where cve_doc =" & m_cve_doc & ")" & vbCrLf & _
                 vbTab & "INSERT into dtic_grl_tpl (cve_doc,Nombre,Tipo_Sec,long_fld,valid,requerido,OBLI,Tipo_Busq) select " & m_cve_doc & ",b.Nombre,a.Tipo_Sec,b.Long_reg,'L',0,'N','1' from dtic_sch_doc a inner join dtic_sec_tpl b on a.Tipo_Doc=b.Tipo_Plant and tipo_sec='GRL' and a.cve_doc=" & m_cve_doc & vbCrLf
