@@ -98,8 +98,8 @@ Public Class CLS_WSMAXDETAIL
                     If (gUsuario IsNot Nothing) AndAlso (gUsuario.Login.Trim <> String.Empty) Then Creator = gUsuario.Iniciales
                     If TableEncName.Trim <> String.Empty AndAlso CampoIdBookEnc.Trim <> String.Empty Then
                         SqlStatement = "INSERT INTO"
-                        SqlStatement += " " & TableEncName & "(creator,datecreated,WS_id,DetailBookId,DetailViewId,NumDocColumn) VALUES ('" & Creator & "',getdate()," & Me.wP_Id & "," & Me.m_Detail_Cnfg_Mim & "," & Me.m_Detail_Cnfg_Max & ",'" & sqlEscape(m_NumDocColumn) & "')"
-                        SqlStatement += ";"
+                        SqlStatement += " " & TableEncName & "(creator,datecreated,WS_id,DetailBookId,DetailViewId,NumDocColumn) VALUES ('" & sqlEscape(Creator) & "',getdate()," & Me.wP_Id & "," & Me.m_Detail_Cnfg_Mim & "," & Me.m_Detail_Cnfg_Max & ",'" & sqlEscape(m_NumDocColumn) & "')"
+                        SqlStatement += ";SELECT @Error = @@ERROR, @RowCount = @@ROWCOUNT;"
                         SqlStatement += "select @@identity"
                         SqlStatement = "Begin Tran;DECLARE @Error AS int SET @Error = @@ERROR; DECLARE @RowCount AS int; " & SqlStatement & "; if @@Rowcount=0 SET @RowCount = @@Rowcount if @Error <> 0 or @RowCount = 0 Begin Rollback End Else Begin Commit Tran End Select @Error as Error, @Rowcount as [Rows affected];"
                         newId = CInt(SqlHelper.ExecuteScalar(SqlStatement, CONFIG.SystemConnectionString))
@@ -141,7 +141,7 @@ Public Class CLS_WSMAXDETAIL
                     If (gUsuario IsNot Nothing) AndAlso (gUsuario.Login.Trim <> String.Empty) Then Creator = gUsuario.Iniciales
                     If TableEncName.Trim <> String.Empty AndAlso CampoIdBookEnc.Trim() <> String.Empty Then
                         SqlStatement = "DELETE from " & TableEncName & " WHERE llRow=" & Me.w_Id & ";"
-                        SqlStatement += "INSERT INTO " & TableEncName & "(creator,datecreated,llRow,WS_id,DetailBookId,DetailViewId,NumDocColumn,idDetail) VALUES ('" & Creator & "',getdate()," & Me.w_Id & "," & Me.wP_Id & "," & Me.m_Detail_Cnfg_Mim & "," & Me.m_Detail_Cnfg_Max & ",'" & sqlEscape(m_NumDocColumn) & "'," & Math.Abs(w_Id) & ");"
+                        SqlStatement += "INSERT INTO " & TableEncName & "(creator,datecreated,llRow,WS_id,DetailBookId,DetailViewId,NumDocColumn,idDetail) VALUES ('" & sqlEscape(Creator) & "',getdate()," & Me.w_Id & "," & Me.wP_Id & "," & Me.m_Detail_Cnfg_Mim & "," & Me.m_Detail_Cnfg_Max & ",'" & sqlEscape(m_NumDocColumn) & "'," & Math.Abs(w_Id) & ");SELECT @Error = @@ERROR, @RowCount = @@ROWCOUNT;"
                         SqlStatement += "select @@identity"
                         SqlStatement = "Begin Tran;DECLARE @Error AS int SET @Error = @@ERROR; DECLARE @RowCount AS int; " & SqlStatement & "; if @@Rowcount=0 SET @RowCount = @@Rowcount if @Error <> 0 or @RowCount = 0 Begin Rollback End Else Begin Commit Tran End Select @Error as Error, @Rowcount as [Rows affected];"
                         code = CInt(SqlHelper.ExecuteScalar(SqlStatement, CONFIG.SystemConnectionString))
