@@ -1,4 +1,5 @@
 Imports System.Text
+Imports System.Text.RegularExpressions
 Imports LORVAVEX.EVRERA.DataAccess
 Imports LORVAVEX.EVRERA.Funciones
 Imports LORVAVEX.EVRERA
@@ -24,23 +25,25 @@ Public Class CLS_WorkSpace
     ''' <summary>Construye una tabla</summary>
     Public Shared Sub BuildTable(ByVal SqlStatement As String, ByVal TableName As String)
         Try
+            Dim SqlDtReader As SqlClient.SqlDataReader = Nothing
             Try
                 Dim SelectStatement As New StringBuilder
-                SelectStatement.AppendLine("DROP TABLE " & TableName & ";")
-                SelectStatement.AppendLine("SELECT 0 AS llRow into " & TableName & ";")
-                SelectStatement.AppendLine(Mid(SqlStatement.Trim.ToUpper, 1, InStr(SqlStatement.Trim.ToUpper, "FROM") - 1) & " INTO " & TableName & " " & Mid(SqlStatement.Trim.ToUpper, InStr(SqlStatement.Trim.ToUpper, "FROM")) & ";")
+                SelectStatement.AppendLine("IF OBJECT_ID('" & TableName & "') IS NOT NULL DROP TABLE " & TableName & ";")
+                Dim FromPos As Integer = Regex.Match(SqlStatement.Trim, "\bFROM\b", RegexOptions.IgnoreCase).Index + 1
+                SelectStatement.AppendLine(Mid(SqlStatement.Trim, 1, FromPos - 1) & " INTO " & TableName & " " & Mid(SqlStatement.Trim, FromPos) & ";")
                 SqlHelper.ExecuteNonQuery(SelectStatement.ToString(), CONFIG.SystemConnectionString, 90)
                 SelectStatement = New StringBuilder("declare @TableName varchar(50);select SUBSTRING(TABLE_NAME,0,LEN(TABLE_NAME)-3) AS TableName from INFORMATION_SCHEMA.tables where TABLE_NAME like '" & TableName & "W%' and TABLE_NAME not like '%WDisplay%'")
-                Dim SqlDtReader As SqlClient.SqlDataReader = SqlHelper.ExecuteReader(SelectStatement.ToString, CONFIG.SystemConnectionString)
+                SqlDtReader = SqlHelper.ExecuteReader(SelectStatement.ToString, CONFIG.SystemConnectionString)
                 Dim HasRows = SqlDtReader.HasRows
                 If HasRows Then
                     SqlDtReader.Read()
                     SqlHelper.ExecuteNonQuery("DROP TABLE " & TableName & "W" & SqlDtReader.GetValue(0).ToString.Trim & ";", CONFIG.SystemConnectionString)
-                    SqlHelper.ExecuteNonQuery("INSERT INTO gPurge (date,tables,[user],action) VALUES (getdate(),'" & TableName & "W" & SqlDtReader.GetValue(0).ToString.Trim & "','" & SqlDtReader.GetValue(0).ToString.Trim & "','Drop table')", CONFIG.SystemConnectionString)
+                    SqlHelper.ExecuteNonQuery("INSERT INTO gPurge (date,tables,[user],action) VALUES (getdate(),'" & TableName & "W" & SqlDtReader.GetValue(0).ToString.Trim & "','" & gUsuario.Iniciales & "','Drop table')", CONFIG.SystemConnectionString)
                     SqlHelper.ExecuteNonQuery("SELECT 0 AS llRow INTO " & TableName & "W" & SqlDtReader.GetValue(0).ToString.Trim & " FROM " & SqlDtReader.GetValue(0).ToString.Trim & " WHERE [Primary]=0;", CONFIG.SystemConnectionString)
                 End If
                 SqlDtReader.Close()
             Finally
+                If SqlDtReader IsNot Nothing Then SqlDtReader.Close()
 
             End Try
         Catch ex As Exception
@@ -67,7 +70,7 @@ Public Class CLS_WorkSpace
     Public Shared Function GetWorkSpacesAvailable() As DataTable
         Dim Bookshelf As DataTable
         Try
-            Bookshelf = SqlHelper.ExecuteDatatable("SELECT t2.Idbook,t3.BookName FROM Bookshelf T1 INNER JOIN WorkSpaces_Features T2 ON T1.idbook=T2.Idbook_Main INNER JOIN Dictionary T3 ON T2.idbook_Main=T3.idbook LEFT JOIN conf_reportes T4 ON T4.book_id=T1.idbook WHERE T4.book_id IS NULL OR t4.idengine=3 AND T3.isenc<>1", CONFIG.SystemConnectionString)
+            Bookshelf = SqlHelper.ExecuteDatatable("SELECT t2.Idbook,t3.BookName FROM Bookshelf T1 INNER JOIN WorkSpaces_Features T2 ON T1.idbook=T2.Idbook_Main INNER JOIN Dictionary T3 ON T2.idbook_Main=T3.idbook LEFT JOIN conf_reportes T4 ON T4.book_id=T1.idbook WHERE (T4.book_id IS NULL OR t4.idengine=3) AND T3.isenc<>1", CONFIG.SystemConnectionString)
         Catch ex As Exception
             Dim Message As String = String.Format("Se presentaron las siguientes excepciones: {0}", ex.Message)
             Console.WriteLine(Message)
