@@ -470,8 +470,8 @@ Public Class EbookBooksTests
         Assert.Equal(Second, Company.GetDocumentNumber())
     End Sub
 
-    ' Chart of accounts: an account and its subaccount are saved with their levels and read back by key and by Id; an
-    ' account that is not given is refused.
+    ' Chart of accounts: an account and its subaccount are saved with their levels and read back by key and by Id, and
+    ' the subaccount gives its parent's key; an account that is not given is refused.
     <Fact>
     Public Sub AccountsAreSavedWithTheirLevelsAndReadBack()
         InstalledDefaultBook(Function() New DefaultBooks.CLS_CuentaContableBAL().GetBookStructure("Sinf"))
@@ -486,6 +486,7 @@ Public Class EbookBooksTests
         Assert.Equal("Banco Norte", Read.TextoNivel2)
         Assert.True(Read.EsDolares)
         Assert.Equal("Bancos de O'Brien", Accounts.GetCuentaInfo(Major.Id).Descripcion)
+        Assert.Equal("1120000000", Accounts.GetCuentaPadre("1120000001", 1))
         Assert.Contains("No se encontró el registro", Assert.ThrowsAny(Of Exception)(Function() Accounts.Save(Nothing, Nothing)).Message)
     End Sub
 

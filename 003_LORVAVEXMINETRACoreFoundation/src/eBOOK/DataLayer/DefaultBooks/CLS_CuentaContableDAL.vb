@@ -274,7 +274,7 @@ Public Class CLS_CuentaContableDAL
         Dim ResultDelete As Integer = 0
         Try
             Dim TableName As String = Functions.GetHeaderTableName(IIf(BookId > 0, BookId, BookName), CONFIG.SystemConnectionString)
-            CommandText = String.Format("SELECT [ConnBook] FROM [" & HeaderTableName & "] WHERE [CveCtaContable] = '{0}'", SqlText(CveCtaContable))
+            CommandText = String.Format("SELECT [ConnBook] FROM [" & TableName & "] WHERE [CveCtaContable] = '{0}'", SqlText(CveCtaContable))
             Dim ConnBookId As Integer = SqlHelper.ExecuteScalar(CommandText, CONFIG.SystemConnectionString)
 
             If ConnBookId = 8 Then
@@ -282,7 +282,7 @@ Public Class CLS_CuentaContableDAL
 
                 Dim dt = SqlHelper.ExecuteDatatable(CommandText, CONFIG.SystemConnectionString)
                 If dt Is Nothing Or dt.Rows.Count <= 0 Then
-                    CommandText = String.Format("DELETE FROM [" & HeaderTableName & "] WHERE [CveCtaContable] = '{0}'", SqlText(CveCtaContable))
+                    CommandText = String.Format("DELETE FROM [" & TableName & "] WHERE [CveCtaContable] = '{0}'", SqlText(CveCtaContable))
                     ResultDelete = SqlHelper.ExecuteNonQuery(CommandText, CONFIG.SystemConnectionString)
                 Else
                     Dim sbCuentas As New Text.StringBuilder
@@ -294,7 +294,7 @@ Public Class CLS_CuentaContableDAL
 
             Else
 
-                CommandText = String.Format("SELECT [Id] FROM [" & HeaderTableName & "] WHERE [CveCtaContable] = '{0}'", SqlText(CveCtaContable))
+                CommandText = String.Format("SELECT [Id] FROM [" & TableName & "] WHERE [CveCtaContable] = '{0}'", SqlText(CveCtaContable))
                 Dim IdCuenta As Integer = SqlHelper.ExecuteScalar(CommandText, CONFIG.SystemConnectionString)
 
                 CommandText = $"SELECT * FROM [eFLotesDet] WHERE [IdCuenta] = {IdCuenta}"
@@ -303,7 +303,7 @@ Public Class CLS_CuentaContableDAL
                 If dtFolioL IsNot Nothing AndAlso dtFolioL.Rows.Count > 0 Then
                     Throw New Exception(My.Resources.ERROR_MSG_117)
                 Else
-                    CommandText = String.Format("DELETE FROM [" & HeaderTableName & "] WHERE [CveCtaContable] = '{0}'", SqlText(CveCtaContable))
+                    CommandText = String.Format("DELETE FROM [" & TableName & "] WHERE [CveCtaContable] = '{0}'", SqlText(CveCtaContable))
                     ResultDelete = SqlHelper.ExecuteNonQuery(CommandText, CONFIG.SystemConnectionString)
                 End If
 
@@ -346,6 +346,7 @@ Public Class CLS_CuentaContableDAL
                 QueryConsultaContpresup = String.Format("SELECT * FROM {0}", CveCatContPresup)
                 dt = New DataTable
                 SqlAbonosQuery = String.Empty
+                CommandText = String.Empty
                 dt = SqlHelper.ExecuteDatatable(QueryConsultaContpresup, CONFIG.SystemConnectionString)
 
                 If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
@@ -363,7 +364,7 @@ Public Class CLS_CuentaContableDAL
                             dtFolioL = SqlHelper.ExecuteDatatable(SqlFoliosLDescSubQuery, CONFIG.SystemConnectionString)
 
                             If dtFolioL.Rows.Count > 0 Then
-                                CommandText += String.Format("SELECT [Descripcion] FROM [{0}] WHERE [CveCtaContable] = '{1}'", dtFolioL.Rows(0)("Descripcion").ToString(), SqlText(CveCtaContable))
+                                CommandText += String.Format("SELECT [CveCtaContable], [Descripcion] FROM [{0}] WHERE [CveCtaContable] = '{1}'", dtFolioL.Rows(0)("Descripcion").ToString(), SqlText(CveCtaContable))
 
                                 If indexTable < dt.Rows.Count - 1 Then
                                     CommandText += " UNION ALL "
@@ -388,8 +389,8 @@ Public Class CLS_CuentaContableDAL
 
                 End If
 
-                Dim dtDesc As DataTable = SqlHelper.ExecuteDatatable(CommandText, CONFIG.SystemConnectionString)
-                Dim dtAbono As DataTable = SqlHelper.ExecuteDatatable(SqlAbonosQuery, CONFIG.SystemConnectionString)
+                Dim dtDesc As DataTable = If(String.IsNullOrEmpty(CommandText), Nothing, SqlHelper.ExecuteDatatable(CommandText, CONFIG.SystemConnectionString))
+                Dim dtAbono As DataTable = If(String.IsNullOrEmpty(SqlAbonosQuery), Nothing, SqlHelper.ExecuteDatatable(SqlAbonosQuery, CONFIG.SystemConnectionString))
 
                 If dtDesc Is Nothing OrElse Not dtDesc.Rows.Count > 0 Then
                     If dtAbono Is Nothing OrElse Not dtAbono.Rows.Count > 0 Then
@@ -445,7 +446,7 @@ Public Class CLS_CuentaContableDAL
             Sql = "WITH Cuentas AS (SELECT * FROM [" + HeaderTableName
             Sql += String.Format("]), CuentasMaxId AS (SELECT * FROM Cuentas WHERE [CveCtaContable] = '{0}'), ", SqlText(CveCtaContable), Nivel)
             Sql += " "
-            Sql += "MaxId AS (SELECT [Id], [IdCuentaPadre], [CveCtaContable], [TextoNivel1], [TextoNivel2], [TextoNivel3], [TextoNivel4], [TextoNivel5], [TextoNivel6], [TextoNivel7], [TextoNivel8] FROM cuentas WHERE [Id] = (SELECT [Id] FROM CuentasMaxId)) SELECT * FROM MaxId"
+            Sql += "MaxId AS (SELECT [Id], [IdCuentaPadre], [CveCtaContable], [TextoNivel1], [TextoNivel2], [TextoNivel3], [TextoNivel4], [TextoNivel5], [TextoNivel6], [TextoNivel7], [TextoNivel8] FROM cuentas WHERE [Id] = (SELECT [IdCuentaPadre] FROM CuentasMaxId)) SELECT * FROM MaxId"
 
             DtCompleto = SqlHelper.ExecuteDatatable(Sql, CONFIG.SystemConnectionString)
             If DtCompleto IsNot Nothing AndAlso DtCompleto.Rows.Count > 0 Then
@@ -486,12 +487,12 @@ Public Class CLS_CuentaContableDAL
             Dim HeaderTableName As String = Book.GetHeaderTableName(BookRelacionCuentaDepto)
             Dim DetailTableName As String = Book.GetDetailTableName(BookRelacionCuentaDepto)
 
-            sb = New Text.StringBuilder
             For Each row As DataRow In Rows
+                sb = New Text.StringBuilder
                 If Not ExisteRegistro(row) Then
                     'Si Nunguno de los Datos del Row se repite, es decir, NO esta el registro con todos los datos de la fila.
-                    sb.AppendLine($"INSERT INTO [{DetailTableName}] ([IdHeader]) VALUES (SELECT [Id] FROM [{HeaderTableName}] WHERE [CveCtaContable] = '{SqlText(row(0).ToString.Trim)}')")
                     sb.AppendLine($"INSERT INTO [{HeaderTableName}]([CveCtaContable]) VALUES ('{SqlText(row(0).ToString.Trim)}')")
+                    sb.AppendLine($"INSERT INTO [{DetailTableName}] ([IdHeader]) SELECT [Id] FROM [{HeaderTableName}] WHERE [CveCtaContable] = '{SqlText(row(0).ToString.Trim)}'")
                     SqlHelper.ExecuteNonQuery(sb.ToString, ConnectionString)
                 Else
                     sb.AppendLine(String.Format("UPDATE [{0}] *SET *WHERE [IdHeader] = (SELECT [Id] FROM [{0}] WHERE [CveCtaContable] = '{1}')", HeaderTableName, SqlText(row(0).ToString.Trim)))
@@ -528,7 +529,7 @@ Public Class CLS_CuentaContableDAL
     Private Function ExisteRegistro(Row As DataRow) As Boolean
         For Each col As DataColumn In Row.Table.Columns
             If GetType(Boolean).Equals(col.DataType) Then
-                If CBool(Row(col)) Then Return True
+                If Not IsDBNull(Row(col)) AndAlso CBool(Row(col)) Then Return True
             End If
         Next
         Return False
