@@ -280,7 +280,7 @@ Namespace eBOOK.DataLayer.DefaultBooks
                     ContactInfo.Add(New CLS_FieldValues("Contacto_Nombre", .Name, FieldType.Texto))
                     ContactInfo.Add(New CLS_FieldValues("Contacto_Password", .Password, FieldType.Texto))
                     ContactInfo.Add(New CLS_FieldValues("Contacto_Puesto", .Position, FieldType.Texto))
-                    ContactInfo.Add(New CLS_FieldValues("Direccion_CP", .PostCode, FieldType.Numero))
+                    ContactInfo.Add(New CLS_FieldValues("Direccion_CP", .PostCode, FieldType.Texto))
                     ContactInfo.Add(New CLS_FieldValues("Direccion_Estado", CType(.StateId, String), FieldType.Numero))
                     ContactInfo.Add(New CLS_FieldValues("Direccion_Calle", .Street, FieldType.Texto))
                     ContactInfo.Add(New CLS_FieldValues("Contacto_Telefono", .Telephone, FieldType.Texto))
@@ -504,10 +504,12 @@ Namespace eBOOK.DataLayer.DefaultBooks
                 End If
 
                 If Name <> String.Empty Then
+                    If FilterBuilder.Length > 0 Then FilterBuilder.Append(" And ")
                     FilterBuilder.AppendFormat("{0} Like '%{1}%'", "Contacto_Nombre", sqlEscape(Name))
                 End If
                 If Company <> String.Empty Then
-                    FilterBuilder.AppendFormat("{0} Like '%{1}%'", "Contacto_Apellidos", sqlEscape(Company))
+                    If FilterBuilder.Length > 0 Then FilterBuilder.Append(" And ")
+                    FilterBuilder.AppendFormat("{0} Like '%{1}%'", "Contacto_Empresa", sqlEscape(Company))
                 End If
 
                 If HeaderTable IsNot Nothing AndAlso HeaderTable.Trim <> String.Empty Then
@@ -519,7 +521,7 @@ Namespace eBOOK.DataLayer.DefaultBooks
                                           sTableDepto & " C On C." & State.CountryIdField & " = St." & State.CountryIdField & " ",
                                           HeaderTable, sTableDirCod, "ClaveProveedor")
 
-                    sSql += String.Format("Where {0} Order by {1}", FilterBuilder.ToString, "Contacto_Nombre")
+                    sSql += String.Format("Where {0} Order by {1}", If(FilterBuilder.Length > 0, FilterBuilder.ToString, "1 = 1"), "Contacto_Nombre")
 
                     dt = SqlHelper.ExecuteDatatable(sSql, Me.ConnectionString)
                 Else
