@@ -183,6 +183,8 @@ Namespace eBOOK.DataLayer.DefaultBooks
                         End If
                     Next
                     Transaction.ExecuteScalar(sb.ToString)
+                Else
+                    Throw New Exception("La poliza no es valida.")
                 End If
 
             Catch ex As Exception
@@ -279,13 +281,13 @@ Namespace eBOOK.DataLayer.DefaultBooks
                              String.Format("'{0}'", sqlEscape(PolizaDetalleInfo.ReferPoliza)), "null"),
                    IIf(PolizaDetalleInfo.UUIDxml IsNot Nothing,
                              String.Format("'{0}'", sqlEscape(PolizaDetalleInfo.UUIDxml)), "null"),
-                   IIf(PolizaDetalleInfo.FechaPoliza.ToString("yyyyMMdd HH:mm:ss") <> "#12:00:00 AM#",
+                   IIf(PolizaDetalleInfo.FechaPoliza <> Date.MinValue,
                              String.Format("'{0}'", PolizaDetalleInfo.FechaPoliza.ToString("yyyyMMdd HH:mm:ss")), "null"),
-                   IIf(PolizaDetalleInfo.FechaMovto.ToString("yyyyMMdd HH:mm:ss") <> "#12:00:00 AM#",
+                   IIf(PolizaDetalleInfo.FechaMovto <> Date.MinValue,
                              String.Format("'{0}'", PolizaDetalleInfo.FechaMovto.ToString("yyyyMMdd HH:mm:ss")), "null")})
 
             sbValues += String.Format("{0}{1}{2}{3}{4}",
-                {IIf(PolizaDetalleInfo.FechaDocumento.ToString("yyyyMMdd HH:mm:ss") <> "#12:00:00 AM#",
+                {IIf(PolizaDetalleInfo.FechaDocumento <> Date.MinValue,
                               String.Format("'{0}'", PolizaDetalleInfo.FechaDocumento.ToString("yyyyMMdd HH:mm:ss")), "null"),
                               IIf(PolizaDetalleInfo.FolioPoliza.ToString IsNot Nothing,
                               PolizaDetalleInfo.FolioPoliza, "null"),
@@ -301,7 +303,7 @@ Namespace eBOOK.DataLayer.DefaultBooks
                               IIf(PolizaDetalleInfo.Credito.ToString IsNot Nothing,
                               PolizaDetalleInfo.Credito, "null"),
                               IIf(PolizaDetalleInfo.NumReferencia IsNot Nothing,
-                              sqlEscape(PolizaDetalleInfo.NumReferencia), "null"),
+                              String.Format("'{0}'", sqlEscape(PolizaDetalleInfo.NumReferencia)), "null"),
                              IIf(PolizaDetalleInfo.MesProceso.ToString IsNot Nothing,
                               PolizaDetalleInfo.MesProceso, "null"),
                              IIf(PolizaDetalleInfo.AnioProceso.ToString IsNot Nothing,
@@ -339,7 +341,7 @@ Namespace eBOOK.DataLayer.DefaultBooks
         Public Function Update(ByVal PolizaDetalleInfo As CLS_PolizaInfo) As String
             Dim sb As String = String.Empty
 
-            sb += String.Format("{0}{1}{2}{3}", {"bookId", "7", "Modifico", PROCNASA.GLOBAL.gUsuario.Iniciales})
+            sb += String.Format("{0}={1},{2}='{3}',", {"bookId", "7", "Modifico", PROCNASA.GLOBAL.gUsuario.Iniciales})
 
             sb += String.Format("{0}={1},{2}={3},",
                 {"CveEmpresa", IIf(PolizaDetalleInfo.CveEmpresa IsNot Nothing,
@@ -392,13 +394,13 @@ Namespace eBOOK.DataLayer.DefaultBooks
             sb += String.Format("{0}={1},{2}={3},",
                 {"UUIDxml", IIf(PolizaDetalleInfo.UUIDxml IsNot Nothing,
                 String.Format("'{0}'", sqlEscape(PolizaDetalleInfo.UUIDxml)), "null"),
-                 "FechaPoliza", IIf(PolizaDetalleInfo.FechaPoliza.ToString("yyyyMMdd HH:mm:ss") <> "#12:00:00 AM#",
+                 "FechaPoliza", IIf(PolizaDetalleInfo.FechaPoliza <> Date.MinValue,
                 String.Format("'{0}'", PolizaDetalleInfo.FechaPoliza.ToString("yyyyMMdd HH:mm:ss")), "null")})
 
             sb += String.Format("{0}={1}, {2}={3},",
-                {"FechaMovto", IIf(PolizaDetalleInfo.FechaMovto.ToString("yyyyMMdd HH:mm:ss") <> "#12:00:00 AM#",
+                {"FechaMovto", IIf(PolizaDetalleInfo.FechaMovto <> Date.MinValue,
                         String.Format("'{0}'", PolizaDetalleInfo.FechaMovto.ToString("yyyyMMdd HH:mm:ss")), "null"),
-                "FechaDocumento", IIf(PolizaDetalleInfo.FechaDocumento.ToString("yyyyMMdd HH:mm:ss") <> "#12:00:00 AM#",
+                "FechaDocumento", IIf(PolizaDetalleInfo.FechaDocumento <> Date.MinValue,
                 String.Format("'{0}'", PolizaDetalleInfo.FechaDocumento.ToString("yyyyMMdd HH:mm:ss")), "null")})
 
             sb += String.Format("{0}={1},{2}={3},",
@@ -416,8 +418,8 @@ Namespace eBOOK.DataLayer.DefaultBooks
             sb += String.Format("{0}={1},{2}={3}, ",
                 {"Credito", IIf(PolizaDetalleInfo.Credito.ToString IsNot Nothing,
                                           PolizaDetalleInfo.Credito, "null"),
-                  "NumReferencia", IIf(PolizaDetalleInfo.NumReferencia.ToString IsNot Nothing,
-                                          sqlEscape(PolizaDetalleInfo.NumReferencia), "null")})
+                  "NumReferencia", IIf(PolizaDetalleInfo.NumReferencia IsNot Nothing,
+                                          String.Format("'{0}'", sqlEscape(PolizaDetalleInfo.NumReferencia)), "null")})
 
             sb += String.Format("{0}={1}, {2}={3},",
                 {"MesProceso", IIf(PolizaDetalleInfo.MesProceso.ToString IsNot Nothing,
@@ -456,8 +458,8 @@ Namespace eBOOK.DataLayer.DefaultBooks
                                 IIf(PolizaDetalleInfo.CopaConceptoServicio IsNot Nothing,
                                     PolizaDetalleInfo.CopaConceptoServicio, "null"))
 
-            Dim sqlUpdate As String = String.Format("UPDATE {0} SET {1} WHERE bookId={2}",
-                                               Me.HeaderTableName, sb, Me.IdBookPolizas)
+            Dim sqlUpdate As String = String.Format("UPDATE {0} SET {1} WHERE id={2}",
+                                               Me.HeaderTableName, sb, PolizaDetalleInfo.Id)
             Return sqlUpdate
         End Function
 
