@@ -148,7 +148,7 @@ Public Class CLS_ProductCategoryDAO
             maestra.ConnectionString = Me.ConnectionString
             Dim TableName As String = maestra.GetHeaderTableName(BookId)
             If TableName IsNot Nothing AndAlso TableName.Trim <> String.Empty Then
-                Dim sql As String = String.Format("DELETE {0} WHERE IdCategory = {1}", TableName, CategoryId)
+                Dim sql As String = String.Format("DELETE {0} WHERE IdCategory = {1}; SELECT @@ROWCOUNT", TableName, CategoryId)
 
                 Dim totaldeleted As Integer = SqlHelper.ExecuteScalar(sql, ConnectionString)
 
@@ -203,14 +203,14 @@ Public Class CLS_ProductCategoryDAO
                     End With
 
                     If builder.ToString.Trim <> String.Empty Then
-                        builder.Append(" AND ")
+                        builder.Append(" AND 1=1")
                     Else
                         builder.Append("1=1")
                     End If
 
                     Dim sql As String = String.Format("Select * From {0} Where {1} Order By {2}" _
                                                           , TableName, builder.ToString, "Name")
-                    Dim ds As DataTable = SqlHelper.ExecuteDatatable(sql, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
+                    Dim ds As DataTable = SqlHelper.ExecuteDatatable(sql, Me.ConnectionString)
                     If ds IsNot Nothing AndAlso ds.Rows.Count > 0 Then
                         result = New List(Of CLS_ProductCategoryInfo)
                         For Each row As DataRow In ds.Rows
