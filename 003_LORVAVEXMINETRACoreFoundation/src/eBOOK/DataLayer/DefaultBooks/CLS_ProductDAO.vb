@@ -609,7 +609,7 @@ Namespace eBOOK.DataLayer.DefaultBooks
                                                   & "p.Precio as PRECIO," _
                                                   & "p.Impuesto as IMPUESTO," _
                                                   & "Cur.Name as MONEDA," _
-                                                  & "p.NumeroCuenta as CUENTA PRODUCTO" _
+                                                  & "p.NumeroCuenta as [CUENTA PRODUCTO]" _
                                                   , "YourBusiness_Id", Fields.Name, Fields.Code)
                 SQL &= String.Format(vbCrLf & "from {0} p" _
                                       & " left outer join " & CategoriesTableName & " Cat on p.YourCategory_Id=Cat.YourCategory_Id" _
