@@ -78,13 +78,14 @@ Public Class CLS_SaldoDAL
         Dim sSpBalanza As String = "Execute " & QuoteObjectName(Sp_BalanzaComprobacion) & " #Anio#, #Mes#"
 
         ' This needs GLOBAL.CONFIG to be set, even when ConnectionString was given.
-        Dim tblSpBalanza As DataTable = ExecuteDatatable(sSpBalanza, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
+        Dim tblSpBalanza As DataTable = GetTableFromStoredProcedure(sSpBalanza, New Hashtable() From {{"Mes", Mes}, {"Anio", Anio}}, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
         If tblSpBalanza IsNot Nothing Then
             CCAdescription = tblSpBalanza.Rows.Count
         End If
 
         Dim result As DataTable = Nothing ' Tabla con el resultado.	
         Dim parameters As Hashtable = Nothing ' Parametros del procedimiento
+        Dim sLevel3To As String = String.Empty
 
         parameters = New Hashtable()
         parameters.Add("Mes", Mes)
@@ -96,12 +97,13 @@ Public Class CLS_SaldoDAL
         parameters.Add("Level3From", String.Empty)
         If CCAdescription = 8 Then
             parameters.Add("Level3To", String.Empty)
+            sLevel3To = ", #Level3To#"
         End If
 
         ' IIf evaluates both branches, so QuoteObjectName also runs when the name is empty; an
         ' empty name falls back to Sys_NmBalanzaComprobacion.
-        result = GetTableFromStoredProcedure(CStr(IIf(Sp_BalanzaComprobacion = String.Empty, "Execute Sys_NmBalanzaComprobacion #Anio#, #Mes#, #Level1From#, #Level1To#, #Level2From#, #Level2To#, #Level3From#",
-                                                 String.Format("Execute {0} #Anio#, #Mes#, #Level1From#, #Level1To#, #Level2From#, #Level2To#, #Level3From#", QuoteObjectName(Sp_BalanzaComprobacion)))), parameters, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
+        result = GetTableFromStoredProcedure(CStr(IIf(Sp_BalanzaComprobacion = String.Empty, "Execute Sys_NmBalanzaComprobacion #Anio#, #Mes#, #Level1From#, #Level1To#, #Level2From#, #Level2To#, #Level3From#" & sLevel3To,
+                                                 String.Format("Execute {0} #Anio#, #Mes#, #Level1From#, #Level1To#, #Level2From#, #Level2To#, #Level3From#", QuoteObjectName(Sp_BalanzaComprobacion)) & sLevel3To)), parameters, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
 
 
         Return result
