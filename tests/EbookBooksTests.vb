@@ -504,26 +504,29 @@ Public Class EbookBooksTests
         Assert.Equal(2, Products.FindBy(New DefaultBooks.CLS_ProductInfo()).Count)
     End Sub
 
-    ' Workers: two workers (the second inactive, under the first) are saved and read back by Id; with the books the search
-    ' and the tree join, both are listed by name and one by the start of its name, and the tree's root is the active one.
+    ' Workers: two workers (the second inactive, under the first) are saved and read back by Id (with the credit days);
+    ' with the books the search and the tree join, both are listed by name and one by the start of its name, the tree's
+    ' root is the active one, and the tree's production counts the sales up to the end of the last day.
     ' Found by country both are live; once the second is deleted as the engine deletes records, only the first. An empty
     ' worker is refused.
     <Fact>
     Public Sub WorkersAreSavedSearchedAndReported()
         InstalledDefaultBook(Function() New DefaultBooks.Trabajador().GetClientsBookStructure("Nomina"))
-        For Each Joined As String In {"eTrabajadorCampain", "eVentasTransaccion", "eApunte", "eTrabajadorTree", "eTrabajador_Contacto"}
+        For Each Joined As String In {"eTrabajadorCampain", "eApunte", "eTrabajadorTree", "eTrabajador_Contacto"}
             UserBook(Joined, {"Id", "NUMERO"})
         Next
+        UserBook("eVentasTransaccion", {"Id", "NUMERO"}, {"HotelId", "NUMERO"}, {"Fecha", "FECHA"}, {"VentaSinIva", "NUMERO"})
         UserBook("eEmpresa", {"Id", "NUMERO"}, {"EmpresaId", "NUMERO"})
         UserBook("eRSV_CentroConsumo", {"Id", "NUMERO"}, {"Name05", "TEXTO"})
         UserBook("eEstate", {"Id", "NUMERO"}, {"Name05", "TEXTO"})
         Dim Workers As New DefaultBooks.Trabajador
-        Dim Id As Integer = Workers.Save(New DefaultBooks.CLS_ClientInfo With {.Clave = "T01", .RFC = "VEGL800101AB1", .NombreComercial = "Laura O'Brien", .Pais = "México", .Email = "lvg@minetra.test", .IsActive = True})
+        Dim Id As Integer = Workers.Save(New DefaultBooks.CLS_ClientInfo With {.Clave = "T01", .RFC = "VEGL800101AB1", .NombreComercial = "Laura O'Brien", .Pais = "México", .Email = "lvg@minetra.test", .IsActive = True, .DiasCredito = 30})
         Dim Second As Integer = Workers.Save(New DefaultBooks.CLS_ClientInfo With {.Clave = "T02", .RFC = "PEAN810202CD2", .NombreComercial = "Andrés Pérez", .Pais = "México", .EmpresaPadre = Id})
         Dim Read As DefaultBooks.CLS_ClientInfo = Workers.GetTrabajador(Id)
         Assert.Equal("Laura O'Brien", Read.NombreComercial)
         Assert.Equal("lvg@minetra.test", Read.Email)
         Assert.True(Read.IsActive)
+        Assert.Equal(30, Read.DiasCredito)
 
         Dim Names As Func(Of DataTable, String()) = Function(t) t.Rows.Cast(Of DataRow).Select(Function(r) r("NombreComercial").ToString().Trim()).ToArray()
         Assert.Equal({"Andrés Pérez", "Laura O'Brien"}, Names(Workers.GetSimpleSearchTable("", "", "", 0, 0, 0, 0, "", 0, 0, "", 0)))
@@ -531,6 +534,13 @@ Public Class EbookBooksTests
         Dim Root As DataRow = Workers.GetSimpleTreeReport().Rows.Cast(Of DataRow).Single()
         Assert.Equal(Id, CInt(Root("TrabajadorId")))
         Assert.Equal(0, CInt(Root("ParentId")))
+        Dim Created As Boolean
+        Call New CLS_Book().VerifyBookStruct(LORVAVEX.MINETRA.CoreFoundation.Front.BusinessLayer.CLS_GeneralConfigBAL.GetBookStructure("CRM"), Created)
+        LORVAVEX.MINETRA.CoreFoundation.Front.DataLayer.CLS_GeneralConfigDAL.Insert(New LORVAVEX.MINETRA.CoreFoundation.Front.EntityObjects.CLS_GeneralConfigInfo With {
+            .FR240010BookId = UserBook("EMPRESAS", {"Id", "NUMERO"}, {"Clave", "TEXTO"}, {"NombreComercial", "TEXTO"})})
+        AddRecords("EMPRESAS", {"Id", "Clave", "NombreComercial"}, {7, "T01", "Cadena Norte"})
+        AddRecords("eVentasTransaccion", {"Id", "HotelId", "Fecha", "VentaSinIva"}, {1, Id, New Date(2026, 3, 9, 23, 59, 30), 1500}, {2, Id, New Date(2026, 3, 10), 900})
+        Assert.Equal({0D, 1500D}, Workers.GetTrabajadorTreeProduction(0, New Date(2026, 3, 1), New Date(2026, 3, 9)).Rows.Cast(Of DataRow).Select(Function(r) CDec(r("Total"))).OrderBy(Function(t) t))
 
         Dim Country As New DefaultBooks.CLS_ClientInfo With {.Pais = "México"}
         Assert.Equal(2, Workers.FindBy(Country).Count)
@@ -566,8 +576,8 @@ Public Class EbookBooksTests
 
     ' Front general configuration and statistics: the configuration saved with Insert reads back with its Id (the record's
     ' key, IdReg) and book ids and Update changes it; with the books it names, the workers' statistics report returns its
-    ' rows for two statistics codes, and the front's report finds the first code's column, then stops at its hidden
-    ' statement (README); an empty first code is refused by both.
+    ' rows for two statistics codes (a day of last year's same month not in the month), and the front's report finds
+    ' the first code's column, then stops at its hidden statement (README); an empty first code is refused by both.
     <Fact>
     Public Sub FrontConfigurationIsSavedAndTheStatisticsReportsRead()
         ProjectDatabases.Prepare("stats")
@@ -602,6 +612,9 @@ Public Class EbookBooksTests
         Assert.Equal({1500D, 900D}, Report.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("VENTA"))))
         Assert.Equal("S1", Report.Rows(0)("IDCORE").ToString.Trim)
         Assert.Equal("Hotel O'Brien", Report.Rows(0)("HOTEL").ToString.Trim)
+        AddRecords("EMPRESAS", {"Id", "Fecha", "estadistica1"}, {Hotel, New Date(2025, 3, 2), "S1"})
+        Report = Workers.GetStatisticReport(CloseDate, Hotel, "OCC", "ADR")
+        Assert.Equal({0, 0}, Report.Rows.Cast(Of DataRow).Where(Function(r) CDate(r("FECHA")).Year = 2025).Select(Function(r) CInt(r("MES"))))
         Assert.Contains("codigo ID estadistica 1", Assert.ThrowsAny(Of Exception)(Function() Workers.GetStatisticReport(CloseDate, Hotel, "", "ADR")).Message)
         Assert.Contains("Invalid arguments", Assert.ThrowsAny(Of Exception)(Function() LORVAVEX.MINETRA.CoreFoundation.Front.DataLayer.CLS_StatisticReportsDAL.GetStatisticReport(CloseDate, Hotel, "OCC", "ADR")).Message)
         Assert.Contains("GuestShows", Assert.ThrowsAny(Of Exception)(Function() LORVAVEX.MINETRA.CoreFoundation.Front.DataLayer.CLS_StatisticReportsDAL.GetStatisticReport(CloseDate, Hotel, "RevPAR", "ADR")).Message)

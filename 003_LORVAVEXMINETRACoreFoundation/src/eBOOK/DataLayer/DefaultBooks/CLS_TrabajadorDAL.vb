@@ -176,6 +176,7 @@ Public Class CLS_TrabajadorDAL
                     lst.Add(New Common.DataLayer.CLS_FieldValues(SKT.eWeb, .Web, ModEnums.FieldType.Texto))
                     lst.Add(New Common.DataLayer.CLS_FieldValues(SKT.eObservaciones, .Observaciones, ModEnums.FieldType.Texto))
                     lst.Add(New Common.DataLayer.CLS_FieldValues(SKT.eIdEstado, CType(.IdEstado, Integer), ModEnums.FieldType.Numero))
+                    lst.Add(New Common.DataLayer.CLS_FieldValues(SKT.eDiasCredito, .DiasCredito, ModEnums.FieldType.Numero))
 
                 End With
 
@@ -230,6 +231,7 @@ Public Class CLS_TrabajadorDAL
                         lst.Add(New Common.DataLayer.CLS_FieldValues(SKT.eWeb, .Web, ModEnums.FieldType.Texto))
                         lst.Add(New Common.DataLayer.CLS_FieldValues(SKT.eObservaciones, .Observaciones, ModEnums.FieldType.Texto))
                         lst.Add(New Common.DataLayer.CLS_FieldValues(SKT.eIdEstado, CType(.IdEstado, Integer), ModEnums.FieldType.Numero))
+                        lst.Add(New Common.DataLayer.CLS_FieldValues(SKT.eDiasCredito, .DiasCredito, ModEnums.FieldType.Numero))
                     End With
 
                     Affected = Functions.UpdateinBook(ModBooks.eTrabajador, lst, Nothing, .Id, ConnectionString)
@@ -454,7 +456,7 @@ Public Class CLS_TrabajadorDAL
                     Dim childField As String = SKT.eEmpresaPadre
                     For Each row As DataRow In Rows
                         sb.Append(String.Format("UPDATE {0} SET {1} = {2}", Functions.GetHeaderTableName(ModBooks.eTrabajador), childField, row(SKT.eTrabajadorId)))
-                        sb.Append(String.Format(" WHERE {0}", row(SKT.eTrabajadorKey)))
+                        sb.Append(String.Format(" WHERE {0} = {1};", SKT.eId, row(SKT.eTrabajadorKey)))
                     Next
 
                     PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(sb.ToString, ConnectionString)
@@ -608,8 +610,8 @@ Public Class CLS_TrabajadorDAL
             If HotelId > 0 Then
                 sb.Append(String.Format(" AND trabajador." & SKT.eHotelId & " = {0}", HotelId))
             End If
-            sb.Append(String.Format(" AND transaccion." & SKT.eFecha & " BETWEEN '{0} 0:00' AND '{1} 23:59'",
-                                    Format(InitialDate, "yyyy-MM-dd"), Format(FinalDate, "yyyy-MM-dd")))
+            Dim dateFilter As String = String.Format(" AND transaccion." & SKT.eFecha & " >= '{0}' AND transaccion." & SKT.eFecha & " < '{1}'",
+                                    Format(InitialDate, "yyyy-MM-dd"), Format(FinalDate.AddDays(1), "yyyy-MM-dd"))
 
             Dim DAL As New CLS_MAESTRA With {.ConnectionString = ConnectionString}
             Dim TrabajadorTableName As String = DAL.GetHeaderTableName(ModBooks.eTrabajador)
@@ -622,9 +624,9 @@ Public Class CLS_TrabajadorDAL
             sql.AppendLine(String.Format(" empresa.Id AS cadena, MIN(trabajador.{0}) AS TrabajadorId, trabajador.{1} AS EmpresaPadre, trabajador.{2} as CoreId,", SKT.eId, SKT.eEmpresaPadre, SKT.eClave))
             sql.AppendLine(String.Format(" trabajador.{0} as hotel, Sum(transaccion.VentaSinIva) AS Total", SKT.eNombreComercial))
             sql.AppendLine(String.Format(" FROM {0} AS trabajador", TrabajadorTableName))
-            sql.AppendLine(String.Format(" INNER JOIN {0} as empresa ON (trabajador.{1} = empresa.{1}{2})", EmpresaGroupTableName, SKT.eClave, sb.ToString))
+            sql.AppendLine(String.Format(" INNER JOIN {0} as empresa ON (trabajador.{1} = empresa.{1})", EmpresaGroupTableName, SKT.eClave))
             sql.AppendLine(String.Format(" INNER JOIN {0} as transaccion ON (transaccion.{1} = trabajador.Id)", TransaccionesTableName, SKT.eHotelId))
-            sql.AppendLine(" WHERE trabajador.CLS_deleted = 0")
+            sql.AppendLine(String.Format(" WHERE trabajador.CLS_deleted = 0{0}{1}", sb.ToString, dateFilter))
             sql.AppendLine(String.Format(" GROUP BY empresa.Id, trabajador.{0}, trabajador.{1}, trabajador.{2}", SKT.eEmpresaPadre, SKT.eClave, SKT.eNombreComercial))
             sql.AppendLine(" UNION ALL")
             sql.AppendLine(" SELECT")
@@ -746,7 +748,7 @@ Public Class CLS_TrabajadorDAL
                             sql.AppendLine(String.Format("SELECT {0}.Clave AS IDCORE, {1}.Valor AS VALOR,", TabEstTableName, HistorialTableName))
                             sql.AppendLine(String.Format(" {0}.VentaSinIva AS VENTA,", TransacionesTableName))
                             sql.AppendLine(String.Format(" CASE WHEN {0}.Fecha = '{1}' THEN 1 ELSE 0 END AS DIA,", EmpresaTableName, Format(CloseDate, "yyyy-MM-dd")))
-                            sql.AppendLine(String.Format(" CASE WHEN MONTH({0}.Fecha) = MONTH('{1}') THEN 1 ELSE 0 END AS MES,", EmpresaTableName, Format(CloseDate, "yyyy-MM-dd")))
+                            sql.AppendLine(String.Format(" CASE WHEN MONTH({0}.Fecha) = MONTH('{1}') AND YEAR({0}.Fecha) = YEAR('{1}') THEN 1 ELSE 0 END AS MES,", EmpresaTableName, Format(CloseDate, "yyyy-MM-dd")))
                             sql.AppendLine(String.Format(" CASE WHEN YEAR({0}.Fecha) = YEAR('{1}') THEN 1 ELSE 0 END AS ANIO,", EmpresaTableName, Format(CloseDate, "yyyy-MM-dd")))
                             sql.AppendLine(String.Format(" CASE WHEN {0}.Fecha <= '{1}' THEN 1 ELSE 0 END AS ACUMULADO,", EmpresaTableName, Format(CloseDate, "yyyy-MM-dd")))
                             sql.AppendLine(String.Format(" CASE WHEN {0}.Fecha < '{1}' THEN 1 ELSE 0 END AS ANTERIOR,", EmpresaTableName, Format(CloseDate, "yyyy-MM-dd")))
