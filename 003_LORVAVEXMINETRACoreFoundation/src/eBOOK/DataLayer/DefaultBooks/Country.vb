@@ -390,10 +390,10 @@ Namespace eBOOK.DataLayer.DefaultBooks
                         ' block.
                         Dim insertDoc As String = String.Format("INSERT INTO {0} " + CLS_Book.MinetraWrite(CStr(New CLS_Conf_Bloq().GetBookId(BookName))) + " {1} ({2}) VALUES", tableName, CLS_Book.MinetraVariables(), NameField)
                         statement.AppendLine(String.Format("{0} ('{1}');", insertDoc.ToString(), Global.LORVAVEX.EVRERA.Funciones.sqlEscape("AFGANISTAN")))
-                        statement.AppendLine(String.Format("ALTER TABLE {0} ENABLE TRIGGER ALL;", tableName))
                         ' Moves the book counter to the highest rec_id in the table, so numbers
                         ' handed out later follow the seeded row instead of colliding with it.
                         statement.AppendLine(String.Format("UPDATE eBook SET last_number = (SELECT MAX(rec_id) FROM {0}) WHERE rec_id = {1};", tableName, New CLS_Conf_Bloq().GetBookId(BookName)))
+                        statement.AppendLine(String.Format("EXECUTE IMMEDIATE 'ALTER TABLE {0} ENABLE ALL TRIGGERS';", tableName))
                         Dim query = New System.Text.StringBuilder("BEGIN ")
                         query.AppendLine()
                         query.Append(statement.ToString())
