@@ -213,9 +213,9 @@ Namespace eBOOK.DataLayer.DefaultBooks
 
                         state2 = Nothing
                         If sbSQL.ToString.Trim <> String.Empty Then
-                            sbSQL.Append(" order by ")
+                            sbSQL.Append(" ")
                         Else
-                            sbSQL.Append(" order by ")
+                            sbSQL.Append("1 = 1")
                         End If
                         Dim strSQL As String
                         strSQL = String.Format("SELECT * FROM {0} WHERE {1} order by {2}", TableName, sbSQL.ToString, NameField)
@@ -363,8 +363,6 @@ Namespace eBOOK.DataLayer.DefaultBooks
                         sbSQL.AppendLine(String.Format(strSQL.ToString & "  ('{0}', {1})", Funciones.sqlEscape("Missouri"), 1))
                         sbSQL.AppendLine(String.Format(strSQL.ToString & "  ('{0}', {1})", Funciones.sqlEscape("Rhode Island"), 1))
                         sbSQL.AppendLine(String.Format(strSQL.ToString & "  ('{0}', {1})", Funciones.sqlEscape("Wisconsin"), 1))
-                        sbSQL.AppendLine(String.Format(strSQL.ToString & "  ('{0}', {1})", Funciones.sqlEscape("Louisiana"), 1))
-                        sbSQL.AppendLine(String.Format(strSQL.ToString & "  ('{0}', {1})", Funciones.sqlEscape("Utah"), 1))
                         sbSQL.AppendLine(String.Format(strSQL.ToString & "  ('{0}', {1})", Funciones.sqlEscape("Minnesota"), 1))
                         sbSQL.AppendLine(String.Format(strSQL.ToString & "  ('{0}', {1})", Funciones.sqlEscape("South Dakota"), 1))
                         sbSQL.AppendLine(String.Format(strSQL.ToString & "  ('{0}', {1})", Funciones.sqlEscape("Michigan"), 1))
