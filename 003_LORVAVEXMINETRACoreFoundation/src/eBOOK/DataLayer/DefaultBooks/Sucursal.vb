@@ -123,7 +123,6 @@ Namespace eBOOK.DataLayer.DefaultBooks
                 If Row IsNot Nothing Then
                     Calle = Row(StreetField).ToString.Trim
                     Colonia = Row(DistrictField).ToString.Trim
-                    CP = Row(PostalCodeField).ToString.Trim
                     Email = Row(EmailField).ToString.Trim
                     Fax = Row(FaxField).ToString.Trim
                     ' Checked because assigning DBNull to an Integer throws. When NU_Id is null,
@@ -131,13 +130,12 @@ Namespace eBOOK.DataLayer.DefaultBooks
                     If Not IsDBNull(Row("NU_Id")) Then
                         Id = Row("NU_Id")
                     End If
-                    If Not IsDBNull(Row(PostalCodeField)) Then
-                        Estado = Row(PostalCodeField)
+                    If Not IsDBNull(Row(PostalCodeField)) AndAlso Row(PostalCodeField).ToString.Trim <> String.Empty Then
+                        CP = Row(PostalCodeField).ToString.Trim
                     End If
-                    ' This runs after the postal-code check, so when both columns hold values,
-                    ' Estado ends up with the state id.
+                    ' The state id column loads into IdEstado; Estado is not read from the row.
                     If Not IsDBNull(Row(StateIdField)) Then
-                        Estado = Row(StateIdField)
+                        IdEstado = Row(StateIdField)
                     End If
                     Localidad = Row(LocalityField).ToString.Trim
                     Municipio = Row(CityField).ToString.Trim
