@@ -239,7 +239,7 @@ Public Class EbookBooksTests
     End Sub
 
     ' Facturak: the general configuration and the series are read by their own data layer from the books the installer
-    ' made (the invoices module writes them; here the engine does).
+    ' made (the invoices module writes them; here the engine does); a flag left empty reads as off.
     <Fact>
     Public Sub FacturakConfigurationAndPaymentSeriesAreRead()
         InstalledBooks()
@@ -258,6 +258,10 @@ Public Class EbookBooksTests
         Assert.True(Config.MostrarFhaGenerarCFD)
         Assert.True(Config.CFDIEnProduccion)
         Assert.Equal("601", Config.RegimenFiscal)
+        Data = New CLS_BookDataset(LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.Facturak.CLS_GeneralConfigBook.m_BookName)
+        Data.HeaderTable.Rows(0)("MODOAGENCIASAUTO") = DBNull.Value
+        Data.Update()
+        Assert.False(New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.Facturak.CLS_GeneralConfigDAL().GetGeneralConfiguracion().ModoAgenciasAuto)
         AddRecords("Series_0", {"Id"}, {1}, {2})
         AddRecords("Asignacion_0", {"serie"}, {2}, {2})
         Dim Series As DataTable = New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.Facturak.CLS_SerieDAL().GetSeriesPAG()

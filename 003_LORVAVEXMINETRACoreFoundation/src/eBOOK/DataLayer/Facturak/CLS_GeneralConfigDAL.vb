@@ -93,7 +93,7 @@ Namespace eBook.DataLayer.Facturak
                             End If
                             ' Any value other than 1 gives False. This property is always
                             ' overwritten, unlike the null-guarded ones.
-                            .MostrarFhaGenerarCFD = IIf(rowCLS_GeneralConfig("MOSTRARFHAGENERARCFD") = 1, True, False)
+                            .MostrarFhaGenerarCFD = IIf(Not IsDBNull(rowCLS_GeneralConfig("MOSTRARFHAGENERARCFD")) AndAlso rowCLS_GeneralConfig("MOSTRARFHAGENERARCFD") = 1, True, False)
 
                             Dim FechaContagilizacion As New CoreFoundation.eBOOK.DataLayer.CLS_Conf_Bloq
                             ' A book id of 0 means the settings book is not registered. The
@@ -112,11 +112,11 @@ Namespace eBook.DataLayer.Facturak
                                 ' column name missing from the result.
                                 Conteneindo_Columna_ChkFechaContabilizacion = HedearDatasetConfiguracionGeneral.HeaderTable.Columns.Contains("CHKFECONTABILIZACION")
                                 If (Conteneindo_Columna_ChkFechaContabilizacion) Then
-                                    .FechaContabilizacion = IIf(rowCLS_GeneralConfig("CHKFECONTABILIZACION") = 1, True, False)
+                                    .FechaContabilizacion = IIf(Not IsDBNull(rowCLS_GeneralConfig("CHKFECONTABILIZACION")) AndAlso rowCLS_GeneralConfig("CHKFECONTABILIZACION") = 1, True, False)
                                 End If
                             End If
                             ' Always overwritten: 1 gives True, any other value gives False.
-                            .ModoAgenciasAuto = IIf(rowCLS_GeneralConfig("MODOAGENCIASAUTO") = 1, True, False)
+                            .ModoAgenciasAuto = IIf(Not IsDBNull(rowCLS_GeneralConfig("MODOAGENCIASAUTO")) AndAlso rowCLS_GeneralConfig("MODOAGENCIASAUTO") = 1, True, False)
                             rowCLS_GeneralConfigIsNotDBNull = Not IsDBNull(rowCLS_GeneralConfig("ID_PSECFDI"))
                             If (rowCLS_GeneralConfigIsNotDBNull) Then
                                 .PSECFDI = rowCLS_GeneralConfig("ID_PSECFDI")
