@@ -51,7 +51,7 @@ Public Class CLS_SerieDAL
 
         ' Inner join gives one row per assignment: a series with several assignments repeats, and
         ' one with none is left out.
-        Dim sqlstr As String = String.Format("SELECT Series_0.Id, Series_0.Serie, Asignacion_0.Fin, Asignacion_0.Seccion FROM {0} INNER JOIN {1} ON Series_0.Id = Asignacion_0.serie order by Series_0.Id ", HeaderTableName, AsignacionName)
+        Dim sqlstr As String = String.Format("SELECT Series_0.Id, Series_0.Serie, Asignacion_0.Fin, Asignacion_0.Seccion FROM {0} Series_0 INNER JOIN {1} Asignacion_0 ON Series_0.Id = Asignacion_0.serie order by Series_0.Id ", HeaderTableName, AsignacionName)
         Dim dsResult As DataTable = SqlHelper.ExecuteDatatable(sqlstr, Me.ConnectionString)
 
         Return dsResult
