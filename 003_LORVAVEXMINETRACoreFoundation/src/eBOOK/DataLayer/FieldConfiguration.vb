@@ -250,6 +250,7 @@ Namespace eBOOK.DataLayer
                 Cmd.ExecuteNonQuery()
             Catch ex As Exception
                 Console.WriteLine(p.a(112667022) & ex.Message)
+                Throw ex
 
             Finally
                 If Cnx IsNot Nothing Then Cnx.Close()
@@ -279,6 +280,7 @@ Namespace eBOOK.DataLayer
                 Cmd.ExecuteNonQuery()
             Catch ex As Exception
                 Console.WriteLine(p.a(112666955) & ex.Message)
+                Throw ex
 
             Finally
                 If Cnx IsNot Nothing Then Cnx.Close()
