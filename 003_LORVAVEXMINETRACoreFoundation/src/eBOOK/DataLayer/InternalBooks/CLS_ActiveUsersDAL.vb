@@ -94,7 +94,7 @@ Public Class CLS_ActiveUsersDAL
             Dim IsHeaderTAbleNameDefined As Boolean = Not String.IsNullOrEmpty(m_HeaderTableName)
 
             If IsHeaderTAbleNameDefined Then
-                Dim l_sql As String = String.Format("select * from ActiveUsers where id={0}", m_HeaderTableName, Id)
+                Dim l_sql As String = String.Format("select * from ActiveUsers where id={1}", m_HeaderTableName, Id)
                 Dim l_Ds As DataTable = SqlHelper.ExecuteDatatable(l_sql, ConnectionString)
                 If l_Ds IsNot Nothing AndAlso l_Ds.Rows.Count > 0 Then
                     Return GetEntityObjects(l_Ds.Rows(0))
@@ -178,9 +178,7 @@ Public Class CLS_ActiveUsersDAL
                 ' Single quotes in UserName are doubled so the name stays inside the SQL literal,
                 ' e.g. ab'c becomes ab''c. All entries for that user are removed.
                 Dim l_Sql As String = String.Format("delete from {0} where UsuarioActivo='{1}'", m_HeaderTableName, Replace(UserName, "'", "''"))
-                ' The scalar result is converted with CInt, so the helper must return a numeric
-                ' value.
-                Return CInt(SqlHelper.ExecuteScalar(l_Sql, Me.ConnectionString, 0))
+                Return SqlHelper.ExecuteNonQuery(l_Sql, Me.ConnectionString, 0)
             End If
         Catch ex As Exception
             Throw New Exception(ex.Message)
