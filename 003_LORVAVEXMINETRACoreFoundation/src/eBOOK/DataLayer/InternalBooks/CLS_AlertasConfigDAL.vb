@@ -188,8 +188,10 @@ Namespace eBOOK.DataLayer.InternalBooks
             objMaestra.ConnectionString = ConnectionString
             Dim strTableName As String = objMaestra.GetHeaderTableName(BookName)
             If Not String.IsNullOrEmpty(strTableName) Then
-                Dim strConsult As String = String.Format("DELETE FROM {0} WHERE [{1}]={2}", strTableName, "Id", AvisoId)
+                Dim strConsult As String = String.Format("DELETE FROM {0} WHERE [{1}]={2}; SELECT @@ROWCOUNT", strTableName, "Id", AvisoId)
                 Return SqlHelper.ExecuteScalar(strConsult, ConnectionString)
+            Else
+                Throw New Exception($"No se encuentra la tabla de {BookName} en la base de datos")
             End If
         End Function
 
