@@ -203,6 +203,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                     Dim CoreData As System.Data.DataTable
                     Dim NomTabla As String
                     Dim CoreBook As New CLS_MAESTRA
+                    CoreBook.ConnectionString = Me.ConnectionString
                     NomTabla = CoreBook.GetHeaderTableName(BookName)
                     If Not String.IsNullOrEmpty(NomTabla) Then
                         Dim objBusca As New CLS_BookTreeStructCfgInfo
@@ -296,6 +297,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                 If FieldCfg IsNot Nothing AndAlso FieldCfg.Count > 0 Then
                     Dim CamposVisibles As New StringBuilder
                     For Each objField As CLS_BookTreeStructFieldInfo In FieldCfg
+                        If CamposVisibles.Length > 0 Then CamposVisibles.Append(",")
                         CamposVisibles.Append(String.Format("{0},{1}", objField.FieldName, objField.FieldDescription))
                     Next
                     Dim Maestra As New CLS_MAESTRA
@@ -337,7 +339,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                             Sqls.Append(String.Format("WHERE (" & CLS_BookTreeStructCfgInfo.FieldName.Id & "='{0}');", objRow.Item(CLS_BookTreeStructCfgInfo.FieldName.Id).ToString.Replace("'", "''")))
                         Next
 
-                        SqlHelper.ExecuteNonQuery(Sqls.ToString, [GLOBAL].CONFIG.SystemConnectionString)
+                        SqlHelper.ExecuteNonQuery(Sqls.ToString, Me.ConnectionString)
                     End If
                     Return True
                 Else
