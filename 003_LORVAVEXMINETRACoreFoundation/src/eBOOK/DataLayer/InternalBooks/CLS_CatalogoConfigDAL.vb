@@ -152,7 +152,7 @@ Namespace eBook.DataLayer.InternalBooks
                 Dim sSQL As String
                 sSQL = String.Format("DELETE FROM {0} WHERE Cam_Id = {1};", Me.FullDataBaseName, Id)
                 Dim RowsAffected As Integer
-                RowsAffected = LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(sSQL, ConnectionString)
+                RowsAffected = LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteNonQuery(sSQL, ConnectionString)
                 Return RowsAffected
             Catch ex As Exception
                 Dim Err As String
