@@ -299,6 +299,7 @@ Namespace eBook.DataLayer.InternalBooks
                                 ' and its links go to the database in one call. Nothing entries in
                                 ' Relations are skipped.
                                 If Not .Relations Is Nothing AndAlso .Relations.Count > 0 Then
+                                    query += "; DECLARE @ControlId INT; SET @ControlId = @@IDENTITY; "
                                     For Each Relation As CLS_ComplementaryTemplateControlRelationInfo In .Relations
                                         If Not Relation Is Nothing Then
                                             With Relation
@@ -313,7 +314,7 @@ Namespace eBook.DataLayer.InternalBooks
                                                 ") VALUES (" &
                                                 "'" & sUsuarioIni & "'" &
                                                 ", SYSDATE" &
-                                                ", 0" &
+                                                ", @ControlId" &
                                                 ", '" & sUsuario & "'" &
                                                 ", " & Funciones.sqlEscape(.BookSourceField) & "" &
                                                 ", " & Funciones.sqlEscape(.TargetPrompt) & "" &
@@ -462,7 +463,7 @@ Namespace eBook.DataLayer.InternalBooks
                                 ' The value returned is @@IDENTITY, not a count of updated rows.
                                 ' @@IDENTITY holds the last identity the session generated, so it
                                 ' depends on the relation inserts in this batch.
-                                query += "; SELECT @@IDENTITY;"
+                                query += "; SELECT ISNULL(@@IDENTITY, 0);"
 
                                 If SqlHelper.CHKConnections Is Nothing Then
                                     ' Same wrapping as in Insert. It must follow the closing
