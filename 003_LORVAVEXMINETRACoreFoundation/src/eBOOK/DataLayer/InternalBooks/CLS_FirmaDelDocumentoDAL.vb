@@ -187,7 +187,7 @@ Namespace eBook.DataLayer.InternalBooks
         ''' <returns>Number of records affected</returns>
         Public Function Delete(ByVal Id As Integer) As Integer
 
-            Dim Sql As String = "DELETE  FROM {0} where Id={1}"
+            Dim Sql As String = "DELETE  FROM {0} where Id={1}; SELECT @@ROWCOUNT"
             Sql = String.Format(Sql, _SchemaName, Id)
 
             Delete = SqlHelper.ExecuteScalar(Sql, ConnectionString)
