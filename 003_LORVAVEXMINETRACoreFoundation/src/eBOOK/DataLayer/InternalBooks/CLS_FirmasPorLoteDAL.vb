@@ -63,9 +63,9 @@ Namespace eBOOK.DataLayer.InternalBooks
 
         Public Function GetNextFolio() As Integer
 
-            ' Any error, or a Nothing result table, leaves the function without a Return. The
+            ' A Nothing result table leaves the function without a Return. The
             ' caller then receives 0, the same as for an empty table, and cannot tell the two
-            ' cases apart.
+            ' cases apart. Errors are passed on to the caller.
             Try
                 Dim data As New DataTable
 
@@ -88,6 +88,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                     End If
                 End If
             Catch
+                Throw
             End Try
         End Function
 
@@ -300,7 +301,7 @@ Namespace eBOOK.DataLayer.InternalBooks
             Dim Result As Boolean
             Dim strSQL As String
 
-            strSQL = String.Format("DELETE FROM {0} WHERE IdLote=(SELECT Id FROM {1} WHERE Id={2} AND CicloFirmaId={3} AND Paso={4})", _tableName, _tableDETName, Id, CicloId, Paso)
+            strSQL = String.Format("DELETE FROM {0} WHERE IdLote=(SELECT Id FROM {1} WHERE Id={2} AND CicloFirmaId={3} AND Paso={4})", _tableDETName, _tableName, Id, CicloId, Paso)
             ' True only when at least one row was affected.
             Result = SqlHelper.ExecuteNonQuery(strSQL, ConnectionString) > 0
 
@@ -319,7 +320,7 @@ Namespace eBOOK.DataLayer.InternalBooks
             Dim Result As Boolean
             Dim strSQL As String
 
-            strSQL = String.Format("UPDATE {0} SET Devuelto =1 WHERE IdLote=(SELECT Id FROM {1} WHERE Id={2} AND CicloFirmaId={3} AND Paso={4})", _tableName, _tableDETName, Id, CicloId, Paso)
+            strSQL = String.Format("UPDATE {0} SET Devuelto =1 WHERE IdLote=(SELECT Id FROM {1} WHERE Id={2} AND CicloFirmaId={3} AND Paso={4})", _tableDETName, _tableName, Id, CicloId, Paso)
             ' True only when at least one row was affected.
             Result = SqlHelper.ExecuteNonQuery(strSQL, ConnectionString) > 0
 
