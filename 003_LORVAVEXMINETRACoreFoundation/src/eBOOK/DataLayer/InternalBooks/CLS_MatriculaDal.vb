@@ -203,7 +203,7 @@ Namespace eBook.DataLayer.InternalBooks
                 ' The increment is done inside the database from the stored value, so no value
                 ' read earlier is written back.
                 Dim Script As String = String.Format("Update {0} Set {1} = {2} + 1 where {3} = '{4}'", tbHeader, "NextFol", "NextFol", "Serie", Replace(Serie, "'", "''"))
-                Return SqlHelper.ExecuteScalar(Script, Me.ConnectionString)
+                Return SqlHelper.ExecuteNonQuery(Script, Me.ConnectionString)
             Catch ex As Exception
                 Dim message As String = ex.Message
                 Console.WriteLine(String.Format("ERROR: {0}", ex.Message))
@@ -222,7 +222,7 @@ Namespace eBook.DataLayer.InternalBooks
                 ' statement.
                 Dim Script As String = "UPDATE " & tbHeader & " SET NextFol=NextFol-1 WHERE [Serie]='" & Replace(Serie, "'", "''") & "'"
 
-                Return SqlHelper.ExecuteScalar(Script, Me.ConnectionString)
+                Return SqlHelper.ExecuteNonQuery(Script, Me.ConnectionString)
             Catch ex As Exception
                 Dim message As String = ex.Message
                 Console.WriteLine(String.Format("ERROR: {0}", ex.Message))
@@ -254,14 +254,14 @@ Namespace eBook.DataLayer.InternalBooks
                 Script.AppendLine(";")
                 Script.AppendLine("-- EL contador no ha sido creado, se crea para esta serie, cuando no existe:")
                 Script.AppendLine("SET @fol = 1 -- PORQUE ES LA PRIMERA VEZ QUE SE CREA EN LAN SERIE")
-                ' This INSERT names the table by BookName, while the other statements in the
-                ' script use the header table name.
-                Script.AppendLine(String.Format("INSERT INTO {0} ([Serie],[Descripcion],[Status],[NextFol])", BookName))
+                ' This INSERT names the table by the header table name, like the other statements
+                ' in the script.
+                Script.AppendLine(String.Format("INSERT INTO {0} ([Serie],[Descripcion],[Status],[NextFol])", tbHeader))
                 Script.AppendLine(String.Format("	-- Tabla: {0}", tbHeader))
                 ' NextFol starts at 2 because @fol is set to 1 just above, so number 1 counts as
                 ' used by this first call.
-                Script.AppendLine(String.Format("	VALUES ('{0}','{1}',1,2)", Replace([GLOBAL].gUsuario.Iniciales, "'", "''"), Replace(Serie, "'", "''")))
-                Script.AppendLine(String.Format("	SET @fol = (Select [NextFol] From {0} where [Serie] = '{1}')", tbHeader, Replace(Serie, "'", "''")))
+                Script.AppendLine(String.Format("	VALUES ('{0}','{1}',1,2)", Replace(Serie, "'", "''"), Replace([GLOBAL].gUsuario.Iniciales, "'", "''")))
+                Script.AppendLine(String.Format("	SET @fol = (Select [NextFol] - 1 From {0} where [Serie] = '{1}')", tbHeader, Replace(Serie, "'", "''")))
                 Script.AppendLine("END")
 
                 ' Only the script text is returned; nothing is run here, so the caller decides
