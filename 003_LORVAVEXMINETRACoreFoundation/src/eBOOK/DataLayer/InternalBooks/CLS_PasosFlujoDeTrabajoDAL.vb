@@ -236,6 +236,7 @@ Public Class CLS_PasosFlujoDeTrabajoDAL
                 .Descripcion = If(Not IsDBNull(Row("Descripcion")), Row("Descripcion"), String.Empty)
                 .OrdenDelPaso = If(Not IsDBNull(Row("OrdenDelPaso")), Row("OrdenDelPaso"), 1)
                 .PermiteImportarDocto = If(Not IsDBNull(Row("PermiteImportarDocto")), Row("PermiteImportarDocto"), False)
+                .DigitalizaParaFirmar = If(Not IsDBNull(Row("DigitalizaParaFirmar")), Row("DigitalizaParaFirmar"), False)
             End With
         End If
         Return dr
@@ -312,7 +313,7 @@ Public Class CLS_PasosFlujoDeTrabajoDAL
         Dim intResultado As Integer
         Dim strTableName As String = GetHeaderTableName(BookName, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
         Dim strSQL As String = String.Format("DELETE FROM {0} WHERE {0}.Id = {1}", strTableName, Id)
-        intResultado = SqlHelper.ExecuteScalar(strSQL, Me.ConnectionString)
+        intResultado = SqlHelper.ExecuteNonQuery(strSQL, Me.ConnectionString)
         Return intResultado
     End Function
 
@@ -349,7 +350,7 @@ Public Class CLS_PasosFlujoDeTrabajoDAL
             Dim IdGrupo As Integer
             ' The cycle id passed in is matched against the IdCliente column of the cycles table.
             intiD = SqlHelper.ExecuteScalar(String.Format("SELECT Id FROM {0} WHERE IdCliente={1}", strSQLTable, CicloId.ToString), Me.ConnectionString)
-            IdGrupo = SqlHelper.ExecuteScalar(String.Format("SELECT Max(IdGrupo) FROM {0}", intiD), Me.ConnectionString)
+            IdGrupo = SqlHelper.ExecuteScalar(String.Format("SELECT Max(IdGrupo) FROM {0} WHERE IdCiclo={1}", strIdCiclosGrupos, intiD), Me.ConnectionString)
             Dim EntityObject As New CLS_PasosFlujoDeTrabajoInfo
 
 
@@ -376,7 +377,7 @@ Public Class CLS_PasosFlujoDeTrabajoDAL
             Dim intiD As Integer
             Dim IdGrupo As Integer
             intiD = SqlHelper.ExecuteScalar(String.Format("SELECT Id FROM {0} WHERE IdCliente={1}", strSQLTable, CicloId.ToString), Me.ConnectionString)
-            IdGrupo = SqlHelper.ExecuteScalar(String.Format("SELECT Max(IdGrupo) FROM {0}", intiD), Me.ConnectionString)
+            IdGrupo = SqlHelper.ExecuteScalar(String.Format("SELECT Max(IdGrupo) FROM {0} WHERE IdCiclo={1}", strIdCiclosGrupos, intiD), Me.ConnectionString)
 
             Dim SQLString As String = String.Format("SELECT * FROM {0} Where IdCliente={2} AND Id = {3} AND IdGrupo={4}", strSQLTable, strIdCiclosGrupos, CicloId, FilterId, IdGrupo.ToString)
             dtData = SqlHelper.ExecuteDatatable(SQLString, Me.ConnectionString)
@@ -477,7 +478,7 @@ Public Class CLS_PasosFlujoDeTrabajoDAL
             Dim strSQLTableNamePasos As String = GetHeaderTableName(BookName, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
             Dim strSQLTable_GruposUsuario As String = GetHeaderTableName("iGruposUsuarios", PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
             Dim Consulta As String = _
-                String.Format("SELECT {3}.DigitalizaParaFirmar FROM {2} INNER JOIN {3} ON {3}.ClavePaso = {2}.Clave  WHERE {2}.IdCiclo={0} AND {3}.IdGrupo = {1} AND ( Digitalizador=1 OR {3}.DigitalizaParaFirmar=1)", _
+                String.Format("SELECT 1 FROM {2} INNER JOIN {3} ON {2}.ClavePaso = {3}.Clave  WHERE {2}.IdCiclo={0} AND {3}.IdGrupo = {1} AND ( Digitalizador=1 OR {2}.DigitalizaParaFirmar=1)", _
                 IdCiclo, IdGrupo, strSQLTableNamePasos, strSQLTable_GruposUsuario)
             Dim resultado As Boolean
             ' Only the first column of the first row is used. Its conversion to Boolean decides
@@ -501,7 +502,7 @@ Public Class CLS_PasosFlujoDeTrabajoDAL
             Dim strSQLTableNamePasos As String = GetHeaderTableName(BookName, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
             Dim strSQLTable_GruposUsuario As String = GetHeaderTableName("iGruposUsuarios", PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
             Dim Consulta As String = _
-                String.Format("SELECT {3}.DigitalizaParaFirmar FROM {2} INNER JOIN {3} ON {3}.ClavePaso = {2}.Clave  WHERE {2}.IdCiclo={0} AND {3}.IdGrupo = {1} AND {3}.DigitalizaParaFirmar=1 ", _
+                String.Format("SELECT {2}.DigitalizaParaFirmar FROM {2} INNER JOIN {3} ON {2}.ClavePaso = {3}.Clave  WHERE {2}.IdCiclo={0} AND {3}.IdGrupo = {1} AND {2}.DigitalizaParaFirmar=1 ", _
                 IdCiclo, IdGrupo, strSQLTableNamePasos, strSQLTable_GruposUsuario)
 
             Dim resultado As Boolean
