@@ -180,7 +180,7 @@ Namespace eBook.DataLayer.InternalBooks
                 If Not String.IsNullOrEmpty(BaseTable) Then
                     Dim Str As String
                     Str = String.Format("DELETE FROM {0} WHERE  ID = {1}", BaseTable, Id)
-                    Return SqlHelper.ExecuteScalar(Str, ConnectionString)
+                    Return SqlHelper.ExecuteNonQuery(Str, ConnectionString)
                 Else
                     Throw New Exception(String.Format("Wrong Table name {0}", BookName))
                 End If
@@ -218,7 +218,7 @@ Namespace eBook.DataLayer.InternalBooks
                 Dim str As String
                 str = String.Format("Select count(*) from {1} Where NAME = '{0}'", Funciones.sqlEscape(ProceduresInfo.Name), BaseTable)
                 Dim cnt As Integer = SqlHelper.ExecuteScalar(str, ConnectionString)
-                If cnt = 1 Then
+                If cnt >= 1 Then
                     Throw New Exception("CODE is already registered in Procedures table, Please user updating instead inserting.")
                 End If
             End If
@@ -230,7 +230,7 @@ Namespace eBook.DataLayer.InternalBooks
         ''' </summary>
         Public Function UpdateBaseStoredProcedure(ByVal ProcedureInfo As CLS_ProceduresDbInfo) As Boolean
             Dim BaseStoredProcedure As String = Functions.GetHeaderTableName("ProcedureSchema")
-            Dim Str As String = String.Format("Select * from  " & BaseStoredProcedure & " Where  CODE = '{0}'", ProcedureInfo.Id)
+            Dim Str As String = String.Format("Select * from  " & BaseStoredProcedure & " Where  CODE = '{0}'", Funciones.sqlEscape(ProcedureInfo.Name.Trim.ToUpper))
             Dim StrFields As StringBuilder
             Dim dt As DataTable = SqlHelper.ExecuteDatatable(Str, ConnectionString)
             StrFields = New StringBuilder
@@ -241,22 +241,22 @@ Namespace eBook.DataLayer.InternalBooks
                         Operation = Rw("FIELD").ToString.Trim.ToUpper
                         Select Case Operation
                             Case "F_CODE"
-                                StrFields.AppendFormat("{0} {1} BYTE,", IIf(StrFields.ToString.Trim <> String.Empty, "@", String.Empty), Rw("NAME").ToString.Trim, IIf(String.Compare(Rw("NULLABLE").ToString, "no", True) = 0, String.Empty, " NOT NULL"))
+                                StrFields.AppendFormat("{0}@{1} BYTE", IIf(StrFields.ToString.Trim <> String.Empty, ",", String.Empty), Rw("NAME").ToString.Trim, IIf(String.Compare(Rw("NULLABLE").ToString, "no", True) = 0, String.Empty, " NOT NULL"))
                             Case "SIZE"
-                                StrFields.AppendFormat("{0} {1} INTEGER,", IIf(StrFields.ToString.Trim <> String.Empty, "@", String.Empty), Rw("NAME").ToString.Trim, IIf(String.Compare(Rw("NULLABLE").ToString, "no", True) = 0, String.Empty, " NOT NULL"))
+                                StrFields.AppendFormat("{0}@{1} INTEGER", IIf(StrFields.ToString.Trim <> String.Empty, ",", String.Empty), Rw("NAME").ToString.Trim, IIf(String.Compare(Rw("NULLABLE").ToString, "no", True) = 0, String.Empty, " NOT NULL"))
                             Case "PRECISION"
-                                StrFields.AppendFormat("{0} {1} INTEGER,", IIf(StrFields.ToString.Trim <> String.Empty, "@", String.Empty), Rw("NAME").ToString.Trim, IIf(String.Compare(Rw("NULLABLE").ToString, "no", True) = 0, String.Empty, " NOT NULL"))
+                                StrFields.AppendFormat("{0}@{1} INTEGER", IIf(StrFields.ToString.Trim <> String.Empty, ",", String.Empty), Rw("NAME").ToString.Trim, IIf(String.Compare(Rw("NULLABLE").ToString, "no", True) = 0, String.Empty, " NOT NULL"))
                             Case "F_SCALE"
-                                StrFields.AppendFormat("{0} {1} INTEGER,", IIf(StrFields.ToString.Trim <> String.Empty, "@", String.Empty), Rw("NAME").ToString.Trim, IIf(String.Compare(Rw("NULLABLE").ToString, "no", True) = 0, String.Empty, " NOT NULL"))
+                                StrFields.AppendFormat("{0}@{1} INTEGER", IIf(StrFields.ToString.Trim <> String.Empty, ",", String.Empty), Rw("NAME").ToString.Trim, IIf(String.Compare(Rw("NULLABLE").ToString, "no", True) = 0, String.Empty, " NOT NULL"))
                         End Select
                     End If
                 Next
             End If
             Str = "DELETE FROM ProcedureSchema WHERE CODE = '" & Funciones.sqlEscape(ProcedureInfo.Name.Trim.ToUpper) & "'"
-            Dim cnt As Integer = SqlHelper.ExecuteScalar(Str, ConnectionString)
+            Dim cnt As Integer = SqlHelper.ExecuteNonQuery(Str, ConnectionString)
             Dim ResType As String = String.Empty
-            If cnt = 1 Then ResType = String.Format("CREATE OR ALTER PROCEDURE {1} {0}", "RESULT(@RESULT = 1)", ProcedureInfo.Name.Trim.ToUpper) Else ResType = String.Format("CREATE PROCEDURE {1} {0}", "RESULT(@RESULT = 1)", ProcedureInfo.Name.Trim.ToUpper)
-            Dim RtSP As New System.Text.StringBuilder("BEGIN")
+            If cnt >= 1 Then ResType = String.Format("CREATE OR ALTER PROCEDURE {1} {0}", "RESULT(@RESULT = 1)", ProcedureInfo.Name.Trim.ToUpper) Else ResType = String.Format("CREATE PROCEDURE {1} {0}", "RESULT(@RESULT = 1)", ProcedureInfo.Name.Trim.ToUpper)
+            Dim RtSP As New System.Text.StringBuilder()
             RtSP.AppendLine()
             RtSP.AppendLine(String.Format("-- {0} ", Now))
             RtSP.AppendLine("-- Inserta Elementos en la Table Procedures")
@@ -279,12 +279,16 @@ Namespace eBook.DataLayer.InternalBooks
                         Using cmd As New SqlClient.SqlCommand(RtSP.ToString, connection, tran)
                             cmd.ExecuteNonQuery()
                         End Using
+                        tran.Commit()
+                    Catch
+                        tran.Rollback()
+                        Throw
                     Finally
-                        If cnt >= 0 Then tran.Commit() Else tran.Rollback()
                         If connection IsNot Nothing Then connection.Close()
                     End Try
                 End Using
             End If
+            Return True
         End Function
         Public Shared Function UpdateTableShema() As String
             Try
