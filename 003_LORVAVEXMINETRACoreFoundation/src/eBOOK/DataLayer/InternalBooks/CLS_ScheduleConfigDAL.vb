@@ -178,6 +178,8 @@ Public Class CLS_ScheduleConfigDAL
 
             End If
 
+            Return True
+
         Catch ex As Exception
             MessageBox.Show(Global.p.a(112572272) & ex.Message, Global.p.a(112626465), MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
@@ -191,7 +193,7 @@ Public Class CLS_ScheduleConfigDAL
         Dim TableName As String = ClsMaestra.GetHeaderTableName(Global.p.a(112522315))
         If Not String.IsNullOrEmpty(TableName) Then
             Dim SQL As String = String.Format(Global.p.a(112505491), TableName, Global.p.a(112631521), ConfigurationID)
-            Return SqlHelper.ExecuteScalar(SQL, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
+            Return SqlHelper.ExecuteScalar(SQL, Me.ConnectionString)
         End If
 
     End Function
