@@ -334,7 +334,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                     Dim sql As String = String.Format("delete from {0} where CVE_ENC={1}", TableName, Id)
                     ' This call takes its connection string straight from the global
                     ' configuration, not from the ConnectionString property.
-                    Dim ra As Integer = CInt(SqlHelper.ExecuteScalar(sql, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString))
+                    Dim ra As Integer = SqlHelper.ExecuteNonQuery(sql, LORVAVEX.EVRERA.GLOBAL.CONFIG.SystemConnectionString)
 
                     Return ra
                 End If
