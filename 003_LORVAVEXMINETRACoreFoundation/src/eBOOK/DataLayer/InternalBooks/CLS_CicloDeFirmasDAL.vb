@@ -217,7 +217,7 @@ Namespace eBook.DataLayer.InternalBooks
 
         Public Function Delete(ByVal Id As Integer) As Integer
             Dim Query As String = String.Format("DELETE FROM {0} WHERE " & EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Id & " = {1}", hTableName, Id)
-            Return SqlHelper.ExecuteScalar(Query, ConnectionString)
+            Return SqlHelper.ExecuteNonQuery(Query, ConnectionString)
         End Function
 
         ''' <summary>
