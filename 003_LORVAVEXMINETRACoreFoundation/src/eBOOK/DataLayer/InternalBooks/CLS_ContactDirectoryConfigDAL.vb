@@ -103,7 +103,7 @@ Public Class CLS_ContactDirectoryConfigDAL
         ' returned.
         If Not String.IsNullOrEmpty(Tabla) Then
             Dim Query As String = String.Format("DELETE FROM {0} WHERE {1}={2}", Tabla, "CVE_ENC", ConfigurationID)
-            Resultado = SqlHelper.ExecuteScalar(Query, ConnectionString)
+            Resultado = SqlHelper.ExecuteNonQuery(Query, ConnectionString)
         End If
         Return Resultado
     End Function
