@@ -244,7 +244,7 @@ Public Class CLS_SemaphoreConfigDAL
             ' This call uses the global system connection string, not the ConnectionString
             ' property, so a value set on this instance is ignored here. No Try block wraps it,
             ' and when the table name is empty the method returns 0 without running anything.
-            ReturnValue = CType(SqlHelper.ExecuteScalar(SQLQuery, [GLOBAL].CONFIG.SystemConnectionString), Integer)
+            ReturnValue = SqlHelper.ExecuteNonQuery(SQLQuery, [GLOBAL].CONFIG.SystemConnectionString)
         End If
         Return ReturnValue
     End Function
