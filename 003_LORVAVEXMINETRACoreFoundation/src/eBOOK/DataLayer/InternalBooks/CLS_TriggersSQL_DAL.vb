@@ -258,7 +258,7 @@ Public Class CLS_TriggersSQL_DAL
             Dim Exists As Boolean = Not String.IsNullOrEmpty(_TableName)
             If Exists Then
                 _SQL = String.Format("DELETE FROM {0} T WHERE T." & CLS_TriggersSQL_Info.ID_COLUMN & " = {1}", _TableName, Id)
-                _Result = SqlHelper.ExecuteScalar(_SQL, CONFIG.CONN_STRING_BOOK)
+                _Result = SqlHelper.ExecuteNonQuery(_SQL, CONFIG.CONN_STRING_BOOK)
             Else
                 Throw New Exception(String.Format("La informacion de la dependencia {0} no está completa", BookName))
             End If
