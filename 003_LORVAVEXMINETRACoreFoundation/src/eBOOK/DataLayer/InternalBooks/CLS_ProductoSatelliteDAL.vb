@@ -199,7 +199,7 @@ Namespace eBOOK.DataLayer.InternalBooks
         Public Function Delete(ByVal Id As Integer) As Integer
             Try
                 Dim Sql As String = String.Format("DELETE FROM [{0}] WHERE Id = {1}", eBookTableName, Id)
-                Dim affectedRows As Integer = CInt(SqlHelper.ExecuteScalar(Sql, ConnectionString))
+                Dim affectedRows As Integer = SqlHelper.ExecuteNonQuery(Sql, ConnectionString)
 
                 Return affectedRows
             Catch ex As Exception
@@ -341,7 +341,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                 ' changed.
                 Sql.AppendFormat("WHERE SatId = {0} AND OwnerLicenseSerial = '{1}' AND ProjectId = '{2}' ", SateliteInfo.Id, SqlText(License), SqlText(ProjectId))
 
-                Dim affectedRows As Integer = CInt(SqlHelper.ExecuteScalar(Sql.ToString(), [GLOBAL].CONFIG_CORP.DbMinetraConnectionString))
+                Dim affectedRows As Integer = SqlHelper.ExecuteNonQuery(Sql.ToString(), [GLOBAL].CONFIG_CORP.DbMinetraConnectionString)
 
                 Return affectedRows
             Catch ex As Exception
@@ -354,7 +354,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                 Dim Sql As New StringBuilder()
 
                 Sql.AppendFormat("DELETE FROM [{0}] WHERE Id = {1}", BookName, Id)
-                Dim affectedRows As Integer = CInt(SqlHelper.ExecuteScalar(Sql.ToString(), [GLOBAL].CONFIG_CORP.DbMinetraConnectionString))
+                Dim affectedRows As Integer = SqlHelper.ExecuteNonQuery(Sql.ToString(), [GLOBAL].CONFIG_CORP.DbMinetraConnectionString)
 
                 Return affectedRows
             Catch ex As Exception
