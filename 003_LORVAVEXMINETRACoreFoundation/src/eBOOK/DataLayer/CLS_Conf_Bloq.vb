@@ -191,7 +191,7 @@ Namespace eBOOK.DataLayer
                             "',ModuleName='" & sqlEscape(.ModuleName) & _
                             "',IdObjetoObligatorio='" & .IdObjetoObligatorio & _
                             "' WHERE Id=" & .Id & " "
-                        Dim updatedRows As Integer = SqlHelper.ExecuteScalar(strSql, Me.ConnectionString)
+                        Dim updatedRows As Integer = SqlHelper.ExecuteNonQuery(strSql, Me.ConnectionString)
                         result = updatedRows
                     End With
                 End If
@@ -213,7 +213,7 @@ Namespace eBOOK.DataLayer
             Dim result As Integer
             Try
                 Dim strSql As String = "DELETE FROM CL_LIBROS WHERE Id=" & BookId & " "
-                Dim deletedRows As Integer = SqlHelper.ExecuteScalar(strSql, ConnectionString)
+                Dim deletedRows As Integer = SqlHelper.ExecuteNonQuery(strSql, ConnectionString)
                 result = deletedRows
             Catch ex As Exception
                 Dim str As String = "Ocurrio un error al intentar eliminar el registro. Error:" & ex.Message
@@ -250,7 +250,7 @@ Namespace eBOOK.DataLayer
                 'La tabla Header y Detail siempre iran en el mismo orden, por que se obtienen de la misma manera 
                 batch.AppendLine(String.Format("DELETE FROM {0} WHERE IdLibro = {1}", sqlHeader, BookId))
 
-                Dim deletedRows As Integer = Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteScalar(batch.ToString, ConnectionString)
+                Dim deletedRows As Integer = Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteNonQuery(batch.ToString, ConnectionString)
                 result = deletedRows
             Catch ex As Exception
                 Dim str As String = "Ocurrio un error al intentar eliminar el registro. Error:" & ex.Message
