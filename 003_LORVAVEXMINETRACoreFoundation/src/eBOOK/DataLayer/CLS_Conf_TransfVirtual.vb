@@ -407,13 +407,13 @@ Namespace eBOOK.DataLayer
             End Try
         End Function
         ''' <summary>
-        ''' Deletes by the Id column, not by UserId. Returns the scalar result on success and -1 on
+        ''' Deletes by the Id column, not by UserId. Returns the rows deleted on success and -1 on
         ''' any failure.
         ''' </summary>
         Public Function Delete(ByVal ID As Integer) As Integer
             Try
                 Dim sql As String = "DELETE FROM [CPR].[CatConexionesVirtuales] WHERE id=" & CStr(ID)
-                Dim result As Integer = SqlHelper.ExecuteScalar(sql, CONFIG.SystemConnectionString)
+                Dim result As Integer = SqlHelper.ExecuteNonQuery(sql, CONFIG.SystemConnectionString)
                 Return result
             Catch ex As Exception
                 Console.WriteLine("Error al actualizar Configuracion de tabla" & ex.TargetSite.Name & " - " & ex.Message)
