@@ -142,7 +142,7 @@ Namespace eBook.DataLayer
             Try
                 'Delete certain row from the table
                 sqlstr = String.Format("DELETE FROM EBK_File_Field_Attachment WHERE Id= {0}", Id)
-                Dim result As Integer = SqlHelper.ExecuteScalar(sqlstr, Me.ConnectionString)
+                Dim result As Integer = SqlHelper.ExecuteNonQuery(sqlstr, Me.ConnectionString)
                 Return result
             Catch ex As Exception
                 Dim errmsg As String = String.Format("Error in Deleting the data {0}", ex.Message)
@@ -158,7 +158,7 @@ Namespace eBook.DataLayer
             Try
                 'Delete certain row from the table
                 sqlstr = String.Format("DELETE FROM EBK_File_Field_Attachment WHERE  BookId  = {0}   AND  SectionType  = '{1}'   AND  RowId  = {2}   AND  FieldName  = '{3}'", BookId, Replace(SectionType, "'", "''"), RowId, Replace(FieldName, "'", "''"))
-                Dim result As Integer = SqlHelper.ExecuteScalar(sqlstr, Me.ConnectionString)
+                Dim result As Integer = SqlHelper.ExecuteNonQuery(sqlstr, Me.ConnectionString)
                 Return result
             Catch ex As Exception
                 Dim errmsg As String = String.Format("Error in Deleting the data {0}", ex.Message)
