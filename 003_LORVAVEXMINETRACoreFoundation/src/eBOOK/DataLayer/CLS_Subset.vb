@@ -299,7 +299,7 @@ Namespace eBook.DataLayer
             Dim strMaestraTable As String = objMaestra.GetHeaderTableName(Me.BookName)
             If Not String.IsNullOrEmpty(strMaestraTable) Then
                 Dim StrSQL As String = String.Format("update {0} set {1} = 1 where Id = {2}", strMaestraTable, ModEnums.DELETED_FIELD, ConfigurationID)
-                Return SqlHelper.ExecuteScalar(StrSQL, Me.ConnectionString)
+                Return SqlHelper.ExecuteNonQuery(StrSQL, Me.ConnectionString)
             End If
         End Function
 #End Region
@@ -435,7 +435,7 @@ Namespace eBook.DataLayer
             Dim strDetailTable As String = objMaestra.GetDetailTableName(Me.BookName)
             If Not String.IsNullOrEmpty(strDetailTable) Then
                 Dim StrSQL As String = String.Format("delete from {0} where Id = {1}", strDetailTable, ProcessId)
-                Return SqlHelper.ExecuteScalar(StrSQL, Me.ConnectionString)
+                Return SqlHelper.ExecuteNonQuery(StrSQL, Me.ConnectionString)
             End If
         End Function
         ''' <summary>
