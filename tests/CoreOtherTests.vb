@@ -334,7 +334,7 @@ Public Class CoreOtherDatabaseTests
         Assert.Equal("DIAS_AGUINALDO", Found(0).VariableName)
         Assert.Equal("Días de aguinaldo d'ley", Found(0).Description)
         Assert.Equal(1, Variables.GetSimpleHelpTable("S").Rows.Count)
-        Variables.Delete(Variable)
+        Assert.Equal(1, Variables.Delete(Variable))
         Assert.Null(Variables.findBy(New Welravia.EntityObjects.CLS_ModuleVariablesInfo With {.ModuleName = "NOMINA"}))
         Dim Catalog As New Welravia.DataLayer.CLS_SESS_VARS_CAT With {.Module_Name = "NOMINA", .Var_Name = "DIAS_AGUINALDO", .Var_Desc = "Días de aguinaldo d'ley", .Var_Type = "Entero", .Var_Mode = "S"}
         Catalog.Insert()

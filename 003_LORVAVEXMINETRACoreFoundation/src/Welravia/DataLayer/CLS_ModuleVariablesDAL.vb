@@ -56,7 +56,7 @@ Public Class CLS_ModuleVariablesDAL
                                             "Mode=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.Mode) & "'" & " " &
                                             "WHERE ModuleName=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.ModuleName) & "'" &
                                             " AND VariableName=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.VariableName) & "'"
-            Dim i As Integer = CInt(LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(sqlstring, [GLOBAL].CONFIG.WelraviaConnectionString))
+            Dim i As Integer = LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteNonQuery(sqlstring, [GLOBAL].CONFIG.WelraviaConnectionString)
             Return i
         Catch ex As Exception
             Console.WriteLine(" Error GFM.DAL.CLS_ModuleVariablesDAL.Update -> " & ex.TargetSite.Name & " : " & ex.Message)
@@ -69,7 +69,7 @@ Public Class CLS_ModuleVariablesDAL
             ' Removes only rows matching both ModuleName and VariableName. Any exception gives -1.
             sqlstring = "DELETE NOMINA65 WHERE ModuleName=" & "'" & Funciones.sqlEscape(ModuleVarianlesInfo.ModuleName) & "'" & " AND " &
                                                "VariableName=" & "'" & Funciones.sqlEscape(ModuleVarianlesInfo.VariableName) & "'"
-            Dim i As Integer = CInt(LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(sqlstring, [GLOBAL].CONFIG.WelraviaConnectionString))
+            Dim i As Integer = LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteNonQuery(sqlstring, [GLOBAL].CONFIG.WelraviaConnectionString)
             Return i
         Catch ex As Exception
             Console.WriteLine(" Error GFM.DAL.CLS_ModuleVariablesDAL.Delete -> " & ex.TargetSite.Name & " : " & ex.Message)
