@@ -110,7 +110,7 @@ Public Class CLS_FILE01
                                             Funciones.sqlEscape(.ProgramCode),
                                             .Id)
 
-                    Dim OptionId As Integer = SqlHelper.ExecuteScalar(sql, ConnectionString)
+                    Dim OptionId As Integer = SqlHelper.ExecuteNonQuery(sql, ConnectionString)
 
                     If OptionId > 0 Then
                         If (.Icon IsNot Nothing AndAlso .Icon.Length > 0) OrElse (.FileData IsNot Nothing AndAlso .FileData.Length > 0) Then
@@ -145,7 +145,7 @@ Public Class CLS_FILE01
         Try
             If MenuOption IsNot Nothing Then
                 Dim sql = String.Format("delete from Opciones_Menu where Id = {0}", MenuOption.Id)
-                Dim OptionId As Integer = SQLDisconectedSchema.ExecuteScalar(sql, ConnectionString)
+                Dim OptionId As Integer = SQLDisconectedSchema.ExecuteNonQuery(sql, ConnectionString)
 
                 Return OptionId
             Else
