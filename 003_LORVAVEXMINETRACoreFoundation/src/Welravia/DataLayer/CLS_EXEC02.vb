@@ -57,7 +57,7 @@ Public Class CLS_EXEC02
             ' All three columns are overwritten, so empty properties on ExeConfig clear the stored
             ' values. The row is chosen by Id alone.
             Dim sSql As String = String.Format("UPDATE EJ_CTEXECONF SET EXEC_TYPE='{0}', EXEC_PATH='{1}', EXEC_ICON='{2}' WHERE ID={3}", PROCNASA.Funciones.sqlEscape(ExeConfig.OptionType), PROCNASA.Funciones.sqlEscape(ExeConfig.Path), PROCNASA.Funciones.sqlEscape(ExeConfig.Icon), ExeConfig.Id)
-            Return CInt(SQL.SQLDisconectedSchema.ExecuteScalar(sSql, _connectionString))
+            Return SQL.SQLDisconectedSchema.ExecuteNonQuery(sSql, _connectionString)
         Catch ex As Exception
             Dim msg As String = String.Format("Error update {0}", ex.Message)
             Console.WriteLine(msg)
@@ -69,7 +69,7 @@ Public Class CLS_EXEC02
         Try
             If ExeConfig Is Nothing Then Throw New Exception("El parámetro 'ExeConfig' no debe ser Nulo")
             Dim sSql As String = String.Format("DELETE FROM EJ_CTEXECONF WHERE ID={0}", ExeConfig.Id)
-            Return CInt(SQL.SQLDisconectedSchema.ExecuteScalar(sSql, _connectionString))
+            Return SQL.SQLDisconectedSchema.ExecuteNonQuery(sSql, _connectionString)
         Catch ex As Exception
             Dim msg As String = String.Format("Error al eliminar el registro {0}", ex.Message)
             Console.WriteLine(msg)
