@@ -60,7 +60,7 @@ Public Class CLS_NOTAS
         Try
             Dim Sql As String = "Update Notas set Nota=N'" & ModFunciones.sqlEscape(_Nota) & "' Where TabName = '" & Replace(_TabName, "'", "''") & "' and Num_doc=" & _Num_Doc & ""
             Dim res As Integer
-            res = DataAccess.SqlHelper.ExecuteScalar(Sql, [GLOBAL].CONFIG.SystemConnectionString)
+            res = DataAccess.SqlHelper.ExecuteNonQuery(Sql, [GLOBAL].CONFIG.SystemConnectionString)
             Return res
         Catch ex As Exception
             Console.WriteLine("Error en la función" & ex.TargetSite.Name & " Descripción: " & ex.Message)
