@@ -125,7 +125,7 @@ Namespace eBOOK.DataLayer
               " WHERE Cve_Doc = " & m_cve_doc
 
 
-            Update = CInt(SqlHelper.ExecuteScalar(strSQL, ConnString))
+            Update = SqlHelper.ExecuteNonQuery(strSQL, ConnString)
         End Function
 
         Public Function Delete() As Integer
