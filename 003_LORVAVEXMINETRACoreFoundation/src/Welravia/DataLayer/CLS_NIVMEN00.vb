@@ -91,7 +91,7 @@ Public Class CLS_NIVMEN00
                 Throw New Exception("Object isn't instantiated.")
             End If
 
-            Return SQLDisconectedSchema.ExecuteScalar(Sql, ConnectionString)
+            Return SQLDisconectedSchema.ExecuteNonQuery(Sql, ConnectionString)
         Catch ex As Exception
             Dim Str As String
             Str = String.Format("Error {0}", ex.Message)
