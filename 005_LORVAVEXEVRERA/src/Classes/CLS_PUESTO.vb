@@ -186,7 +186,7 @@ Partial Public Class CLS_PUESTO
             ' Retirement is logical: ESTATUS=2 keeps the row, and every list query here filters it
             ' out with ESTATUS!=2.
             SQL.AppendLine(String.Format("UPDATE SITI_PUESTOS SET ESTATUS=2 WHERE ID={0}", Me.ID))
-            Return SqlHelper.ExecuteScalar(SQL.ToString(), CONFIG.CONN_STRING_PASS)
+            Return SqlHelper.ExecuteNonQuery(SQL.ToString(), CONFIG.CONN_STRING_PASS)
         Catch ex As Exception
             MessageBox.Show("Error al Borrar puesto" + vbCrLf + ex.Message)
         End Try
