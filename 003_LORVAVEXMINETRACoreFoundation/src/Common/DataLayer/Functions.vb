@@ -73,7 +73,7 @@ Namespace Common.DataLayer
                     If drResult IsNot Nothing AndAlso drResult.Rows.Count > 0 Then
                         filteredResult = New DataTable
                         For Each dataRowColumn As DataRow In drResult.Rows
-                            filteredResult.Columns.Add(If(filteredResult.Columns.Cast(Of DataColumn)().Any(Function(c) c.ColumnName = dataRowColumn("ColumnName").ToString), String.Empty, dataRowColumn("ColumnName").ToString), System.Type.GetType(dataRowColumn("DataType").ToString))
+                            filteredResult.Columns.Add(DataAccess.SQL.SQLDisconectedSchema.ResultColumnName(filteredResult, dataRowColumn("ColumnName").ToString), System.Type.GetType(dataRowColumn("DataType").ToString))
                         Next
                     Else
                         Throw New Exception("The result don't have columns information")
@@ -132,7 +132,7 @@ Namespace Common.DataLayer
                     If drResult IsNot Nothing AndAlso drResult.Rows.Count > 0 Then
                         filteredResult = New DataTable
                         For Each dataRowColumn As DataRow In drResult.Rows
-                            filteredResult.Columns.Add(If(filteredResult.Columns.Cast(Of DataColumn)().Any(Function(c) c.ColumnName = dataRowColumn("ColumnName").ToString), String.Empty, dataRowColumn("ColumnName").ToString), System.Type.GetType(dataRowColumn("DataType").ToString))
+                            filteredResult.Columns.Add(DataAccess.SQL.SQLDisconectedSchema.ResultColumnName(filteredResult, dataRowColumn("ColumnName").ToString), System.Type.GetType(dataRowColumn("DataType").ToString))
                         Next
                     Else
                         Throw New Exception("The result don't have columns information")

@@ -32,7 +32,7 @@ Namespace Common.DataLayer.DataAccess.SQL
                     If Not dtSchema Is Nothing AndAlso dtSchema.Rows.Count > 0 Then
                         dtreturn = New DataTable
                         For Each rowSchema In dtSchema.Rows
-                            dtreturn.Columns.Add(If(dtreturn.Columns.Cast(Of DataColumn)().Any(Function(c) c.ColumnName = rowSchema("ColumnName").ToString()), String.Empty, rowSchema("ColumnName").ToString()), System.Type.GetType(rowSchema("DataType").ToString()))
+                            dtreturn.Columns.Add(ResultColumnName(dtreturn, rowSchema("ColumnName").ToString()), System.Type.GetType(rowSchema("DataType").ToString()))
                         Next
                     Else
                         Throw New Exception("LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteDatatable: The schema table retrieved does not contains any field definitions")
@@ -101,7 +101,7 @@ Namespace Common.DataLayer.DataAccess.SQL
                     If Not dtSchema Is Nothing AndAlso dtSchema.Rows.Count > 0 Then
                         dtreturn = New DataTable
                         For Each rowSchema In dtSchema.Rows
-                            dtreturn.Columns.Add(If(dtreturn.Columns.Cast(Of DataColumn)().Any(Function(c) c.ColumnName = rowSchema("ColumnName").ToString()), String.Empty, rowSchema("ColumnName").ToString()), System.Type.GetType(rowSchema("DataType").ToString()))
+                            dtreturn.Columns.Add(ResultColumnName(dtreturn, rowSchema("ColumnName").ToString()), System.Type.GetType(rowSchema("DataType").ToString()))
                         Next
                     Else
                         Throw New Exception("LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteDatatable: The schema table retrieved does not contains any field definitions")
@@ -327,7 +327,7 @@ Namespace Common.DataLayer.DataAccess.SQL
                     If (IsValidReader) Then
                         dtreturn = New DataTable
                         For Each rowSchema As DataRow In dt.Rows
-                            dtreturn.Columns.Add(If(dtreturn.Columns.Cast(Of DataColumn)().Any(Function(c) c.ColumnName = rowSchema("ColumnName").ToString()), String.Empty, rowSchema("ColumnName").ToString()), System.Type.GetType(rowSchema("DataType").ToString()))
+                            dtreturn.Columns.Add(ResultColumnName(dtreturn, rowSchema("ColumnName").ToString()), System.Type.GetType(rowSchema("DataType").ToString()))
                         Next
                     Else
                         Throw New Exception("LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteDatatable: The schema table retrieved does not contains any field definitions")
@@ -413,6 +413,12 @@ Namespace Common.DataLayer.DataAccess.SQL
         ''' <summary>
         ''' Determines wether the required table exists in the current database
         ''' </summary>
+        ''' <summary>The name a result column is added under: an exact repeat of a name already in the table
+        ''' gets an empty name, which Columns.Add turns into Column1, Column2 and so on.</summary>
+        Friend Shared Function ResultColumnName(ByVal Table As DataTable, ByVal ColumnName As String) As String
+            Return If(Table.Columns.Cast(Of DataColumn)().Any(Function(c) c.ColumnName = ColumnName), String.Empty, ColumnName)
+        End Function
+
         Public Shared Function TableExists(ByVal Tablename As String, ByVal ConnectionString As String) As Boolean
             Try
                 Dim Query As New StringBuilder
