@@ -89,20 +89,21 @@ Namespace eBOOK.DataLayer.InternalBooks
                             usuario = gUsuario.Iniciales
                         End If
                         If (Not filtro.Trim() = String.Empty AndAlso Not templateid.Trim() = String.Empty) Then
-                            Consulta = "InsertCFG_TemplateFilters"
+                            Consulta = String.Empty
                             Consulta &= "('" & filtro & "', '" & usuario & "', " & Me.TemplateId & ",'"
                             Consulta &= Funciones.sqlEscape(Left(Me.FilterSelection, 4000)) & "', '" & Funciones.sqlEscape(Left(Me.FilterDescription, 1000)) & "', "
-                            Consulta &= IIf(Me.ModifiedQuery, "TRUE", "FALSE") & "), " & Chr(13) & Chr(10) & Chr(13)
+                            Consulta &= IIf(Me.ModifiedQuery, "TRUE", "FALSE") & ")" & Chr(13) & Chr(10)
                             If (Me.FilterCollection IsNot Nothing AndAlso Me.FilterCollection.Count > 0) Then
                                 Dim detalle As CLS_TemplateFilters_Detail
                                 For Each d As CLS_TemplateFilters_Detail In Me.FilterCollection
                                     If (Not d Is Nothing) Then
                                         detalle = d
-                                        Consulta &= "('" & templateid & "', '" & usuario & "', '" & Funciones.sqlEscape(detalle.VariableName) & "', '" & Funciones.sqlEscape(detalle.Concatena) &
+                                        Consulta &= ";" & Chr(13) & Chr(10) & "INSERT INTO CFG_TemplateFilters_Detail (FILTER_ID, LASTUSER, TEMPLATE_ID, VARIABLE_NAME, CONCATENA, FIELD_DESCRIPTION, FIELD_NAME, FIELD_BOOKTYPE, SECTION_TYPE, OPERATOR, DEFVALUE, ASK, ENVIRONMENT_VARIABLE, FIELD_HELP_ID, OBLIGATORIO) VALUES " &
+                                            "('" & filtro & "', '" & usuario & "', " & Me.TemplateId & ", '" & Funciones.sqlEscape(detalle.VariableName) & "', '" & Funciones.sqlEscape(detalle.Concatena) &
                                             "', '" & Funciones.sqlEscape(detalle.FieldDescription) & "', '" & Funciones.sqlEscape(detalle.FieldName) & "', '" & Funciones.sqlEscape(detalle.FieldBookType) & "', '" &
                                             Funciones.sqlEscape(detalle.SectionType) & "', '" & Funciones.sqlEscape(detalle.Operator) & "', '" & Funciones.sqlEscape(detalle.DefValue) & "', " &
                                             IIf(detalle.Ask, "TRUE", "FALSE") & ", " & detalle.EnvironmentVariable & ", " & detalle.FieldHelpId &
-                                            ", " & IIf(detalle.Obligatorio, "TRUE", "FALSE") & "), " & Chr(13)
+                                            ", " & IIf(detalle.Obligatorio, "TRUE", "FALSE") & ")" & Chr(13)
                                         detalle = Nothing
                                     End If
                                 Next
@@ -153,19 +154,21 @@ Namespace eBOOK.DataLayer.InternalBooks
                             Consulta = "INSERT INTO CFG_TemplateFilters_Backup (BCK_ID, FILTER_ID, BKP_LASTUSER, TEMPLATE_ID, FILTER_SELECTION, FILTER_DESCRIPTION, MODIFIED_QUERY)" +
                                 " SELECT '" + filtro + "', FILTER_ID, LASTUSER, TEMPLATE_ID, FILTER_SELECTION, FILTER_DESCRIPTION, MODIFIED_QUERY FROM" +
                                 " CFG_TemplateFilters  WHERE FILTER_ID = " + CStr(System.Math.Abs(FilterId)) + ";" 'Bloque de inserción de Copia de Seguridad
-                            Consulta &= "UPDATE CFG_TemplateFilters SET LASTUSER = '" & filtro & "', FILTER_SELECTION = '" & usuario & "'," &
-                                " TEMPLATE_ID = " & CStr(FilterId) & ", FILTER_SELECTION = '" & Funciones.sqlEscape(Left(Me.FilterSelection, 4000)) & "', MODIFIED_QUERY = " &
+                            Consulta &= "UPDATE CFG_TemplateFilters SET LASTUSER = '" & usuario & "', FILTER_DESCRIPTION = '" & Funciones.sqlEscape(Left(Me.FilterDescription, 1000)) & "'," &
+                                " TEMPLATE_ID = " & CStr(Me.TemplateId) & ", FILTER_SELECTION = '" & Funciones.sqlEscape(Left(Me.FilterSelection, 4000)) & "', MODIFIED_QUERY = " &
                                 IIf(Me.ModifiedQuery, "TRUE", "FALSE") & " WHERE FILTER_ID = " & Math.Abs(FilterId) & ";" & Chr(13) & Chr(10) & Chr(13) 'Bloque de Actualización de la Configuracion del Filtro
                             Consulta += "INSERT INTO CFG_TemplateFilters_Detail_Backup (BCK_ID, FILTER_ID, BKP_LASTUSER, TEMPLATE_ID, VARIABLE_NAME, CONCATENA, FIELD_DESCRIPTION, FIELD_NAME, FIELD_BOOKTYPE, " +
                                 " SECTION_TYPE, OPERATOR, DEFVALUE, ASK, ENVIRONMENT_VARIABLE, FIELD_HELP_ID, OBLIGATORIO) SELECT '" + templateid + "', FILTER_ID, LASTUSER, " +
                                 " TEMPLATE_ID, VARIABLE_NAME, CONCATENA, FIELD_DESCRIPTION, FIELD_NAME, FIELD_BOOKTYPE, SECTION_TYPE, OPERATOR, DEFVALUE, ASK, ENVIRONMENT_VARIABLE, " +
                                 " FIELD_HELP_ID, OBLIGATORIO FROM CFG_TemplateFilters_Detail WHERE FILTER_ID = " + CStr(Math.Abs(FilterId)) + ";" 'Inserta en la copia de seguridad de los detalles de Filtro
+                            Consulta &= "DELETE FROM CFG_TemplateFilters_Detail WHERE FILTER_ID = " & CStr(Math.Abs(FilterId)) & ";" & Chr(13) & Chr(10)
                             If (Me.FilterCollection IsNot Nothing AndAlso Me.FilterCollection.Count > 0) Then
                                 Dim detalle As CLS_TemplateFilters_Detail
                                 For Each d As CLS_TemplateFilters_Detail In Me.FilterCollection
                                     If (Not d Is Nothing) Then
                                         detalle = d
-                                        Consulta &= "('" & templateid & "', " & CStr(System.Math.Abs(FilterId)) & ", '" & usuario & "', '" &
+                                        Consulta &= "INSERT INTO CFG_TemplateFilters_Detail (FILTER_ID, LASTUSER, TEMPLATE_ID, VARIABLE_NAME, CONCATENA, FIELD_DESCRIPTION, FIELD_NAME, FIELD_BOOKTYPE, SECTION_TYPE, OPERATOR, DEFVALUE, ASK, ENVIRONMENT_VARIABLE, FIELD_HELP_ID, OBLIGATORIO) VALUES " &
+                                            "(" & CStr(System.Math.Abs(FilterId)) & ", '" & usuario & "', " & CStr(Me.TemplateId) & ", '" &
                                             Funciones.sqlEscape(detalle.VariableName) & "', '" &
                                             Funciones.sqlEscape(detalle.Concatena) & "', '" &
                                             Funciones.sqlEscape(detalle.FieldDescription) & "', '" &
@@ -177,14 +180,13 @@ Namespace eBOOK.DataLayer.InternalBooks
                                             IIf(detalle.Ask, "TRUE", "FALSE") & ", " &
                                             detalle.EnvironmentVariable & ", " &
                                             detalle.FieldHelpId & "," &
-                                            IIf(detalle.Obligatorio, "TRUE", "FALSE") & "), " & Chr(13)
+                                            IIf(detalle.Obligatorio, "TRUE", "FALSE") & ");" & Chr(13)
                                         detalle = Nothing
                                     End If
                                 Next
                             End If
                             'Ejecuta la consulta y obtiene el resultado (1=OK ; 0=KO)
                             Consulta += Chr(13) + Chr(10) + "SELECT @@ROWCOUNT;" + Chr(13) + Chr(10)
-                            Consulta = "INSERT INTO CFG_TemplateFilters (FILTER_ID, LASTUSER, TEMPLATE_ID, FILTER_SELECTION, FILTER_DESCRIPTION, MODIFIED_QUERY) VALUES " + Consulta + Chr(13) + Chr(10)
                             ID = SqlHelper.ExecuteScalar(Consulta, [GLOBAL].CONFIG.SystemConnectionString)
                         Else
                             Console.WriteLine("Credenciales no válidas")
@@ -227,6 +229,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                 End If
             Catch ex As Exception
                 Console.WriteLine("Error al cargar el filtro especificado('" + ex.TargetSite.Name + "'): " + ex.Message)
+                Throw
             End Try
         End Sub
 
@@ -406,7 +409,7 @@ Namespace eBOOK.DataLayer.InternalBooks
             Try
                 Dim encHeaderTablename As String = Functions.GetHeaderTableName(bookName)
                 If Not String.IsNullOrEmpty(encHeaderTablename) Then
-                    Dim strQuery As String = "SELECT * FROM " + encHeaderTablename + " WHERE TEMPLATE_ID = " + CStr(TemplateId) + "  AND (GLOBAL=TRUE OR area_id = " + CStr(TemplateId) + " AND FILTER_ID ='" & CStr(FilterId) & "'"
+                    Dim strQuery As String = "SELECT * FROM " + encHeaderTablename + " WHERE TEMPLATE_ID = " + CStr(TemplateId) + "  AND (GLOBAL=TRUE OR area_id = " + CStr(TemplateId) + ") AND FILTER_ID ='" & CStr(FilterId) & "'"
                     ' EJECUTA LA CONSULTA Y OBTIENE EL RESULTADO (1=OK ; 0=KO)
                     Dim int_results As Integer = SqlHelper.ExecuteScalar(strQuery, [GLOBAL].CONFIG.CONN_STRING_BOOK)
                     If int_results > 0 Then
@@ -447,9 +450,9 @@ Namespace eBOOK.DataLayer.InternalBooks
                         'SOLO SI SON DISTINTOS LAS DESCRIPCIONES DE LOS FILTROS RECIBIDOS como parámetro en la cabecera del método
                         If (CnfgFilter.FilterDescription.Trim.ToUpper() <> slcFilter.FilterDescription.Trim.ToUpper()) Then
                             If (strSelected.Trim = String.Empty) Then
-                                strSelected = strSelected + "AND ( DESCRIPTION = '" + Funciones.sqlEscape(CnfgFilter.FilterDescription) + "'"
+                                strSelected = strSelected + "AND ( FILTER_DESCRIPTION = '" + Funciones.sqlEscape(CnfgFilter.FilterDescription) + "'"
                             Else
-                                strSelected = strSelected + " OR DESCRIPTION = '" + Funciones.sqlEscape(CnfgFilter.FilterDescription) + "'"
+                                strSelected = strSelected + " OR FILTER_DESCRIPTION = '" + Funciones.sqlEscape(CnfgFilter.FilterDescription) + "'"
                             End If
                         End If
                         'La condición en el Where se mantiene si es un filtro diferente
@@ -490,13 +493,13 @@ Namespace eBOOK.DataLayer.InternalBooks
                         CnfgFilter = Nothing 'libera la variable
 
                         If (strSelected.Trim() <> String.Empty) Then
-                            strSelected = ")" + strSelected + ")"
+                            strSelected = strSelected + ")"
                         Else
                             strSelected = " AND ( 1=2 )"
                         End If
 
                         'Contruye la instrucción para ejecutar y la ejecuta 
-                        Dim strSQL = "GetCFG_Filters" + encHeaderTablename + strSelected
+                        Dim strSQL = "SELECT * FROM " + encHeaderTablename + " WHERE 1=1 " + strSelected
                         dtbFilters = SqlHelper.ExecuteDatatable(strSQL, [GLOBAL].CONFIG.SystemConnectionString)
                         If (Not dtbFilters Is Nothing AndAlso dtbFilters.Rows.Count > 0) Then
 
