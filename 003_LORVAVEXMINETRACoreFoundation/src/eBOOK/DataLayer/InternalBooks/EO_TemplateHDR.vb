@@ -200,7 +200,7 @@ Namespace eBook.DataLayer.InternalBooks
                         End If
 
                         ' Rows come back ordered by pgOrder.
-                        Dim sql As String = String.Format("SELECT * FROM {0} WHERE 1=1 {1} ORDER BY {2}", TableName, SqlWhere.ToString(), "pgOrder")
+                        Dim sql As String = String.Format("SELECT * FROM {0} WHERE 1=1 {1} 1=1 ORDER BY {2}", TableName, SqlWhere.ToString(), "pgOrder")
 
                         Dim dt As DataTable = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(sql, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
 
