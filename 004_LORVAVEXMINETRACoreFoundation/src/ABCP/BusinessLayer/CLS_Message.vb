@@ -104,6 +104,7 @@ Namespace ABCP.BusinessLayer
                                                FlagInfo.InitialDate, _
                                                FlagInfo.FinalDate, _
                                                FlagInfo.Ubicacion)
+          Return True
         End If
       End If
     End Function
