@@ -139,6 +139,7 @@ Namespace CRM.BusinessLayer
                 HotelList = CLS_HotelBAL.FindBy(New CLS_HotelInfo)
                 HasHotels = HotelList IsNot Nothing AndAlso HotelList.Count > 0
                 If Not HasHotels Then Exit Function
+                IsOk = True
                 For Each Hotel In HotelList
                     ' This is yesterday relative to the current moment, so the time of day is
                     ' kept.
@@ -152,6 +153,7 @@ Namespace CRM.BusinessLayer
                     ' An alert goes out when yesterday has no report or its first report has
                     ' HasError set. Any later reports in the list are not checked.
                     If ReportList Is Nothing OrElse ReportList.Count = 0 OrElse ReportList(0).HasError = True Then
+                        IsOk = False
                         Subject = String.Format("Replicación de información del hotel: {0}", Hotel.Name)
                         Body = String.Format("No fue posible replicar la información de la fecha {0}", ActualDate.ToShortDateString)
                         ' Addresses are comma-separated. Each one is trimmed, and empty or invalid
