@@ -14,7 +14,7 @@ Public Class RPT_Sinf_AuxiliarDeCuentasMesDeptoNiv0670
 ''' </summary>
 Public Overrides Property ResourceName() As String
     Get
-		Return "RPT_Sinf_AuxiliarDeCuentasMesDeptoNiv0675.rpt"
+		Return "RPT_Sinf_AuxiliarDeCuentasMesDeptoNiv0670.rpt"
 	End Get
 	Set(ByVal value As String)
 		' Do nothing
@@ -32,7 +32,7 @@ End Property
 
 Public Overrides Property FullResourceName() As String
     Get
-		Return "FinancieroConsolidadoCorporativo.RPT_Sinf_AuxiliarDeCuentasMesDeptoNiv0675.rpt"
+		Return "FinancieroConsolidadoCorporativo.RPT_Sinf_AuxiliarDeCuentasMesDeptoNiv0670.rpt"
 	End Get
 	Set(ByVal value As String)
 		' Do nothing
