@@ -147,7 +147,8 @@ Public Class CoreOtherDatabaseTests
     ''' their fields. CreateMenuItem grants each new item to the level-1 users, whom it looks up through ABCP CLS_User
     ''' (hidden SQL): on its own transaction that failure rolls the item back, so the items are made inside the
     ''' shared transactions of EVRERA's CLS_CHKConnections, which CreateMenuItem joins and where the failure is only
-    ''' logged. The screening tree lists none of them (no G code, no option file).
+    ''' logged. The screening tree lists none of them (no G code, no option file). An item is deleted once: deleting
+    ''' it again answers False.
     ''' </summary>
     <Fact>
     Public Sub MenuItemsAreCreatedUnderTheirParentWithTheNextCode()
@@ -174,6 +175,8 @@ Public Class CoreOtherDatabaseTests
         Assert.Equal("Facturas d'Oaxaca", Item.Description)
         Assert.Equal("VTA", Item.ProgramCode)
         Assert.Equal(0, Menu.GetTreeMenuTable().Rows.Count)
+        Assert.True(Menu.Delete(Facturas))
+        Assert.False(Menu.Delete(Facturas))
     End Sub
 
     ''' <summary>

@@ -153,7 +153,7 @@ Public Class CLS_NIVMEN00
                 ' The entry itself is deleted only when the child query returned a table. If it
                 ' returned Nothing, nothing is deleted.
                 Sql = String.Format("delete from NIVMEN00 where id={0}", MenuId)
-                SqlHelper.ExecuteNonQuery(Sql, ConnectionString)
+                Return SqlHelper.ExecuteNonQuery(Sql, ConnectionString)
             End If
         Catch ex As Exception
             Dim Str As String

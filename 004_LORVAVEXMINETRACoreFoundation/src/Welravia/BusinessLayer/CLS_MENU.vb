@@ -57,7 +57,7 @@ Namespace Welravia.BusinessLayer
         ''' <remarks></remarks>
         Public Function Delete(ByVal Id As Integer) As Boolean
             Dim ok As Integer = ed.Delete(Id)
-            Return True
+            Return ok <> 0
         End Function
         ''' <summary>
         ''' Obtiene los Objetos de Negocios con los parametros suminestrados a traves del objeto Menu
