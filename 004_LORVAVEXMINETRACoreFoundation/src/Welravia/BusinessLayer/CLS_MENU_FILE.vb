@@ -41,6 +41,7 @@ Namespace Welravia.BusinessLayer
 
         Public Sub New(ByVal ConnectionString As String)
             Me.ObjDataLayer = New CLS_FILE01(ConnectionString)
+            Me._ConnectionString = ConnectionString
         End Sub
 
         ''' <summary>
