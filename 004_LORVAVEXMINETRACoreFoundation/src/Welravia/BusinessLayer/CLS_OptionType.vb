@@ -38,11 +38,12 @@ Namespace Welravia.BusinessLayer
         End Sub
 
         ''' <summary>
-        ''' The connection string is passed only to the data layer. The ConnectionString property
-        ''' keeps its own value, which only its setter changes.
+        ''' The connection string is passed to the data layer and kept as the value of the
+        ''' ConnectionString property.
         ''' </summary>
         Public Sub New(ByVal ConnectionString As String)
             Me.ObjDataLayer = New CLS_EXEC02(ConnectionString)
+            Me._ConnectionString = ConnectionString
         End Sub
 
         ''' <summary>
