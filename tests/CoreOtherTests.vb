@@ -385,7 +385,7 @@ Public Class CoreOtherDatabaseTests
             [GLOBAL].gUsuario = New Classes.CLS_USUARIO With {.Iniciales = "ALO"}
             Dim Tasks As New Welravia.BusinessLayer.CLS_TaskList With {.Code = "CIERRE", .Name = "Cierre de mes", .Description = "Pasos del cierre"}
             Tasks.ListDetail = New List(Of Welravia.EntityObjects.CLS_TaskItemInfo) From {
-                New Welravia.EntityObjects.CLS_TaskItemInfo With {.ItemDescription = "Respaldo", .ItemParam = "respaldo.exe", .ItemTypeId = 1},
+                New Welravia.EntityObjects.CLS_TaskItemInfo With {.ItemDescription = "Respaldo", .ItemParam = "respaldo.exe", .ItemTypeId = 1, .NextItemSucc = 2, .OutputVariables = "total"},
                 New Welravia.EntityObjects.CLS_TaskItemInfo With {.ItemDescription = "Pólizas", .ItemParam = "polizas.exe", .ItemTypeId = 1}}
             Dim Id As Integer = Tasks.SaveTaskList()
             Assert.True(Id > 0)
@@ -394,6 +394,12 @@ Public Class CoreOtherDatabaseTests
             Assert.Equal({"Respaldo", "Pólizas"}, Loaded.ItemDesc)
             Assert.Equal({1, 2}, Loaded.ListDetail.Select(Function(i) i.ItemOrder).ToArray())
             Assert.Equal("polizas.exe", Loaded.ListDetail(1).ItemParam)
+            ' Saving the loaded list again keeps its items once, with their jumps and output variables.
+            Loaded.UpdateTaskList()
+            Assert.Equal(2, Loaded.ListDetail.Count)
+            Dim Updated As New Welravia.BusinessLayer.CLS_TaskList(Id)
+            Assert.Equal({2, 0}, Updated.NextItemSucc)
+            Assert.Equal("total", Updated.ItemPostProc(0))
         Finally
             [GLOBAL].gUsuario = PreviousUser
         End Try

@@ -521,6 +521,7 @@ Public Class CLS_TaskList
                         _taskDetail_DAL.Delete(currentItem.TaskListId, currentItem.ItemOrder)
                     End If
                 Next
+                Me.ListDetail.Clear()
             End If
 
             ' Insert new Task list items
@@ -542,6 +543,15 @@ Public Class CLS_TaskList
                     .ItemParam = Me.ItemParams(i)
                     .ItemOrder = (i + 1)
                     .InputVariables = Me.ItemPreProc(i)
+                    If Me.NextItemSucc IsNot Nothing AndAlso i < Me.NextItemSucc.Length Then
+                        .NextItemSucc = Me.NextItemSucc(i)
+                    End If
+                    If Me.NextItemFail IsNot Nothing AndAlso i < Me.NextItemFail.Length Then
+                        .NextItemFail = Me.NextItemFail(i)
+                    End If
+                    If Me.ItemPostProc IsNot Nothing AndAlso i < Me.ItemPostProc.Length Then
+                        .OutputVariables = Me.ItemPostProc(i)
+                    End If
 
                 End With
 
@@ -693,8 +703,8 @@ Public Class CLS_TaskList
                 Return Me._taskDetail_DAL.Update(oDet)
             Else
                 ' The arguments are filled in the order the message names them, so the first
-                ' placeholder gets itemOrder and the second gets Me.Id.
-                Throw New Exception(String.Format("No existe el item de la tarea lista {0} con orden {1}", itemOrder, Me.Id))
+                ' placeholder gets Me.Id and the second gets itemOrder.
+                Throw New Exception(String.Format("No existe el item de la tarea lista {0} con orden {1}", Me.Id, itemOrder))
             End If
         Catch ex As Exception
             Dim strError As String = String.Format("Ocurrió un error al salvar la declaración de variables iniciales: {0}.", ex.Message)
@@ -869,7 +879,7 @@ Public Class CLS_TaskList
 
                         End If
                     Next i
-                    Pre_ProcessTask_Item = i
+                    Pre_ProcessTask_Item = i - 1
                 Else
                     'return error condition
 
@@ -1208,23 +1218,22 @@ Public Class CLS_TaskList
             'Retrieve the List
             cat_vars = CLS_SESS_VARS_CAT.findBy(New CLS_SESS_VARS_CAT())
 
+            ' Set the structure of a DataTable to be return to the caller
+            oTable = New DataTable()
+
+            With oTable
+                .Columns.Add("Code", GetType(Integer))
+                .Columns.Add("Module", GetType(String))
+                .Columns.Add("Name", GetType(String))
+                .Columns.Add("Descripction", GetType(String))
+                .Columns.Add("Type", GetType(String))
+                .Columns.Add("Creation Date", GetType(DateTime))
+                .Columns.Add("Variable Mode", GetType(String))
+            End With
+
             ' Test if there is at least one row
 
             If Not (cat_vars Is Nothing) AndAlso cat_vars.Length > 0 Then
-
-                ' Set the structure of a DataTable to be return to the caller
-                oTable = New DataTable()
-
-                With oTable
-                    .Columns.Add("Code", GetType(Integer))
-                    .Columns.Add("Module", GetType(String))
-                    .Columns.Add("Name", GetType(String))
-                    .Columns.Add("Descripction", GetType(String))
-                    .Columns.Add("Type", GetType(String))
-                    .Columns.Add("Creation Date", GetType(DateTime))
-                    .Columns.Add("Variable Mode", GetType(String))
-                End With
-
 
                 'Traverse the vars list and add them to the data Table.
                 For Each record In cat_vars
