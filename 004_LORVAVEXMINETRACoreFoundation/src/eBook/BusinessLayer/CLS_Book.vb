@@ -408,10 +408,11 @@ Namespace eBook.BusinessLayer
                         ol.MandatoryProcess = Book.MandatoryProcess
                         ol.MandatoryParameters = Book.MandatoryParameters
                         ' Save failures here are swallowed so an existing book's id is still
-                        ' returned. The new CLS_Book takes its connection string from
-                        ' [GLOBAL].CONFIG, not from this instance's ConnectionString.
+                        ' returned. The new CLS_Book is given this instance's
+                        ' ConnectionString.
                         Try
                             Dim bookLogic As New CLS_Book()
+                            bookLogic.ConnectionString = _strConnectionString
                             bookLogic.Save(ol)
                         Catch ex As Exception
                         End Try
