@@ -677,6 +677,23 @@ Public Class EbookBooksTests
         For Each Line As DataRow In Read.dtDet.Rows
             Assert.Equal(Read.dtEnc.Rows(0)("CVE_ENC"), Line("CVE_ENC"))
         Next
+
+        ' With no user signed in, a document is saved and deleted too (under the system user).
+        Dim Previous = [GLOBAL].gUsuario
+        Try
+            [GLOBAL].gUsuario = Nothing
+            Dim Unsigned As New CLS_Book_Document(New CLS_Book().GetBook(BookId))
+            Unsigned.dtEnc.Rows.Add(Unsigned.dtEnc.NewRow())
+            Dim Second As Integer = Unsigned.Save()
+            Assert.True(Second > Number)
+            Dim Gone As New CLS_Book_Document(New CLS_Book().GetBook(BookId))
+            Gone.SetNumDocto(Second)
+            Gone.Delete()
+            Gone.SetNumDocto(Second)
+            Assert.Equal(0, Gone.dtEnc.Rows.Count)
+        Finally
+            [GLOBAL].gUsuario = Previous
+        End Try
     End Sub
 
     ' Job 3: rows added to a book's dataset are stored with the book's key and the user, and a dataset opened with a

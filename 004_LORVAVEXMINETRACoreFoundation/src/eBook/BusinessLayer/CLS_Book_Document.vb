@@ -213,8 +213,10 @@ Public Class CLS_Book_Document
             Dim Res As Integer = Me.Update
             Dim Bit As Welravia.BusinessLayer.CLS_Bitacora = New Welravia.BusinessLayer.CLS_Bitacora
             ' NMD is the last positive number found in the header rows, or 0 if none was found.
-            ' gUsuario must be non-null here.
-            Bit.PushBitacora(PROCNASA.GLOBAL.gUsuario.ID, Welravia.EntityObjects.CLS_BitacoraInfo.eType.BOK, String.Format("Deleted due to eBook delete; BookId: {0}", NMD))
+            ' The entry is logged only when gUsuario is set.
+            If Not PROCNASA.GLOBAL.gUsuario Is Nothing Then
+                Bit.PushBitacora(PROCNASA.GLOBAL.gUsuario.ID, Welravia.EntityObjects.CLS_BitacoraInfo.eType.BOK, String.Format("Deleted due to eBook delete; BookId: {0}", NMD))
+            End If
             Return Res
         Catch ex As Exception
             Dim Message As String = "(CLS_Book_Document.Delete!) " & ex.Message
@@ -351,7 +353,9 @@ Public Class CLS_Book_Document
                             Catch
                             End Try
                             Dim Bit As New Welravia.BusinessLayer.CLS_Bitacora
-                            Bit.PushBitacora(PROCNASA.GLOBAL.gUsuario.ID, Welravia.EntityObjects.CLS_BitacoraInfo.eType.BOK, String.Format("Created by eBook {0} save. Num_Doc/BookId: {1}", Me.ei.Name, NewCode_Enc))
+                            If Not PROCNASA.GLOBAL.gUsuario Is Nothing Then
+                                Bit.PushBitacora(PROCNASA.GLOBAL.gUsuario.ID, Welravia.EntityObjects.CLS_BitacoraInfo.eType.BOK, String.Format("Created by eBook {0} save. Num_Doc/BookId: {1}", Me.ei.Name, NewCode_Enc))
+                            End If
                             Return NewCode_Enc
                         Else
                             Throw New Exception("Could not get a consecutive for this document.")
