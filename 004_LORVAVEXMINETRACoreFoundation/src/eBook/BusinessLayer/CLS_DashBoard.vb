@@ -868,7 +868,7 @@ Public Class CLS_DashBoard
                             'Evaluamos el tipo de dato
                             column = schema.Columns(LevelColumns(n).ColumnName.Trim)
                             t = column.DataType.ToString.Trim
-                            If t = "System.Int32" Or t = "System.Decimal" Then
+                            If Not (t = "System.Int32" Or t = "System.Decimal") Then
                                 sqlwhere &= IIf(sqlwhere.Trim <> String.Empty, " AND " & LevelColumns(n).ColumnName.Trim & "='" & NivelArray(n).Trim & "'", LevelColumns(n).ColumnName.Trim & "='" & NivelArray(n).Trim & "'")
                             Else
                                 sqlwhere &= IIf(sqlwhere.Trim <> String.Empty, " AND " & LevelColumns(n).ColumnName.Trim & "=" & NivelArray(n).Trim, LevelColumns(n).ColumnName.Trim & "=" & NivelArray(n).Trim)
@@ -879,7 +879,7 @@ Public Class CLS_DashBoard
                             If Not DepartmentColumns Is Nothing AndAlso DepartmentColumns.Count > 0 Then
                                 column = schema.Columns(DepartmentColumns(0).ColumnName.Trim)
                                 t = column.DataType.ToString.Trim
-                                If t = "System.Int32" Or t = "System.Decimal" Then
+                                If Not (t = "System.Int32" Or t = "System.Decimal") Then
                                     sqlwhere &= IIf(sqlwhere.Trim <> String.Empty, " AND " & DepartmentColumns(0).ColumnName.Trim & "='" & Departamento.Trim & "'", DepartmentColumns(0).ColumnName.Trim & "='" & Departamento.Trim & "'")
                                 Else
                                     sqlwhere &= IIf(sqlwhere.Trim <> String.Empty, " AND " & DepartmentColumns(0).ColumnName.Trim & "=" & Departamento.Trim, DepartmentColumns(0).ColumnName.Trim & "=" & Departamento.Trim)
@@ -898,7 +898,7 @@ Public Class CLS_DashBoard
                         Next
 
                         If gb.Trim <> String.Empty Then
-                            sqlcolumsStr = sqlcolumsStr & "," & gb
+                            sqlcolumsStr = sqlcolumsStr & gb
                         End If
 
                         For Each column In saldoTotal.Columns
@@ -965,7 +965,7 @@ Public Class CLS_DashBoard
                 For Each r As DataColumn In tsource.Columns
                     Try
                         NewR(r.ColumnName.Trim) = IIf(Not IsDBNull(tsource.Rows(0)(r.ColumnName.Trim)) AndAlso Not Double.IsNaN(tsource.Rows(0)(r.ColumnName.Trim)), tsource.Rows(0)(r.ColumnName.Trim), 0)
-                        If Not IsDBNull(tsource.Rows(0)(r.ColumnName.Trim)) AndAlso IsNumeric(tsource.Rows(0)(r.ColumnName.Trim)) AndAlso Not tTotal Is Nothing AndAlso tTotal.Rows.Count > 0 AndAlso Not IsDBNull(tTotal.Rows(0)(r.ColumnName.Trim)) AndAlso IsNumeric(tTotal.Rows(0)(r.ColumnName.Trim)) AndAlso CInt(tTotal.Rows(0)(r.ColumnName.Trim)) <> 0 Then
+                        If Not IsDBNull(tsource.Rows(0)(r.ColumnName.Trim)) AndAlso IsNumeric(tsource.Rows(0)(r.ColumnName.Trim)) AndAlso Not tTotal Is Nothing AndAlso tTotal.Rows.Count > 0 AndAlso Not IsDBNull(tTotal.Rows(0)(r.ColumnName.Trim)) AndAlso IsNumeric(tTotal.Rows(0)(r.ColumnName.Trim)) AndAlso CDbl(tTotal.Rows(0)(r.ColumnName.Trim)) <> 0 Then
                             NewR(r.ColumnName.Trim & "%") = tsource.Rows(0)(r.ColumnName.Trim) / tTotal.Rows(0)(r.ColumnName.Trim)
                         Else
                             NewR(r.ColumnName.Trim & "%") = 0
@@ -1084,10 +1084,10 @@ Public Class CLS_DashBoard
                     descCol = LevelColumns(n).DescriptionColumn.Trim
 
                     If descCol <> String.Empty Then
-                        sqldesc &= "," & lvlColumn & "=" & descCol & " as CNivelD"
+                        sqldesc &= lvlColumn & "=" & descCol & " as CNivelD"
                         sqlcolumsStr &= "," & descCol
                     Else
-                        sqldesc &= "," & lvlColumn & " as CNivelD"
+                        sqldesc &= lvlColumn & " as CNivelD"
                     End If
 
                 Else
@@ -1260,7 +1260,7 @@ Public Class CLS_DashBoard
             End If
 
         Catch ex As Exception
-            Dim smsg As String = String.Format("Error al intertar obtener la tabla de ayuda", ex.Message)
+            Dim smsg As String = String.Format("Error al intertar obtener la tabla de ayuda: {0}", ex.Message)
             Console.WriteLine(smsg)
             Throw New Exception(smsg)
         End Try
