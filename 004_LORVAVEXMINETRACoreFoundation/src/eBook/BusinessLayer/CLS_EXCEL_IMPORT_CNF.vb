@@ -58,10 +58,10 @@ Public Class CLS_EXCEL_IMPORT_CNF
         Me._templateCode = -1
         Me._importStatus = 1
         Try
-            ' Compares CVE_PLANTILLA_EI with bookCode and CVE_LIBRO_EI with templatecode. saveConf
+            ' Compares CVE_PLANTILLA_EI with templatecode and CVE_LIBRO_EI with bookCode. saveConf
             ' uses the same pairing in its Delete and Insert, so a set loaded here is the one a
             ' later save replaces. Sorting by NUM_COLUMNA_EI fixes each column's array position.
-            cSql = "Select * from CNF_EXCEL_IMPORT where CVE_PLANTILLA_EI = " + CStr(bookCode) + " and CVE_LIBRO_EI = " + CStr(templatecode) + " and NOM_LIBRO_EI ='" + SqlText(bookname) + "' Order by NUM_COLUMNA_EI"
+            cSql = "Select * from CNF_EXCEL_IMPORT where CVE_PLANTILLA_EI = " + CStr(templatecode) + " and CVE_LIBRO_EI = " + CStr(bookCode) + " and NOM_LIBRO_EI ='" + SqlText(bookname) + "' Order by NUM_COLUMNA_EI"
             oData.SetDataAdapter_(cSql)
             oData.DataAdapter.Fill(oDs, "Cnf_Excel_Import")
             nRowCount = oDs.Tables("Cnf_Excel_Import").Rows.Count
@@ -72,9 +72,10 @@ Public Class CLS_EXCEL_IMPORT_CNF
                 Me._bookName = (oDs.Tables("Cnf_Excel_Import").Rows(0).Item("NOM_LIBRO_EI")).ToString.Trim
                 Me._bookCode = bookCode
                 Me._templateCode = templatecode
-                ' A NULL FECHA_ULTIMA_CARGA makes CDate throw here. Loading then stops with the
-                ' arrays still at one element.
-                Me._lastImportDate = CDate(oDs.Tables("Cnf_Excel_Import").Rows(0).Item("FECHA_ULTIMA_CARGA"))
+                ' A NULL FECHA_ULTIMA_CARGA leaves lastImportDate at its default value.
+                If Not IsDBNull(oDs.Tables("Cnf_Excel_Import").Rows(0).Item("FECHA_ULTIMA_CARGA")) Then
+                    Me._lastImportDate = CDate(oDs.Tables("Cnf_Excel_Import").Rows(0).Item("FECHA_ULTIMA_CARGA"))
+                End If
                 Me._lastFileImported = CType(oDs.Tables("Cnf_Excel_Import").Rows(0).Item("ARCHIVO_ULTIMA_CARGA"), String)
 
                 ReDim Me._IncludeColumn(nRowCount - 1)
@@ -152,7 +153,9 @@ Public Class CLS_EXCEL_IMPORT_CNF
                 Me._bookName = (oDs.Tables("Cnf_Excel_Import").Rows(0).Item("NOM_LIBRO_EI")).ToString.Trim
                 Me._bookCode = nBookCode
                 Me._templateCode = templatecode
-                Me._lastImportDate = CDate(oDs.Tables("Cnf_Excel_Import").Rows(0).Item("FECHA_ULTIMA_CARGA"))
+                If Not IsDBNull(oDs.Tables("Cnf_Excel_Import").Rows(0).Item("FECHA_ULTIMA_CARGA")) Then
+                    Me._lastImportDate = CDate(oDs.Tables("Cnf_Excel_Import").Rows(0).Item("FECHA_ULTIMA_CARGA"))
+                End If
                 Me._lastFileImported = CType(oDs.Tables("Cnf_Excel_Import").Rows(0).Item("ARCHIVO_ULTIMA_CARGA"), String)
 
                 ReDim Me._IncludeColumn(nRowCount - 1)
@@ -265,14 +268,14 @@ Public Class CLS_EXCEL_IMPORT_CNF
     ''' not written.
     ''' </summary>
     Public Sub saveConf()
-        Dim cSql As String = "Delete CNF_EXCEL_IMPORT where CVE_PLANTILLA_EI = " + CStr(Me._bookCode) + " and CVE_LIBRO_EI = " + CStr(Me._templateCode) + " and NOM_LIBRO_EI ='" + SqlText(Me._bookName) + "' " + vbCrLf
+        Dim cSql As String = "Delete CNF_EXCEL_IMPORT where CVE_PLANTILLA_EI = " + CStr(Me._templateCode) + " and CVE_LIBRO_EI = " + CStr(Me._bookCode) + " and NOM_LIBRO_EI ='" + SqlText(Me._bookName) + "' " + vbCrLf
         Dim cSqlComp As String = "Insert into CNF_EXCEL_IMPORT (CVE_PLANTILLA_EI, CVE_LIBRO_EI, NOM_HOJA_LIBRO, NOM_LIBRO_EI , ARCHIVO_ULTIMA_CARGA ,INCLUIR, NOM_COLUMNA, TIPO_COLUMNA) values("
         Dim i As Integer
         Try
             ' ColumnName and ColumnType need at least as many elements as IncludeColumn. Otherwise
             ' the loop throws and nothing is executed.
             For i = 1 To Me._IncludeColumn.Length
-                cSql += cSqlComp + CStr(Me._bookCode) + "," + CStr(Me._templateCode) + ",'" + SqlText(Me._workSheetName) + "','" + SqlText(Me._bookName) + "','" + SqlText(Me._lastFileImported) + "','" + SqlText(Me._IncludeColumn(i - 1)) + "','" + SqlText(Me._columnName(i - 1)) + "','" + SqlText(Me._columnType(i - 1)) + "')" + vbCrLf
+                cSql += cSqlComp + CStr(Me._templateCode) + "," + CStr(Me._bookCode) + ",'" + SqlText(Me._workSheetName) + "','" + SqlText(Me._bookName) + "','" + SqlText(Me._lastFileImported) + "','" + SqlText(Me._IncludeColumn(i - 1)) + "','" + SqlText(Me._columnName(i - 1)) + "','" + SqlText(Me._columnType(i - 1)) + "')" + vbCrLf
             Next i
             SqlHelper.ExecuteNonQuery(cSql, CONFIG.SystemConnectionString)
         Catch ex As Exception
@@ -314,11 +317,11 @@ Public Class CLS_EXCEL_IMPORT_CNF
             cSql = "delete CNF_EXCEL_IMPORT where CVE_PLANTILLA_EI = " & CStr(templateId) & vbCrLf
             cSqlComp = "Insert into CNF_EXCEL_IMPORT (CVE_PLANTILLA_EI, CVE_LIBRO_EI, NOM_HOJA_LIBRO, NOM_LIBRO_EI , ARCHIVO_ULTIMA_CARGA ,INCLUIR, NOM_COLUMNA, TIPO_COLUMNA) values("
 
-            ' Each row gets 0 in CVE_PLANTILLA_EI, templateId in CVE_LIBRO_EI and an empty
+            ' Each row gets templateId in CVE_PLANTILLA_EI, 0 in CVE_LIBRO_EI and an empty
             ' NOM_LIBRO_EI. dt must have NOM_HOJA_LIBRO, ARCHIVO_ULTIMA_CARGA, INCLUIR,
             ' NOM_COLUMNA and TIPO_COLUMNA, or reading it throws and -1 is returned.
             For i As Integer = 1 To dt.Rows.Count
-                cSql &= cSqlComp & "0," & CStr(templateId) & ",'" & SqlText(dt.Rows(i - 1).Item("NOM_HOJA_LIBRO").ToString.Trim) & "','','" _
+                cSql &= cSqlComp & CStr(templateId) & ",0,'" & SqlText(dt.Rows(i - 1).Item("NOM_HOJA_LIBRO").ToString.Trim) & "','','" _
                        & SqlText(dt.Rows(i - 1).Item("ARCHIVO_ULTIMA_CARGA").ToString.Trim) & "','" & SqlText(dt.Rows(i - 1).Item("INCLUIR").ToString.Trim) & "','" & SqlText(dt.Rows(i - 1).Item("NOM_COLUMNA").ToString.Trim) & "','" _
                        & SqlText(dt.Rows(i - 1).Item("TIPO_COLUMNA").ToString.Trim) & "')" & vbCrLf
             Next
