@@ -12,8 +12,8 @@ Public Class CLS_FIELDNOTES
         Load(Id)
     End Sub
     ''' <summary>
-    ''' Copies fields only when CPY reports an Id above 0. Otherwise, and on any error, the defaults
-    ''' stay and the problem is written only to the console.
+    ''' Copies fields only when CPY reports an Id above 0. Otherwise the defaults stay and the
+    ''' problem is written only to the console. An error is written to the console and rethrown.
     ''' </summary>
     Private Sub Load(ByVal noteId As Integer)
         Try
@@ -33,6 +33,7 @@ Public Class CLS_FIELDNOTES
             End If
         Catch ex As Exception
             Console.WriteLine("Error method: " + ex.TargetSite.Name + " >> " + ex.Message)
+            Throw
         End Try
     End Sub
     ''' <summary>
