@@ -140,26 +140,27 @@ Namespace eBook.BusinessLayer
             Try
                 Dim UploadedFile As New FileInfo(FileFullName)
                 If UploadedFile.Exists Then
-                    Dim Arch As FileStream = New FileStream(UploadedFile.FullName, FileMode.Open, FileAccess.Read)
-                    ' Upper bound is Length - 1, so an empty file gives a zero-length array (0 - 1
-                    ' = -1).
-                    Dim FileData() As Byte = New Byte(CInt(Arch.Length) - 1) {}
-                    Arch.Read(FileData, 0, CInt(Arch.Length))
+                    Using Arch As FileStream = New FileStream(UploadedFile.FullName, FileMode.Open, FileAccess.Read)
+                        ' Upper bound is Length - 1, so an empty file gives a zero-length array (0 - 1
+                        ' = -1).
+                        Dim FileData() As Byte = New Byte(CInt(Arch.Length) - 1) {}
+                        Arch.Read(FileData, 0, CInt(Arch.Length))
 
-                    'Checks the range
-                    If Arch.Length > 10485760 Then  'from 0 to 10Mb
-                        Throw New Exception(p.a(1344462145)) '"File size out of range"
-                    End If
+                        'Checks the range
+                        If Arch.Length > 10485760 Then  'from 0 to 10Mb
+                            Throw New Exception(p.a(1344462145)) '"File size out of range"
+                        End If
 
-                    With FileAttachInfo
-                        .FileName = UploadedFile.Name
-                        .FileData = FileData
-                        ' Extension includes the leading dot, so ContentType holds ".pdf" rather
-                        ' than a MIME type.
-                        .ContentType = UploadedFile.Extension
-                    End With
+                        With FileAttachInfo
+                            .FileName = UploadedFile.Name
+                            .FileData = FileData
+                            ' Extension includes the leading dot, so ContentType holds ".pdf" rather
+                            ' than a MIME type.
+                            .ContentType = UploadedFile.Extension
+                        End With
 
-                    Arch.Close()
+                        Arch.Close()
+                    End Using
 
                     Return Save(FileAttachInfo)
                 Else
