@@ -10,7 +10,7 @@ Public Class CLS_IND_AN_PREPA
         getBookName = "IND_AN_PREPA"
     End Function
 
-    Public ReadOnly Property BookName() As String
+    Public Overrides ReadOnly Property BookName() As String
         Get
             Return "IND_AN_PREPA"
         End Get
