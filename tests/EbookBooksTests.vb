@@ -133,6 +133,9 @@ Public Class EbookBooksTests
         Dim Read As New CLS_BookDataset(CLS_IND_METASEM.m_BookName, "IND_CLAVE = 'S02'")
         Assert.Equal(1, Read.HeaderTable.Rows.Count)
         Assert.Equal(New CLS_Book().GetBook(CLS_IND_METASEM.m_BookName).Id, CInt(Read.HeaderTable.Rows(0)("CVE_BLOQ")))
+        ' The annual book's unit description is text.
+        AddRecords(CLS_IND_META_ANUAL.m_BookName, {"IND_MU_DESC"}, {"Porcentaje de alumnos"})
+        Assert.Equal(1, New CLS_BookDataset(CLS_IND_META_ANUAL.m_BookName, "IND_MU_DESC = 'Porcentaje de alumnos'").HeaderTable.Rows.Count)
     End Sub
 
     ' Signature cycle: the signers of a group are saved, listed by group and read back by Id or initials.

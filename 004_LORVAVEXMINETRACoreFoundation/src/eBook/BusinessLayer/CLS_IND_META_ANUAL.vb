@@ -44,7 +44,7 @@ Namespace eBook.BusinessLayer
                     .Coord_Y = 45
                     .Description = "Desc_MU_Indice"
                     .FieldName = "IND_MU_DESC"
-                    .FieldType = GetType(System.Decimal).ToString
+                    .FieldType = GetType(System.String).ToString
                     .isMandatory = True
                     .Length = 250
                     .Letter = String.Empty
