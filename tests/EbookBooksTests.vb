@@ -111,6 +111,15 @@ Public Class EbookBooksTests
         Dim FieldCount As Integer = CInt(Scalar(Saved))
         Installer.ExecuteBookVerification()
         Assert.Equal(FieldCount, CInt(Scalar(Saved)))
+
+        ' A book's template is saved again when its version is newer: "1.10" after "1.9" adds the new field's column.
+        Dim Versioned As New CLS_Template_Field_Collection
+        Versioned.Add(New CLS_Template_Fields With {.FieldName = "Nombre", .Description = "Nombre", .FieldType = "TEXTO", .SectionType = "E"c, .Length = 50})
+        Dim Created As Boolean
+        CLS_InternalBook_StructVerification.VerifyBookStruct("IND_VERSIONES", "Versiones", Versioned, "1.9", True, Created)
+        Versioned.Add(New CLS_Template_Fields With {.FieldName = "Clave", .Description = "Clave", .FieldType = "TEXTO", .SectionType = "E"c, .Length = 20})
+        CLS_InternalBook_StructVerification.VerifyBookStruct("IND_VERSIONES", "Versiones", Versioned, "1.10", True, Created)
+        Assert.True(SqlHelper.GetTableWithNoData("[IND_VERSIONES]", [GLOBAL].CONFIG.SystemConnectionString).Columns.Contains("Clave"))
     End Sub
 
     ' ---- One job per book family, on the project whose internal books are installed (InstalledBooks) ----

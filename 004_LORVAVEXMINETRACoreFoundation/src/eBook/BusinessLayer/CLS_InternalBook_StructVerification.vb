@@ -148,11 +148,10 @@ Namespace eBook.BusinessLayer
                         Dim cTemplate As New CLS_Template(BookInfo.TemplateId)
                         cTemplate.TemplateType = CLS_TemplateInfo.eType.InternalBook
                         cTemplate.Fields = Fields
-                        ' Saves when no version is given, or when BookVersion sorts after the
-                        ' stored version in a case-insensitive string comparison. Because the
-                        ' comparison is textual, "1.10" sorts before "1.9" and would not trigger a
-                        ' save.
-                        If String.IsNullOrEmpty(BookVersion) OrElse Not String.Compare(BookVersion, cTemplate.Version, True) <= 0 Then
+                        ' Saves when no version is given, or when BookVersion is newer than the
+                        ' stored version. Dot-separated parts are compared as numbers when both
+                        ' are numeric, so "1.10" is newer than "1.9".
+                        If String.IsNullOrEmpty(BookVersion) OrElse Not CompareBookVersions(BookVersion, cTemplate.Version) <= 0 Then
                             cTemplate.Version = BookVersion
                             cTemplate.Save()
                         End If
@@ -196,6 +195,25 @@ Namespace eBook.BusinessLayer
                     Return CBook.CreateNormalBookTables(BookInfo)
                 End If
             End If
+        End Function
+
+        Private Shared Function CompareBookVersions(ByVal a As String, ByVal b As String) As Integer
+            Dim pa() As String = If(a, String.Empty).Split("."c)
+            Dim pb() As String = If(b, String.Empty).Split("."c)
+            For i As Integer = 0 To Math.Max(pa.Length, pb.Length) - 1
+                Dim sa As String = If(i < pa.Length, pa(i).Trim, "0")
+                Dim sb As String = If(i < pb.Length, pb(i).Trim, "0")
+                Dim na As Integer
+                Dim nb As Integer
+                Dim c As Integer
+                If Integer.TryParse(sa, na) AndAlso Integer.TryParse(sb, nb) Then
+                    c = na.CompareTo(nb)
+                Else
+                    c = String.Compare(sa, sb, True)
+                End If
+                If c <> 0 Then Return c
+            Next
+            Return 0
         End Function
 
     End Class
