@@ -46,8 +46,9 @@ Namespace eBook.BusinessLayer
                     End If
                 End If
             Catch ex As Exception
-                ' Errors are logged and swallowed, so the object is left with its default values.
+                ' Errors are logged and rethrown, so no object is left that looks like an unsaved note.
                 Console.WriteLine("CLS_Notes.GetNota: " + ex.TargetSite.Name + " " + ex.Message)
+                Throw
             End Try
         End Sub
 #End Region
