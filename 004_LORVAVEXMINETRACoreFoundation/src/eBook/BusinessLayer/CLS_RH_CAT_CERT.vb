@@ -122,14 +122,14 @@ Namespace eBook.BusinessLayer
         '
         TemplateFieldStruct.Add(tmpField)
         '
-        'Coord_X: 5  Coord_Y: 5
-        'Descripcion: eeee
+        'Coord_X: 5  Coord_Y: 85
+        'Descripcion: Recurso Nombre
         'TabIndex: 16
         '
         tmpField = New eBook.BusinessLayer.CLS_Template_Fields
         tmpField.Coord_X = 5
-        tmpField.Coord_Y = 5
-        tmpField.Description = "eeee"
+        tmpField.Coord_Y = 85
+        tmpField.Description = "Recurso Nombre"
         tmpField.FieldName = "RecursoNombre"
         tmpField.FieldType = 1
         tmpField.isMandatory = False
