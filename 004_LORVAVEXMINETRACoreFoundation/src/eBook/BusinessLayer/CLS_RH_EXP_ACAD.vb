@@ -138,10 +138,10 @@ Public Class CLS_RH_EXP_ACAD
                 .Coord_Y = 125
                 .Description = "Fecha Final2"
                 .FieldName = "FecFinal2"
-                .FieldType = gc_FT_Textbox_Unico
+                .FieldType = gc_FT_Date_Opcional
                 .isMandatory = False
                 .Length = 50
-                .Letter = String.Empty
+                .Letter = gc_FT_Element_Date_YYYYMMDD
                 .Read_Only = False
                 .SectionType = "E"c
                 .TabIndex = 24
