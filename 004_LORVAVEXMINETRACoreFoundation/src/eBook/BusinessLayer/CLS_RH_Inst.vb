@@ -45,8 +45,8 @@ Public Class CLS_RH_Inst : Inherits CLS_InternalBook
             With o
                 .Coord_X = 5
                 .Coord_Y = 25
-                .Description = "RH_Idiomas_Sist|Nombre del Idioma"
-                .FieldName = ("RH_Idiomas_Sist")
+                .Description = "RH_Inst_Sist|Nombre de la Institución"
+                .FieldName = ("RH_Inst_Sist")
                 .FieldType = E_FIELD_TYPES.Character_Extended
                 .isMandatory = False
                 .Length = 250
@@ -60,8 +60,8 @@ Public Class CLS_RH_Inst : Inherits CLS_InternalBook
             With o
                 .Coord_X = 5
                 .Coord_Y = 45
-                .Description = "RH_Idiomas_Sist_Obs"
-                .FieldName = ("RH_Idiomas_Sist_Obs")
+                .Description = "RH_Inst_Sist_Obs"
+                .FieldName = ("RH_Inst_Sist_Obs")
                 .FieldType = E_FIELD_TYPES.Character_Extended
                 .isMandatory = False
                 .Length = 250
