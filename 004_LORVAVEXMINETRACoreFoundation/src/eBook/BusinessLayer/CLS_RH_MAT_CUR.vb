@@ -66,7 +66,7 @@ Public Class CLS_RH_MAT_CUR : Inherits CLS_InternalBook
                 .Letter = "N"
                 .Read_Only = False
                 .SectionType = "E"c
-                .TabIndex = 4
+                .TabIndex = 8
             End With
             oCol.Add(o)
             Return oCol
