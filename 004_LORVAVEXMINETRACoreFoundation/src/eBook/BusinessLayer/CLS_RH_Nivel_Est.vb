@@ -29,7 +29,7 @@ Public Class CLS_RH_Nivel_Est : Inherits CLS_InternalBook
                 .Coord_X = 5
                 .Coord_Y = 5
                 .Description = "RH_Nivel_Est_Sist_nom|Nombre"
-                .FieldName = ("RH_Mat_Sist_Nom")
+                .FieldName = ("RH_Nivel_Est_Sist_nom")
                 .FieldType = E_FIELD_TYPES.Character
                 .isMandatory = True
                 .Length = 50
@@ -73,7 +73,7 @@ Public Class CLS_RH_Nivel_Est : Inherits CLS_InternalBook
             o = New CLS_Template_Fields()
             With o
                 .Coord_X = 5
-                .Coord_Y = 45
+                .Coord_Y = 65
                 .Description = "RH_Nivel_Est_Sist"
                 .FieldName = ("RH_Nivel_Est_Sist")
                 ' Character_Extended but capped at 50 characters, not the 250 used by the other
