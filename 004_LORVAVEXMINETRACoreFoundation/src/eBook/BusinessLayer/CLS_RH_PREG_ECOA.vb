@@ -90,7 +90,7 @@ Public Class CLS_RH_PREG_ECOA : Inherits CLS_InternalBook
             o = New CLS_Template_Fields()
             With o
                 .Coord_X = 5
-                .Coord_Y = 65
+                .Coord_Y = 85
                 .Description = "RH_PreguntaECOA_Sist_Val_Col|Validación por colegio"
                 .FieldName = ("RH_PreguntaECOA_Sist_Val_Col")
                 ' An optional integer, like the repetition count above.
