@@ -69,7 +69,7 @@ Namespace eBook.BusinessLayer
                 field = New CLS_Template_Fields
                 With field
                     .Coord_X = 5
-                    .Coord_Y = 25
+                    .Coord_Y = 45
                     ' The label is the key itself.
                     .Description = "CB_Observaciones"
                     .FieldName = "CB_Observaciones"
