@@ -28,6 +28,11 @@ Namespace CrystalDecisions.CrystalReports.Engine
         Public Sub SetParameterValue(ByVal name As String, ByVal val As Object)
             mParameterValues(name) = val
         End Sub
+
+        ''' <summary>Closes the loaded report: it no longer names a file.</summary>
+        Public Sub Close()
+            mFileName = Nothing
+        End Sub
     End Class
 
     ''' <summary>A report compiled into the program; its layout is the embedded resource it names.</summary>

@@ -191,7 +191,7 @@ Public Class CLS_ReportBAL
     End Function
 
     Public Function Delete(ByVal ReportId As Integer) As Integer
-        Me.ex.Delete(ReportId)
+        Return Me.ex.Delete(ReportId)
     End Function
 
     Public Function DeleteLogic(ByVal ReportId As Integer) As Integer
@@ -216,7 +216,7 @@ Public Class CLS_ReportBAL
             InitStatement += SQLStatement
             Return SqlHelper.ExecuteDatatable(InitStatement, ConnectionString)
         Catch ex As Exception
-            Return Nothing
+            Throw
         End Try
     End Function
 
@@ -417,6 +417,10 @@ Public Class CLS_ReportBAL
             End If
         Catch ex As Exception
             MessageBox.Show(String.Format("No se pudo cargar el reporte. Error:{0}" & vbCrLf & " " & vbCrLf & "{1}:{2}", ex.Message, "SISTEMAS", ex.StackTrace))
+            If Not report Is Nothing Then
+                report.Close()
+                report.Dispose()
+            End If
             Return Nothing
         End Try
 
