@@ -346,10 +346,11 @@ Namespace eBook.BusinessLayer
         End Function
 
         ''' <summary>
-        ''' Acts on the record held in fb, so it depends on a prior Load or Save on this instance.
+        ''' Acts on the record held in fb, or else on the stored template with this instance's Id.
         ''' </summary>
         Public Function DeleteLogic() As Boolean
             Try
+                If fb Is Nothing AndAlso Me._Id > 0 Then fb = New DataLayer.CLS_Template(Me._Id)
                 If fb Is Nothing Then fb = New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template
                 With fb
 
@@ -410,8 +411,7 @@ Namespace eBook.BusinessLayer
         ''' </summary>
         Public Function VerifyTemplateStruct(ConnectionString As String, ByRef bCreated As Boolean) As Integer
             Try
-                ' The connection string is only checked for presence. The save below uses the
-                ' system connection string.
+                ' The connection string must be given. The save below writes through it.
                 If String.IsNullOrEmpty(ConnectionString) Then
                     Throw New Exception("Debe especificar la conexión a la base de datos")
                 End If
@@ -437,7 +437,7 @@ Namespace eBook.BusinessLayer
                 ' over a stored "1.9" does not save. Version strings must sort as text in the
                 ' intended order.
                 If bCreated OrElse String.IsNullOrEmpty(Me.Version) OrElse String.Compare(Me.Version, tpl.Version, True) > 0 Then
-                    Result = Save(PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
+                    Result = Save(ConnectionString)
                 End If
 
                 ' On creation, the returned Id is the one produced by the insert.
@@ -477,7 +477,7 @@ Namespace eBook.BusinessLayer
                 Dim Result As Integer = 0
 
                 If bCreated OrElse String.IsNullOrEmpty(Me.Version) OrElse String.Compare(Me.Version, tpl.Version, True) > 0 Then
-                    Result = Save(PROCNASA.GLOBAL.CONFIG.SystemConnectionString, byCheckaModule)
+                    Result = Save(ConnectionString, byCheckaModule)
                 End If
 
                 If bCreated Then Me.Id = Result
