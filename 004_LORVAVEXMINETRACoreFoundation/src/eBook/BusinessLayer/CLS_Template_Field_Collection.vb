@@ -468,11 +468,15 @@ Public Class CLS_Template_Field_Collection
                 '''<remarks> Extraemos la lista de campos </remarks>
                 Dim sortedFields() As DataRow = Ordered_Table.Select(String.Empty, "IDX_TAB ASC", DataViewRowState.CurrentRows)
                 If sortedFields.Length > 0 Then
+                    Dim usedPositions As New ArrayList()
                     For Each item As DataRow In sortedFields
+                        Dim position As Integer = -1
                         ' Every sorted row scans the whole input, so the cost grows with the
                         ' square of the field count.
                         For Each field As CLS_Template_Fields In Fields
-                            If item("NOMBRE").ToString().Trim.ToUpper() = field.FieldName.Trim.ToUpper AndAlso item("IDX_TAB") = field.TabIndex Then
+                            position += 1
+                            If item("NOMBRE").ToString().Trim.ToUpper() = field.FieldName.Trim.ToUpper AndAlso item("IDX_TAB") = field.TabIndex AndAlso Not usedPositions.Contains(position) Then
+                                usedPositions.Add(position)
                                 Sorted_Fields_Collection.Add(field)
                                 Exit For
                             End If
