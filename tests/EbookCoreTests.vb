@@ -177,7 +177,7 @@ Public Class EbookCoreTests
     End Sub
 
     ' Job 3: a template's fields are read back with the engine's types (text and dates from DOC_GRL01, numbers from
-    ' Doc_Num03).
+    ' Doc_Num03); a field saved hidden and read-only with base field 12 comes back so, and a search for mandatory fields finds it.
     <Fact>
     Public Sub TemplateFieldsAreReadBackWithTheirTypes()
         Dim Book As CLS_BookInfo = NewSalesBook()
@@ -185,6 +185,13 @@ Public Class EbookCoreTests
         Assert.Equal({"Cliente", "Fecha", "Importe", "Partida", "Total"}, Fields.Select(Function(f) f.FieldName).OrderBy(Function(n) n).ToArray())
         Dim Importe As New Books.CLS_Template_Fields(Books.CLS_Template_Fields.eFieldTypes.Numero.ToString, Fields.Single(Function(f) f.FieldName = "Importe").Id)
         Assert.Equal("A", Importe.Letter)
+        Call New Books.CLS_Template_Fields With {.TemplateId = Book.TemplateId, .FieldName = "Referencia", .Description = "Referencia", .FieldType = "TEXTO",
+                                                 .SectionType = "E"c, .Hide = True, .Read_Only = True, .isMandatory = True, .BaseField = 12}.Save()
+        Dim Referencia As Books.CLS_Template_Fields = Books.CLS_Template_Fields.GetFields(Book.TemplateId).Single(Function(f) f.FieldName = "Referencia")
+        Assert.True(Referencia.Hide AndAlso Referencia.Read_Only)
+        Assert.Equal(12, Referencia.BaseField)
+        Dim Mandatory As Books.CLS_Template_Field_Collection = Books.CLS_Template_Fields.FindBy(New Books.CLS_Template_Fields With {.TemplateId = Book.TemplateId, .isMandatory = True})
+        Assert.Equal("Referencia", Mandatory.Cast(Of Books.CLS_Template_Fields)().Single().FieldName)
     End Sub
 
     ' Job 4: a first-generation template layout is inserted in TEMPLATECONF, its new key comes back, and it is loaded

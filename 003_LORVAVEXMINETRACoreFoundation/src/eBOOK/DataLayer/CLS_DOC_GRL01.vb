@@ -42,7 +42,7 @@ Public Class CLS_DOC_GRL01
     Public Property ActualizaChecka As String = "0"
     Public Property Multiple As Char = "0"c
     Public Property SoloLectura As String = ""
-    Public Property CmpBase As Char = "0"c
+    Public Property CmpBase As String = "0"
     Public Property Rel_Def As Char = "0"c
     Public Property Documentacion As String = String.Empty
     Public Property ValidacionEsp As String = String.Empty
@@ -385,7 +385,7 @@ Public Class CLS_DOC_GRL01
                 If (Row("Unico").ToString.Trim() <> String.Empty) Then Me.Unico = CChar(Row("Unico").ToString.Trim())
                 If (Row("Multiple").ToString.Trim() <> String.Empty) Then Me.Multiple = CChar(Row("Multiple").ToString.Trim())
                 If (Row("SoloLectura").ToString.Trim() <> String.Empty) Then Me.SoloLectura = Row("SoloLectura").ToString.Trim
-                If (Row("CmpBase").ToString.Trim() <> String.Empty) Then Me.CmpBase = CChar(Row("CmpBase").ToString.Trim())
+                If (Row("CmpBase").ToString.Trim() <> String.Empty) Then Me.CmpBase = Row("CmpBase").ToString.Trim()
                 If (Row("Rel_Def").ToString.Trim() <> String.Empty) Then Me.Rel_Def = CChar(Row("Rel_Def").ToString.Trim())
                 Me.Nombre = Row("Nombre").ToString.Trim
                 Me.Documentacion = Row("Documentacion").ToString.Trim

@@ -51,7 +51,7 @@ Partial Public Class CLS_Doc_Num03
 
     Public Property SoloLectura As String = "0"
 
-    Public Property CmpBase As Char = "0"c
+    Public Property CmpBase As String = "0"
 
     Public Property Rel_Def As Char = "0"c
 
@@ -278,7 +278,7 @@ Partial Public Class CLS_Doc_Num03
                     SoloLectura = Row("Nom_SoloL").ToString.Trim()
                 End If
                 If Row("CmpBase").ToString.Trim() <> String.Empty Then
-                    CmpBase = CChar(Row("CmpBase").ToString.Trim())
+                    CmpBase = Row("CmpBase").ToString.Trim()
                 End If
                 If Row("Rel_Def").ToString.Trim() <> String.Empty Then
                     Rel_Def = CChar(Row("Rel_Def").ToString.Trim())

@@ -578,6 +578,7 @@ Namespace eBook.BusinessLayer
                     If Fld_Help.Id > 0 Then
                         r_Help = Fld_Help
                     Else
+                        Fld_Help = Nothing
                         r_Help = Nothing
                     End If
                 Else
@@ -847,7 +848,7 @@ Namespace eBook.BusinessLayer
                             .Cmp_Binding = BindingField
                             .Cmp_Filtro = FilterField
                             .Cmp_Padre = ParentField
-                            .CmpBase = BaseField.ToString.Chars(0)
+                            .CmpBase = BaseField.ToString
                             .Coord_X = Coord_X
                             .Coord_Y = Coord_Y
                             .Cve_Doc = TemplateId
@@ -866,23 +867,23 @@ Namespace eBook.BusinessLayer
                                     .F_Obs = "3"c
                             End Select
                             .Field_is_Email = CType(IIf(Me.IsEmail, 1, 0), Short)
-                            .FuncionAutomatica = CType(IIf(AutomaticSpecialFunction, "SI", "NO"), String)
+                            .FuncionAutomatica = CType(IIf(AutomaticSpecialFunction, eTrueFalse.[TRUE].ToString, eTrueFalse.[FALSE].ToString), String)
                             .FuncionEsp = SpecialFunction
                             .HourType = Me.HourType
                             .Id_Dato01 = Id
                             .Idx_Tab = CType(TabIndex, Short)
-                            .Llave = CType(IIf(isKeyField, "SI", "NO"), String)
+                            .Llave = CType(IIf(isKeyField, eTrueFalse.[TRUE].ToString, eTrueFalse.[FALSE].ToString), String)
                             .Longitud = CType(Length, Short)
                             .Multilinea = MultiLine
                             .Multiple = CType(IIf(Multiple, "S", "N"), Char)
                             .Nom_Col = FieldName
                             .Nombre = CType(FieldName, String)
                             .O_Dato = CType(IIf(isMandatory, "S", "N"), Char)
-                            .Oculto = CType(IIf(Hide, "SI", "NO"), String)
+                            .Oculto = CType(IIf(Hide, eTrueFalse.[TRUE].ToString, eTrueFalse.[FALSE].ToString), String)
                             .Page_Index = PageIndex
                             .Plantilla = TemplateId
                             .Rel_Def = CType(IIf(Definitive, "S", "N"), Char)
-                            .SoloLectura = CType(IIf(Read_Only, "SI", "NO"), String)
+                            .SoloLectura = CType(IIf(Read_Only, eTrueFalse.[TRUE].ToString, eTrueFalse.[FALSE].ToString), String)
                             .Tab_Bng = BindingTable
                             .Tipo_Sec = SectionType
                             .Unico = CType(IIf(Unique, "S", "N"), Char)
@@ -892,7 +893,7 @@ Namespace eBook.BusinessLayer
                             .DisplayFormat = DisplayFormat
                             .FunctionInParameters = FunctionInParameters
                             .FunctionOutParameters = FunctionOutParameters
-                            .ActualizaChecka = CType(IIf(ActualizaChecka, "SI", "NO"), String)
+                            .ActualizaChecka = CType(IIf(ActualizaChecka, eTrueFalse.[TRUE].ToString, eTrueFalse.[FALSE].ToString), String)
                         End With
 
                         l_Return = l_TDC
@@ -931,6 +932,7 @@ Namespace eBook.BusinessLayer
                             .SpecialValidation = SpecialValidation
                             .WebService = WebService
                             .Width = Width
+                            .EnvironmentVariable = EnvironmentVariable
                             .FunctionInParameters = FunctionInParameters
                             .FunctionOutParameters = FunctionOutParameters
                             .ActualizaChecka = ActualizaChecka
@@ -945,7 +947,7 @@ Namespace eBook.BusinessLayer
                             .Cmp_Binding = BindingField
                             .Cmp_Filtro = FilterField
                             .Cmp_Padre = ParentField
-                            .CmpBase = BaseField.ToString.Chars(0)
+                            .CmpBase = BaseField.ToString
                             .Coord_X = Coord_X
                             .Coord_Y = Coord_Y
                             .Cve_Doc = TemplateId
@@ -953,29 +955,30 @@ Namespace eBook.BusinessLayer
                             .DefValue = DefaultValue
                             .Documentacion = Documentation
                             .Formula = Formula
-                            .FuncionAutomatica = CType(IIf(AutomaticSpecialFunction, "SI", "NO"), String)
+                            .FuncionAutomatica = CType(IIf(AutomaticSpecialFunction, eTrueFalse.[TRUE].ToString, eTrueFalse.[FALSE].ToString), String)
                             .FuncionEsp = SpecialFunction
                             .Id_Num = Id
                             .Idx_Tab = CType(TabIndex, Short)
                             .Letra = Letter
                             .LinkBook = LinkToBook
                             .LinkVista = View
-                            .Llave = CType(IIf(isKeyField, "SI", "NO"), String)
+                            .Llave = CType(IIf(isKeyField, eTrueFalse.[TRUE].ToString, eTrueFalse.[FALSE].ToString), String)
                             .Nom_Col = FieldName
                             .Nombre = CType(FieldName, String)
                             .O_Num = CType(IIf(isMandatory, "S", "N"), Char)
-                            .Oculto = CType(IIf(Hide, "SI", "NO"), String)
+                            .Oculto = CType(IIf(Hide, eTrueFalse.[TRUE].ToString, eTrueFalse.[FALSE].ToString), String)
                             .OrdenCalculo = CalculationOrder
                             .Page_Index = PageIndex
                             .Plantilla = TemplateId
                             .Rel_Def = CType(IIf(Definitive, "S", "N"), Char)
-                            .SoloLectura = CType(IIf(Read_Only, "SI", "NO"), String)
+                            .SoloLectura = CType(IIf(Read_Only, eTrueFalse.[TRUE].ToString, eTrueFalse.[FALSE].ToString), String)
                             .Tab_Bng = BindingTable
                             .Tipo_Sec = SectionType
                             .Totalizable = isTotalizable
                             .Valida = Validation
                             .ValidacionEsp = SpecialValidation
                             .Width = CType(Width, Short)
+                            .EnvironmentVariable = EnvironmentVariable
                             .FunctionInParameters = FunctionInParameters
                             .FunctionOutParameters = FunctionOutParameters
                             .DisplayFormat = DisplayFormat
@@ -1003,7 +1006,7 @@ Namespace eBook.BusinessLayer
                     Throw New Exception("Debe especificar el tipo de campo a utilizar.")
                 End If
 
-                If SectionType = String.Empty Then
+                If SectionType = Nothing Then
                     Throw New Exception("Debe especificar el tipo de sección a utilizar.")
                 End If
 
@@ -1073,9 +1076,9 @@ Namespace eBook.BusinessLayer
 
                     'Campo base
                     If Field.BaseField <> l_beforeFld.BaseField Then
-                        l_TDC.CmpBase = Field.BaseField.ToString.Chars(0)
+                        l_TDC.CmpBase = Field.BaseField.ToString
                         l_Txt.BaseField = Field.BaseField
-                        l_Num.CmpBase = Field.BaseField.ToString.Chars(0)
+                        l_Num.CmpBase = Field.BaseField.ToString
                     End If
 
                     'Campos de Relación con Documentación
@@ -1137,7 +1140,7 @@ Namespace eBook.BusinessLayer
                     End If
 
                     If Field.IsEmail <> l_beforeFld.IsEmail Then
-                        l_TDC.Field_is_Email = CType(IIf(Field.IsEmail, "S", "N"), Short)
+                        l_TDC.Field_is_Email = CType(IIf(Field.IsEmail, 1, 0), Short)
                     End If
 
 
@@ -1151,7 +1154,7 @@ Namespace eBook.BusinessLayer
                     'Confirma si se requiere dato
                     If Field.isMandatory <> l_beforeFld.isMandatory Then
                         l_TDC.O_Dato = CType(IIf(Field.isMandatory, "S", "N"), Char)
-                        l_Txt.IsMandatory = CType(IIf(Field.isMandatory, "S", "N"), Boolean)
+                        l_Txt.IsMandatory = Field.isMandatory
                         l_Num.O_Num = CType(IIf(Field.isMandatory, "S", "N"), Char)
                     End If
 
