@@ -164,9 +164,9 @@ Namespace eBook.BusinessLayer
                     End With
                 End If
             Catch ex As Exception
-                ' Errors are only written to the console; the method then returns Nothing, the
-                ' same as for a null argument.
+                ' Errors are written to the console and then rethrown to the caller.
                 Console.WriteLine(My.Resources.MissingLocal.Cls_View_msg_3 & ex.TargetSite.Name & My.Resources.MissingLocal.Cls_View_msg_4 & ex.Message)
+                Throw
             End Try
             Return Nothing
         End Function
