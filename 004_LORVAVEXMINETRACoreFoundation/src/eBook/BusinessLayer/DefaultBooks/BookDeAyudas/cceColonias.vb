@@ -146,6 +146,7 @@ Namespace eBook.BusinessLayer.DefaultBooks.BookDeAyudas
                     oCmdTrans.ExecuteNonQuery(strComando)
                 Next
                 oCmdTrans.CommitTransaction()
+                Return True
 
 
             End If
