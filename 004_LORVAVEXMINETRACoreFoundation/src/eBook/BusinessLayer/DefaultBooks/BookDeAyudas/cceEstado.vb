@@ -139,7 +139,9 @@ Namespace eBook.BusinessLayer.DefaultBooks.BookDeAyudas
                 ' Rows are only added in memory during the loop. They are written in this single
                 ' Update once every record has been parsed.
                 m_Dataset.Update()
+                Return True
             End If
+            Return False
         End Function
         Public Function GetorCreateHelp() As Integer
             Try
