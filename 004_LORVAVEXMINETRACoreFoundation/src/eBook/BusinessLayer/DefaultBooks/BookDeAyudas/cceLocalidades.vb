@@ -138,7 +138,9 @@ Namespace eBook.BusinessLayer.DefaultBooks.BookDeAyudas
                 ' Rows exist only in memory until this single Update, which runs after every
                 ' record has been parsed.
                 m_Dataset.Update()
+                Return True
             End If
+            Return False
         End Function
         Public Function GetorCreateHelp() As Integer
             Try
