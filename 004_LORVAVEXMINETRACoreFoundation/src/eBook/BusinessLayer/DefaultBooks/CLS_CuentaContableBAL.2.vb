@@ -382,7 +382,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                             SubCuenta(MINETRA_EBOOK_MAIN_FIELD_ACCOUNT & "1") = aCuenta
                             SubCuenta(MINETRA_EBOOK_MAIN_FIELD_ACCOUNTDESCRIPTION & "1") = GCuenta
                         Else
-                            Dim rowsSelect() As DataRow = CatalogoCuentasDataset.HeaderTable.Select("[" & MINETRA_EBOOK_MAIN_BOOK_FIELD_LEVEL & "] = " & aCuenta.ToString.Trim & " and [" & MINETRA_EBOOK_MAIN_BOOK_FIELD_LEVEL & "] = " & accountLevel.ToString.Trim & " and [" & MINETRA_EBOOK_MAIN_BOOK_FIELD_CODEFATHER & "] = " & cuentaMayor.ToString.Trim, "")
+                            Dim rowsSelect() As DataRow = CatalogoCuentasDataset.HeaderTable.Select("[" & MINETRA_EBOOK_MAIN_BOOK_FIELD_NameCode & "] = '" & Replace(cuentaMayor.ToString.Trim, "'", "''") & "'", "")
 
                             If rowsSelect IsNot Nothing AndAlso rowsSelect.Length > 0 Then
                                 SubCuenta(MINETRA_EBOOK_MAIN_BOOK_FIELD_CODEFATHERLEVEL) = rowsSelect(0)(MINETRA_EBOOK_MAIN_BOOK_FIELD_CODEFATHER)
@@ -479,7 +479,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                             SubCuenta(MINETRA_EBOOK_MAIN_FIELD_ACCOUNT & "1") = aCuenta
                             SubCuenta(MINETRA_EBOOK_MAIN_FIELD_ACCOUNTDESCRIPTION & "1") = GCuenta
                         Else
-                            Dim rowsSelect() As DataRow = CatalogoCuentasDataset.HeaderTable.Select("[" & MINETRA_EBOOK_MAIN_BOOK_FIELD_LEVEL & "] = " & aCuenta.ToString.Trim & " and [" & MINETRA_EBOOK_MAIN_BOOK_FIELD_LEVEL & "] = " & accountLevel.ToString.Trim & " and [" & MINETRA_EBOOK_MAIN_BOOK_FIELD_CODEFATHER & "] = " & cuentaMayor.ToString.Trim, "")
+                            Dim rowsSelect() As DataRow = CatalogoCuentasDataset.HeaderTable.Select("[" & MINETRA_EBOOK_MAIN_BOOK_FIELD_NameCode & "] = '" & Replace(cuentaMayor.ToString.Trim, "'", "''") & "'", "")
 
                             If rowsSelect IsNot Nothing AndAlso rowsSelect.Length > 0 Then
                                 SubCuenta(MINETRA_EBOOK_MAIN_BOOK_FIELD_CODEFATHERLEVEL) = rowsSelect(0)(MINETRA_EBOOK_MAIN_BOOK_FIELD_CODEFATHER)
