@@ -487,7 +487,8 @@ Public Class EbookBooksTests
     End Sub
 
     ' Chart of accounts: an account and its subaccount are saved with their levels and read back by key and by Id, and
-    ' the subaccount gives its parent's key; an account that is not given is refused.
+    ' the subaccount gives its parent's key; an automatic subaccount is made for document 5 without a book dataset; an
+    ' account that is not given is refused.
     <Fact>
     Public Sub AccountsAreSavedWithTheirLevelsAndReadBack()
         InstalledDefaultBook(Function() New DefaultBooks.CLS_CuentaContableBAL().GetBookStructure("Sinf"))
@@ -503,6 +504,10 @@ Public Class EbookBooksTests
         Assert.True(Read.EsDolares)
         Assert.Equal("Bancos de O'Brien", Accounts.GetCuentaInfo(Major.Id).Descripcion)
         Assert.Equal("1120000000", Accounts.GetCuentaPadre("1120000001", 1))
+        Accounts.HelperDataTable = New DataTable()
+        Accounts.HelperDataTable.Columns.Add("Codigo_Cuenta")
+        Assert.Equal("1120000005", Accounts.AltaCuenta_Automatica(Nothing, Major, 5, "", "", "A", ""))
+        Assert.Equal(Major.Id, Accounts.GetCuentaInfo("1120000005").IdCuentaPadre)
         Assert.Contains("No se encontró el registro", Assert.ThrowsAny(Of Exception)(Function() Accounts.Save(Nothing, Nothing)).Message)
     End Sub
 

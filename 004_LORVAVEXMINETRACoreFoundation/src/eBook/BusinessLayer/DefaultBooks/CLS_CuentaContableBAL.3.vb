@@ -206,7 +206,7 @@ Partial Public Class CLS_CuentaContableBAL
             ' again.
             drNew("Codigo_Cuenta") = CuentaNva.CveCtaContable.ToString().Trim()
             HelperDataTable.Rows.Add(drNew)
-            BookDataSet.Update()
+            If BookDataSet Is Nothing = False Then BookDataSet.Update()
             CveCta = CuentaNva.CveCtaContable
 
         Catch ex As Exception
@@ -307,6 +307,8 @@ Partial Public Class CLS_CuentaContableBAL
                     CuentaNva.Descripcion = CuentaNva.Descripcion.Remove(50, (CuentaNva.Descripcion.Length - 50))
                 End If
 
+            Else
+                Throw New Exception("No se encontro el encabezado del documento")
             End If
 
 
@@ -389,7 +391,7 @@ Partial Public Class CLS_CuentaContableBAL
             ' variant checks, so dollar codes are not handed out again as ordinary ones.
             drNew("Codigo_Cuenta") = CuentaNva.CveCtaContable.ToString().Trim()
             HelperDataTable.Rows.Add(drNew)
-            BookDataSet.Update()
+            If BookDataSet Is Nothing = False Then BookDataSet.Update()
             CveCta = CuentaNva.CveCtaContable
 
         Catch ex As Exception
@@ -460,7 +462,7 @@ Partial Public Class CLS_CuentaContableBAL
             drNew = HelperDataTable.NewRow()
             drNew("Codigo_Cuenta") = CuentaNva.CveCtaContable.ToString().Trim()
             HelperDataTable.Rows.Add(drNew)
-            BookDataSet.Update()
+            If BookDataSet Is Nothing = False Then BookDataSet.Update()
             CveCta = CuentaNva.CveCtaContable
 
         Catch ex As Exception
