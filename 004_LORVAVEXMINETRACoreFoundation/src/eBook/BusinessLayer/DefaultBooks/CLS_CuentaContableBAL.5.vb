@@ -133,7 +133,7 @@ Partial Public Class CLS_CuentaContableBAL
             Dim oBusinessBook As New CLS_Book
             Dim oBook As CLS_BookInfo = oBusinessBook.GetBook("CuentaFlujo")
             Dim Cuenta As Boolean
-            If oBook IsNot Nothing Then
+            If oBook IsNot Nothing AndAlso CuentaBookInfo IsNot Nothing Then
                 Cuenta = oBook.Id > 0
             End If
 
@@ -141,9 +141,9 @@ Partial Public Class CLS_CuentaContableBAL
                 Dim HelpBusiness As New CLS_HELP
 
                 Dim oCriteria As New CLS_TabEstInfo
-                ' GetHelp_CuentaFlujo uses the same description. Whichever of the two runs first
-                ' creates the shared help, and the other reuses it.
-                oCriteria.Description = "Cuentas Flujo Efectivo"
+                ' The description differs from the one in GetHelp_CuentaFlujo, so the filtered
+                ' level-8 help is kept apart from the plain one.
+                oCriteria.Description = "Cuentas Flujo Efectivo Nivel 8"
                 Dim helps As List(Of CLS_TabEstInfo) = HelpBusiness.FindBy(oCriteria)
 
                 Dim HelpId As Integer
@@ -286,24 +286,24 @@ Partial Public Class CLS_CuentaContableBAL
                 oTable = SqlHelper.GetTableFromStoredProcedure(CLS_DB.spActCtasBan, GetHashTable("Cve_Cta_Contable", 1, "1110-01-015", 2, 8), ConnectionString)
                 ' The column check only shows that the procedure returned a result set with that
                 ' column. Rows(0) then still needs at least one row.
-                Dim CtaDolares As Boolean = oTable.Columns.Contains(CLS_DB.bdCatCuentasContables.Cve_Cta_Contable)
+                Dim CtaDolares As Boolean = oTable.Columns.Contains(CLS_DB.bdCatCuentasContables.Cve_Cta_Contable) AndAlso oTable.Rows.Count > 0
                 If CtaDolares Then
                     ' The code is written to row 0 of the header table, so that table must already
                     ' hold a row before Update.
                     oDataset.HeaderTable.Rows.Item(0)(CLS_DB.bdCatCuentasContables.Cve_Cta_Contable_DOLARES) = oTable.Rows(0)(CLS_DB.bdCatCuentasContables.Cve_Cta_Contable)
                 End If
                 oTable = SqlHelper.GetTableFromStoredProcedure(CLS_DB.spActCtasBan, GetHashTable("Cve_Cta_Contable", 1, "1120-01-015", 2, 8), ConnectionString)
-                Dim CtaCliDolares As Boolean = oTable.Columns.Contains(CLS_DB.bdCatCuentasContables.Cve_Cta_Contable)
+                Dim CtaCliDolares As Boolean = oTable.Columns.Contains(CLS_DB.bdCatCuentasContables.Cve_Cta_Contable) AndAlso oTable.Rows.Count > 0
                 If CtaCliDolares Then
                     oDataset.HeaderTable.Rows.Item(0)(CLS_DB.bdCatCuentasContables.Cve_Cta_Contable_CLIENTES_DOLARES) = oTable.Rows(0)(CLS_DB.bdCatCuentasContables.Cve_Cta_Contable)
                 End If
                 oTable = SqlHelper.GetTableFromStoredProcedure(CLS_DB.spActCtasBan, GetHashTable("Cve_Cta_Contable", 1, "4610-01-001", 2, 8), ConnectionString)
-                Dim Cta_Utilidad_Cambiaria As Boolean = oTable.Columns.Contains(CLS_DB.bdCatCuentasContables.Cve_Cta_Contable)
+                Dim Cta_Utilidad_Cambiaria As Boolean = oTable.Columns.Contains(CLS_DB.bdCatCuentasContables.Cve_Cta_Contable) AndAlso oTable.Rows.Count > 0
                 If Cta_Utilidad_Cambiaria Then
                     oDataset.HeaderTable.Rows.Item(0)(CLS_DB.bdCatCuentasContables.Cve_Cta_Contable_UTILIDAD_CAMBIARIA) = oTable.Rows(0)(CLS_DB.bdCatCuentasContables.Cve_Cta_Contable)
                 End If
                 oTable = SqlHelper.GetTableFromStoredProcedure(CLS_DB.spActCtasBan, GetHashTable("Cve_Cta_Contable", 1, "5120-02-002", 2, 8), ConnectionString)
-                Dim Cta_Perdida_Cambiaria As Boolean = oTable.Columns.Contains(CLS_DB.bdCatCuentasContables.Cve_Cta_Contable)
+                Dim Cta_Perdida_Cambiaria As Boolean = oTable.Columns.Contains(CLS_DB.bdCatCuentasContables.Cve_Cta_Contable) AndAlso oTable.Rows.Count > 0
                 If Cta_Perdida_Cambiaria Then
                     oDataset.HeaderTable.Rows.Item(0)(CLS_DB.bdCatCuentasContables.Cve_Cta_Contable_PERDIDA_CAMBIARIA) = oTable.Rows(0)(CLS_DB.bdCatCuentasContables.Cve_Cta_Contable)
                 End If
