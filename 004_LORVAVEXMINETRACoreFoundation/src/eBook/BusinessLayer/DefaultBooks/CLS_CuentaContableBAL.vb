@@ -169,7 +169,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
 
             With Fields
                 ' Visible fields form a left column at X 5, each one 20 below the previous: 25,
-                ' 45, 65 and so on up to 145. In the same order, TabIndex grows by 5 from 5 to 40.
+                ' 45, 65 and so on up to 165. In the same order, TabIndex grows by 5 from 5 to 40.
                 .Coord_X = 5
                 .Coord_Y = 25
                 .Description = "Número de Cuenta Contable"
@@ -322,7 +322,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
             Fields = New CLS_Template_Fields
             With Fields
                 .Coord_X = 5
-                .Coord_Y = 145
+                .Coord_Y = 165
                 .Description = "No de Cuenta Agro"
                 .FieldName = "CveCtaAgro"
                 .FieldType = ControlType.TextBox
