@@ -140,7 +140,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 With NewTemplate
                     .Description = BookName
                     .Fields = EmployeeFieldCollection()
-                    .Version = "3.8.9.0"
+                    .Version = TemplateVersion
                 End With
 
                 Dim oStr = New CLS_BookStructure(AssemblyName, BookInfo, "", NewTemplate)
