@@ -36,7 +36,7 @@ Public Class CLS_EndUserEmployeeBAL
         GetContactInfo = Clients.GetContactInfo(UserName)
     End Function
     Public Overloads Function GetContactInfoByNumEmpleado(ByVal NumEmpleado As String) As CLS_EmployeeUserInfo
-        GetContactInfoByNumEmpleado = Clients.GetContactInfo(NumEmpleado)
+        GetContactInfoByNumEmpleado = Clients.GetContactInfoByNumEmpleado(NumEmpleado)
     End Function
 
     Public Overloads Function GetContactsList() As List(Of CLS_EmployeeUserInfo)
@@ -392,7 +392,7 @@ Public Class CLS_EndUserEmployeeBAL
                         GetOrCreateHelp = ListTabEst.Item(0).Id
                     Else
                         .Field1 = "INICIALES"
-                        .Code = String.Format("LISTAUSUARIOS", BookId.ToString())
+                        .Code = String.Format("LISTAUSUARIOS{0}", BookId.ToString())
                         .Header1 = "Captura"
                         .TableName = TableName
                         Return H.Insert(TabEst)
