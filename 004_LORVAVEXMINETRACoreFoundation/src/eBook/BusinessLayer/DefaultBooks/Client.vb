@@ -1211,6 +1211,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     .SectionType = "E"
                     .TabIndex = 165
                 End With
+                List.Add(L)
 
                 L = New CLS_Template_Fields
                 With L
@@ -1520,7 +1521,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                         .Clave = m_DefaultIntegradorCode
                         .Descripcion = "Este integrador ha sido creado automáticamente. "
                         .Nombre = "Integrador de Clientes"
-                        .ScheduleId = SchedulerInfo.Id
+                        .ScheduleId = If(SchedulerInfo IsNot Nothing, SchedulerInfo.Id, 0)
                         .UsarAgenda = True
 
                     End With
