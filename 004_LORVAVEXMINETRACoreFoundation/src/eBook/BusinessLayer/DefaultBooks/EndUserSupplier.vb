@@ -789,7 +789,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 Dim oB As New CLS_Book
                 Dim Book As CoreFoundation.eBook.EntityObjects.CLS_BookInfo = oB.GetBook(Me.Book_Name)
                 Dim oField As New CLS_Template_Fields
-                oField.FieldName = "UserName"
+                oField.FieldName = "User Name"
                 oField.SectionType = CLS_Template_Fields.eSectionType.E_CONTACT
                 oField.TemplateId = Book.TemplateId
                 Dim Fields As CLS_Template_Field_Collection = CLS_Template_Fields.FindBy(oField)
