@@ -543,7 +543,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 '------ Agregando Campo Estado --------------------------
                 TemplateFields = New CLS_Template_Fields
                 With TemplateFields
-                    .Coord_X = 5
+                    .Coord_X = 205
                     .Coord_Y = 145
                     .Description = "Estado"
                     .Documentation = ""
@@ -583,7 +583,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
 
                 TemplateFields = New CLS_Template_Fields
                 With TemplateFields
-                    .Coord_X = 5
+                    .Coord_X = 205
                     .Coord_Y = 165
                     .Description = "CP"
                     .Documentation = "CP"
