@@ -1170,6 +1170,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 If _BookId > 0 Then
                     ' Verificar y crear la agenda en caso de ser necesario
                     Dim _Schedule As CLS_ScheduleConfigInfo = GetOrCreateDefaultSchedule()
+                    If _Schedule Is Nothing Then Return Nothing
 
                     If _IntegradortEntityObject Is Nothing Then _IntegradortEntityObject = New CLS_IntegradorConfigInfo
 
