@@ -608,8 +608,8 @@ Public Class CLS_AccountingSystemBAL
             .FieldType = "TexBox"
             .isMandatory = False
             .Letter = String.Empty
-            ' Both "last integrated" fields are set to Length 1, unlike the 50 or 70 of the other
-            ' text fields.
+            ' The "last integrated" fields are set to Length 1 (month) and 4 (year), unlike the 50
+            ' or 70 of the other text fields.
             .Length = 1
             .Read_Only = False
             .SectionType = "E"
@@ -627,7 +627,7 @@ Public Class CLS_AccountingSystemBAL
             .FieldType = "TexBox"
             .isMandatory = False
             .Letter = String.Empty
-            .Length = 1
+            .Length = 4
             .Read_Only = False
             .SectionType = "E"
             .TabIndex = 95
