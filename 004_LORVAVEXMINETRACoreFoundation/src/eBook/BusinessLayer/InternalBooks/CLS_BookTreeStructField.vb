@@ -170,7 +170,7 @@ Public Class CLS_BookTreeStructField : Inherits CLS_InternalBook : Implements II
                 .isMandatory = True
                 .Length = 50
 
-                .Letter = DBEntities.FieldTypeNames.VarcharFieldTypeName
+                .Letter = DBEntities.FieldTypeNames.LongIntegerFieldTypeName
                 .Read_Only = True
                 .SectionType = "E"c
                 .TabIndex = 12
