@@ -362,6 +362,7 @@ Public Class EbookBooksTests
         Dim Found = Buttons.GetEntityObject("CONTRATOS", "Alta", "Imprimir")
         Assert.Equal(Id, Found.Id)
         Assert.Equal("Imprime el contrato de O'Brien", Buttons.GetEntityObject(Id).Description)
+        Assert.Equal("Alta", Buttons.GetEntityObject(Id).ProgramSectionName)
         Assert.Equal(2, Buttons.FindBy(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ButtonInfo With {.ProgramName = "CONTRATOS"}).Count)
         Assert.ThrowsAny(Of Exception)(Function() Buttons.Save(New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ButtonInfo With {.ProgramSectionName = "Alta", .Prompt = "X"}))
     End Sub

@@ -209,7 +209,7 @@ Public Class CLS_Button : Inherits CLS_InternalBook : Implements IInternalBook
                 .Coord_Y = 5
                 .Description = DBEntities.DESC_PROGRAMSECTION_NAME
                 .FieldName = Button_ProgramSectionName
-                .FieldType = FieldTypeCodes.LongIntegerCode
+                .FieldType = FieldTypeCodes.VarcharCode
                 .isMandatory = False
                 .Letter = String.Empty
                 .Read_Only = False
@@ -435,7 +435,7 @@ Public Class CLS_Button : Inherits CLS_InternalBook : Implements IInternalBook
                 .Letter = String.Empty
                 .Read_Only = False
                 .SectionType = "E"c
-                .TabIndex = 36
+                .TabIndex = 46
                 .Width = 300
             End With
 
