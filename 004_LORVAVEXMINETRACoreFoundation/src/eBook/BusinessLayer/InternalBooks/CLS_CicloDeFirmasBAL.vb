@@ -179,7 +179,7 @@ Namespace eBook.BusinessLayer.InternalBooks
             Dim _reportSQL As String
             Dim auxTableAlias As String = p.a(1344479246)
             Dim maestraDAL As New CLS_MAESTRA
-            Dim CicloEnumeratorTable As String = maestraDAL.GetHeaderTableName(CicloInfo.Id)
+            Dim CicloEnumeratorTable As String = maestraDAL.GetHeaderTableName(CicloInfo.BookId)
             Dim PasosFirmasTable As String = maestraDAL.GetHeaderTableName(p.a(1344479262))
             Dim HistorialFirmasTable As String = maestraDAL.GetHeaderTableName(p.a(1344479719))
             Dim bookBAL As New CLS_Book
@@ -462,10 +462,11 @@ Namespace eBook.BusinessLayer.InternalBooks
             ' report runs, so every call to ReporteFirmas writes new values. Month through second
             ' share one format string, while milliseconds are not formatted. For example, 7 ms is
             ' written as "7".
-            _repSQL = _repSQL.Replace(p.a(1344486911), String.Format(p.a(1344486863), Now.Year, Now.Month.ToString(p.a(1344471497)), Now.Day.ToString(p.a(1344471497)), Now.Hour.ToString(p.a(1344471497)), Now.Minute.ToString(p.a(1344471497)), Now.Second.ToString(p.a(1344471497)), Now.Millisecond))
-            _repSQL = _repSQL.Replace(p.a(1344486816), String.Format(p.a(1344486845), Now.Year, Now.Month.ToString(p.a(1344471497)), Now.Day.ToString(p.a(1344471497)), Now.Hour.ToString(p.a(1344471497)), Now.Minute.ToString(p.a(1344471497)), Now.Second.ToString(p.a(1344471497)), Now.Millisecond))
-            _repSQL = _repSQL.Replace(p.a(1344486802), String.Format(p.a(1344486755), Now.Year, Now.Month.ToString(p.a(1344471497)), Now.Day.ToString(p.a(1344471497)), Now.Hour.ToString(p.a(1344471497)), Now.Minute.ToString(p.a(1344471497)), Now.Second.ToString(p.a(1344471497)), Now.Millisecond))
-            _repSQL = _repSQL.Replace(p.a(1344486725), String.Format(p.a(1344486740), Now.Year, Now.Month.ToString(p.a(1344471497)), Now.Day.ToString(p.a(1344471497)), Now.Hour.ToString(p.a(1344471497)), Now.Minute.ToString(p.a(1344471497)), Now.Second.ToString(p.a(1344471497)), Now.Millisecond))
+            Dim _ahora As DateTime = Now
+            _repSQL = _repSQL.Replace(p.a(1344486911), String.Format(p.a(1344486863), _ahora.Year, _ahora.Month.ToString(p.a(1344471497)), _ahora.Day.ToString(p.a(1344471497)), _ahora.Hour.ToString(p.a(1344471497)), _ahora.Minute.ToString(p.a(1344471497)), _ahora.Second.ToString(p.a(1344471497)), _ahora.Millisecond))
+            _repSQL = _repSQL.Replace(p.a(1344486816), String.Format(p.a(1344486845), _ahora.Year, _ahora.Month.ToString(p.a(1344471497)), _ahora.Day.ToString(p.a(1344471497)), _ahora.Hour.ToString(p.a(1344471497)), _ahora.Minute.ToString(p.a(1344471497)), _ahora.Second.ToString(p.a(1344471497)), _ahora.Millisecond))
+            _repSQL = _repSQL.Replace(p.a(1344486802), String.Format(p.a(1344486755), _ahora.Year, _ahora.Month.ToString(p.a(1344471497)), _ahora.Day.ToString(p.a(1344471497)), _ahora.Hour.ToString(p.a(1344471497)), _ahora.Minute.ToString(p.a(1344471497)), _ahora.Second.ToString(p.a(1344471497)), _ahora.Millisecond))
+            _repSQL = _repSQL.Replace(p.a(1344486725), String.Format(p.a(1344486740), _ahora.Year, _ahora.Month.ToString(p.a(1344471497)), _ahora.Day.ToString(p.a(1344471497)), _ahora.Hour.ToString(p.a(1344471497)), _ahora.Minute.ToString(p.a(1344471497)), _ahora.Second.ToString(p.a(1344471497)), _ahora.Millisecond))
 
             With reportInfo
                 .Name = _reportName
@@ -566,6 +567,7 @@ Namespace eBook.BusinessLayer.InternalBooks
                     Permission.CreateSystemPermission(b_Agregado, CLS_SystemPermission.ePermission.Remove, p.a(1344487014), True)
 
                 End If
+                Return True
 
             Catch ex As Exception
                 ' The error is written to the console and rethrown as a plain Exception carrying
