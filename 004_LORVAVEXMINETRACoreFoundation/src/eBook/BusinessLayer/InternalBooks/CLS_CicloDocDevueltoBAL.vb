@@ -147,8 +147,8 @@ Public Class CLS_CicloDocDevueltoBAL
                 selectScript = selectScript.Replace("(ID,BookId,Pagina,TotalPaginas,IdDocumento,NumeroPaginaDocumento,Comentario,UsuarioDevuelve,FechaDevuelve)", "")
             End If
 
-            selectScript = selectScript.Replace("@iCicloDocDevuelto", lHeaderTable)
             selectScript = selectScript.Replace("@iCicloDocDevuelto_vs", lDetailTable)
+            selectScript = selectScript.Replace("@iCicloDocDevuelto", lHeaderTable)
             ' @ibDocumento and @iDocumento differ at the third character, so neither replacement
             ' rewrites the other's placeholder.
             selectScript = selectScript.Replace("@ibActualizacion", ibActualizacion)
@@ -159,6 +159,7 @@ Public Class CLS_CicloDocDevueltoBAL
             SqlHelper.ExecuteNonQuery(selectScript, ConnectionString)
 
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
