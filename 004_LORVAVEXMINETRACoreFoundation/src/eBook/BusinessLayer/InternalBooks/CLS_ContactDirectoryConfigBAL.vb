@@ -168,6 +168,7 @@ Namespace eBook.BusinessLayer.InternalBooks
                     .Name = "Directorio de usuarios del Sistema"
                 End With
                 da.Insert(contactConfigInfo)
+                Return da.GetId(m_DefaultDirectory)
 
             Else
                 ' Raised when neither the lookup nor the build yields a positive book id; no
