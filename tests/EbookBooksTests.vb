@@ -377,6 +377,11 @@ Public Class EbookBooksTests
         Assert.Equal(Id, Dashboards.GetId("Ventas de O'Brien"))
         Assert.Equal("<tablero/>", Dashboards.GetEntityObject(Id).XMLContent)
         Assert.Contains("nombre del Tablero", Assert.ThrowsAny(Of Exception)(Function() Dashboards.Save(New CLS_DashboardInfo With {.XMLName = "x.xml", .XMLContent = "<t/>"}, Nothing)).Message)
+        ' An indented template is written out as well-formed XML; an Id without a dashboard has no parameters to check.
+        Dim Indented As Integer = Dashboards.Save(New CLS_DashboardInfo With {.Name = "Indicadores", .XMLName = "indicadores.xml", .XMLContent = "<Graficos>" & vbCrLf & "  <Consultas/>" & vbCrLf & "</Graficos>"}, Nothing)
+        Dim XmlFile As String = Dashboards.DownloadContentAsXMLFile(New CLS_DashboardInfo With {.Id = Indented}, IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N")))
+        Assert.Equal("<Graficos><Consultas/></Graficos>", IO.File.ReadAllText(XmlFile))
+        Assert.False(Dashboards.CheckParametersStatus(Indented + 100))
     End Sub
 
     ' Integrator subsets: the subsets of two integrators are saved, found by integrator and read back by Id.

@@ -169,7 +169,7 @@ Namespace eBook.BusinessLayer.InternalBooks
 
                 Dim XmlDoc As New XmlDocument
                 Dim xmlContent As String = DashRet.XMLContent.Trim()
-                xmlContent = Regex.Replace(xmlContent, "\s+<", ">")
+                xmlContent = Regex.Replace(xmlContent, "\s+<", "<")
                 ' This StreamWriter constructor replaces any existing file with the same name.
                 Dim sW As StreamWriter = New StreamWriter(xmlFileName)
                 sW.Write(xmlContent)
@@ -257,7 +257,7 @@ Namespace eBook.BusinessLayer.InternalBooks
         Public Function CheckParametersStatus(ByVal dashboardId As Integer) As Boolean
             Try
                 Dim CurrentDashboard As CLS_DashboardInfo = GetEntityObject(dashboardId)
-                Dim xmlContent As XDocument = XDocument.Parse(CurrentDashboard.XMLContent)
+                Dim xmlContent As XDocument = If(CurrentDashboard Is Nothing, Nothing, XDocument.Parse(CurrentDashboard.XMLContent))
 
                 Dim DefinedParams As Boolean = Not CurrentDashboard Is Nothing AndAlso CurrentDashboard.Id > 0
                 Dim DashboardQuestions As List(Of CLS_DashboardQuestionInfo) = Nothing
