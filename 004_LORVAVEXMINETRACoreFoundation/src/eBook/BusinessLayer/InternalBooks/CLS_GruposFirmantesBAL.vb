@@ -353,7 +353,7 @@ Public Class CLS_GruposFirmantesBAL
             .Read_Only = False
             .SectionType = "E"c
             .Width = 400
-            .TabIndex = 60
+            .TabIndex = 65
         End With
         m_TemplCol.Add(m_structField)
         Return m_TemplCol
