@@ -234,7 +234,9 @@ Partial Public Class CLS_HEADERDETAILBOOKIMPORT
                 ' Id 0 marks a configuration not yet stored, so it is inserted. Any other Id
                 ' updates the existing record. The return value comes from the data layer.
                 If Id = 0 Then
-                    Return c.Insert()
+                    Dim inserted As Integer = c.Insert()
+                    Id = inserted
+                    Return inserted
                 Else
                     Return c.Update()
                 End If
