@@ -125,7 +125,7 @@ Namespace eBook.BusinessLayer.InternalBooks
         ''' <summary>
         ''' Builds a new collection on every call, in display order. X is always 5 and every field
         ''' is in section "E". Y grows by 20 from 25 to 225, then by 25 to 250. TabIndex grows by 5
-        ''' from 0 to 50.
+        ''' from 0 to 55.
         ''' </summary>
         Public Function GetTemplateFieldStruct() As CLS_Template_Field_Collection Implements IInternalBook.GetTemplateFieldStruct
             Dim Fields As New CLS_Template_Field_Collection
@@ -334,7 +334,7 @@ Namespace eBook.BusinessLayer.InternalBooks
                 .Length = 50
                 .Read_Only = False
                 .SectionType = "E"
-                .TabIndex = 50
+                .TabIndex = 55
             End With
             Fields.Add(Field)
             '******************************************************************************************************
@@ -413,7 +413,7 @@ Namespace eBook.BusinessLayer.InternalBooks
                 ' The seal text ends with the current time, so two calls with identical arguments
                 ' give different FirmaEncriptada values. It is computed before Cancelada is set,
                 ' so the cancel state never enters the seal.
-                .FirmaEncriptada = CLS_Encryption.Encrypt(String.Format("{0:0}{1:1}{2:2}{3:3}", .DocId, .Iniciales, .Ciclo, Date.Now.ToString(sDateTimeFormatSQL)))
+                .FirmaEncriptada = CLS_Encryption.Encrypt(String.Format("{0:0}{1:1}{2:0}{3:3}", .DocId, .Iniciales, .Ciclo, Date.Now.ToString(sDateTimeFormatSQL)))
                 .Cancelada = cancelar
                 If cancelar = 1 Then
                     .FechaCancelacion = Date.Now
