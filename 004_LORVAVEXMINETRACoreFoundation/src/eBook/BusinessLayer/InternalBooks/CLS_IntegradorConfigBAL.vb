@@ -433,7 +433,7 @@ Namespace eBook.BusinessLayer.InternalBooks
                     .Letter = String.Empty
                     .Read_Only = True
                     .SectionType = OGUITabType.General
-                    .TabIndex = 50
+                    .TabIndex = 77
                     .Width = 112
                 End With
                 mResult.Add(Field)
