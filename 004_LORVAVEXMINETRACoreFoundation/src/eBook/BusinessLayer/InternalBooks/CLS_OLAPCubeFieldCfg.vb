@@ -253,7 +253,7 @@ Namespace eBook.BusinessLayer.InternalBooks
                     .Letter = Formato.Texto
                     .Read_Only = True
                     .SectionType = "E"c    ' indica que las propiedades  van en la seccion de propiedades de Bitacora del Campo
-                    .TabIndex = 24
+                    .TabIndex = 28
                 End With
 
                 l_Template_Fields_Collection.Add(l_Template_Fields)
