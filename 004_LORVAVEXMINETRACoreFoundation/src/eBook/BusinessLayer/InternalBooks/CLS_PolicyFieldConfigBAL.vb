@@ -80,7 +80,7 @@ Namespace eBook.BusinessLayer.InternalBooks
                     .Coord_Y = 25
                     .Description = "BaseCulture"
                     .FieldName = "BaseCulture"
-                    .FieldType = "Numérico Decimal"
+                    .FieldType = "Cadena de Caracteres"
                     .isMandatory = True
                     .Length = 50
                     .Letter = "en-us"
