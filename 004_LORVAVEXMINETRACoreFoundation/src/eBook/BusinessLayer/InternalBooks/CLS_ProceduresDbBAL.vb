@@ -78,6 +78,7 @@ Namespace eBook.BusinessLayer.InternalBooks
         ''' </summary>
         Public Function Delete(ByVal Id As Integer) As Integer
             Dim ProgramParametersBAL As New CLS_ProgramParametersBAL
+            ProgramParametersBAL.ConnectionString = ConnectionString
 
             ProgramParametersBAL.Delete(Id)
 
@@ -106,6 +107,7 @@ Namespace eBook.BusinessLayer.InternalBooks
             Try
                 If ProcedureInfo Is Nothing = False Then
                     Dim ProgramParametersBAL As New CLS_ProgramParametersBAL
+                    ProgramParametersBAL.ConnectionString = ConnectionString
                     Dim ProgramParametersInfo As New CLS_ProgramParametersInfo
                     ProgramParametersInfo = ProgramParametersBAL.GetEntityObjects(ProcedureInfo.Id)
                     ' Running is refused while any parameter record is stored for this procedure's
@@ -118,7 +120,7 @@ Namespace eBook.BusinessLayer.InternalBooks
                         ' error.
                         If SqlHelper.StoreProcedureExists(ProcedureInfo.Name) Then
                             SqlHelper.ExecuteStoredProcedure(ProcedureInfo.Name, Nothing, ConnectionString)
-                            Throw New Exception("El Proceso ha sido ejecutado satisfactoriamente")
+                            Return True
                         Else
                             Throw New Exception("El Proceso " & ProcedureInfo.Name & ", no ha sido instalado en los procedimientos almacenados de esta base de datos")
                         End If
