@@ -381,7 +381,7 @@ Namespace eBook.BusinessLayer.InternalBooks
                 .FieldName = "AddState"
                 .FieldType = "Tabla"
                 .isMandatory = False
-                .Letter = "cGNRL_Tema_Correo_Code"
+                .Letter = "cGNRL_Estd_Code_Help"
                 .Length = 50
                 .Read_Only = False
                 .SectionType = "E"
