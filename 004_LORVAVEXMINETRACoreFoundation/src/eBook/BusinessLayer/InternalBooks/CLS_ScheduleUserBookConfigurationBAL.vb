@@ -461,8 +461,8 @@ Namespace eBook.BusinessLayer.InternalBooks
 
         ''' <summary>
         ''' Chooses between update and insert by whether the header table holds any row at all, not
-        ''' by the user in the settings object. Failures are shown in a message box and are not
-        ''' passed to the caller.
+        ''' by the user in the settings object. Failures are shown in a message box and reported
+        ''' to the caller as a return value of -1.
         ''' </summary>
         Public Shared Function Save(ByVal ScheduleUserConfigurationInfo As CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ScheduleUserConfigurationInfo) As Integer
 
@@ -503,6 +503,7 @@ Namespace eBook.BusinessLayer.InternalBooks
                 ' Any exception from the book lookup, the query or the DAL call ends up here and
                 ' is not rethrown.
                 MessageBox.Show("Error Guardando el Objeto TimeReport : " & ex.Message, String.Empty, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                Return -1
             End Try
 
 
