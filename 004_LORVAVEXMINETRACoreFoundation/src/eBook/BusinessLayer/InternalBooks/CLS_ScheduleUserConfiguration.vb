@@ -71,6 +71,11 @@ Namespace eBook.BusinessLayer.InternalBooks
                             ScheduleUserConfigInfo.AnticipationDays = ScheduleConfigDataRow("DiasAnticipacion")
                         End If
 
+                        Dim ExisteMostrarFechasVencidas As Boolean = ScheduleConfigDS.Tables(0).Columns.Contains("MostrarFechasVencidas")
+                        If ExisteMostrarFechasVencidas AndAlso Not IsDBNull(ScheduleConfigDataRow("MostrarFechasVencidas")) Then
+                            ScheduleUserConfigInfo.ViewExpiredActivities = ScheduleConfigDataRow("MostrarFechasVencidas")
+                        End If
+
 
                         Dim ColorCanceladoBack = Not IsDBNull(ScheduleConfigDataRow("ColorCanceladoBack"))
                         If ColorCanceladoBack Then
@@ -146,13 +151,13 @@ Namespace eBook.BusinessLayer.InternalBooks
                             End If
                         End If
 
-                        Dim ExisteColorNormalCancelDurac As Boolean = ScheduleConfigDS.Tables(0).Columns.Contains("ColorCancelado")
+                        Dim ExisteColorNormalCancelDurac As Boolean = ScheduleConfigDS.Tables(0).Columns.Contains("ColorFinalizado")
                         Dim ColorNormalCancelDuracEstado As Boolean
                         If ExisteColorNormalCancelDurac Then
-                            ColorNormalCancelDuracEstado = Not IsDBNull(ScheduleConfigDataRow("ColorCancelado"))
+                            ColorNormalCancelDuracEstado = Not IsDBNull(ScheduleConfigDataRow("ColorFinalizado"))
 
                             If ColorNormalCancelDuracEstado Then
-                                ScheduleUserConfigInfo.DurationFinalizadoColor = System.Drawing.Color.FromArgb(ScheduleConfigDataRow("ColorCancelado").ToString.Trim)
+                                ScheduleUserConfigInfo.DurationFinalizadoColor = System.Drawing.Color.FromArgb(ScheduleConfigDataRow("ColorFinalizado").ToString.Trim)
                             End If
                         End If
 
@@ -215,8 +220,7 @@ Namespace eBook.BusinessLayer.InternalBooks
                 ScheduleConfigDS.Tables(0).Rows(0)("HoraFinal") = ScheduleConfigInfo.FinalHour
                 ScheduleConfigDS.Tables(0).Rows(0)("Intervalo") = ScheduleConfigInfo.Interval
                 ScheduleConfigDS.Tables(0).Rows(0)("DiasAnticipacion") = ScheduleConfigInfo.AnticipationDays.ToString
-                ' This column is written here only. GetEntityObject does not read it back, so a
-                ' loaded entity keeps ViewExpiredActivities at its default.
+                ' GetEntityObject reads this column back into ViewExpiredActivities.
                 ScheduleConfigDS.Tables(0).Rows(0)("MostrarFechasVencidas") = ScheduleConfigInfo.ViewExpiredActivities
                 ' Colours are saved as ToArgb integers, the same form GetEntityObject parses back
                 ' with FromArgb.
@@ -233,9 +237,9 @@ Namespace eBook.BusinessLayer.InternalBooks
                 ScheduleConfigDS.Tables(0).Rows(0)("ColorTextoNormal") = ScheduleConfigInfo.TextCancelledColor.ToArgb
                 ScheduleConfigDS.Tables(0).Rows(0)("ColorCanceladoBack") = ScheduleConfigInfo.BackgroundCancelledColor.ToArgb
 
-                Dim ExisteColorFinalizado As Boolean = ScheduleConfigDS.Tables(0).Columns.Contains("ColorCancelado")
+                Dim ExisteColorFinalizado As Boolean = ScheduleConfigDS.Tables(0).Columns.Contains("ColorFinalizado")
                 If ExisteColorFinalizado Then
-                    ScheduleConfigDS.Tables(0).Rows(0)("ColorCancelado") = ScheduleConfigInfo.DurationFinalizadoColor.ToArgb
+                    ScheduleConfigDS.Tables(0).Rows(0)("ColorFinalizado") = ScheduleConfigInfo.DurationFinalizadoColor.ToArgb
                 End If
                 Dim ExisteColorFinalizadoText As Boolean = ScheduleConfigDS.Tables(0).Columns.Contains("ColorTextoFinalizado")
                 If ExisteColorFinalizadoText Then
