@@ -64,16 +64,14 @@ Public Class CLS_SubSet
         Return gd.GetSubSetConfiguration(Code)
     End Function
     Public Function Save(ByVal SubSetInfo As CLS_SubsetInfo) As Integer
-        ' Runs before validation, so an empty but non-Nothing process list clears the stored
-        ' processes even when ConfigurationIsValid then throws; a Nothing list leaves them
-        ' untouched. A Nothing SubSetInfo fails here, before ConfigurationIsValid can raise
-        ' Subset_Not_Null.
-        If SubSetInfo.Processes IsNot Nothing AndAlso SubSetInfo.Processes.Count < 1 Then
-            gd.DeleteProcess(SubSetInfo.Id)
-        End If
         ' ConfigurationIsValid either returns True or throws, so any invalid input leaves Save
         ' through an exception rather than through the last return.
         If ConfigurationIsValid(SubSetInfo) Then
+            ' Runs after validation, so an empty but non-Nothing process list clears the stored
+            ' processes only for a valid subset; a Nothing list leaves them untouched.
+            If SubSetInfo.Processes IsNot Nothing AndAlso SubSetInfo.Processes.Count < 1 Then
+                gd.DeleteProcess(SubSetInfo.Id)
+            End If
             ' An Id of 0 marks a subset not yet stored: it is inserted and the value from
             ' gd.Insert is returned. Any other Id is updated and returned unchanged.
             If SubSetInfo.Id = 0 Then
@@ -396,7 +394,7 @@ Public Class CLS_SubSet
                 .Coord_Y = 265
                 .Description = "Descripción del subconjunto."
                 .FieldName = "SubSet_Description"
-                .FieldType = "System.Decimal"
+                .FieldType = "System.String"
                 .isMandatory = False
                 .Length = 50
                 .Letter = "L"
