@@ -166,8 +166,8 @@ Namespace eBook.BusinessLayer.InternalBooks
                     .ModifiedQuery = Me.ModifiedQuery
                     .TemplateId = Me.TemplateId
                     Dim hasdetails As Boolean = If(Me.FilterCollection Is Nothing, False, If(Me.FilterCollection.Count > 0, True, False))
+                    .FilterCollection = New List(Of DataLayer.CLS_TemplateFilters_Detail)
                     If hasdetails = True Then
-                        .FilterCollection = New List(Of DataLayer.CLS_TemplateFilters_Detail)
                         For Each fdetail In Me.FilterCollection
                             If fdetail Is Nothing Then
                                 Continue For
