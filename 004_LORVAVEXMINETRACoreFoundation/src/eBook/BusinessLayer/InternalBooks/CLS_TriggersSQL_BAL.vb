@@ -252,14 +252,14 @@ Public Class CLS_TriggersSQL_BAL : Inherits CLS_InternalBook : Implements IInter
     End Function
 
     ''' <summary>
-    ''' Any exception is caught here and the caller receives 0, because Nothing converts to 0 for an
-    ''' Integer. A 0 can therefore mean either a failure or a zero result from the data layer.
+    ''' Any exception is caught here and passed on to the caller, so a 0 is always a zero result
+    ''' from the data layer.
     ''' </summary>
     Public Function UpdateFieldTriggerScript() As Integer
         Try
             Return CLS_TriggersSQL_DAL.UpdateFieldTriggerScript
         Catch ex As Exception
-            Return Nothing
+            Throw
         End Try
     End Function
 
