@@ -121,18 +121,21 @@ Public Class CLS_WSMAXDETAIL
             Dim _tempDataObj As DAL_WSMAXDETAIL
             m_WSMAXDETAIL = New DAL_WSMAXDETAIL(Ws_Id)
             _tempDataObj = m_WSMAXDETAIL
-            ' Values are copied only when a record exists (Id above 0). Otherwise the properties
-            ' keep their previous values, which on a new object are 0 and an empty NumDocColumn.
+            ' Values are copied only when a record exists (Id above 0). Otherwise WsId takes Ws_Id and
+            ' the other properties keep their previous values, which on a new object are 0 and an empty NumDocColumn.
             If _tempDataObj.Id > 0 Then
                 Id = _tempDataObj.Id
                 WsId = _tempDataObj.WS_Id
                 DetailBook = _tempDataObj.DetailBookId
                 DetailView = _tempDataObj.DetailViewId
                 NumDocColumn = _tempDataObj.NumDocColumn
+            Else
+                WsId = Ws_Id
             End If
             _tempDataObj = Nothing
         Catch ex As Exception
             Console.WriteLine("CLS_LineXWS.getWSMaxDetail => " & ex.TargetSite.Name & " : " & ex.Message)
+            Throw
         End Try
     End Sub
 
@@ -165,6 +168,7 @@ Public Class CLS_WSMAXDETAIL
 
         Catch ex As Exception
             Console.WriteLine("CLS_LineXWS.save => " & ex.TargetSite.Name & " : " & ex.Message)
+            Throw
         End Try
 
     End Function
