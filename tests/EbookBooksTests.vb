@@ -210,9 +210,9 @@ Public Class EbookBooksTests
         Assert.Contains("tipo de actividad", Assert.ThrowsAny(Of Exception)(Function() Schedule.Save(New CLS_ScheduleAppointmentInfo With {.AssignedUser = "LVG"})).Message)
 
         Dim Address As String = "lvg" & Id & Guid.NewGuid().ToString("N").Substring(0, 6) & "@minetra.test"
-        Schedule.SendActivityByEmail(Read, New LORVAVEX.MINETRA.CoreFoundation.ABCP.EntityObjects.CLS_UserInfo With {.Email = Address, .UseMail = True},
+        Assert.True(Schedule.SendActivityByEmail(Read, New LORVAVEX.MINETRA.CoreFoundation.ABCP.EntityObjects.CLS_UserInfo With {.Email = Address, .UseMail = True},
             New LORVAVEX.MINETRA.CoreFoundation.Welravia.EntityObjects.CLS_WelraviaConfigurationInfo With {.SmtpServer = "127.0.0.1",
-                .SmtpPort = CInt(Environment.GetEnvironmentVariable("LORVAVEX_SMTP_PORT")), .SmtpLogin = "agenda@minetra.test", .SmtpPass = "x"})
+                .SmtpPort = CInt(Environment.GetEnvironmentVariable("LORVAVEX_SMTP_PORT")), .SmtpLogin = "agenda@minetra.test", .SmtpPass = "x"}))
         Dim Mail As String = IO.Directory.GetFiles(IO.Path.Combine(Environment.GetEnvironmentVariable("LORVAVEX_SERVERS_DIR"), "mail", "new")).
             Select(Function(f) IO.File.ReadAllText(f)).Single(Function(m) m.Contains("X-RcptTo: " & Address))
         Assert.Contains("Subject: Recordatorio Agenda APROVE", Mail)

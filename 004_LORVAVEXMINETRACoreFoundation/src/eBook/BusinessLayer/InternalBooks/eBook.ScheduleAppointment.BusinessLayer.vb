@@ -338,11 +338,12 @@ Partial Public Class CLS_ScheduleAppointment
                     If Not String.IsNullOrEmpty(.SmtpServer) AndAlso _
                         Not String.IsNullOrEmpty(.SmtpPass) Then
                         ' SmtpLogin is used both as the login and as the sender address. The
-                        ' sender name comes from the global user.
+                        ' sender name comes from the global user, or "Administrador" when none is logged in.
                         LORVAVEX.EVRERA.BusinessLayer.CLS_Email.SendEmailMessage(.SmtpServer, .SmtpPort, .SmtpLogin, .SmtpPass, _
-                                                                                 .SmtpLogin, LORVAVEX.EVRERA.GLOBAL.gUsuario.Nombre, AddressTo, _
+                                                                                 .SmtpLogin, If(LORVAVEX.EVRERA.GLOBAL.gUsuario IsNot Nothing, LORVAVEX.EVRERA.GLOBAL.gUsuario.Nombre, "Administrador"), AddressTo, _
                                                                                  "Recordatorio Agenda APROVE", _Body.ToString(), _
                                                                                  False, True, Nothing, WelraviaCfg.SmtpSSL)
+                        SendActivityByEmail = True
                     End If
                 End With
             End If
