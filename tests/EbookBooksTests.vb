@@ -207,6 +207,7 @@ Public Class EbookBooksTests
         Assert.Equal("Llamada", Read.ActivityTypeName)
         Assert.Equal(Comment, Read.Comment)
         Assert.Equal(New Date(2026, 3, 9), Read.StartDate.Date)
+        Assert.Equal(Id, CInt(Scalar("SELECT Id FROM [" & New CLS_Book().GetBook(CLS_ScheduleAppointment.m_BookName).HeaderTableName & "] WHERE NUM_DOC = " & Id)))
         Assert.Contains("tipo de actividad", Assert.ThrowsAny(Of Exception)(Function() Schedule.Save(New CLS_ScheduleAppointmentInfo With {.AssignedUser = "LVG"})).Message)
 
         Dim Address As String = "lvg" & Id & Guid.NewGuid().ToString("N").Substring(0, 6) & "@minetra.test"

@@ -42,7 +42,7 @@ Partial Public Class CLS_ScheduleAppointment
                 .Coord_Y = 5
                 .Description = "Identificador único"
                 .FieldName = "Id"
-                .FieldType = TEMPLATE_FIELD_TYPE.DATE
+                .FieldType = TEMPLATE_FIELD_TYPE.INTEGER
                 ' isMandatory is True for every field except ClientLastName, Country, CampoAyuda,
                 ' Visible, Confirmed, Notify, ScheduleConfigCode, IdMessageRef, AsuntoCod and
                 ' IdTarea.
@@ -585,7 +585,7 @@ Partial Public Class CLS_ScheduleAppointment
                 .DefaultValue = "NADA"
                 .Description = "Campo Ayuda 2"
                 .FieldName = "CampoAyuda"
-                .FieldType = TEMPLATE_FIELD_TYPE.CURRENCY
+                .FieldType = TEMPLATE_FIELD_TYPE.STRING
                 .isMandatory = False
                 .Length = 50
                 .Letter = ""
