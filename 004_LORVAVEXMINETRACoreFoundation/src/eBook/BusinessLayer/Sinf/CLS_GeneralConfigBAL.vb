@@ -77,12 +77,12 @@ Namespace eBook.BusinessLayer.Sinf
         End Function
 
         Public Function GetCtaBajaCoparmex() As String
-            ' Any failure returns String.Empty, so callers cannot tell a failed read from an empty
+            ' Any failure is passed on to the caller, so a failed read is not taken for an empty
             ' value.
             Try
                 Return m_DAL.GetCtaBajaCoparmex()
             Catch
-                Return String.Empty
+                Throw
             End Try
         End Function
 #End Region
