@@ -46,11 +46,13 @@ Namespace eBook.BusinessLayer.Sinf
                     End If
                 End If
 
+                Return sistemaId > 0
+
             Catch ex As Exception
-                Dim msg As String = String.Format("ErrorLanzadoEnVerifySinfPermissionsConMensaje",
+                Dim msg As String = String.Format("ErrorLanzadoEnVerifySinfPermissionsConMensaje: {0}",
                                                     ex.Message)
                 Console.WriteLine(msg)
-                Throw New Exception(msg)
+                Throw New Exception(msg, ex)
             End Try
 
         End Function
@@ -75,10 +77,10 @@ Namespace eBook.BusinessLayer.Sinf
 
             Catch ex As Exception
 
-                Dim msg As String = String.Format("ErrorLanzadoEnGetUserPermissionsOverSinfConMensaje",
+                Dim msg As String = String.Format("ErrorLanzadoEnGetUserPermissionsOverSinfConMensaje: {0}",
                                                     ex.Message)
                 Console.WriteLine(msg)
-                Throw New Exception(msg)
+                Throw New Exception(msg, ex)
             End Try
 
             Return _ret
