@@ -1,5 +1,5 @@
 ' Stand-in for System.DirectoryServices.AccountManagement as CLS_ActiveDirectory uses it: PrincipalContext,
-' UserPrincipal, PrincipalSearcher, ContextType, IdentityType. A plain stand-in: no directory can be reached
+' Principal, UserPrincipal, PrincipalSearcher, PrincipalSearchResult, ContextType, IdentityType. A plain stand-in: no directory can be reached
 ' here, so it holds no account. No credentials are valid, no identity is found, searches find nothing and
 ' the process runs under no directory account.
 
@@ -37,8 +37,18 @@ Namespace System.DirectoryServices.AccountManagement
         End Sub
     End Class
 
-    Public Class UserPrincipal
+    Public Class Principal
         Implements IDisposable
+
+        ''' <summary>The context the principal was found in or made for.</summary>
+        Public ReadOnly Property Context As PrincipalContext
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+    End Class
+
+    Public Class UserPrincipal
+        Inherits Principal
 
         ''' <summary>A user to search for (a query filter) in the context.</summary>
         Public Sub New(ByVal context As PrincipalContext)
@@ -72,9 +82,6 @@ Namespace System.DirectoryServices.AccountManagement
         Public Function GetUnderlyingObject() As Object
             Return Nothing
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
     End Class
 
     Public NotInheritable Class PrincipalSearcher
@@ -84,9 +91,18 @@ Namespace System.DirectoryServices.AccountManagement
         End Sub
 
         ''' <summary>Finds nothing in the empty directory.</summary>
-        Public Function FindAll() As IEnumerable(Of UserPrincipal)
-            Return New List(Of UserPrincipal)()
+        Public Function FindAll() As PrincipalSearchResult(Of Principal)
+            Return New PrincipalSearchResult(Of Principal)()
         End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+    End Class
+
+    ''' <summary>The principals a search found; disposing it releases them.</summary>
+    Public Class PrincipalSearchResult(Of T As Principal)
+        Inherits List(Of T)
+        Implements IDisposable
 
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub

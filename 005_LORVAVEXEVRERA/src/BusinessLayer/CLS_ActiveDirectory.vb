@@ -58,7 +58,11 @@ Namespace BusinessLayer
         Public Shared Function GetCurrentUser() As CLS_ADUser_Info
 
             Using context As New PrincipalContext(ContextType.Domain)
-                Return InternalGetUserInfo(UserPrincipal.Current)
+                Using CurrentUser As UserPrincipal = UserPrincipal.Current
+                    Using CurrentContext As PrincipalContext = If(CurrentUser Is Nothing, Nothing, CurrentUser.Context)
+                        Return InternalGetUserInfo(CurrentUser)
+                    End Using
+                End Using
             End Using
         End Function
 
@@ -148,9 +152,13 @@ Namespace BusinessLayer
         Private Shared Function InternalGetAllUsers(ByVal ctx As PrincipalContext) As List(Of CLS_ADUser_Info)
             Using searcher As New PrincipalSearcher(New UserPrincipal(ctx))
                 Dim UserList As New List(Of CLS_ADUser_Info)
-                For Each UserLogin As UserPrincipal In searcher.FindAll()
-                    UserList.Add(InternalGetUserInfo(UserLogin))
-                Next
+                Using Results As PrincipalSearchResult(Of Principal) = searcher.FindAll()
+                    For Each UserLogin As UserPrincipal In Results
+                        Using UserLogin
+                            UserList.Add(InternalGetUserInfo(UserLogin))
+                        End Using
+                    Next
+                End Using
                 Return UserList
             End Using
         End Function
