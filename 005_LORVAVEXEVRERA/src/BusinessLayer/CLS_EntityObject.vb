@@ -34,11 +34,12 @@ Namespace BusinessLayer
                             Case GetType(TimeSpan) : TypeToChange = GetType(String)
                         End Select
                         Value = Row.Item(PropertyFieldName)
-                        ' Only String targets replace DBNull, using an empty string. Any other
-                        ' type passes DBNull straight into CTypeDynamic.
+                        ' String targets replace DBNull with an empty string. Any other type
+                        ' replaces DBNull with Nothing before CTypeDynamic.
                         If DBNull.Value.Equals(Value) Then
                             Select Case TypeToChange
                                 Case GetType(String) : Value = String.Empty
+                                Case Else : Value = Nothing
                             End Select
                         End If
                         Value = CTypeDynamic(Value, TypeToChange)
@@ -188,7 +189,7 @@ Namespace BusinessLayer
                     If (Me.TableName Is Nothing OrElse String.IsNullOrEmpty(Me.TableName)) Then Me._TableName = EntityObject.GetType().Name
                     If EntityDataSet IsNot Nothing Then
                         If (EntityDataSet.Tables.Count > 0 AndAlso EntityDataSet.Tables.Contains(Me.TableName) AndAlso EntityDataSet.Tables.Item(Me.TableName).Rows.Count > 0) Then
-                            Me.EntityObject.FillEntityObject(EntityObject, EntityDataSet.Tables.Item(0).Rows(0))
+                            Me.EntityObject.FillEntityObject(EntityObject, EntityDataSet.Tables.Item(Me.TableName).Rows(0))
                         Else
                             ' When the expected table is absent or empty, Save_ writes the
                             ' object's current values into the same file.
