@@ -530,15 +530,15 @@ Namespace BusinessLayer
                                 If Not ds Is Nothing AndAlso ds.Tables.Contains("t69_base") AndAlso ds.Tables("t69_base").Rows.Count > 0 Then
                                     Dim dr_69_campo() As DataRow = ds.Tables("t69_base").Select(String.Format("ID_VARIABLE='{0}'", filas_combobox))
                                     ' One ColN entry is written per matching t69_base row,
-                                    ' numbered from 1.
+                                    ' numbered after Col1 and Col2.
                                     For i = 1 To dr_69_campo.Length
                                         'escribo las columnas
-                                        swSchema.WriteLine(String.Format("Col{0}=COL{0} Char", i))
+                                        swSchema.WriteLine(String.Format("Col{0}=COL{1} Char", i + 2, i))
                                     Next
                                     ' This is an exact, case-sensitive match. For example, 4
-                                    ' matching rows write Col1 to Col4 and then Col5.
+                                    ' matching rows write Col3 to Col6 and then Col7.
                                     If A69 = "Entidad Responsable" Then 'debo agregar una columna extra
-                                        swSchema.WriteLine(String.Format("Col{0}=COL{0} Char", dr_69_campo.Length + 1))
+                                        swSchema.WriteLine(String.Format("Col{0}=COL{1} Char", dr_69_campo.Length + 3, dr_69_campo.Length + 1))
                                     End If
                                 End If
                             End If
@@ -605,7 +605,7 @@ Namespace BusinessLayer
                         swSchema.WriteLine("Col2=GLOSA_SUBIR_NIVEL Char")
                         'cantidad de filas del A69-----------------------                
                         For i = 1 To ds.Tables("t69_base").Rows.Count
-                            swSchema.WriteLine(String.Format("Col{0}=COL{0} Char", i))
+                            swSchema.WriteLine(String.Format("Col{0}=COL{1} Char", i + 2, i))
                         Next
                         swSchema.Close()
                     End Using
@@ -704,10 +704,10 @@ Namespace BusinessLayer
                 'read file and remove all blank space
                 reader = New StreamReader(CSVFilePath, System.Text.Encoding.Default)
                 Dim strPZ As String = reader.ReadToEnd
-                ' Every whitespace character, line breaks included, and every parenthesis is
+                ' Every whitespace character except line breaks, and every parenthesis, is
                 ' removed. The result is then written back over the input file, so the file on
                 ' disk changes before it is read again below.
-                Dim str = Regex.Replace(strPZ, "([(\t\n\r\f\v)\s])+", String.Empty)
+                Dim str = Regex.Replace(strPZ, "([(\t\f\v)]|[^\S\r\n])+", String.Empty)
                 reader.Close()
                 reader.Dispose()
                 IO.File.WriteAllText(CSVFilePath, str, System.Text.Encoding.Default)
@@ -766,6 +766,7 @@ Namespace BusinessLayer
                 Console.WriteLine(msg)
                 Throw New Exception(msg)
             Finally
+                If reader IsNot Nothing Then reader.Dispose()
             End Try
 
             Return dtResultado
@@ -819,6 +820,7 @@ Namespace BusinessLayer
                 Console.WriteLine(msg)
                 Throw New Exception(msg)
             Finally
+                If reader IsNot Nothing Then reader.Dispose()
             End Try
 
             Return dtResultado
