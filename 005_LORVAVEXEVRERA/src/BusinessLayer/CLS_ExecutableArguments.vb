@@ -33,22 +33,22 @@ Public Class CLS_ExecutableArguments
 
     ''' <summary>
     ''' Returns String.Empty when the name is not found or the list is empty. An empty or all-blank
-    ''' argument throws at the first-character check.
+    ''' argument is skipped.
     ''' </summary>
     Public Shared Function ArgumentRequest(ByVal CommandLine As ReadOnlyCollection(Of String), ByVal DesiredArgument As String) As String
         Dim ReturnValue As String = String.Empty
 
         If Not IsNothing(CommandLine) AndAlso CommandLine.Count > 0 Then
             For Each Argument In CommandLine
-                If Argument.Trim()(0) = "-" Then
+                If Argument.Trim().StartsWith("-") Then
                     Dim sLines As String() = Argument.Substring(1).Split("&")
 
                     If Not IsNothing(sLines) AndAlso sLines.Count > 0 Then
 
                         For Each sLine In sLines
-                            ' A segment matches if it contains the name anywhere, and the first
+                            ' A segment matches if the text before its first "=" equals the name, and the first
                             ' match wins. For "-USR=u1&PASS=p1" with "PASS", the value is "p1".
-                            If InStr(sLine, DesiredArgument) > 0 AndAlso InStr(sLine, "=") > 0 Then
+                            If InStr(sLine, "=") > 0 AndAlso sLine.Substring(0, InStr(sLine, "=") - 1).Trim() = DesiredArgument Then
                                 Dim indexEquals As Integer = InStr(sLine, "=")
 
                                 ' The value is everything after the first "=", so "K=a=b" gives
