@@ -143,15 +143,23 @@ Public Class CLS_Image
         ' Returns:     True if operation completes successfully; False otherwise
         '------------------------------------------------------------------------------------
 
+        Dim oStagingImage As Bitmap = Nothing
+        Dim oGraphicsContext As Graphics = Nothing
+        Dim oShrunkenImage As Bitmap = Nothing
+        Dim imageGraphicsContext As Graphics = Nothing
+        Dim oImageReopenedFromFileSystem As Bitmap = Nothing
+        Dim oShrunkenImageDoppleganger As Bitmap = Nothing
+        Dim oImageReopenedContext As Graphics = Nothing
+
         Try
 
             ' Get a bitmap.
-            Dim oStagingImage As Bitmap = New Bitmap(SourceImage.Width, SourceImage.Height)
+            oStagingImage = New Bitmap(SourceImage.Width, SourceImage.Height)
 
             ' Drawing into a fresh bitmap gives a 32-bit ARGB copy whatever the source pixel
             ' format. Later Graphics calls then work even for indexed images, and the copy
             ' outlives the disposed source.
-            Dim oGraphicsContext As Graphics = Graphics.FromImage(oStagingImage)
+            oGraphicsContext = Graphics.FromImage(oStagingImage)
             oGraphicsContext.DrawImage(SourceImage, 0, 0, oStagingImage.Width, oStagingImage.Height)
             oGraphicsContext.Dispose()
 
@@ -207,13 +215,13 @@ Public Class CLS_Image
             ' Do the actual shrinking of the image.
 
             ' Create a new bitmap from the source image
-            Dim oShrunkenImage As Bitmap = New Bitmap(CType(oStagingImage.Width * _
+            oShrunkenImage = New Bitmap(CType(oStagingImage.Width * _
                                                                      imageShrinkFactor, Integer), _
                                                                CType(oStagingImage.Height * _
                                                                      imageShrinkFactor, Integer))
 
             ' Create a new graphics object from the previously existing Image object
-            Dim imageGraphicsContext As Graphics = Graphics.FromImage(oShrunkenImage)
+            imageGraphicsContext = Graphics.FromImage(oShrunkenImage)
 
             ' Copy the source image into the new bitmap image containing the new
             ' image size for the modified image.
@@ -261,15 +269,15 @@ Public Class CLS_Image
             ' Create another Bitmap object for the purpose of releasing the lock on the original file
             ' opened above and modified, otherwise an error will occur when Dispose method is called on the
             ' imageContext object below.
-            Dim oImageReopenedFromFileSystem As Bitmap = New Bitmap(TargetImageFileFullPath)
+            oImageReopenedFromFileSystem = New Bitmap(TargetImageFileFullPath)
 
             ' Create another Bitmap object for the purpose of releasing the lock on the original file
             ' opened above and modified, otherwise an error will occur when Dispose method is called on the
             ' imageContext object below.
-            Dim oShrunkenImageDoppleganger As Bitmap = New Bitmap(oImageReopenedFromFileSystem.Width, oImageReopenedFromFileSystem.Height)
+            oShrunkenImageDoppleganger = New Bitmap(oImageReopenedFromFileSystem.Width, oImageReopenedFromFileSystem.Height)
 
             ' Create a new graphics object from the previously existing Image object
-            Dim oImageReopenedContext As Graphics = Graphics.FromImage(oShrunkenImageDoppleganger)
+            oImageReopenedContext = Graphics.FromImage(oShrunkenImageDoppleganger)
 
             ' Reading the saved file back and redrawing it makes a file that cannot be decoded
             ' fail here, inside the Try.
@@ -292,6 +300,17 @@ Public Class CLS_Image
             Dim sError As String = String.Format("Error shrinking from Image to Byte Array: image object in memory could not be shrunk. The error message reported was: {0}", ex.Message)
             Console.WriteLine(sError)
             Throw New Exception(sError)
+
+        Finally
+
+            If oImageReopenedContext IsNot Nothing Then oImageReopenedContext.Dispose()
+            If imageGraphicsContext IsNot Nothing Then imageGraphicsContext.Dispose()
+            If oGraphicsContext IsNot Nothing Then oGraphicsContext.Dispose()
+            If oShrunkenImageDoppleganger IsNot Nothing Then oShrunkenImageDoppleganger.Dispose()
+            If oImageReopenedFromFileSystem IsNot Nothing Then oImageReopenedFromFileSystem.Dispose()
+            If oShrunkenImage IsNot Nothing Then oShrunkenImage.Dispose()
+            If oStagingImage IsNot Nothing Then oStagingImage.Dispose()
+            If SourceImage IsNot Nothing Then SourceImage.Dispose()
 
         End Try
 
