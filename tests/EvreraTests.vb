@@ -112,7 +112,7 @@ Public Class EvreraTests
         Assert.Equal("Juan <Pérez> & Cía", back.DisplayName)
 
         Dim file As String = Path.Combine(NewTempFolder(), "doc.xml")
-        CLS_Xml.WriteXMLString(file, "<doc version='2'><item code='" & CLS_Xml.XMLScape("a<b") & "'/></doc>")
+        Assert.True(CLS_Xml.WriteXMLString(file, "<doc version='2'><item code='" & CLS_Xml.XMLScape("a<b") & "'/></doc>"))
         Dim document As New Xml.XmlDocument()
         document.LoadXml(CLS_Xml.GetXMLString(file))
         Assert.Equal("a<b", New CLS_Xml().GetAttributeFromNode(document, "item", "CODE"))

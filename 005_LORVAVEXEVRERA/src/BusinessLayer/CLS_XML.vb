@@ -59,6 +59,7 @@ Namespace BusinessLayer
                 ' creating the file.
                 xdoc.LoadXml(XMLString.Trim)
                 xdoc.Save(FullFileName)
+                Return True
 
 
             Catch ex As Exception
