@@ -184,12 +184,12 @@ Public Class CLS_FTP
             ftp_Request.ContentLength = fileInfo_Renamed.Length
 
 
-            Dim fileStream_Renamed As FileStream = fileInfo_Renamed.OpenRead()
+            Using fileStream_Renamed As FileStream = fileInfo_Renamed.OpenRead()
             Dim buff As Integer = 2048
             Dim buffer(buff) As Byte
             Dim contentLen As Integer
 
-            Dim ftpStream As Stream = ftp_Request.GetRequestStream()
+            Using ftpStream As Stream = ftp_Request.GetRequestStream()
 
             ' Copies at most 2048 bytes per read until Read returns 0.
             contentLen = fileStream_Renamed.Read(buffer, 0, buff)
@@ -200,6 +200,8 @@ Public Class CLS_FTP
             Loop
             fileStream_Renamed.Close()
             ftpStream.Close()
+            End Using
+            End Using
             UploadFileUsingFTP = FileName & ExtensionFile
         Catch ex As Exception
             Dim message As String = "Exception uploding file on FTP server. Exception Message: " + ex.Message
@@ -235,12 +237,12 @@ Public Class CLS_FTP
             ftp_Request.ContentLength = fileInfo_Renamed.Length
 
 
-            Dim fileStream_Renamed As FileStream = fileInfo_Renamed.OpenRead()
+            Using fileStream_Renamed As FileStream = fileInfo_Renamed.OpenRead()
             Dim buff As Integer = 2048
             Dim buffer(buff) As Byte
             Dim contentLen As Integer
 
-            Dim ftpStream As Stream = ftp_Request.GetRequestStream()
+            Using ftpStream As Stream = ftp_Request.GetRequestStream()
 
             contentLen = fileStream_Renamed.Read(buffer, 0, buff)
 
@@ -250,6 +252,8 @@ Public Class CLS_FTP
             Loop
             fileStream_Renamed.Close()
             ftpStream.Close()
+            End Using
+            End Using
             UploadFileUsingFTPToTargetFile = fileInfo_Renamed.Name
         Catch ex As Exception
             Dim message As String = "Exception uploding file on FTP server. Exception Message: " + ex.Message
@@ -284,12 +288,12 @@ Public Class CLS_FTP
             ftp_Request.ContentLength = fileInfo_Renamed.Length
 
 
-            Dim fileStream_Renamed As FileStream = fileInfo_Renamed.OpenRead()
+            Using fileStream_Renamed As FileStream = fileInfo_Renamed.OpenRead()
             Dim buff As Integer = 2048
             Dim buffer(buff) As Byte
             Dim contentLen As Integer
 
-            Dim ftpStream As Stream = ftp_Request.GetRequestStream()
+            Using ftpStream As Stream = ftp_Request.GetRequestStream()
 
             contentLen = fileStream_Renamed.Read(buffer, 0, buff)
 
@@ -299,6 +303,8 @@ Public Class CLS_FTP
             Loop
             fileStream_Renamed.Close()
             ftpStream.Close()
+            End Using
+            End Using
         Catch ex As Exception
             Dim message As String = "Exception CreateFolder(). Exception Message: " + ex.Message
             Console.WriteLine(message)
@@ -307,11 +313,11 @@ Public Class CLS_FTP
     End Sub
     Public Shared Sub DownLoadFile(ByVal CompleteFTPPath As String, ByVal CompleteLocalPath As String, Optional ByVal UName As String = "", Optional ByVal PWD As String = "")
         Dim ftp_Request As FtpWebRequest
-        Dim ftp_Response As FtpWebResponse
+        Dim ftp_Response As FtpWebResponse = Nothing
 
-        Dim ftpStream_Renamed As Stream
+        Dim ftpStream_Renamed As Stream = Nothing
 
-        Dim fileStream_Renamed As FileStream
+        Dim fileStream_Renamed As FileStream = Nothing
 
         Try
             ftp_Request = CType(WebRequest.Create(New Uri(CompleteFTPPath)), FtpWebRequest)
@@ -343,6 +349,10 @@ Public Class CLS_FTP
             Dim message As String = "Exception Download(). Exception message: " + ex.Message
             Console.WriteLine(message)
             Throw New Exception(message)
+        Finally
+            If fileStream_Renamed IsNot Nothing Then fileStream_Renamed.Close()
+            If ftpStream_Renamed IsNot Nothing Then ftpStream_Renamed.Close()
+            If ftp_Response IsNot Nothing Then ftp_Response.Close()
         End Try
     End Sub
 
