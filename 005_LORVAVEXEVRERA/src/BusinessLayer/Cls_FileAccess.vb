@@ -17,9 +17,10 @@ Public Class CLS_FileAccess
                     ' A null or blank path or empty data throws inside the retry loop, so it is
                     ' retried too and fails after about 2 seconds.
                     If FileFullName IsNot Nothing AndAlso FileFullName.Trim() <> String.Empty AndAlso Data IsNot Nothing AndAlso Data.Length > 0 Then
-                        Dim FileStream As FileStream = New FileStream(FileFullName, FileMode.Create, FileAccess.Write)
-                        FileStream.Write(Data, 0, Data.Length)
-                        FileStream.Close()
+                        Using FileStream As FileStream = New FileStream(FileFullName, FileMode.Create, FileAccess.Write)
+                            FileStream.Write(Data, 0, Data.Length)
+                            FileStream.Close()
+                        End Using
                         Return True
                     Else
                         Throw New Exception("Main Properties not set.")
@@ -48,7 +49,12 @@ Public Class CLS_FileAccess
         Dim fileData As Byte() = New Byte(streamLength - 1) {}
 
         ' Read the file into a byte array
-        stream.Read(fileData, 0, streamLength)
+        Dim offset As Integer = 0
+        While offset < streamLength
+            Dim bytesRead As Integer = stream.Read(fileData, offset, streamLength - offset)
+            If bytesRead = 0 Then Exit While
+            offset += bytesRead
+        End While
         stream.Close()
 
         Return fileData
