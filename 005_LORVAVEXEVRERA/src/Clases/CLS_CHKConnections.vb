@@ -42,7 +42,7 @@ Namespace Clases
         Public Sub StartConnectionsAndTransactions()
             Try
                 ' All three connections are opened before any transaction begins. If one fails,
-                ' the ones already opened are not closed here, and the error is rewrapped with
+                ' the ones already opened are disposed here, and the error is rewrapped with
                 ' only its message.
                 Me.ConnectionEbook = New SqlClient.SqlConnection([GLOBAL].CONFIG.SystemConnectionString) : Me.ConnectionEbook.Open()
                 Me.ConnectionWelravia = New SqlClient.SqlConnection([GLOBAL].CONFIG.WelraviaConnectionString) : Me.ConnectionWelravia.Open()
@@ -54,6 +54,9 @@ Namespace Clases
                 Me.TransactionPassword = Me.ConnectionPassword.BeginTransaction(System.Data.IsolationLevel.ReadCommitted)
 
             Catch ex As Exception
+                If Me.ConnectionEbook IsNot Nothing Then Me.ConnectionEbook.Dispose()
+                If Me.ConnectionWelravia IsNot Nothing Then Me.ConnectionWelravia.Dispose()
+                If Me.ConnectionPassword IsNot Nothing Then Me.ConnectionPassword.Dispose()
                 Throw New Exception(String.Format("Error al iniciar las conexiones requeridas por operaciones distribuídas: {0}", ex.Message))
             End Try
         End Sub
@@ -63,21 +66,21 @@ Namespace Clases
         ''' </summary>
         Public Sub CloseWithCommit()
             Try
-                ' Commits run in sequence. If a later one throws, earlier commits stay in effect,
-                ' the connections are not closed, and SqlHelper.CHKConnections is not cleared.
+                ' Commits run in sequence. If a later one throws, earlier commits stay in effect;
+                ' the connections are still closed and SqlHelper.CHKConnections is cleared.
                 Me.TransactionEbook.Commit()
                 Me.TransactionWelravia.Commit()
                 Me.TransactionPassword.Commit()
 
-                Me.ConnectionEbook.Close() : Me.ConnectionEbook.Dispose()
-                Me.ConnectionWelravia.Close() : Me.ConnectionWelravia.Dispose()
-                Me.ConnectionPassword.Close() : Me.ConnectionPassword.Dispose()
+            Catch ex2 As Exception
+                Throw New Exception(String.Format("Error al cerrar las conexiones requeridas por operaciones distribuídas con la operación commit. Err.: {0}", ex2.Message))
+            Finally
+                If Me.ConnectionEbook IsNot Nothing Then Me.ConnectionEbook.Close() : Me.ConnectionEbook.Dispose()
+                If Me.ConnectionWelravia IsNot Nothing Then Me.ConnectionWelravia.Close() : Me.ConnectionWelravia.Dispose()
+                If Me.ConnectionPassword IsNot Nothing Then Me.ConnectionPassword.Close() : Me.ConnectionPassword.Dispose()
 
                 'Ya que se han cerrado todas las conexiones a la BD, eliminar la variable que maneja esto.
                 SqlHelper.CHKConnections = Nothing
-
-            Catch ex2 As Exception
-                Throw New Exception(String.Format("Error al cerrar las conexiones requeridas por operaciones distribuídas con la operación commit. Err.: {0}", ex2.Message))
             End Try
         End Sub
 
@@ -86,21 +89,21 @@ Namespace Clases
         ''' </summary>
         Public Sub CloseWithRollBack()
             Try
-                ' Rollbacks run in sequence. If one throws, the remaining transactions and all
-                ' connections are left as they are.
+                ' Rollbacks run in sequence. If one throws, closing the connections still ends
+                ' the remaining transactions.
                 Me.TransactionEbook.Rollback()
                 Me.TransactionWelravia.Rollback()
                 Me.TransactionPassword.Rollback()
 
-                Me.ConnectionEbook.Close() : Me.ConnectionEbook.Dispose()
-                Me.ConnectionWelravia.Close() : Me.ConnectionWelravia.Dispose()
-                Me.ConnectionPassword.Close() : Me.ConnectionPassword.Dispose()
+            Catch ex2 As Exception
+                Throw New Exception(String.Format("Error al cerrar las conexiones requeridas por operaciones distribuídas con la operación commit. Err.: {0}", ex2.Message))
+            Finally
+                If Me.ConnectionEbook IsNot Nothing Then Me.ConnectionEbook.Close() : Me.ConnectionEbook.Dispose()
+                If Me.ConnectionWelravia IsNot Nothing Then Me.ConnectionWelravia.Close() : Me.ConnectionWelravia.Dispose()
+                If Me.ConnectionPassword IsNot Nothing Then Me.ConnectionPassword.Close() : Me.ConnectionPassword.Dispose()
 
                 'Ya que se han cerrado todas las conexiones a la BD, eliminar la variable que maneja esto.
                 SqlHelper.CHKConnections = Nothing
-
-            Catch ex2 As Exception
-                Throw New Exception(String.Format("Error al cerrar las conexiones requeridas por operaciones distribuídas con la operación commit. Err.: {0}", ex2.Message))
             End Try
         End Sub
 
