@@ -86,7 +86,7 @@ Public Class CLS_ITEMS
 
     ''' <summary>
     ''' Rewrites every editable column of the row whose ID equals m_ID. Returns the affected row
-    ''' count, which is 0 when no such row exists.
+    ''' count, which is 0 when no such row exists, and -1 when the update fails.
     ''' </summary>
     Public Function Update() As Integer
         Try
@@ -96,6 +96,7 @@ Public Class CLS_ITEMS
 
         Catch ex As Exception
             MessageBox.Show("Error al actualizar el registro " & ex.Message)
+            Return -1
         End Try
     End Function
 
