@@ -59,11 +59,11 @@ Public Class CLS_ITEMS_FILE
             End If
 
             dt.Rows.Add(dr)
-            acc.DataAdapter.Update(dt)
+            Return acc.DataAdapter.Update(dt)
         Catch ex As Exception
             MessageBox.Show("Error " & ex.Message)
         End Try
-
+        Return 0
     End Function
 
     ''' <summary>
