@@ -374,7 +374,7 @@ Public Class CLS_PERMISOS_COLLECTION
 
     ''' <summary>
     ''' One entry per row from GetAllSistemas_, in that order. Systems with no rights still get an
-    ''' all-false entry. Any exception is swallowed and Nothing is returned.
+    ''' all-false entry. On any exception the message is shown and Nothing is returned.
     ''' </summary>
     Public Shared Function GetPuestoPermisosCollection_(ByVal nIdPuesto As Integer) As CLS_PERMISOS_COLLECTION
         Try
@@ -388,7 +388,8 @@ Public Class CLS_PERMISOS_COLLECTION
                 Next
             End If
             Return c
-        Catch
+        Catch ex As Exception
+            MessageBox.Show("ERROR obteniendo Permisos por Puesto " & ex.Message)
         End Try
     End Function
 
@@ -408,7 +409,8 @@ Public Class CLS_PERMISOS_COLLECTION
                 Next
             End If
             Return PermsCol
-        Catch
+        Catch ex As Exception
+            MessageBox.Show("ERROR obteniendo Permisos por Usuario " & ex.Message)
         End Try
     End Function
 
