@@ -24,7 +24,7 @@ Namespace Components
 								Dim dt As DataTable = CType(DataSource, DataTable)
 								lcTableName = TableStyles(0).GridColumnStyles(0).MappingName
 								' Set before raising the event so handlers can read it.
-								RowSelected = dt.Rows(CurrentRowIndex)
+								RowSelected = CType(BindingContext(DataSource, DataMember).Current, DataRowView).Row
 
 								RaiseEvent GridEnterPressed_(Me, New EventArgs)
 							Catch ex As Exception
