@@ -94,6 +94,23 @@ Public Class EvreraProjectTests
         Assert.Equal(Format(Fuera, "00") & ":30", SqlHelper.ExecuteScalar("SELECT HORAFIN FROM USUARIO WHERE LOGIN = 'fuera'", [GLOBAL].CONFIG.CONN_STRING_PASS))
     End Sub
 
+    ' Job: an alert saved on a machine with Spanish regional settings keeps its afternoon start and end.
+    <Fact>
+    Public Sub AlertIsSavedWithItsTimesUnderSpanishSettings()
+        ProjectDatabases.Prepare("alertas")
+        Dim Cultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-MX")
+        Try
+            Dim Alerta As New Controls.CLS_MENSAJE With {.Destino = 1, .Linea1 = "Junta", .FechaInicio = New Date(2024, 5, 1, 14, 5, 0), .FechaFin = New Date(2024, 5, 1, 15, 30, 0)}
+            Assert.Equal(0, CerrandoAvisos(AddressOf Alerta.Save))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Cultura
+        End Try
+        Dim Fila As DataRow = Controls.CLS_MENSAJE.GetAllMessageByUser_(1).Rows(0)
+        Assert.Equal(New Date(2024, 5, 1, 14, 5, 0), CDate(Fila("FechaInicio")))
+        Assert.Equal(New Date(2024, 5, 1, 15, 30, 0), CDate(Fila("FechaFin")))
+    End Sub
+
     ' Job: llenaTabla loads a query's rows behind its progress bar.
     <Fact>
     Public Sub LlenaTablaLoadsTheRowsOfTheQuery()

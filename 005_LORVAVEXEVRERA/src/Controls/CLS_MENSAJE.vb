@@ -39,10 +39,10 @@ Public Class CLS_MENSAJE
         Try
             ' The server stamps Fecha with GETDATE(), so the Fecha property is not stored.
             ' NombreOrigen fills NombreDestino. CInt(True) is -1, so Confirmacion is sent as -1 or
-            ' 0. hh:mm tt writes 12-hour time with the culture's AM/PM mark, e.g. 14:05 becomes
+            ' 0. hh:mm tt writes 12-hour time with the invariant AM/PM mark, e.g. 14:05 becomes
             ' 02:05 PM.
             Dim cn As String = "INSERT INTO BITACORAS_ALERTAS (TipoMsg,Status,Destino_destino,NombreDestino,Fecha,Hora,Origen,Confirmacion,Linea1,Linea2,Linea3,FechaInicio,FechaFin) 
-                    VALUES('" & SqlText(TipoMsg) & "','" & SqlText(Status) & "'," & Destino.ToString & ",'" & SqlText(NombreOrigen) & "',GETDATE(),'" & SqlText(Hora) & "'," & Origen.ToString & "," & CInt(Confirmacion).ToString & ",'" & SqlText(Linea1) & "','" & SqlText(Linea2) & "','" & SqlText(Linea3) & "','" & Format(FechaInicio, "yyyy-MM-dd hh:mm tt") & "','" & Format(FechaFin, "yyyy-MM-dd hh:mm tt") & "')"
+                    VALUES('" & SqlText(TipoMsg) & "','" & SqlText(Status) & "'," & Destino.ToString & ",'" & SqlText(NombreOrigen) & "',GETDATE(),'" & SqlText(Hora) & "'," & Origen.ToString & "," & CInt(Confirmacion).ToString & ",'" & SqlText(Linea1) & "','" & SqlText(Linea2) & "','" & SqlText(Linea3) & "','" & FechaInicio.ToString("yyyy-MM-dd hh:mm tt", System.Globalization.CultureInfo.InvariantCulture) & "','" & FechaFin.ToString("yyyy-MM-dd hh:mm tt", System.Globalization.CultureInfo.InvariantCulture) & "')"
 
             DataAccess.SqlHelper.ExecuteNonQuery(cn, [GLOBAL].CONFIG.CONN_STRING_PASS)
 
@@ -65,7 +65,7 @@ Public Class CLS_MENSAJE
 
             ' Status, TipoMsg, Origen and Confirmacion are left unchanged here. Status is changed
             ' only through UpdateStatus.
-            Dim cn As String = "UPDATE BITACORAS_ALERTAS SET Destino_destino = " & Destino.ToString & ", NombreDestino = '" & SqlText(NombreOrigen) & "', Hora = '" & SqlText(Hora) & "', FechaInicio = '" & Format(FechaInicio, "yyyy-MM-dd hh:mm tt") & "', FechaFin = '" & Format(FechaFin, "yyyy-MM-dd hh:mm tt") & "', Linea1 = '" & SqlText(Linea1) & "', Linea2 = '" & SqlText(Linea2) & "', Linea3 = '" & SqlText(Linea3) & "' WHERE IdMsg = " & Id.ToString & ""
+            Dim cn As String = "UPDATE BITACORAS_ALERTAS SET Destino_destino = " & Destino.ToString & ", NombreDestino = '" & SqlText(NombreOrigen) & "', Hora = '" & SqlText(Hora) & "', FechaInicio = '" & FechaInicio.ToString("yyyy-MM-dd hh:mm tt", System.Globalization.CultureInfo.InvariantCulture) & "', FechaFin = '" & FechaFin.ToString("yyyy-MM-dd hh:mm tt", System.Globalization.CultureInfo.InvariantCulture) & "', Linea1 = '" & SqlText(Linea1) & "', Linea2 = '" & SqlText(Linea2) & "', Linea3 = '" & SqlText(Linea3) & "' WHERE IdMsg = " & Id.ToString & ""
 
             cn = DataAccess.SqlHelper.ExecuteNonQuery(cn, [GLOBAL].CONFIG.CONN_STRING_PASS)
         Catch ex As Exception
