@@ -248,6 +248,12 @@ Public Class CTRL_BANDERAS
                 Return Format(Fecha, "HH:mm:ss")
         End Select
         diferencia = Fecha.TimeOfDay.Subtract(diferencia)
+        If diferencia < TimeSpan.Zero Then
+            ' The advance crosses midnight, so the time wraps and both dates move back one day.
+            diferencia = diferencia.Add(New TimeSpan(1, 0, 0, 0))
+            oBandera.FechaInicio = oBandera.FechaInicio.AddDays(-1)
+            oBandera.FechaFin = oBandera.FechaFin.AddDays(-1)
+        End If
         Return Format(diferencia.Hours, "00") & ":" & Format(diferencia.Minutes, "00") & ":" & Format(diferencia.Seconds, "00")
     End Function
 
@@ -255,9 +261,10 @@ Public Class CTRL_BANDERAS
     Private Sub CargarDatos()
 
         ' Replaces oBandera with the stored record. When nothing is found the fields keep their
-        ' current values and only a message is shown.
-        oBandera = CLS_MENSAJE.GetBanderasById_(Icre)
-        If oBandera IsNot Nothing Then
+        ' current values, oBandera is kept, and only a message is shown.
+        Dim encontrada As CLS_MENSAJE = CLS_MENSAJE.GetBanderasById_(Icre)
+        If encontrada IsNot Nothing Then
+            oBandera = encontrada
             txtDestinoClave.Text = oBandera.ClaveDestino
             txtDestinoClave.Tag = oBandera.Destino
             txtNombreOrigen.Text = oBandera.NombreOrigen
