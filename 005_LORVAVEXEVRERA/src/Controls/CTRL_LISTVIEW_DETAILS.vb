@@ -11,7 +11,8 @@ Public Class CTRL_LISTVIEW_DETAILS
         End Get
         Set(ByVal Value As DataTable)
             _DataSource = Value
-            ' Each assignment adds columns and rows to whatever the list already holds.
+            ' Each assignment replaces the columns and rows the list already holds.
+            lstvDetails.Clear()
             AddControl()
         End Set
     End Property
@@ -51,12 +52,11 @@ Public Class CTRL_LISTVIEW_DETAILS
     Private Function SetColumnWidth(str As String) As Integer
         Dim xReturn As Integer = 0
         Try
-            Dim xgraphic As Graphics = Graphics.FromHwnd(lstvDetails.Handle)
-            Dim sf As New StringFormat(StringFormat.GenericTypographic)
-            ' The width is the measured text plus 20 pixels of padding, with text wrapping at 500.
-            ' Text measuring 80.4 pixels gives a width of 100.
-            xReturn = xgraphic.MeasureString(str, lstvDetails.Font, 500, sf).Width + 20
-            xgraphic.Dispose()
+            Using xgraphic As Graphics = Graphics.FromHwnd(lstvDetails.Handle), sf As New StringFormat(StringFormat.GenericTypographic)
+                ' The width is the measured text plus 20 pixels of padding, with text wrapping at 500.
+                ' Text measuring 80.4 pixels gives a width of 100.
+                xReturn = xgraphic.MeasureString(str, lstvDetails.Font, 500, sf).Width + 20
+            End Using
             Return xReturn
         Catch ex As Exception
             MessageBox.Show("Err, " & ex.TargetSite.Name & " - Err: " & ex.Message, "Mansajeria", MessageBoxButtons.OK, MessageBoxIcon.Error)
