@@ -79,6 +79,7 @@ Public Class CTRL_TOOLHERRAMIENTAS
                     f.ShowDialog()
                 Case 5
                     Dim f2 As New Forms.Preguntas
+                    f = f2
                     f2.userInitials = [GLOBAL].gUsuario.Iniciales
                     f2.userName = [GLOBAL].gUsuario.Nombre
                     f2.userLevel = CStr([GLOBAL].gUsuario.Nivel)
@@ -129,6 +130,7 @@ Public Class CTRL_TOOLHERRAMIENTAS
             ps.Start()
             ' This blocks the UI thread until the launched agenda program exits.
             ps.WaitForExit()
+            ps.Dispose()
         Else
             MessageBox.Show("No se encontró el programa de : " & MENSAJES_NOMBRE, "Eventos")
         End If
