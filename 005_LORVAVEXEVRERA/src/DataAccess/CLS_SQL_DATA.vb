@@ -46,7 +46,7 @@ Public Class CLS_SQL_DATA
         Try
             Me.Connection = New SqlConnection(StringConnection)
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     Public Sub SetDataAdapter_(ByVal query As String)
