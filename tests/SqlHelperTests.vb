@@ -46,6 +46,10 @@ Public Class SqlHelperTests
         Assert.Equal(10.5D, CDec(dt.Rows(0)("Saldo")))
         Assert.Equal(DBNull.Value, dt.Rows(1)("Saldo"))
         Assert.Equal(GetType(Integer), dt.Columns("Id").DataType)
+        ' A failing query gives its connection back: with a pool of one, the next query still gets it.
+        Dim One As String = Cs & "Max Pool Size=1;Connect Timeout=5;"
+        Assert.Throws(Of Exception)(Function() SqlHelper.ExecuteDatatable("SELECT Id FROM NoExiste", One))
+        Assert.Equal(2, SqlHelper.ExecuteDatatable("SELECT Id FROM Clientes", One).Rows.Count)
     End Sub
 
     <Fact>
@@ -109,6 +113,7 @@ Public Class SqlHelperTests
         Dim name = Database & "_b"
         Assert.True(SqlHelper.CreateDatabase(Server, User, Password, name))
         Assert.True(SqlHelper.VerifyDatabaseConnection(Server, User, Password, name))
+        Assert.False(SqlHelper.VerifyDatabaseConnection(SqlHelper.BuildSQLConnectionString(Server, User, "Clave{1}", name), 5))
         SqlConnection.ClearAllPools()
         Assert.True(SqlHelper.DropDatabase(Server, User, Password, name))
         Assert.False(SqlHelper.VerifyDatabaseConnection(SqlHelper.BuildSQLConnectionString(Server, User, Password, name)))

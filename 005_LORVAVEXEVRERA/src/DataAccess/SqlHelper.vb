@@ -113,16 +113,18 @@ Namespace DataAccess
 
 
                         Conn = New SqlConnection(ConnectionString)
-                        Conn.Open()
+                        Try
+                            Conn.Open()
 
-                        Cmd = New SqlCommand(SelectStatement, Conn)
-                        Cmd.CommandTimeout = CommandTimeout
-                        If Parameters IsNot Nothing Then AddCommandParameters(Cmd, Parameters)
+                            Cmd = New SqlCommand(SelectStatement, Conn)
+                            Cmd.CommandTimeout = CommandTimeout
+                            If Parameters IsNot Nothing Then AddCommandParameters(Cmd, Parameters)
 
-                        DA = New SqlDataAdapter(Cmd)
-                        DA.Fill(TempDT)
-
-                        Conn.Close()
+                            DA = New SqlDataAdapter(Cmd)
+                            DA.Fill(TempDT)
+                        Finally
+                            Conn.Close()
+                        End Try
 
 
                         If Conn IsNot Nothing Then Conn.Dispose()
@@ -498,13 +500,18 @@ Namespace DataAccess
                         End If
                     Else
                         Dim conn As New SqlConnection(Connectionstring)
-                        conn.Open()
-                        Using cmd As New SqlCommand(Query)
+                        Try
+                            conn.Open()
+                            Using cmd As New SqlCommand(Query)
 
-                            cmd.Connection = conn
-                            cmd.CommandTimeout = CommandTimeout
-                            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
-                        End Using
+                                cmd.Connection = conn
+                                cmd.CommandTimeout = CommandTimeout
+                                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+                            End Using
+                        Catch
+                            conn.Dispose()
+                            Throw
+                        End Try
                     End If
                 Else
                     Throw New ArgumentException("Insufficient information to execute the query.")
@@ -784,9 +791,10 @@ Namespace DataAccess
 
         Public Shared Function GetSchemaTable(SQLStatement As String, Connection As SqlConnection) As DataTable
             Using Cmd As SqlCommand = New SqlCommand(SQLStatement, Connection)
-                Dim rdr As SqlDataReader = Cmd.ExecuteReader()
-                Dim ST As DataTable = rdr.GetSchemaTable()
-                Return ST
+                Using rdr As SqlDataReader = Cmd.ExecuteReader()
+                    Dim ST As DataTable = rdr.GetSchemaTable()
+                    Return ST
+                End Using
             End Using
         End Function
 
@@ -946,7 +954,7 @@ Namespace DataAccess
 
                 If ConnectionString IsNot Nothing AndAlso ConnectionString.Trim() <> String.Empty Then
 
-                    Using CnnString As New SqlConnection(String.Format(ConnectionString & ";Connection Timeout={0};", Timeout))
+                    Using CnnString As New SqlConnection(ConnectionString & ";Connection Timeout=" & Timeout.ToString() & ";")
                         Try
                             Console.Write("Connection Timeout: " & CnnString.ConnectionTimeout)
                             CnnString.Open()
@@ -1305,7 +1313,8 @@ Namespace DataAccess
 
                         'Step 2:
                         sSQL = New StringBuilder()
-                        sSQL.AppendLine(String.Format("backup log {0} with truncate_only", QuoteName(Database)))
+                        sSQL.AppendLine("IF EXISTS (SELECT 1 FROM sys.database_recovery_status WHERE database_id = DB_ID() AND last_log_backup_lsn IS NOT NULL)")
+                        sSQL.AppendLine(String.Format("backup log {0} to disk = N'NUL'", QuoteName(Database)))
                         ' Uses 999 seconds, because truncating a large log can outlast the 30
                         ' second default.
                         SqlHelper.ExecuteNonQuery(sSQL.ToString(), SQLConnectionString, 999)
@@ -1459,7 +1468,7 @@ Namespace DataAccess
             Dim NameLDF As String = dtBackUpInfo.Rows(1).Item("LogicalName").ToString.Trim
             RestorePath = Funciones.mod_path_(RestorePath)
             Dim script As String = "RESTORE DATABASE " & QuoteName(NewDataBaseName) & " FROM DISK =" & QuoteLiteral(BakFile) & "WITH REPLACE,MOVE " & QuoteLiteral(NameMDF) & _
-                   " TO " & QuoteLiteral(RestorePath & NewDataBaseName) & ",MOVE " & QuoteLiteral(NameLDF) & " TO " & QuoteLiteral(RestorePath & NewDataBaseName)
+                   " TO " & QuoteLiteral(RestorePath & NewDataBaseName & ".mdf") & ",MOVE " & QuoteLiteral(NameLDF) & " TO " & QuoteLiteral(RestorePath & NewDataBaseName & "_log.ldf")
             ExecuteNonQuery(script, ConnectionString, 999)
             Return True
         End Function
@@ -1588,7 +1597,7 @@ Namespace DataAccess
 
                         ' 5 seconds becomes 5000 ms, the unit Ping.Send expects.
                         Dim msTimeOut = Timeout * 1000
-                        PingReply = PingHost.Send(splitted(0), msTimeOut)
+                        PingReply = PingHost.Send(If(splitted(0).StartsWith("("), "localhost", splitted(0)), msTimeOut)
 
                         If PingReply Is Nothing Then
                             Throw New Exception("Host must answer ping a in a lowercase time")
@@ -1656,7 +1665,7 @@ Namespace DataAccess
         ''' </summary>
         Public Shared Function VerifyLastBackup(dbName As String) As DateTime
             Try
-                Dim Query As String = "SELECT Max(backup_set_id) FROM msdb.dbo.backupset where database_name = @dbName and type='D'"
+                Dim Query As String = "SELECT Max(backup_finish_date) FROM msdb.dbo.backupset where database_name = @dbName and type='D'"
                 Dim result As Object
                 Using cmd As New SqlCommand(Query)
                     cmd.Parameters.AddWithValue("@dbName", If(dbName, String.Empty))
