@@ -32,8 +32,7 @@ Public Class Agenda
             dtsAgenda = New DataSet(NameOf(dtsAgenda))
             dataClient.SetDataAdapter_("SELECT * FROM SGA_Top_Agenda")
             dataClient.DataAdapter.Fill(dtsAgenda, "Agenda")
-            ' If the connection or Fill fails, the Catch only shows the message. dataClient or the
-            ' table may then be missing for every later handler.
+            ' If the connection or Fill fails, the Catch shows the message and closes the form.
             If dtsAgenda.Tables.Count > 0 Then
                 ' Rows.Find throws unless the table has a primary key, and every lookup in this
                 ' form goes through Find on Cod_Agenda.
@@ -43,6 +42,7 @@ Public Class Agenda
             CmdEliminar.Enabled = False
         Catch ex As Exception
             MessageBox.Show("Error al mostrar la información " + ex.Message)
+            Me.Close()
         End Try
     End Sub
 
@@ -135,8 +135,8 @@ Public Class Agenda
                         .Item("Observacion") = txtObservacion.Text.Trim()
                         .Item("referencia") = TxtCodigoRDBMS_Ciudad.Text.Trim()
                     End With
-                    ' A key already in the table makes Rows.Add throw. The empty Catch then ends
-                    ' the click with no message and the boxes left filled.
+                    ' A key already in the table makes Rows.Add throw. The Catch then shows the
+                    ' message and leaves the boxes filled.
                     dtsAgenda.Tables(0).Rows.Add(newRow)
                 Else
                     findclient = dtsAgenda.Tables(0).Rows.Find(TxtTelefonos_Ciudad.Text.Trim())
@@ -157,7 +157,8 @@ Public Class Agenda
                 ' empties.
                 limpiar_Group_Of_TextBox()
             End If
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -179,12 +180,12 @@ Public Class Agenda
         busqueda = Funciones.ayudaF4x_(dtsAgenda.Tables("Agenda"), TxtTelefonos_Ciudad.Text.Trim(), "Telefono de Agenda", "Cod_Agenda", "Telefono", String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty)
         If Not busqueda Is Nothing Then
             TxtTelefonos_Ciudad.Text = busqueda.Item("Cod_Agenda")
-            TxtFax_Ciudad.Text = busqueda.Item("Fax_Agenda")
-            TxtCodigo_Pais.Text = busqueda.Item("Telefonos_Agenda")
+            TxtFax_Ciudad.Text = busqueda.Item("Fax_Agenda").ToString()
+            TxtCodigo_Pais.Text = busqueda.Item("Telefonos_Agenda").ToString()
             TxtCodigo_Departamento.Text = busqueda.Item("Cod_Departamento_Agenda").ToString()
             TxtNombre_Ciudad.Text = busqueda.Item("Cod_Ciudad_Agenda").ToString()
             TxtCodigo_Ciudad.Text = busqueda.Item("Celular_Agenda").ToString()
-            txtObservacion.Text = busqueda.Item("Observacion")
+            txtObservacion.Text = busqueda.Item("Observacion").ToString()
             TxtCodigoRDBMS_Ciudad.Text = busqueda.Item("referencia").ToString().Trim()
         End If
     End Sub
@@ -266,12 +267,12 @@ Public Class Agenda
                 findCliente = dtsAgenda.Tables("Agenda").Rows.Find(TxtTelefonos_Ciudad.Text.Trim())
                 If Not findCliente Is Nothing Then
                     TxtTelefonos_Ciudad.Text = findCliente.Item("Cod_Agenda")
-                    TxtFax_Ciudad.Text = findCliente.Item("Fax_Agenda")
-                    TxtCodigo_Pais.Text = findCliente.Item("Telefonos_Agenda")
+                    TxtFax_Ciudad.Text = findCliente.Item("Fax_Agenda").ToString()
+                    TxtCodigo_Pais.Text = findCliente.Item("Telefonos_Agenda").ToString()
                     TxtCodigo_Departamento.Text = findCliente.Item("Cod_Departamento_Agenda").ToString()
                     TxtNombre_Ciudad.Text = findCliente.Item("Cod_Ciudad_Agenda").ToString()
                     TxtCodigo_Ciudad.Text = findCliente.Item("Celular_Agenda").ToString()
-                    txtObservacion.Text = findCliente.Item("Observacion")
+                    txtObservacion.Text = findCliente.Item("Observacion").ToString()
                     TxtCodigoRDBMS_Ciudad.Text = findCliente.Item("referencia").ToString().Trim()
                     insertando = True
                 Else
