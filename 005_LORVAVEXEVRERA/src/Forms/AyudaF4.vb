@@ -150,17 +150,17 @@ Namespace Forms
             Dim temp2 As Drawing.SizeF
             For Each column As DataColumn In AyudaTblCopia.Columns
                 If column.ColumnName = Columna Then
-                    temp2 = g.MeasureString(column.Caption, DataGrid1.Font, 500, strFormat)
+                    temp2 = g.MeasureString(Header, DataGrid1.Font, 500, strFormat)
                     For Each temp In AyudaTbl.Rows
-                        ' This writes an empty string into the caller's table wherever the column
-                        ' is null.
-                        If temp(Columna).Equals(DBNull.Value) Then
-                            temp(Columna) = String.Empty
+                        ' A null cell is measured as an empty string.
+                        Dim texto As String = String.Empty
+                        If Not temp(Columna).Equals(DBNull.Value) Then
+                            texto = CStr(temp(Columna))
                         End If
                         ' A cell wins by its untrimmed width but is stored at its trimmed width.
                         ' Each measure is laid out at most 500 wide.
-                        If g.MeasureString(CStr(temp(Columna)), DataGrid1.Font, 500, strFormat).Width > temp2.Width Then
-                            temp2 = g.MeasureString(CType(temp(Columna), String).TrimEnd, DataGrid1.Font, 500, strFormat)
+                        If g.MeasureString(texto, DataGrid1.Font, 500, strFormat).Width > temp2.Width Then
+                            temp2 = g.MeasureString(texto.TrimEnd, DataGrid1.Font, 500, strFormat)
                         End If
                     Next
                     Dim column1 = New LORVAVEX.EVRERA.Components.txtEnterEvent
@@ -181,13 +181,31 @@ Namespace Forms
                     Exit For
                 End If
             Next
+            strFormat.Dispose()
+            g.Dispose()
         End Sub
+
+        Private Function EscaparLike(ByVal texto As String) As String
+            Dim sb As New System.Text.StringBuilder
+            For Each c As Char In texto
+                If c = "*"c Or c = "%"c Or c = "["c Or c = "]"c Then
+                    sb.Append("[").Append(c).Append("]")
+                Else
+                    sb.Append(c)
+                End If
+            Next
+            Return sb.ToString
+        End Function
+
+        Private Function Comillas(ByVal valor As Object) As String
+            Return Replace(String.Empty & valor, "'", "''")
+        End Function
 
         Private Sub txtFiltro_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFiltro.TextChanged
             AyudaTblCopia.Rows.Clear()
             Dim rowselect As DataRow() = Nothing
             If AyudaTbl.Columns(NomColumna1).DataType.Equals(Type.GetType("System.String")) Then
-                rowselect = AyudaTbl.Select(NomColumna1 + " Like '" + Replace(txtFiltro.Text, "'", "''") + "%'")
+                rowselect = AyudaTbl.Select(NomColumna1 + " Like '" + Replace(EscaparLike(txtFiltro.Text), "'", "''") + "%'")
 
             ElseIf AyudaTbl.Columns(NomColumna1).DataType.Equals(Type.GetType("System.DateTime")) Then
                 Try
@@ -196,13 +214,15 @@ Namespace Forms
 
                 Catch
                     rowselect = AyudaTbl.Select(NomColumna1 & " IS NULL")
-                    ' Clearing the box raises TextChanged once more. That nested call lands here
-                    ' again, and setting the same empty text raises no further event.
-                    txtFiltro.Text = String.Empty
+                    ' Text that does not parse yet stays in the box so a date can be typed in full.
                 End Try
             Else
                 If txtFiltro.Text <> String.Empty Then
-                    rowselect = AyudaTbl.Select(NomColumna1 + " >= " + txtFiltro.Text)
+                    Try
+                        rowselect = AyudaTbl.Select(NomColumna1 + " >= " + txtFiltro.Text)
+                    Catch
+                        rowselect = AyudaTbl.Select(NomColumna1 & " IS NULL")
+                    End Try
                 Else
                     'Select() sin filtro daba un error de que solo puede aceptar 32765 expresiones comparadas con "or"
                     rowselect = AyudaTbl.Select(NomColumna1 & " <> null")
@@ -221,27 +241,27 @@ Namespace Forms
             Else
                 Dim temp() As DataRow
                 ' The current row is found again in the copy from its first one or two grid cells.
-                ' Strings and dates compare with quoted equality, other types with >=. The first
-                ' match is returned.
+                ' Strings and dates compare with quoted equality, other types with unquoted
+                ' equality. The first match is returned.
                 If (AyudaTbl.Columns(NomColumna1).DataType.Equals(Type.GetType("System.String")) Or AyudaTbl.Columns(NomColumna1).DataType.Equals(Type.GetType("System.DateTime"))) Then
                     If NomColumna2 <> String.Empty Then
                         If (AyudaTbl.Columns(NomColumna2).DataType.Equals(Type.GetType("System.String")) Or AyudaTbl.Columns(NomColumna2).DataType.Equals(Type.GetType("System.DateTime"))) Then
-                            temp = AyudaTblCopia.Select(NomColumna1 & " = '" & DataGrid1(DataGrid1.CurrentRowIndex, 0) & "' and " & NomColumna2 & " = '" & DataGrid1(DataGrid1.CurrentRowIndex, 1) & "'")
+                            temp = AyudaTblCopia.Select(NomColumna1 & " = '" & Comillas(DataGrid1(DataGrid1.CurrentRowIndex, 0)) & "' and " & NomColumna2 & " = '" & Comillas(DataGrid1(DataGrid1.CurrentRowIndex, 1)) & "'")
                         Else
-                            temp = AyudaTblCopia.Select(NomColumna1 & " = '" & DataGrid1(DataGrid1.CurrentRowIndex, 0) & "' and " & NomColumna2 & " >= " & DataGrid1(DataGrid1.CurrentRowIndex, 1))
+                            temp = AyudaTblCopia.Select(NomColumna1 & " = '" & Comillas(DataGrid1(DataGrid1.CurrentRowIndex, 0)) & "' and " & NomColumna2 & " = " & DataGrid1(DataGrid1.CurrentRowIndex, 1))
                         End If
                     Else
-                        temp = AyudaTblCopia.Select(NomColumna1 & " = '" & DataGrid1(DataGrid1.CurrentRowIndex, 0) & "'")
+                        temp = AyudaTblCopia.Select(NomColumna1 & " = '" & Comillas(DataGrid1(DataGrid1.CurrentRowIndex, 0)) & "'")
                     End If
                 Else
                     If NomColumna2 <> String.Empty Then
                         If (AyudaTbl.Columns(NomColumna2).DataType.Equals(Type.GetType("System.String")) Or AyudaTbl.Columns(NomColumna2).DataType.Equals(Type.GetType("System.DateTime"))) Then
-                            temp = AyudaTblCopia.Select(NomColumna1 & " >= " & DataGrid1(DataGrid1.CurrentRowIndex, 0) & " and " & NomColumna2 & " = '" & DataGrid1(DataGrid1.CurrentRowIndex, 1) & "'")
+                            temp = AyudaTblCopia.Select(NomColumna1 & " = " & DataGrid1(DataGrid1.CurrentRowIndex, 0) & " and " & NomColumna2 & " = '" & Comillas(DataGrid1(DataGrid1.CurrentRowIndex, 1)) & "'")
                         Else
-                            temp = AyudaTblCopia.Select(NomColumna1 & " >= " & DataGrid1(DataGrid1.CurrentRowIndex, 0) & " and " & NomColumna2 & " >= " & DataGrid1(DataGrid1.CurrentRowIndex, 1))
+                            temp = AyudaTblCopia.Select(NomColumna1 & " = " & DataGrid1(DataGrid1.CurrentRowIndex, 0) & " and " & NomColumna2 & " = " & DataGrid1(DataGrid1.CurrentRowIndex, 1))
                         End If
                     Else
-                        temp = AyudaTblCopia.Select(NomColumna1 & " >= " & DataGrid1(DataGrid1.CurrentRowIndex, 0))
+                        temp = AyudaTblCopia.Select(NomColumna1 & " = " & DataGrid1(DataGrid1.CurrentRowIndex, 0))
                     End If
                 End If
                 ' A nonzero length converts to True.
