@@ -54,6 +54,7 @@ Public Class Calculadora
             End If
         End If
         display.Dispose()
+        Return RunningTotal
     End Function
 
     '--------------------------------------------------
@@ -71,6 +72,10 @@ Public Class Calculadora
         txtDisplay.SelectionStart = Len(txtDisplay.Text)
     End Sub
     Private Sub btnPunto_Click(ByVal Sender As Object, ByVal e As System.EventArgs) Handles btnPunto.Click
+        If NuevoNumero Then
+            txtDisplay.Text = "0"
+            NuevoNumero = False
+        End If
         If txtDisplay.Text.IndexOf(",") > 0 Then
             'si ya existe el separador decimal no se añade otro -- uso "," en lugar de "."
         Else
@@ -84,6 +89,24 @@ Public Class Calculadora
         txtDisplay.Focus()
         txtDisplay.SelectionStart = Len(txtDisplay.Text)
     End Sub
+
+    Private Function ValorDisplay() As Double
+        Return Val(txtDisplay.Text.Replace(",", "."))
+    End Function
+
+    Private Function OperacionPendiente(ByVal a As Double, ByVal b As Double) As Double
+        Select Case UltimoOperador
+            Case "+"c
+                Return a + b
+            Case "-"c
+                Return a - b
+            Case "*"c
+                Return a * b
+            Case "/"c
+                Return a / b
+        End Select
+        Return b
+    End Function
 
     '--------------------------------------------------
     'BOTON Borrar Display
@@ -110,9 +133,9 @@ Public Class Calculadora
     Private Sub btnDivido_Click(ByVal Sender As Object, ByVal e As System.EventArgs) Handles btnDivido.Click
         Ready = True
         If PendingOperation Then
-            Num2 = Val(txtDisplay.Text)
-            If Num2 <> 0 Then
-                Num1 = Num1 / Num2
+            Num2 = ValorDisplay()
+            If Num2 <> 0 Or UltimoOperador <> "/"c Then
+                Num1 = OperacionPendiente(Num1, Num2)
             Else
                 ' The message replaces the number and pending state is dropped, so the next digit
                 ' starts a fresh entry.
@@ -127,7 +150,7 @@ Public Class Calculadora
         Else
             ' First operator press only stores the operand; a result appears from the second
             ' operator press or "=".
-            Num1 = Val(txtDisplay.Text)
+            Num1 = ValorDisplay()
             PendingOperation = True
         End If
         UltimoOperador = "/"
@@ -142,11 +165,11 @@ Public Class Calculadora
     Private Sub btnPor_Click(ByVal Sender As Object, ByVal e As System.EventArgs) Handles btnPor.Click
         Ready = True
         If PendingOperation Then
-            Num2 = Val(txtDisplay.Text)
-            Num1 = Num1 * Num2
+            Num2 = ValorDisplay()
+            Num1 = OperacionPendiente(Num1, Num2)
             txtDisplay.Text = Num1
         Else
-            Num1 = Val(txtDisplay.Text)
+            Num1 = ValorDisplay()
             PendingOperation = True
         End If
         UltimoOperador = "*"
@@ -161,11 +184,11 @@ Public Class Calculadora
     Private Sub btnMenos_Click(ByVal Sender As Object, ByVal e As System.EventArgs) Handles btnMenos.Click
         Ready = True
         If PendingOperation Then
-            Num2 = Val(txtDisplay.Text)
-            Num1 = Num1 - Num2
+            Num2 = ValorDisplay()
+            Num1 = OperacionPendiente(Num1, Num2)
             txtDisplay.Text = Num1
         Else
-            Num1 = Val(txtDisplay.Text)
+            Num1 = ValorDisplay()
             PendingOperation = True
         End If
         UltimoOperador = "-"
@@ -180,11 +203,11 @@ Public Class Calculadora
     Private Sub btnSuma_Click(ByVal Sender As Object, ByVal e As System.EventArgs) Handles btnSuma.Click
         Ready = True
         If PendingOperation Then
-            Num2 = Val(txtDisplay.Text)
-            Num1 = Num1 + Num2
+            Num2 = ValorDisplay()
+            Num1 = OperacionPendiente(Num1, Num2)
             txtDisplay.Text = Num1
         Else
-            Num1 = Val(txtDisplay.Text)
+            Num1 = ValorDisplay()
             PendingOperation = True
         End If
         UltimoOperador = "+"
@@ -203,7 +226,7 @@ Public Class Calculadora
         ' With Ready False, Num2 keeps the last operand, so repeated "=" repeats the step: 2 + 3 =
         ' gives 5, another = gives 8.
         If Ready Then
-            Num2 = Val(txtDisplay.Text)
+            Num2 = ValorDisplay()
         End If
         Select Case UltimoOperador
             Case "+"
@@ -253,7 +276,7 @@ Public Class Calculadora
     '--------------------------------------------------
     Private Sub btnSigno_Click(ByVal Sender As Object, ByVal e As System.EventArgs) Handles btnSigno.Click
         'cambiar signo numero visualizado en Display
-        txtDisplay.Text = -Val(txtDisplay.Text)
+        txtDisplay.Text = -ValorDisplay()
         ' Marks the negated value as finished, so the next digit replaces it rather than
         ' appending.
         NuevoNumero = True
@@ -306,7 +329,7 @@ Public Class Calculadora
             If IsNegativeNumber Then
                 txtDisplay.Text = "Error"
             Else
-                txtDisplay.Text = Math.Sqrt(Val(txtDisplay.Text))
+                txtDisplay.Text = Math.Sqrt(ValorDisplay())
             End If
         Catch ex As Exception
             txtDisplay.Text = "Error"
@@ -318,10 +341,10 @@ Public Class Calculadora
     '--------------------------------------------------
     Private Sub btnAcumularM_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAcumularM.Click
         ' Memory keys change only RunningTotal; the display and pending operation are untouched.
-        RunningTotal = RunningTotal + Val(txtDisplay.Text)
+        RunningTotal = RunningTotal + ValorDisplay()
     End Sub
     Private Sub btnQuitarM_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnQuitarM.Click
-        RunningTotal = RunningTotal - Val(txtDisplay.Text)
+        RunningTotal = RunningTotal - ValorDisplay()
     End Sub
     Private Sub btnRecuperarM_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRecuperarM.Click
         ' Recalling memory does not set NuevoNumero, so a typed digit is appended to the recalled
