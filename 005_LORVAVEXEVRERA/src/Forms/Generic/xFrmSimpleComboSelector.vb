@@ -22,6 +22,7 @@ Public Class xFrmSimpleComboSelector
     End Sub
 
     Private Sub btnAceptar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAceptar.Click
+        If Not Check() Then Return
         ' DialogResult is set before Close so that ShowDialog returns OK. Cancel gets its result
         ' from the button's designer setting.
         Me.DialogResult = Windows.Forms.DialogResult.OK
