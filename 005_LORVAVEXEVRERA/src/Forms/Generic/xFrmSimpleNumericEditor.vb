@@ -33,6 +33,7 @@ Public Class xFrmSimpleNumericEditor
     Private Sub OKButtonSimpleButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButtonSimpleButton.Click
         ' The designer gives this button no DialogResult, so OK is set here for the caller to
         ' read.
+        If Not Validacion() Then Return
         Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub
