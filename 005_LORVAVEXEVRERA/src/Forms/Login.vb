@@ -82,6 +82,9 @@ Public Class Login : Inherits System.Windows.Forms.Form
             ' shown its message and the dialog stays open.
             If validaHoraYFecha(lUsr) Then
                 Me.Close()
+            Else
+                lUsr.Nivel = 99
+                lUsr.Existe = False
             End If
         Else
             ' A failed match still records what was typed, with Nivel 99 and Existe False, so a
@@ -217,7 +220,7 @@ Public Class Login : Inherits System.Windows.Forms.Form
             ' Times are compared as text. This orders correctly only because both sides use
             ' zero-padded 24-hour fields. For example, with a start of 08:05, the time "08:05:00"
             ' is not less than "08:05", so access is allowed from 08:05.
-            Dim bFalso2 As Boolean = (sHoraActual < shorai) Or (sHoraActual > shoraf)
+            Dim bFalso2 As Boolean = (sHoraActual < shorai) Or (Strings.Left(sHoraActual, 5) > shoraf)
             If bFalso2 Then
                 MessageBox.Show("El Usuario no puede acceder al sistema el día de hoy.", "Seguridad del Sistema", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return (False)
