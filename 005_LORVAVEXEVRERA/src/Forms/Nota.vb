@@ -13,6 +13,7 @@ Partial Public Class Nota
     Private Obj_DAT As CLS_SQL_DATA
     Private Obj_Ds As DataSet
     Private Existe As Boolean = False
+    Private Str_Msg As String = String.Empty
 
 #Region "CONSTRUCTOR"
     Public Sub New(ByVal ctrl As Control)
@@ -44,6 +45,7 @@ Partial Public Class Nota
         InitializeComponent()
         Foco = ctrl
         Txt_Nota.Text = msg
+        Str_Msg = msg
         Me.ShowInTaskbar = False
         'Add any initialization after the InitializeComponent() call.
     End Sub
@@ -98,7 +100,7 @@ Partial Public Class Nota
                 ' key and cannot work without it.
                 Obj_Ds.Tables("SYS_NOTES").PrimaryKey = C
             End If
-            Txt_Nota.Text = String.Empty
+            Txt_Nota.Text = Str_Msg
             XIdForm = Foco.FindForm.Name
             ' The control name plus Str_Index lets one control keep several notes. Str_Index
             ' defaults to empty.
@@ -149,7 +151,7 @@ Partial Public Class Nota
             DR = Obj_Ds.Tables("SYS_NOTES").Rows.Find(PrKey)
 
             If DR IsNot Nothing Then
-                Txt_Nota.Text = DR.Item("NOTE")
+                Txt_Nota.Text = DR.Item("NOTE").ToString()
                 Existe = True
             End If
 
