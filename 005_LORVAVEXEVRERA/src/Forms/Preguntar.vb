@@ -46,12 +46,12 @@ Public Class Preguntar
         Me.LblRevisorNombre.Text = String.Empty
         Me.LblSubTemaRespuestaDescripcion.Text = String.Empty
         If Editar Then
-            oConn2 = New SqlConnection
-            oConn2.ConnectionString = [GLOBAL].CONFIG.CONN_STRING_PASS
-            oConn2.Open()
             oCmdB.CommandText = "SELECT * FROM C_REVISIONES"
             da = New SqlDataAdapter(oCmdB.CommandText, [GLOBAL].CONFIG.CONN_STRING_PASS)
             Try
+                oConn2 = New SqlConnection
+                oConn2.ConnectionString = [GLOBAL].CONFIG.CONN_STRING_PASS
+                oConn2.Open()
                 ds = New DataSet
                 ' AddWithKey loads the key and AutoIncrement information. GuardarRegistro relies
                 ' on it to skip identity columns and to let the command builder generate the
@@ -60,6 +60,7 @@ Public Class Preguntar
                 da.Fill(ds)
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
+                Me.BtnGuardar.Enabled = False
             End Try
 
             ' Collapses the form for new-question mode: the folio row and the answer group are
@@ -97,6 +98,10 @@ Public Class Preguntar
                 InfoComplete()
             End If
         End If
+    End Sub
+
+    Private Sub Preguntar_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+        If oConn2 IsNot Nothing Then oConn2.Dispose()
     End Sub
 
     Private Sub BtnGuardar_Click(sender As Object, e As EventArgs) Handles BtnGuardar.Click
@@ -298,8 +303,8 @@ Public Class Preguntar
             inc = Columnas.Count - 1
             For j = 0 To inc
                 ' Nulls in the caller's row are replaced in place so the Text assignments below
-                ' never receive DBNull. FC_MODIF defaults to today, H_MODIF to the current time of
-                ' day, and any other date to the current date and time.
+                ' never receive DBNull. FC_MODIF defaults to today, and H_MODIF and any other date
+                ' to the current date and time.
                 If Fila.IsNull(j) = True Then
                     Select Case Columnas(j).DataType.ToString
                         Case "System.String"
@@ -314,7 +319,7 @@ Public Class Preguntar
                             If Columnas(j).ColumnName = "FC_MODIF" Then
                                 Fila(j) = Now.Date
                             ElseIf Columnas(j).ColumnName = "H_MODIF" Then
-                                Fila(j) = Now.TimeOfDay
+                                Fila(j) = Now()
                             Else
                                 Fila(j) = Now()
                             End If
@@ -328,16 +333,16 @@ Public Class Preguntar
             ' "TengoDinero" leaves the current selection unchanged.
             Select Case Fila("C_ANSWERTYPE")
                 Case "STRING"
-                    Me.RadioButton0N.Select()
+                    Me.RadioButton0N.Checked = True
                 Case "BOOL"
-                    Me.RadioButton1N.Select()
+                    Me.RadioButton1N.Checked = True
                 Case "TengoDinero"
                 Case "MFECHA"
-                    Me.RadioButton3N.Select()
+                    Me.RadioButton3N.Checked = True
                 Case "TengoCaja"
-                    Me.RadioButton4N.Select()
+                    Me.RadioButton4N.Checked = True
                 Case Else
-                    Me.RadioButton0N.Select()
+                    Me.RadioButton0N.Checked = True
             End Select
 
             Me.TxtFolio.Text = Fila("C_REVISION")
@@ -583,7 +588,13 @@ Public Class Preguntar
             ' Adding the row to ds makes it the last row, so a second save in the same session
             ' gets the next folio.
             ds.Tables(0).Rows.Add(Fila)
-            da.Update(ds)
+            Try
+                da.Update(ds)
+            Catch ex As Exception
+                ds.Tables(0).Rows.Remove(Fila)
+                MessageBox.Show("Error al guardar la pregunta. " & ex.Message)
+                Exit Sub
+            End Try
             ds.AcceptChanges()
             MessageBox.Show("Se guardó la pregunta con folio: " & CStr(Fila("C_REVISION")))
             ' The form stays open, cleared and ready for the next question.
@@ -633,9 +644,11 @@ Public Class Preguntar
             ' Zero rows means no question has this folio.
             If filas = 0 Then
                 MessageBox.Show("No se actualizó el registro.")
+                Return False
             End If
         Catch ex As Exception
             MessageBox.Show("Error al guardar la respuesta. " & ex.Message & vbCrLf & ex.StackTrace)
+            Return False
         End Try
         Return True
     End Function
@@ -709,6 +722,7 @@ Public Class Preguntar
                 MessageBox.Show("No se eliminó el registro.")
             End If
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
             MessageBox.Show("Error al eliminar la pregunta. " & ex.Message & vbCrLf & ex.StackTrace)
             ' On failure the form stays open, so the user can retry or cancel.
             Exit Sub
@@ -718,6 +732,10 @@ Public Class Preguntar
     End Sub
 
     Private Sub BtnComentarios_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnComentarios.Click
+        Dim folio As Integer
+        If Not Integer.TryParse(Me.TxtFolio.Text, folio) Then
+            Exit Sub
+        End If
         Dim cmntC1 As New Comment
 
         cmntC1.LblSubTema_Codigo.Text = Me.LblSubTemaDescripcion.Text.Trim
@@ -726,7 +744,7 @@ Public Class Preguntar
         cmntC1.LblFolio.Text = Me.LblSubTemaRespuestaDescripcion.Text.Trim
         cmntC1.lblToDO.Text = Me.TxtRespuesta.Text.Trim
         cmntC1.lblFecha.Text = Me.TxtComentario.Text.Trim
-        cmntC1.qFolio = CInt(Me.TxtFolio.Text)
+        cmntC1.qFolio = folio
         cmntC1.userInitials = Me.userInitials
         cmntC1.ShowDialog()
         cmntC1.Dispose()
