@@ -23,6 +23,7 @@ Partial Public Class Preguntas
             adaptador.Fill(dsPreguntas)
         Catch Exp As Exception
             MessageBox.Show(Exp.Message)
+            Exit Sub
         End Try
         Dim numColumnas As Integer = encabezados.Length
         Dim columnas(numColumnas) As DataGridTextBoxColumn
@@ -109,12 +110,12 @@ Partial Public Class Preguntas
     '           el boton bVisualizarListaPreguntas
     '-------------------------------------------------------------------------
     Private Sub Visualizar(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bVisualizarListaPreguntas.Click, dgListaPreguntas.DoubleClick
-        If (dsPreguntas.Tables(0).Rows.Count) = 0 Then
+        If dsPreguntas.Tables.Count = 0 OrElse (dsPreguntas.Tables(0).Rows.Count) = 0 Then
             MsgBox("No hay ninguna pregunta en la lista.")
             Exit Sub
         End If
 
-        If (dsPreguntas.Tables(0).Rows.Count < dgListaPreguntas.CurrentRowIndex) Then
+        If (dsPreguntas.Tables(0).Rows.Count <= dgListaPreguntas.CurrentRowIndex) Then
             MsgBox("No hay ninguna pregunta en la lista.")
             Exit Sub
         End If
@@ -205,6 +206,7 @@ Partial Public Class Preguntas
 	End Sub
 
     Private Sub Salir(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bSalirBuscarPreguntas.Click
+        Me.Close()
         Me.Dispose()
     End Sub
 
