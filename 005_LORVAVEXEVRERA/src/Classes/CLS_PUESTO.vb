@@ -151,7 +151,7 @@ Partial Public Class CLS_PUESTO
                   "' WHERE  CLAVE = '" & SqlText(Clave) & "'"
 
             res = SqlHelper.ExecuteNonQuery(sql, CONFIG.CONN_STRING_PASS)
-            m_PERMISOS.SetPermisosPuesto_(res)
+            m_PERMISOS.SetPermisosPuesto_(Me.ID)
             Return res
         Catch ex As Exception
             MessageBox.Show("Error al Inserta el puesto" + vbCrLf + ex.Message)
