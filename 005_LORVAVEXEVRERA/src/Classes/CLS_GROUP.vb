@@ -110,7 +110,7 @@ Public Class CLS_GROUP
             query = "UPDATE grupos SET Descripcion='" & SqlStr(Me.Descripcion) & "', Nivel=" + m_NIVEL.ToString + ", DiasInicial=" + m_DIAINI.ToString + ",DiasFinal=" + m_DIAFIN.ToString + ",Dias='" + SqlStr(m_DIAS) + "',HoraInicial='" + Format(m_HORAINI, ConfigHour) + "',HoraFinal='" + Format(m_HORAFIN, ConfigHour) + "' WHERE Clave='" & SqlStr(Me.Clave) & "'"
             Dim ID As Integer
             ID = SqlHelper.ExecuteNonQuery(query, CONFIG.CONN_STRING_PASS)
-            m_PERMISOS.SetPermGroup_(ID)
+            m_PERMISOS.SetPermGroup_(Me.ID)
             Return ID
             '***************************************************************************************************
         Catch ex As Exception
