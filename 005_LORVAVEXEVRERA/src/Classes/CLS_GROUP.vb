@@ -50,7 +50,7 @@ Public Class CLS_GROUP
             ' marker.
             query = "INSERT INTO grupos( " _
                & "Clave,Descripcion,Nivel,DiasInicial,DiasFinal,Dias,HoraInicial,HoraFinal, CreateDate, OrganizationId, License) " _
-               & "VALUES (N'" + SqlStr(Me.Clave) + "',N'" + SqlStr(Me.Descripcion) + "'," + m_NIVEL.ToString + "," + m_DIAINI.ToString + "," + m_DIAFIN.ToString + ",N'" + SqlStr(m_DIAS) + "',N'" + Format(m_HORAINI, ConfigHour) + "',N'" + Format(m_HORAFIN, ConfigHour) + "',N'" + CreateDate.ToString("MM/dd/yyyy hh:mm tt") + "'," & ProjectId & ",N'" & SqlStr(License) & "'); set @id = @@identity;"
+               & "VALUES (N'" + SqlStr(Me.Clave) + "',N'" + SqlStr(Me.Descripcion) + "'," + m_NIVEL.ToString + "," + m_DIAINI.ToString + "," + m_DIAFIN.ToString + ",N'" + SqlStr(m_DIAS) + "',N'" + Format(m_HORAINI, ConfigHour) + "',N'" + Format(m_HORAFIN, ConfigHour) + "',N'" + CreateDate.ToString("MM/dd/yyyy hh:mm tt", System.Globalization.CultureInfo.InvariantCulture) + "'," & ProjectId & ",N'" & SqlStr(License) & "'); set @id = @@identity;"
             Dim ID As Integer
             ID = SqlHelper.ExecuteScalar(query, CONFIG_CORP.DbMinetraConnectionString)
             Return ID
