@@ -122,7 +122,7 @@ Partial Public Class Preguntas
 
         Dim frmPregunta As Preguntar
         frmPregunta = New Preguntar
-        frmPregunta.Fila = dsPreguntas.Tables(0).Rows(dgListaPreguntas.CurrentRowIndex)
+        frmPregunta.Fila = CType(BindingContext(dsPreguntas.Tables(0)).Current, DataRowView).Row
         frmPregunta.Columnas = dsPreguntas.Tables(0).Columns
         frmPregunta.Editar = False
         frmPregunta.AllowAnswerEdit = True
