@@ -504,7 +504,7 @@ Public Class CTRL_MENSAJES
                 Flag = _usr Is Nothing
 
                 If Flag Then
-                    mName = mName & "ERROR#;"
+                    If mDest(i - 1).Trim.Length > 0 Then mName = mName & "ERROR#;"
                 Else
                     mName = mName & _usr.Nombre.Trim & ";"
                     Resp += 1
