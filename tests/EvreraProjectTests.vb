@@ -94,6 +94,39 @@ Public Class EvreraProjectTests
         Assert.Equal(Format(Fuera, "00") & ":30", SqlHelper.ExecuteScalar("SELECT HORAFIN FROM USUARIO WHERE LOGIN = 'fuera'", [GLOBAL].CONFIG.CONN_STRING_PASS))
     End Sub
 
+    ' Job: updating a position or a group rewrites the permissions of that position or group; the others keep theirs.
+    <Fact>
+    Public Sub UpdatingAPositionOrAGroupRewritesItsOwnPermissions()
+        ProjectDatabases.Prepare("permisos")
+        Dim Caja As New CLS_PUESTO With {.Clave = "CAJ", .Descripcion = "Caja"}
+        Dim Ventas As New CLS_PUESTO With {.Clave = "VEN", .Descripcion = "Ventas"}
+        Dim Cajeros As New CLS_GROUP With {.Clave = "CAJ", .Descripcion = "Cajeros"}
+        Dim Vendedores As New CLS_GROUP With {.Clave = "VEN", .Descripcion = "Vendedores"}
+        For Each Elemento As CLS_ELEMENTO In {Caja, Ventas, Cajeros, Vendedores}
+            Elemento.Permisos.Sistema = "1"
+            Elemento(If(Elemento Is Caja OrElse Elemento Is Cajeros, 3, 5)) = True
+        Next
+        Caja.Insert() : Ventas.Insert() : Cajeros.Insert() : Vendedores.Insert()
+
+        Ventas = CLS_PUESTO.GetPuestoByClave_("VEN")
+        Vendedores = CLS_GROUP.GetGroupByCode_("VEN")
+        For Each Elemento As CLS_ELEMENTO In {Ventas, Vendedores}
+            Elemento.Permisos.Sistema = "1"
+            Elemento(6) = True
+        Next
+        Assert.Equal(1, Ventas.Update())
+        Assert.Equal(1, Vendedores.Update())
+
+        Dim DeCaja = CLS_PERMISOS.GetPermisosByPuestoAndSystem_(1, CLS_PUESTO.GetPuestoByClave_("CAJ").ID)
+        Dim DeVentas = CLS_PERMISOS.GetPermisosByPuestoAndSystem_(1, Ventas.ID)
+        Assert.Equal({True, False, False}, {DeCaja(3), DeCaja(5), DeCaja(6)})
+        Assert.Equal({False, False, True}, {DeVentas(3), DeVentas(5), DeVentas(6)})
+        Dim DeCajeros = CLS_PERMISOS.GetPermByGroupAndSystem_(1, CLS_GROUP.GetGroupByCode_("CAJ").ID)
+        Dim DeVendedores = CLS_PERMISOS.GetPermByGroupAndSystem_(1, Vendedores.ID)
+        Assert.Equal({True, False, False}, {DeCajeros(3), DeCajeros(5), DeCajeros(6)})
+        Assert.Equal({False, False, True}, {DeVendedores(3), DeVendedores(5), DeVendedores(6)})
+    End Sub
+
     ' Job: an alert saved on a machine with Spanish regional settings keeps its afternoon start and end.
     <Fact>
     Public Sub AlertIsSavedWithItsTimesUnderSpanishSettings()
