@@ -115,7 +115,7 @@ Namespace Forms
                 ' with a null date are shown and the filter is cleared. Other types match values
                 ' greater than or equal to the typed number.
                 If AyudaTbl.Columns(NomColumna1).DataType.Equals(Type.GetType("System.String")) Then
-                    rowselect = AyudaTbl.Select(NomColumna1 + " Like '" + Replace(TablaFiltro, "'", "''") + "%'")
+                    rowselect = AyudaTbl.Select(NomColumna1 + " Like '" + Replace(EscaparLike(TablaFiltro), "'", "''") + "%'")
                 ElseIf AyudaTbl.Columns(NomColumna1).DataType.Equals(Type.GetType("System.DateTime")) Then
                     Try
                         Dim fecha As Date = CDate(TablaFiltro)
@@ -128,7 +128,11 @@ Namespace Forms
                     End Try
                 Else
                     If TablaFiltro <> String.Empty Then
-                        rowselect = AyudaTbl.Select(NomColumna1 + " >= " + TablaFiltro)
+                        Try
+                            rowselect = AyudaTbl.Select(NomColumna1 + " >= " + TablaFiltro)
+                        Catch
+                            rowselect = AyudaTbl.Select(NomColumna1 & " IS NULL")
+                        End Try
                     Else
                         'Select() sin filtro daba un error de que solo puede aceptar 32765 expresiones comparadas con "or"
                         rowselect = AyudaTbl.Select(NomColumna1 & " <> null")
