@@ -235,6 +235,19 @@ Public Class EvreraTests
         Assert.Equal(New String() {"Nombre", "Clave"}, simpleGrid.TableStyles(0).GridColumnStyles.Cast(Of DataGridColumnStyle)().Select(Function(c) c.MappingName).ToArray())
         Assert.Equal(1, CType(simpleGrid.DataSource, DataTable).Rows.Count)
         simple.Close()
+
+        ' A numeric key: a letter in the filter shows no row (instead of failing), a number picks its row.
+        Dim numbers As New DataTable("Numeros")
+        numbers.Columns.Add("Clave", GetType(Integer))
+        numbers.Columns.Add("Nombre")
+        numbers.Rows.Add(5, "Cinco")
+        numbers.Rows.Add(3, "Tres")
+        Dim byKey As New Forms.AyudaF4(numbers, "t", "Clave", "Clave")
+        byKey.Show()
+        Assert.Empty(CType(CType(byKey.Controls.Find("DataGrid1", True)(0), DataGrid).DataSource, DataTable).Rows)
+        byKey.Controls.Find("txtFiltro", True)(0).Text = "3"
+        CType(byKey.Controls.Find("btnAceptar", True)(0), Button).PerformClick()
+        Assert.Equal("Tres", byKey.RowSelected("Nombre"))
     End Sub
 
     <Fact>
