@@ -294,7 +294,7 @@ Public Class Calculadora
             Dim ValToDivideBy As Double = CDbl(txtDisplay.Text)
             Dim CanDivideByTheNumber As Boolean = (ValToDivideBy <> 0)
             If CanDivideByTheNumber Then
-                txtDisplay.Text = 1 / ValToDivideBy
+                txtDisplay.Text = 1 / ValorDisplay()
             Else
                 txtDisplay.Text = "cannot divide by 0"
             End If
@@ -313,7 +313,7 @@ Public Class Calculadora
                 txtDisplay.Text = "Error"
             Else
                 ' Math.Log is the natural logarithm, not base 10.
-                txtDisplay.Text = Math.Log(CDbl(txtDisplay.Text))
+                txtDisplay.Text = Math.Log(ValorDisplay())
             End If
         Catch ex As Exception
             txtDisplay.Text = "Error"
