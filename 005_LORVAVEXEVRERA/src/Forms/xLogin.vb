@@ -118,6 +118,9 @@ Public Class xLogin
 
                 '   Cerrar la forma
                 Me.Close()
+            Else
+                Me.mUsuario.Nivel = 99
+                Me.mUsuario.Existe = False
             End If
 
         Else
