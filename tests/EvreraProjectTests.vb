@@ -49,8 +49,9 @@ Public Class EvreraProjectTests
         Usuario.InsertUser()
     End Sub
 
-    ' Signs in through the login dialog; a refusal's message is closed and the dialog cancelled.
-    Private Shared Function Entrar(Login As String, ByRef Avisos As Integer) As Boolean
+    ' Signs in through the login dialog; a refusal's message is closed and the dialog cancelled (or closed by its
+    ' title bar); True where the program's start lets the user in (Program.Iniciar).
+    Private Shared Function Entrar(Login As String, ByRef Avisos As Integer, Optional Cerrar As Boolean = False) As Boolean
         Dim Pulsado As Boolean = False, Entro As Boolean
         Dim Usuario As New CLS_USUARIO
         Avisos += CerrandoAvisos(
@@ -64,12 +65,14 @@ Public Class EvreraProjectTests
                     Dialogo.Controls.Find("txtPasswd", True)(0).Text = "Clave#2"
                     ' Clicked after this tick, so that the next ticks can close a refusal's message.
                     Dialogo.BeginInvoke(New Action(AddressOf CType(Dialogo.Controls.Find("bbtnOk", True)(0), Button).PerformClick))
+                ElseIf Cerrar Then
+                    Dialogo.Close()
                 Else
                     CType(Dialogo.Controls.Find("bbtnCancelar", True)(0), Button).PerformClick()
                 End If
             End Sub)
-        Assert.True(Usuario.Existe, Login & " was not found")
-        Return Entro
+        Assert.True(Usuario.Nombre = Login, Login & " was not found")
+        Return Entro AndAlso Usuario.Existe
     End Function
 
     ' Job: the login refuses a user outside his hours and a user whose group allows no day, and lets a user inside his
@@ -86,9 +89,10 @@ Public Class EvreraProjectTests
         Dim Avisos As Integer = 0
         Assert.False(Entrar("fuera", Avisos))
         Assert.False(Entrar("sindias", Avisos))
-        Assert.Equal(2, Avisos)
+        Assert.False(Entrar("fuera", Avisos, Cerrar:=True))
+        Assert.Equal(3, Avisos)
         Assert.True(Entrar("dentro", Avisos))
-        Assert.Equal(2, Avisos)
+        Assert.Equal(3, Avisos)
 
         CLS_USUARIO.GetUsuaurioByLogin_("fuera").UpdateUser()
         Assert.Equal(Format(Fuera, "00") & ":30", SqlHelper.ExecuteScalar("SELECT HORAFIN FROM USUARIO WHERE LOGIN = 'fuera'", [GLOBAL].CONFIG.CONN_STRING_PASS))
