@@ -15,7 +15,7 @@ Public Class RPT_Sinf_AuxiliarDeCuentasMesDeptoNiv0675
 ''' </summary>
 Public Overrides Property ResourceName() As String
     Get
-		Return "RPT_Sinf_AuxiliarDeCuentasMesDeptoNiv0670.rpt"
+		Return "RPT_Sinf_AuxiliarDeCuentasMesDeptoNiv0675.rpt"
 	End Get
 	Set(ByVal value As String)
 		' Do nothing
@@ -33,7 +33,7 @@ End Property
 
 Public Overrides Property FullResourceName() As String
     Get
-		Return "FinancieroConsolidado.RPT_Sinf_AuxiliarDeCuentasMesDeptoNiv0670.rpt"
+		Return "FinancieroConsolidado.RPT_Sinf_AuxiliarDeCuentasMesDeptoNiv0675.rpt"
 	End Get
 	Set(ByVal value As String)
 		' Do nothing
