@@ -338,7 +338,7 @@ Public Class CLS_TriggersSQL_DAL
                 _TransUpdateK_contact = True
             End If
 
-            SQLScript.AppendLine("ON " & _Ensamble)
+            SQLScript.AppendLine("BEFORE " & _Ensamble & " ON " & _TableName)
             SQLScript.AppendLine("FOR EACH ROW")
             SQLScript.AppendLine("BEGIN")
 
