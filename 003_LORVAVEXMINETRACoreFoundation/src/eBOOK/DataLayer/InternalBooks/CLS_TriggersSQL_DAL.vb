@@ -369,6 +369,7 @@ Public Class CLS_TriggersSQL_DAL
 
                 End Try
             End Using
+            _Result = True
         Catch ex As Exception
             x = String.Format("Error al cargar información.{0}", ex.Message)
             Console.WriteLine(x)
