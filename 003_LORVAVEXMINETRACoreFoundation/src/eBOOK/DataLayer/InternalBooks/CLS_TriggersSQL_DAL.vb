@@ -386,7 +386,7 @@ Public Class CLS_TriggersSQL_DAL
             _Instruction = "ALTER TABLE iTRIGGERSSQL MODIFY TRIGGER_SCRIPT CLOB"
             Result = SqlHelper.ExecuteScalar(_Instruction, CONFIG.CONN_STRING_BOOK)
         Catch ex As Exception
-            Result = 0
+            Throw
         End Try
 
         Return Result
