@@ -105,6 +105,18 @@ Public Class CLS_SemaphoreConfigDAL
                     If Not IsDBNull(Row(LIST_TABLE_HEADER.schedule_id)) Then
                         .ScheduleId = CType(Row(LIST_TABLE_HEADER.schedule_id), Integer)
                     End If
+                    If Not IsDBNull(Row(LIST_TABLE_HEADER.workspace_id)) Then
+                        .WorkspaceId = CType(Row(LIST_TABLE_HEADER.workspace_id), Integer)
+                    End If
+                    If Not IsDBNull(Row(LIST_TABLE_HEADER.filter_green)) Then
+                        .GreenFilterId = CType(Row(LIST_TABLE_HEADER.filter_green), Integer)
+                    End If
+                    If Not IsDBNull(Row(LIST_TABLE_HEADER.filter_yellow)) Then
+                        .YellowFilterId = CType(Row(LIST_TABLE_HEADER.filter_yellow), Integer)
+                    End If
+                    If Not IsDBNull(Row(LIST_TABLE_HEADER.filter_red)) Then
+                        .RedFilterId = CType(Row(LIST_TABLE_HEADER.filter_red), Integer)
+                    End If
                     If Not IsDBNull(Row(LIST_TABLE_HEADER.report_green)) Then
                         .ReportGreenId = CType(Row(LIST_TABLE_HEADER.report_green), Integer)
                     End If
