@@ -253,10 +253,9 @@ Public Class CLS_SemaphoreConfigDAL
         Dim TableHeaderName As String = store.GetHeaderTableName(BookName)
         If Not String.IsNullOrEmpty(TableHeaderName) Then
             Dim SQLQuery As String = String.Format("Delete from {0} where {1}={2}", TableHeaderName, LIST_TABLE_HEADER.uid, ConfigurationID)
-            ' This call uses the global system connection string, not the ConnectionString
-            ' property, so a value set on this instance is ignored here. No Try block wraps it,
-            ' and when the table name is empty the method returns 0 without running anything.
-            ReturnValue = SqlHelper.ExecuteNonQuery(SQLQuery, [GLOBAL].CONFIG.SystemConnectionString)
+            ' No Try block wraps this, and when the table name is empty the method returns 0
+            ' without running anything.
+            ReturnValue = SqlHelper.ExecuteNonQuery(SQLQuery, ConnectionString)
         End If
         Return ReturnValue
     End Function
