@@ -274,13 +274,13 @@ Public Class CLS_SemaphoreConfigDAL
         With SemaphoreConfig
             ' String.Compare returns an Integer, so comparing it with Nothing means comparing it
             ' with 0. The condition holds only when the texts differ, ignoring case.
-            If String.Compare(.Code, iSemaphore.Code, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.code, Funciones.sqlEscape(.Code))
-            If String.Compare(.Description, iSemaphore.Description, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.description, Funciones.sqlEscape(.Description))
+            If String.Compare(.Code, iSemaphore.Code, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.code, UCase(Funciones.sqlEscape(.Code)))
+            If String.Compare(.Description, iSemaphore.Description, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.description, UCase(Funciones.sqlEscape(.Description)))
             If .GreenFilterId <> iSemaphore.GreenFilterId Then Filter &= String.Format("and {0}={1} ", LIST_TABLE_HEADER.filter_green, .GreenFilterId)
             If .YellowFilterId <> iSemaphore.YellowFilterId Then Filter &= String.Format("and {0}={1} ", LIST_TABLE_HEADER.filter_yellow, .YellowFilterId)
             If .RedFilterId <> iSemaphore.RedFilterId Then Filter &= String.Format("and {0}={1} ", LIST_TABLE_HEADER.filter_red, .RedFilterId)
             If .Id <> iSemaphore.Id Then Filter &= String.Format("and {0}={1} ", LIST_TABLE_HEADER.uid, .Id)
-            If String.Compare(.Name, iSemaphore.Name, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.name, Funciones.sqlEscape(.Name))
+            If String.Compare(.Name, iSemaphore.Name, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.name, UCase(Funciones.sqlEscape(.Name)))
             ' These columns are matched with LIKE on their text rather than with equality, so a
             ' WorkspaceId of 5 also matches 15, 50 or 250. The filter ids above use exact
             ' equality.
@@ -290,9 +290,9 @@ Public Class CLS_SemaphoreConfigDAL
             If .ReportRedId <> iSemaphore.ReportRedId Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.report_red, .ReportRedId)
             If .ReportYellowId <> iSemaphore.ReportYellowId Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.report_yellow, .ReportYellowId)
             If .PrincipalReportId <> iSemaphore.PrincipalReportId Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.report_principal, .PrincipalReportId)
-            If String.Compare(.DescriptionGreen, iSemaphore.DescriptionGreen, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.description_green, Funciones.sqlEscape(.DescriptionGreen))
-            If String.Compare(.DescriptionRed, iSemaphore.DescriptionRed, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.description_red, Funciones.sqlEscape(.DescriptionRed))
-            If String.Compare(.DescriptionYellow, iSemaphore.DescriptionYellow, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.description_yellow, Funciones.sqlEscape(.DescriptionYellow))
+            If String.Compare(.DescriptionGreen, iSemaphore.DescriptionGreen, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.description_green, UCase(Funciones.sqlEscape(.DescriptionGreen)))
+            If String.Compare(.DescriptionRed, iSemaphore.DescriptionRed, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.description_red, UCase(Funciones.sqlEscape(.DescriptionRed)))
+            If String.Compare(.DescriptionYellow, iSemaphore.DescriptionYellow, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.description_yellow, UCase(Funciones.sqlEscape(.DescriptionYellow)))
             If .UsarAgenda <> iSemaphore.UsarAgenda Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.usar_agenda, .UsarAgenda)
         End With
 
