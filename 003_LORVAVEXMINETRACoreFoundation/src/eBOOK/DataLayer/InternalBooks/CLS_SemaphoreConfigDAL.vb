@@ -281,15 +281,12 @@ Public Class CLS_SemaphoreConfigDAL
             If .RedFilterId <> iSemaphore.RedFilterId Then Filter &= String.Format("and {0}={1} ", LIST_TABLE_HEADER.filter_red, .RedFilterId)
             If .Id <> iSemaphore.Id Then Filter &= String.Format("and {0}={1} ", LIST_TABLE_HEADER.uid, .Id)
             If String.Compare(.Name, iSemaphore.Name, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.name, UCase(Funciones.sqlEscape(.Name)))
-            ' These columns are matched with LIKE on their text rather than with equality, so a
-            ' WorkspaceId of 5 also matches 15, 50 or 250. The filter ids above use exact
-            ' equality.
-            If .WorkspaceId <> iSemaphore.WorkspaceId Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.workspace_id, .WorkspaceId)
-            If .ScheduleId <> iSemaphore.ScheduleId Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.schedule_id, .ScheduleId)
-            If .ReportGreenId <> iSemaphore.ReportGreenId Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.report_green, .ReportGreenId)
-            If .ReportRedId <> iSemaphore.ReportRedId Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.report_red, .ReportRedId)
-            If .ReportYellowId <> iSemaphore.ReportYellowId Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.report_yellow, .ReportYellowId)
-            If .PrincipalReportId <> iSemaphore.PrincipalReportId Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.report_principal, .PrincipalReportId)
+            If .WorkspaceId <> iSemaphore.WorkspaceId Then Filter &= String.Format("and {0}={1} ", LIST_TABLE_HEADER.workspace_id, .WorkspaceId)
+            If .ScheduleId <> iSemaphore.ScheduleId Then Filter &= String.Format("and {0}={1} ", LIST_TABLE_HEADER.schedule_id, .ScheduleId)
+            If .ReportGreenId <> iSemaphore.ReportGreenId Then Filter &= String.Format("and {0}={1} ", LIST_TABLE_HEADER.report_green, .ReportGreenId)
+            If .ReportRedId <> iSemaphore.ReportRedId Then Filter &= String.Format("and {0}={1} ", LIST_TABLE_HEADER.report_red, .ReportRedId)
+            If .ReportYellowId <> iSemaphore.ReportYellowId Then Filter &= String.Format("and {0}={1} ", LIST_TABLE_HEADER.report_yellow, .ReportYellowId)
+            If .PrincipalReportId <> iSemaphore.PrincipalReportId Then Filter &= String.Format("and {0}={1} ", LIST_TABLE_HEADER.report_principal, .PrincipalReportId)
             If String.Compare(.DescriptionGreen, iSemaphore.DescriptionGreen, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.description_green, UCase(Funciones.sqlEscape(.DescriptionGreen)))
             If String.Compare(.DescriptionRed, iSemaphore.DescriptionRed, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.description_red, UCase(Funciones.sqlEscape(.DescriptionRed)))
             If String.Compare(.DescriptionYellow, iSemaphore.DescriptionYellow, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.description_yellow, UCase(Funciones.sqlEscape(.DescriptionYellow)))
