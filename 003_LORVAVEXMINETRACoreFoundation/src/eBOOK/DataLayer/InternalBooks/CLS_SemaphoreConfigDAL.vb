@@ -290,7 +290,7 @@ Public Class CLS_SemaphoreConfigDAL
             If String.Compare(.DescriptionGreen, iSemaphore.DescriptionGreen, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.description_green, UCase(Funciones.sqlEscape(.DescriptionGreen)))
             If String.Compare(.DescriptionRed, iSemaphore.DescriptionRed, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.description_red, UCase(Funciones.sqlEscape(.DescriptionRed)))
             If String.Compare(.DescriptionYellow, iSemaphore.DescriptionYellow, True) <> Nothing Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.description_yellow, UCase(Funciones.sqlEscape(.DescriptionYellow)))
-            If .UsarAgenda <> iSemaphore.UsarAgenda Then Filter &= String.Format("and upper({0}) like '%{1}%' ", LIST_TABLE_HEADER.usar_agenda, .UsarAgenda)
+            If .UsarAgenda <> iSemaphore.UsarAgenda Then Filter &= String.Format("and {0}={1} ", LIST_TABLE_HEADER.usar_agenda, IIf(.UsarAgenda, 1, 0))
         End With
 
         Dim Store As New CLS_MAESTRA With {.ConnectionString = ConnectionString}
