@@ -68,9 +68,8 @@ Public Class CLS_SemaphoreConfigDAL
             Dim Store As New CLS_MAESTRA With {.ConnectionString = ConnectionString}
             Dim TableHeaderName As String = Store.GetHeaderTableName(BookName)
             If Not String.IsNullOrEmpty(TableHeaderName) Then
-                ' The column is upper-cased but the argument is not, so a code only matches if it
-                ' is passed in upper case. A null code is searched as an empty string.
-                Dim SQLQuery As String = String.Format("SELECT * FROM {0} WHERE upper({1})='{2}'", TableHeaderName, LIST_TABLE_HEADER.code, Funciones.sqlEscape(If(Code, String.Empty)))
+                ' A null code is searched as an empty string.
+                Dim SQLQuery As String = String.Format("SELECT * FROM {0} WHERE upper({1})='{2}'", TableHeaderName, LIST_TABLE_HEADER.code, UCase(Funciones.sqlEscape(If(Code, String.Empty))))
                 Dim Data As DataTable = SqlHelper.ExecuteDatatable(SQLQuery, ConnectionString)
                 If Data IsNot Nothing AndAlso Data.Rows.Count > 0 Then
                     ReturnValue = GetEntityObject(Data.Rows(0))
@@ -162,7 +161,7 @@ Public Class CLS_SemaphoreConfigDAL
         Dim Store As New CLS_MAESTRA With {.ConnectionString = ConnectionString}
         Dim TableHeaderName As String = Store.GetHeaderTableName(BookName)
         If Not String.IsNullOrEmpty(TableHeaderName) Then
-            Dim SQLQuery As String = String.Format("select " & LIST_TABLE_HEADER.uid & " from {0} where upper({1})='{2}'", TableHeaderName, LIST_TABLE_HEADER.code, Funciones.sqlEscape(If(Code, String.Empty)))
+            Dim SQLQuery As String = String.Format("select " & LIST_TABLE_HEADER.uid & " from {0} where upper({1})='{2}'", TableHeaderName, LIST_TABLE_HEADER.code, UCase(Funciones.sqlEscape(If(Code, String.Empty))))
             ' No Try block wraps this, so errors reach the caller unchanged. A scalar of Nothing
             ' converts to 0, while DBNull would throw an InvalidCastException.
             Return CType(SqlHelper.ExecuteScalar(SQLQuery, ConnectionString), Integer)
