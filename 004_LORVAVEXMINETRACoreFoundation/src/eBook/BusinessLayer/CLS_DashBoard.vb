@@ -1024,7 +1024,7 @@ Public Class CLS_DashBoard
                         sqlwhere &= "," & LevelColumns(n).ColumnName.Trim
                         'Evaluamos el tipo de dato
                         Dim t1 = schema.Columns(LevelColumns(n).ColumnName.Trim).DataType.ToString.Trim
-                        If t1 = "System.Int32" Or t1 = "System.Decimal" Then
+                        If Not (t1 = "System.Int32" Or t1 = "System.Decimal") Then
                             qwhere &= LevelColumns(n).ColumnName.Trim & "='" & colArray(n) & "' AND "
                         Else
                             qwhere &= LevelColumns(n).ColumnName.Trim & "=" & colArray(n) & " AND "
@@ -1054,7 +1054,7 @@ Public Class CLS_DashBoard
                                 sqlwhere &= "," & LevelColumns(n).ColumnName.Trim
                                 'Evaluamos el tipo de dato
                                 Dim t1 = schema.Columns(LevelColumns(n).ColumnName.Trim).DataType.ToString.Trim
-                                If t1 = "System.Int32" Or t1 = "System.Decimal" Then
+                                If Not (t1 = "System.Int32" Or t1 = "System.Decimal") Then
                                     qwhere &= LevelColumns(n).ColumnName.Trim & "='" & colArray(n) & "' AND "
                                 Else
                                     qwhere &= LevelColumns(n).ColumnName.Trim & "=" & colArray(n) & " AND "
@@ -1099,7 +1099,7 @@ Public Class CLS_DashBoard
                 If Not Depto = String.Empty Then
                     If Not DepartmentColumns Is Nothing AndAlso DepartmentColumns.Count > 0 Then
                         Dim t3 = schema.Columns(DepartmentColumns(0).ColumnName.Trim).DataType.ToString.Trim
-                        If t3 = "System.Int32" Or t3 = "System.Decimal" Then
+                        If Not (t3 = "System.Int32" Or t3 = "System.Decimal") Then
                             qwhere &= " AND " & DepartmentColumns(0).ColumnName.Trim & "='" & Depto & "'"
                         Else
                             qwhere &= " AND " & DepartmentColumns(0).ColumnName.Trim & "=" & Depto
@@ -1122,7 +1122,7 @@ Public Class CLS_DashBoard
                         r2p = dstnt.Rows(0)
                         If r2p("Encabezado").ToString.Trim = String.Empty Then
                             For Each col As DataColumn In _acumulator.Columns
-                                If Not IsDBNull(r2p(col.ColumnName.Trim)) AndAlso IsNumeric(r2p(col.ColumnName.Trim)) AndAlso CInt(r2p(col.ColumnName.Trim)) <> 0 Then
+                                If Not IsDBNull(r2p(col.ColumnName.Trim)) AndAlso IsNumeric(r2p(col.ColumnName.Trim)) AndAlso CDbl(r2p(col.ColumnName.Trim)) <> 0 Then
                                     Dim drillDrillSource As DataTable = Acumulator.Clone
                                     Dim drillDrillLTable As DataRow = drillDrillSource.NewRow()
 
