@@ -197,7 +197,7 @@ Namespace eBook.BusinessLayer
             End If
         End Function
 
-        Private Shared Function CompareBookVersions(ByVal a As String, ByVal b As String) As Integer
+        Friend Shared Function CompareBookVersions(ByVal a As String, ByVal b As String) As Integer
             Dim pa() As String = If(a, String.Empty).Split("."c)
             Dim pb() As String = If(b, String.Empty).Split("."c)
             For i As Integer = 0 To Math.Max(pa.Length, pb.Length) - 1

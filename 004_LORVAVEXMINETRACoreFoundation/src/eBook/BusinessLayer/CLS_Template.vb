@@ -433,10 +433,9 @@ Namespace eBook.BusinessLayer
 
                 Dim Result As Integer = 0
 
-                ' Versions compare as text, ignoring case: "1.9" sorts above "1.10", so "1.10"
-                ' over a stored "1.9" does not save. Version strings must sort as text in the
-                ' intended order.
-                If bCreated OrElse String.IsNullOrEmpty(Me.Version) OrElse String.Compare(Me.Version, tpl.Version, True) > 0 Then
+                ' Versions compare part by part, as numbers where both parts are numeric, so
+                ' "1.10" over a stored "1.9" saves.
+                If bCreated OrElse String.IsNullOrEmpty(Me.Version) OrElse CLS_InternalBook_StructVerification.CompareBookVersions(Me.Version, tpl.Version) > 0 Then
                     Result = Save(ConnectionString)
                 End If
 
@@ -476,7 +475,7 @@ Namespace eBook.BusinessLayer
 
                 Dim Result As Integer = 0
 
-                If bCreated OrElse String.IsNullOrEmpty(Me.Version) OrElse String.Compare(Me.Version, tpl.Version, True) > 0 Then
+                If bCreated OrElse String.IsNullOrEmpty(Me.Version) OrElse CLS_InternalBook_StructVerification.CompareBookVersions(Me.Version, tpl.Version) > 0 Then
                     Result = Save(ConnectionString, byCheckaModule)
                 End If
 
