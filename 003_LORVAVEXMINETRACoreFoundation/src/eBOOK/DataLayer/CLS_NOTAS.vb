@@ -96,7 +96,7 @@ Public Class CLS_NOTAS
 
         Catch ex As Exception
             Console.WriteLine("Error en la función" & ex.TargetSite.Name & " Descripción: " & ex.Message)
-
+            Throw
         End Try
     End Sub
 #End Region

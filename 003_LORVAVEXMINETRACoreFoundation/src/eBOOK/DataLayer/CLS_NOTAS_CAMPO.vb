@@ -168,6 +168,7 @@ Namespace eBook.DataLayer
 
             Catch ex As Exception
                 Console.WriteLine("LoadInfo : " & ex.TargetSite.Name & " : " & ex.Message)
+                Throw
             End Try
         End Sub
 
