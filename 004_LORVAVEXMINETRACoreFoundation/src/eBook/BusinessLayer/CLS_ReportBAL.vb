@@ -540,6 +540,10 @@ Public Class CLS_ReportBAL
             End If
         Catch ex As Exception
             MessageBox.Show(String.Format("No se pudo cargar el reporte. Error:{0}" & vbCrLf & " " & vbCrLf & "{1}:{2}", ex.Message, "SISTEMAS", ex.StackTrace))
+            If Not report Is Nothing Then
+                report.Close()
+                report.Dispose()
+            End If
             Return Nothing
         End Try
 
