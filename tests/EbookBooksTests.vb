@@ -668,6 +668,14 @@ Public Class EbookBooksTests
         Assert.True(SqlHelper.TableExists("ePresupuesto", [GLOBAL].CONFIG.SystemConnectionString))
         Assert.Equal(Id, Books.VerifyBookStruct(New DefaultBooks.CLS_PresupuestoBAL().GetBookStructure("Sinf"), Created))
         Assert.False(Created)
+        ' Its template is saved again when the version is newer: "1.10" after "1.9" adds the new field's column.
+        For Each Version As String In {"1.9", "1.10"}
+            Dim Newer As CLS_BookStructure = New DefaultBooks.CLS_PresupuestoBAL().GetBookStructure("Sinf")
+            Newer.Template.Version = Version
+            If Version = "1.10" Then Newer.Template.Fields.Add(New CLS_Template_Fields With {.FieldName = "Revision", .Description = "Revision", .FieldType = "TEXTO", .SectionType = "E"c, .Length = 20})
+            Books.VerifyBookStruct(Newer, Created)
+        Next
+        Assert.True(SqlHelper.GetTableWithNoData("[ePresupuesto]", [GLOBAL].CONFIG.SystemConnectionString).Columns.Contains("Revision"))
     End Sub
 
     ''' <summary>A book "CONTRATOS" with its own header and detail tables, created through CLS_Book.</summary>
