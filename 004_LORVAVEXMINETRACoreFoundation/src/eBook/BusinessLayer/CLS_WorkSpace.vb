@@ -542,8 +542,9 @@ Namespace eBook.BusinessLayer.DefaultBooks.BookDeAyudas
 
                 ' All rows are written in a single Update after the loop.
                 m_Instance.Update()
-
+                Return True
             End If
+            Return False
         End Function
 
         ''' <summary>
