@@ -240,10 +240,12 @@ Public Class EbookBooksTests
         Assert.Equal(2, Systems.GetEntityObjects().Count)
         Assert.Equal(SystemId, Systems.GetEntityObjects("SC1").Id)
         Assert.Equal(4, Systems.GetEntityObjects(SystemId).IdCatalogoCuentas)
-        ' The last integrated year, entered on the book's screen, is kept whole.
+        ' The last integrated month and year, entered on the book's screen, are kept whole.
         Dim Period As New CLS_BookDataset(CLS_AccountingSystemBAL.m_BookName, "CVE_ENC = " & SystemId)
+        Period.HeaderTable.Rows(0)("UltimoMesIntegrado") = "12"
         Period.HeaderTable.Rows(0)("UltimoAnioIntegrado") = "2025"
         Period.Update()
+        Assert.Equal("12", Scalar("SELECT UltimoMesIntegrado FROM eAccountingSystem WHERE CVE_ENC = " & SystemId))
         Assert.Equal("2025", Scalar("SELECT UltimoAnioIntegrado FROM eAccountingSystem WHERE CVE_ENC = " & SystemId))
 
         ' Policy capture configurations (their fields' configuration is hidden, so they are written by the data layer).

@@ -608,9 +608,9 @@ Public Class CLS_AccountingSystemBAL
             .FieldType = "TexBox"
             .isMandatory = False
             .Letter = String.Empty
-            ' The "last integrated" fields are set to Length 1 (month) and 4 (year), unlike the 50
+            ' The "last integrated" fields are set to Length 2 (month) and 4 (year), unlike the 50
             ' or 70 of the other text fields.
-            .Length = 1
+            .Length = 2
             .Read_Only = False
             .SectionType = "E"
             .TabIndex = 95
