@@ -99,9 +99,9 @@ Public Class EvreraTests
         Dim folder As String = NewTempFolder()
         Dim zip As String = Path.Combine(folder, "factura.zip")
         Assert.True(CLS_Zip.CompressFile("factura.xml", "<factura total='10.50'/>", zip))
-        Dim target As String = Path.Combine(folder, "salida")
+        Dim target As String = Path.Combine(folder, "salida.xml")
         Assert.Equal(target, CLS_Zip.DecompressFile(zip, target))
-        Assert.Equal("<factura total='10.50'/>", File.ReadAllText(Path.Combine(target, "factura.xml")))
+        Assert.Equal("<factura total='10.50'/>", File.ReadAllText(target))
     End Sub
 
     <Fact>

@@ -83,9 +83,11 @@ Namespace BusinessLayer
                 ' Only the first entry is extracted. An empty archive extracts nothing but still
                 ' returns TargetXMLFile.
                 For Each Entrada As ZipEntry In zipper
-                    ' DotNetZip takes this argument as the base directory. The entry is written
-                    ' beneath it under its own entry name.
-                    Entrada.Extract(TargetXMLFile, ExtractExistingFileAction.OverwriteSilently)
+                    ' The entry's content is written to TargetXMLFile itself, replacing any
+                    ' existing file.
+                    Using Destino As New FileStream(TargetXMLFile, FileMode.Create, FileAccess.Write)
+                        Entrada.Extract(Destino)
+                    End Using
                     Exit For
                 Next
 
