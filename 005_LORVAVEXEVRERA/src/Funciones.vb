@@ -1328,6 +1328,19 @@ Public NotInheritable Class Funciones
         Return str
     End Function
 
+    'Encierra entre corchetes los caracteres especiales del LIKE de un filtro de DataTable.
+    Friend Shared Function EscaparLike(ByVal texto As String) As String
+        Dim sb As New System.Text.StringBuilder
+        For Each c As Char In texto
+            If c = "*"c Or c = "%"c Or c = "["c Or c = "]"c Then
+                sb.Append("[").Append(c).Append("]")
+            Else
+                sb.Append(c)
+            End If
+        Next
+        Return sb.ToString
+    End Function
+
 #Region " Manejadores y Clases "
 
     ''' <summary>

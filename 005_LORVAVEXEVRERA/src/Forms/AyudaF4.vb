@@ -115,7 +115,7 @@ Namespace Forms
                 ' with a null date are shown and the filter is cleared. Other types match values
                 ' greater than or equal to the typed number.
                 If AyudaTbl.Columns(NomColumna1).DataType.Equals(Type.GetType("System.String")) Then
-                    rowselect = AyudaTbl.Select(NomColumna1 + " Like '" + Replace(EscaparLike(TablaFiltro), "'", "''") + "%'")
+                    rowselect = AyudaTbl.Select(NomColumna1 + " Like '" + Replace(Funciones.EscaparLike(TablaFiltro), "'", "''") + "%'")
                 ElseIf AyudaTbl.Columns(NomColumna1).DataType.Equals(Type.GetType("System.DateTime")) Then
                     Try
                         Dim fecha As Date = CDate(TablaFiltro)
@@ -189,18 +189,6 @@ Namespace Forms
             g.Dispose()
         End Sub
 
-        Private Function EscaparLike(ByVal texto As String) As String
-            Dim sb As New System.Text.StringBuilder
-            For Each c As Char In texto
-                If c = "*"c Or c = "%"c Or c = "["c Or c = "]"c Then
-                    sb.Append("[").Append(c).Append("]")
-                Else
-                    sb.Append(c)
-                End If
-            Next
-            Return sb.ToString
-        End Function
-
         Private Function Comillas(ByVal valor As Object) As String
             Return Replace(String.Empty & valor, "'", "''")
         End Function
@@ -209,7 +197,7 @@ Namespace Forms
             AyudaTblCopia.Rows.Clear()
             Dim rowselect As DataRow() = Nothing
             If AyudaTbl.Columns(NomColumna1).DataType.Equals(Type.GetType("System.String")) Then
-                rowselect = AyudaTbl.Select(NomColumna1 + " Like '" + Replace(EscaparLike(txtFiltro.Text), "'", "''") + "%'")
+                rowselect = AyudaTbl.Select(NomColumna1 + " Like '" + Replace(Funciones.EscaparLike(txtFiltro.Text), "'", "''") + "%'")
 
             ElseIf AyudaTbl.Columns(NomColumna1).DataType.Equals(Type.GetType("System.DateTime")) Then
                 Try
