@@ -143,8 +143,8 @@ Public Class ayuda
 #Region "Carga de datos"
     'Aplica el filtro a la tabla origen de datos..
     Private Sub AplicarFiltro()
-        ' Needs Campo1 set and at least one source row. With an empty table Rows(0) throws, the
-        ' message is shown, and the grid gets the empty table assigned just below.
+        ' Needs Campo1 set. With an empty source table the grid gets an empty copy of its
+        ' structure.
         Try
             Dim dt As New DataTable
             Dim ColType As Type
@@ -154,9 +154,9 @@ Public Class ayuda
             _DataSourceFiltrada = dt
 
             'Obtenemos el tipo de dato del campo del filtro
-            ColType = _DataSource.Rows(0).Item(_campo1).GetType()
-            ' The column type comes from the first row's value, so a DBNull there sends a text
-            ' column down the non-text branch.
+            ColType = _DataSource.Columns(_campo1).DataType
+            ' The column type comes from the column definition, so null values do not change
+            ' the branch taken.
             EsString = ColType.Equals(System.Type.GetType("System.String"))
 
             'filtramos segun el tipo de dato de la columna.
@@ -166,7 +166,7 @@ Public Class ayuda
                 ' Single quotes in the filter are doubled so they stay inside the LIKE literal, as
                 ' in '%O''Neil%'. The text is trimmed and may match anywhere. An empty filter
                 ' gives '%%', which matches every non-null value. Matches are sorted by Campo1.
-                FilasSel = _DataSource.Select(_campo1 & " like '%" & _Filtro.Trim.Replace("'", "''") & "%'", _campo1)
+                FilasSel = _DataSource.Select(_campo1 & " like '%" & Funciones.EscaparLike(_Filtro.Trim.Replace("'", "''")) & "%'", _campo1)
 
                 'Copiamos la estructura del DataTable de la fuente de datos
                 _DataSourceFiltrada = _DataSource.Clone()
@@ -179,7 +179,7 @@ Public Class ayuda
             Else
                 Dim FilasSel() As DataRow
 
-                FilasSel = _DataSource.Select(_campo1 & "= ''", _campo1)
+                FilasSel = _DataSource.Select(_campo1 & " = '" & _Filtro.Trim.Replace("'", "''") & "'", _campo1)
 
                 'Copiamos la estructura del DataTable de la fuente de datos
                 _DataSourceFiltrada = _DataSource.Clone()
