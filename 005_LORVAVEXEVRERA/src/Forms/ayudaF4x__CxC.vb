@@ -266,22 +266,14 @@ Public Class ayudaF4x__CxC
         _ContarFil = Contar_(txt_campo.Text, "_")
 
         Dim dat() As String
-        dat = Split(Replace(txt_campo.Text, "'", "''"), "_")
+        dat = Split(Funciones.EscaparLike(Replace(txt_campo.Text, "'", "''")), "_")
         _Campo = dat(0)
 
-        Select Case _ContarFil
-
-            Case 1
-                VecBus1 = dat(1)
-            Case 2
-                VecBus2 = dat(2)
-            Case 3
-                VecBus3 = dat(3)
-            Case 4
-                VecBus4 = dat(4)
-            Case 5
-                VecBus5 = dat(5)
-        End Select
+        If _ContarFil >= 1 Then VecBus1 = dat(1)
+        If _ContarFil >= 2 Then VecBus2 = dat(2)
+        If _ContarFil >= 3 Then VecBus3 = dat(3)
+        If _ContarFil >= 4 Then VecBus4 = dat(4)
+        If _ContarFil >= 5 Then VecBus5 = dat(5)
 
         Select Case intBtn
 
@@ -522,10 +514,11 @@ Public Class ayudaF4x__CxC
             Dim ruta As String = "\\appserver.example\Aplicaciones\Gateway\bin\Gateway.exe"
             Dim argumentos As String = gUsuario.Login + "_" + gUsuario.Password + "_" + CStr(intRow)
             Dim myProcessor As New ProcessStartInfo(ruta, argumentos)
-            Dim myProcess As New Process()
-            myProcess.StartInfo = myProcessor
-            myProcess.Start()
-            myProcess.WaitForExit()
+            Using myProcess As New Process()
+                myProcess.StartInfo = myProcessor
+                myProcess.Start()
+                myProcess.WaitForExit()
+            End Using
         Catch ex As Exception
             MessageBox.Show("Se produjo el siguiente error al leer la Factura. " + ex.Message)
         End Try
