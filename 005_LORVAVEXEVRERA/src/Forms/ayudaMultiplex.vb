@@ -247,19 +247,24 @@ Namespace Forms
             ' Reading Handle creates the ListView window if it does not exist yet.
             Dim ListViewItemGraphics As Graphics = Graphics.FromHwnd(Me.ListView1.Handle)
             Dim StrFormat As New System.Drawing.StringFormat(StringFormat.GenericTypographic)
+            Try
 
-            'First do Measure for the column width based on the DisplayName
-            Dim ColSize As SizeF
-            ColSize = ListViewItemGraphics.MeasureString(DisplayName, Me.ListView1.Font, 500, StrFormat)
-            columnWidth = ColSize.Width + 20
-            ' Scans every row of the table, not only the current rows that are listed.
-            For i = 0 To TotalItems - 1
-                ColSize = ListViewItemGraphics.MeasureString(mDataSource.Rows(i).Item(Campo).ToString, Me.ListView1.Font, 500, StrFormat)
-                If ColSize.Width > columnWidth Then
-                    columnWidth = ColSize.Width + 20
-                End If
-            Next i
-            ListViewItemGraphics.Dispose()
+                'First do Measure for the column width based on the DisplayName
+                Dim ColSize As SizeF
+                ColSize = ListViewItemGraphics.MeasureString(DisplayName, Me.ListView1.Font, 500, StrFormat)
+                columnWidth = ColSize.Width + 20
+                ' Scans every row of the table except deleted ones, not only the current rows that are listed.
+                For i = 0 To TotalItems - 1
+                    If mDataSource.Rows(i).RowState = System.Data.DataRowState.Deleted Then Continue For
+                    ColSize = ListViewItemGraphics.MeasureString(mDataSource.Rows(i).Item(Campo).ToString, Me.ListView1.Font, 500, StrFormat)
+                    If ColSize.Width > columnWidth Then
+                        columnWidth = ColSize.Width + 20
+                    End If
+                Next i
+            Finally
+                ListViewItemGraphics.Dispose()
+                StrFormat.Dispose()
+            End Try
             CheckWidth = columnWidth + 20
         End Function
 
