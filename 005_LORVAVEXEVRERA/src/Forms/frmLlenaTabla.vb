@@ -51,7 +51,7 @@ Public Class frmLlenaTabla
 
     Private Sub Actualizar()
         Dim cmd As SqlCommand
-        Dim cn As SqlConnection
+        Dim cn As SqlConnection = Nothing
 
         Try
             Cursor = Cursors.WaitCursor
@@ -135,6 +135,7 @@ Public Class frmLlenaTabla
             MessageBox.Show(Mensajes.MensajeTitulo & ex.TargetSite.Name.Trim & Mensajes.MensajeSeparador & ex.Message, Mensajes.MensajeInformativo, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' Also runs after the Exit Sub above, so the bar and cursor are always reset.
+            If cn IsNot Nothing Then cn.Dispose()
             progressbar.Visible = False
             Cursor = Cursors.Default
         End Try
