@@ -257,7 +257,7 @@ Public NotInheritable Class Funciones
                 Dim UtfString As String = System.Text.Encoding.UTF8.GetString(ByteArray)
 
                 ' Remove special characters
-                Dim VerifyValidChars As New Text.RegularExpressions.Regex("[^0-9^a-z^A-Z]")
+                Dim VerifyValidChars As New Text.RegularExpressions.Regex("[^0-9a-zA-Z]")
                 ReturnValue = VerifyValidChars.Replace(UtfString, String.Empty)
             End If
         Catch ex As Exception
@@ -457,7 +457,7 @@ Public NotInheritable Class Funciones
                 Segments = 1
             End If
 
-            If Segments > SplitModeValue Then Segments = SplitModeValue
+            If Segments > SplitModeValue Then Segments = Math.Max(SplitModeValue, 1)
             SplitModeValue = SplitModeValue / Segments
 
             ' create rows
@@ -693,6 +693,7 @@ Public NotInheritable Class Funciones
                     form_.ShowDialog()
 
                     xrows = form_.SelectedRow
+                    form_.Dispose()
                 Else
                     MessageBox.Show("No se encontraron datos.", "Advertencia", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
@@ -733,6 +734,7 @@ Public NotInheritable Class Funciones
                     AyudaF4.ShowDialog()
 
                     xrows = AyudaF4.RowSelected
+                    AyudaF4.Dispose()
                 Else
                     MessageBox.Show("No se encontraron datos.", "Advertencia", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
@@ -797,6 +799,7 @@ Public NotInheritable Class Funciones
 
 
                     xrow = form_.SelectedRow
+                    form_.Dispose()
                 Else
                     MessageBox.Show("No se encontraron datos.", "Advertencia", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
@@ -903,7 +906,7 @@ Public NotInheritable Class Funciones
             form_.Referencia = Referencia
             form_.Saldo = Saldo
             form_.FhaCorte = FhaCorte
-            form_.lEsconderVentanaVacia = True
+            form_.lEsconderVentanaVacia = lEsconderVentanaVacia
 
             form_.ShowDialog()
             frmPagosAfacturas = True
