@@ -875,6 +875,7 @@ Public NotInheritable Class Funciones
 
 
                     xrow = form_.SelectedRow
+                    form_.Dispose()
                 Else
                     MessageBox.Show("No se encontraron datos.", "Advertencia", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
@@ -909,6 +910,7 @@ Public NotInheritable Class Funciones
             form_.lEsconderVentanaVacia = lEsconderVentanaVacia
 
             form_.ShowDialog()
+            form_.Dispose()
             frmPagosAfacturas = True
         Catch ex As Exception
             MessageBox.Show("Error: " + ex.Message)
@@ -935,6 +937,7 @@ Public NotInheritable Class Funciones
             ayudaM.ShowDialog()
 
             ayudaMultiple_ = ayudaM.Valores
+            ayudaM.Dispose()
         Catch ex As Exception
             MessageBox.Show("Error: " + ex.Message)
         End Try
@@ -981,6 +984,7 @@ Public NotInheritable Class Funciones
 
             If ayudaM IsNot Nothing Then
                 ayudaMultiplex_ = ayudaM.Seleccion.Trim
+                ayudaM.Dispose()
             End If
         Catch ex As Exception
             MessageBox.Show("Error: " + ex.Message)
