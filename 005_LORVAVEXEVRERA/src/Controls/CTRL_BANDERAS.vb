@@ -349,10 +349,10 @@ Public Class CTRL_BANDERAS
             Dim rows As DataRow()
             If sorteando And Not Bloqueo Then
                 If txtDestinoClave.Text.Trim <> String.Empty Then
-                    ' Single quotes are doubled so the typed text cannot break the
-                    ' DataTable.Select filter. The first prefix match wins when several aliases
-                    ' share the prefix.
-                    rows = dtDestinos.Select("Alias LIKE '" & txtDestinoClave.Text.Trim.Replace("'", "''") & "%'")
+                    ' Single quotes are doubled and LIKE wildcards bracketed so the typed text
+                    ' cannot break the DataTable.Select filter. The first prefix match wins when
+                    ' several aliases share the prefix.
+                    rows = dtDestinos.Select("Alias LIKE '" & Funciones.EscaparLike(txtDestinoClave.Text.Trim.Replace("'", "''")) & "%'")
                     If rows IsNot Nothing Then
 
                         If rows.Length > 0 Then
@@ -378,7 +378,7 @@ Public Class CTRL_BANDERAS
                 If txtNombreOrigen.Text.Trim <> String.Empty Then
                     ' Same prefix match as the alias lookup, but by name. The first matching row
                     ' sets both the alias and the ID.
-                    rows = dtDestinos.Select("Nombre LIKE '" & txtNombreOrigen.Text.Trim.Replace("'", "''") & "%'")
+                    rows = dtDestinos.Select("Nombre LIKE '" & Funciones.EscaparLike(txtNombreOrigen.Text.Trim.Replace("'", "''")) & "%'")
                     If rows IsNot Nothing Then
 
                         If rows.Length > 0 Then
