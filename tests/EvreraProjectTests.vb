@@ -152,17 +152,21 @@ Public Class EvreraProjectTests
     <Fact>
     Public Sub LlenaTablaLoadsTheRowsOfTheQuery()
         ProjectDatabases.Prepare("llena")
-        Dim Tabla As DataTable = Nothing, Activado As Boolean = False
-        ' Xvfb has no window manager to activate the shown dialog, so the test raises its activation, once and after
-        ' the timer's tick.
-        Assert.Equal(0, CerrandoAvisos(Sub() Tabla = Funciones.llenaTabla_("SELECT Tipo_Plant, Nombre FROM dtic_sec_tpl WHERE Tipo_Plant < 3", [GLOBAL].CONFIG.SystemConnectionString),
+        Dim Tabla As DataTable = Nothing, Activado As Form = Nothing
+        ' Xvfb has no window manager to activate the shown dialog, so the test raises its activation, once a dialog and
+        ' after the timer's tick.
+        Dim Activar As Action(Of List(Of Form)) =
             Sub(Abiertas)
                 Dim Dialogo As Form = Abiertas.FirstOrDefault(Function(f) TypeOf f Is Forms.frmLlenaTabla)
-                If Dialogo Is Nothing OrElse Activado Then Return
-                Activado = True
-                Dim Activar = GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                Dialogo.BeginInvoke(New Action(Sub() Activar.Invoke(Dialogo, {EventArgs.Empty})))
-            End Sub))
+                If Dialogo Is Nothing OrElse Dialogo Is Activado Then Return
+                Activado = Dialogo
+                Dim OnActivated = GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Dialogo.BeginInvoke(New Action(Sub() OnActivated.Invoke(Dialogo, {EventArgs.Empty})))
+            End Sub
+        ' A failing query gives its connection back: with a pool of one, the next load still gets it.
+        Dim Uno As String = [GLOBAL].CONFIG.SystemConnectionString & ";Max Pool Size=1;Connect Timeout=5"
+        Assert.Equal(1, CerrandoAvisos(Sub() Funciones.llenaTabla_("SELECT Nombre FROM NoExiste", Uno), Activar))
+        Assert.Equal(0, CerrandoAvisos(Sub() Tabla = Funciones.llenaTabla_("SELECT Tipo_Plant, Nombre FROM dtic_sec_tpl WHERE Tipo_Plant < 3", Uno), Activar))
         Assert.Equal({"classic", "InternalBook"}, Tabla.Rows.Cast(Of DataRow)().Select(Function(r) r("Nombre").ToString()).OrderBy(Function(n) n).ToArray())
     End Sub
 

@@ -221,12 +221,24 @@ Public Class EvreraTests
         Assert.Equal(2, list.Items.Count)
         Assert.True(list.Items(1).Checked)
         multiple.Close()
+        ' A row deleted and not yet accepted is left out of the list and of the column widths.
+        Dim pending As DataTable = table.Copy()
+        pending.AcceptChanges()
+        pending.Rows(0).Delete()
+        Dim withDeleted As New Forms.ayudaMultiplex With {.DataSource = pending, .Campo1 = "Clave", .Titulo1 = "Clave", .Campo2 = "Nombre", .Titulo2 = "Nombre"}
+        Assert.Equal(0, EvreraProjectTests.CerrandoAvisos(AddressOf withDeleted.Show))
+        Assert.Equal(2, CType(withDeleted.Controls.Find("ListView1", True)(0), ListView).Columns.Count)
+        withDeleted.Close()
 
+        table.Rows.Add("03", "Tres", "Oaxaca")
         Dim lookup As New Forms.ayudaF4x With {.DataSource = table, .Campo1 = "Clave", .Titulo1 = "Clave", .Campo2 = "Ciudad", .Titulo2 = "Ciudad"}
         lookup.Show()
         Dim grid As DataGrid = CType(lookup.Controls.Find("Grid", True)(0), DataGrid)
         Assert.Equal(New String() {"Clave", "Ciudad"}, grid.TableStyles(0).GridColumnStyles.Cast(Of DataGridColumnStyle)().Select(Function(c) c.MappingName).ToArray())
         Assert.True(CType(lookup.Controls.Find("btn_ver_factura", True)(0), Button).Text.Contains("Aceptar"))
+        ' Pasted text with two separators searches all three terms: 01 or 03 or 05.
+        lookup.Controls.Find("txt_campo", True)(0).Text = "01_03_05"
+        Assert.Equal(2, table.DefaultView.Count)
         lookup.Close()
 
         Dim simple As New Forms.ayuda With {.DataSource = table, .Filtro = "un", .Campo1 = "Nombre", .Titulo1 = "Nombre", .Campo2 = "Clave", .Titulo2 = "Clave"}
@@ -235,6 +247,16 @@ Public Class EvreraTests
         Assert.Equal(New String() {"Nombre", "Clave"}, simpleGrid.TableStyles(0).GridColumnStyles.Cast(Of DataGridColumnStyle)().Select(Function(c) c.MappingName).ToArray())
         Assert.Equal(1, CType(simpleGrid.DataSource, DataTable).Rows.Count)
         simple.Close()
+        ' The column's type decides the search: a text column whose first value is empty is still searched as text.
+        Dim blanks As DataTable = table.Clone()
+        blanks.Rows.Add("00", Nothing, "Colima")
+        For Each row As DataRow In table.Rows
+            blanks.ImportRow(row)
+        Next
+        Dim afterBlank As New Forms.ayuda With {.DataSource = blanks, .Filtro = "un", .Campo1 = "Nombre", .Titulo1 = "Nombre"}
+        afterBlank.Show()
+        Assert.Equal(1, CType(CType(afterBlank.Controls.Find("grdAyuda", True)(0), DataGrid).DataSource, DataTable).Rows.Count)
+        afterBlank.Close()
 
         ' A numeric key: a letter in the filter shows no row (instead of failing), a number picks its row.
         Dim numbers As New DataTable("Numeros")
@@ -248,6 +270,11 @@ Public Class EvreraTests
         byKey.Controls.Find("txtFiltro", True)(0).Text = "3"
         CType(byKey.Controls.Find("btnAceptar", True)(0), Button).PerformClick()
         Assert.Equal("Tres", byKey.RowSelected("Nombre"))
+        ' ayuda searches a number column for the number given.
+        Dim byNumber As New Forms.ayuda With {.DataSource = numbers, .Filtro = "3", .Campo1 = "Clave", .Titulo1 = "Clave"}
+        Assert.Equal(0, EvreraProjectTests.CerrandoAvisos(AddressOf byNumber.Show))
+        Assert.Equal(1, CType(CType(byNumber.Controls.Find("grdAyuda", True)(0), DataGrid).DataSource, DataTable).Rows.Count)
+        byNumber.Close()
     End Sub
 
     <Fact>
