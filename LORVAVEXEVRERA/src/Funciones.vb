@@ -11,11 +11,11 @@ Public NotInheritable Class Funciones
     Public Const WM_SetRedraw = &HB
 
     ' Comparison operators of a filter condition, written as they go into the SQL (eBook CTRL_FILTRO).
-    Public Const STR_0 As String = "="
-    Public Const const_2 As String = ">"
-    Public Const const_3 As String = "<="
-    Public Const const_4 As String = ">="
-    Public Const const_5 As String = "<>"
+    Public Const OPERADOR_IGUAL As String = "="
+    Public Const OPERADOR_MAYOR As String = ">"
+    Public Const OPERADOR_MENOR_IGUAL As String = "<="
+    Public Const OPERADOR_MAYOR_IGUAL As String = ">="
+    Public Const OPERADOR_DISTINTO As String = "<>"
     ' Field types of a filter condition (the SQL type names of the book's fields).
     Public Const const_tipo_fecha As String = "DATE"
     Public Const const_tipo_entero As String = "INT"

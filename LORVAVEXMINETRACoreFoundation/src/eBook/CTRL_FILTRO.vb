@@ -16,7 +16,7 @@ Public Class CTRL_FILTRO
     ''' <summary>
     ''' The default matches the VALUE_MEMBER of the " = " row, so a new row starts on equals.
     ''' </summary>
-    Private iOperator As String = LORVAVEX.EVRERA.Funciones.STR_0
+    Private iOperator As String = LORVAVEX.EVRERA.Funciones.OPERADOR_IGUAL
     Private iHelpId As Integer
     Private Namefiltro As String = String.Empty
     Private iIdFiltro As Integer
@@ -339,23 +339,23 @@ Public Class CTRL_FILTRO
         Try
             Dim dr As DataRow
             dr = dtOperadores.NewRow
-            dr("VALUE_MEMBER") = LORVAVEX.EVRERA.Funciones.STR_0
+            dr("VALUE_MEMBER") = LORVAVEX.EVRERA.Funciones.OPERADOR_IGUAL
             dr("VALUE_DISPLAY") = " = "
             dtOperadores.Rows.Add(dr)
             dr = dtOperadores.NewRow
-            dr("VALUE_MEMBER") = LORVAVEX.EVRERA.Funciones.const_2
+            dr("VALUE_MEMBER") = LORVAVEX.EVRERA.Funciones.OPERADOR_MAYOR
             dr("VALUE_DISPLAY") = " > "
             dtOperadores.Rows.Add(dr)
             dr = dtOperadores.NewRow
-            dr("VALUE_MEMBER") = LORVAVEX.EVRERA.Funciones.const_3
+            dr("VALUE_MEMBER") = LORVAVEX.EVRERA.Funciones.OPERADOR_MENOR_IGUAL
             dr("VALUE_DISPLAY") = " <= "
             dtOperadores.Rows.Add(dr)
             dr = dtOperadores.NewRow
-            dr("VALUE_MEMBER") = LORVAVEX.EVRERA.Funciones.const_4
+            dr("VALUE_MEMBER") = LORVAVEX.EVRERA.Funciones.OPERADOR_MAYOR_IGUAL
             dr("VALUE_DISPLAY") = " >= "
             dtOperadores.Rows.Add(dr)
             dr = dtOperadores.NewRow
-            dr("VALUE_MEMBER") = LORVAVEX.EVRERA.Funciones.const_5
+            dr("VALUE_MEMBER") = LORVAVEX.EVRERA.Funciones.OPERADOR_DISTINTO
             dr("VALUE_DISPLAY") = " != "
             dtOperadores.Rows.Add(dr)
             dr = dtOperadores.NewRow()
