@@ -212,8 +212,8 @@ Public Class CLS_ITEMS
         Try
             sql = "Select * From UPD_TYPE_FILE Where TipoArchId00 = " & CStr(idTipo) & ";"
             dtSt = SqlHelper.ExecuteDatatable(sql, [GLOBAL].CONFIG.CONN_STRING_SIST)
-            If CBool(dtSt IsNot Nothing) AndAlso dtSt.Rows.Count > 0 Then
-                TipoArchivo = CStr(dtSt.Rows(0)("TipoArchivo00").ToString.Trim)
+            If dtSt IsNot Nothing AndAlso dtSt.Rows.Count > 0 Then
+                TipoArchivo = dtSt.Rows(0)("TipoArchivo00").ToString.Trim
             Else
                 TipoArchivo = String.Empty
             End If

@@ -559,7 +559,7 @@ Public Class Calculadora
         'restringir introducir sólo números (o neutros y punto)
         If Not Char.IsDigit(e.KeyChar) And Not Char.IsControl(e.KeyChar) Then
             'uso "," porque el "." decimal es coma ","
-            If e.KeyChar <> CStr(",") Then
+            If e.KeyChar <> "," Then
                 ' Only digits, control keys and the comma get through; "." is rejected here.
                 e.Handled = True
             Else

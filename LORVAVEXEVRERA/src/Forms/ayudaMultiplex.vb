@@ -205,17 +205,17 @@ Namespace Forms
                 Dim r() As System.Data.DataRow = Me.mDataSource.Select(String.Empty, mCampo1, System.Data.DataViewRowState.CurrentRows)
                 Dim i As Integer
                 For Each rr In r
-                    Dim li As New ListViewItem(CStr(rr.Item(mCampo1).ToString.Trim))
+                    Dim li As New ListViewItem(rr.Item(mCampo1).ToString.Trim)
                     ' Sub-items are added only for non-empty field names, so a skipped field
                     ' shifts the later ones one column left.
                     If mCampo2 <> String.Empty Then
-                        li.SubItems.Add(CStr(rr.Item(mCampo2).ToString.Trim))
+                        li.SubItems.Add(rr.Item(mCampo2).ToString.Trim)
                     End If
                     If mCampo3 <> String.Empty Then
-                        li.SubItems.Add(CStr(rr.Item(mCampo3).ToString.Trim))
+                        li.SubItems.Add(rr.Item(mCampo3).ToString.Trim)
                     End If
                     If mCampo4 <> String.Empty Then
-                        li.SubItems.Add(CStr(rr.Item(mCampo4).ToString.Trim))
+                        li.SubItems.Add(rr.Item(mCampo4).ToString.Trim)
                     End If
                     ' Blank entries, such as the single one Split returns for an empty Seleccion,
                     ' never tick a row.
