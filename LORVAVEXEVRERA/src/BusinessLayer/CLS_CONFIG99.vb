@@ -493,8 +493,7 @@ Public Class CLS_Config99
     End Sub
 
     Public Function Copy() As CLS_Config99
-        Dim Result As CLS_Config99 = DirectCast(CLS_Reflection.CopyPropertyValues(Me), CLS_Config99)
-        Return Result
+        Return DirectCast(CLS_Reflection.CopyPropertyValues(Me), CLS_Config99)
     End Function
 
     Private Sub private_Save_XML()

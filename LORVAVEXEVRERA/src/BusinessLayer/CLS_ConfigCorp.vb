@@ -339,11 +339,8 @@ Namespace BusinessLayer
     ''' so switches that connection to integrated security.
     ''' </summary>
     Private Function GetUnsecure(value As String) As String
-      Dim b64 As String
-
       Try
-        b64 = Components.CLS_AES.Decrypt(value, "YOUR_PASS_PHRASE", "YOUR_SALT_VALUE", "", 2, "YOUR_INIT_VECTOR", 256)
-        Return b64
+        Return Components.CLS_AES.Decrypt(value, "YOUR_PASS_PHRASE", "YOUR_SALT_VALUE", "", 2, "YOUR_INIT_VECTOR", 256)
       Catch
         Return String.Empty
       End Try

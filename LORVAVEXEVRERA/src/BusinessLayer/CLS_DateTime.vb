@@ -27,8 +27,7 @@ Namespace BusinessLayer
 
         'Function to get the full date format of the current thread culture eg. dd/MM/yyyy
         Public Shared Function GetCurrentDateFormats() As String
-            Dim df = System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
-            Return df
+            Return System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
         End Function
         ' Function to try parsing of all date formats 
         Public Shared Function ParseExact(ByVal DateString As String) As DateTime

@@ -8,13 +8,11 @@ Namespace BusinessLayer
 Public Class CLS_Json
     Public Shared Function SerializeObject(Obj As Object) As String
         Dim _serializer As New JavaScriptSerializer()
-        Dim _Json As String = _serializer.Serialize(Obj)
-        Return _Json
+        Return _serializer.Serialize(Obj)
     End Function
     Public Shared Function DeserializeObject(Json As String, TargetType As Type) As Object
         Dim _serializer As New JavaScriptSerializer()
-        Dim _Obj As Object = _serializer.Deserialize(Json, TargetType)
-        Return _Obj
+        Return _serializer.Deserialize(Json, TargetType)
     End Function
 End Class
 End Namespace

@@ -103,8 +103,7 @@ Public Class CLS_RegEx
                 ' The parameter named Regex hides the type, hence the full name.
                 Dim r As New System.Text.RegularExpressions.Regex(Regex)
                 ' Every match of the pattern is removed; only unmatched characters remain.
-                Dim str As String = r.Replace(Txt, String.Empty)
-                Return str
+                Return r.Replace(Txt, String.Empty)
 
             Else
                 Return Value

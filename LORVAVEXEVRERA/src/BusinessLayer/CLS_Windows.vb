@@ -9,8 +9,7 @@ Namespace BusinessLayer
             Dim os As OperatingSystem = Environment.OSVersion
             ' Windows 8 is NT 6.2, so this passes for major above 6, or major 6 with minor 2 or
             ' more.
-            Dim result As Boolean = os.Platform = PlatformID.Win32NT AndAlso (os.Version.Major > 6 OrElse (os.Version.Major = 6 AndAlso Not os.Version.Minor < 2))
-            Return result
+            Return os.Platform = PlatformID.Win32NT AndAlso (os.Version.Major > 6 OrElse (os.Version.Major = 6 AndAlso Not os.Version.Minor < 2))
         End Function
 
     End Class

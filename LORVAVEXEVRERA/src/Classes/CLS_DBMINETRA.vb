@@ -17,8 +17,7 @@ Namespace Classes
                 ' literals, and Nothing becomes an empty string. The integers are formatted
                 ' straight into the statement.
                 Dim query As String = String.Format(querystring, If(Initials, String.Empty).Replace("'", "''"), UserId, LocalId, ServerId, ProjectId, If(License, String.Empty).Replace("'", "''"))
-                Dim rowsaffected As Integer = SqlHelper.ExecuteNonQuery(query, [GLOBAL].CONFIG_CORP.DbMinetraConnectionString)
-                Return rowsaffected
+                Return SqlHelper.ExecuteNonQuery(query, [GLOBAL].CONFIG_CORP.DbMinetraConnectionString)
             Catch ex As Exception
                 ' The original exception is replaced, so only its message survives; its type and
                 ' stack trace are lost.

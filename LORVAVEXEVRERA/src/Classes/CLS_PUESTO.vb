@@ -200,8 +200,7 @@ Partial Public Class CLS_PUESTO
             ' A blank DbMinetraServer means no corporate database is configured, so the local
             ' database is read. Otherwise the corporate database is read.
             If String.IsNullOrWhiteSpace(CONFIG_CORP.DbMinetraServer) Then
-                Dim DtPass As DataTable = GetAllPuestosDbPass()
-                Return DtPass
+                Return GetAllPuestosDbPass()
             End If
             Return GetAllPuestosDbMinetra()
         Catch ex As Exception

@@ -28,8 +28,7 @@ Public Class CLS_SqlCommandWithTransaction
             Me.Connection.Open()
             Me.Transaction = Me.Connection.BeginTransaction(IsolationLevel.ReadCommitted)
         Catch ex As Exception
-            Dim tempEx = ex
-            Dim msg = String.Format("Fallo Iniciar una transacion, Error: {0}", tempEx.Message)
+            Dim msg = String.Format("Fallo Iniciar una transacion, Error: {0}", ex.Message)
             Console.WriteLine(msg)
             Throw New Exception(msg)
         End Try
@@ -59,8 +58,7 @@ Public Class CLS_SqlCommandWithTransaction
                 Me.Transaction.Dispose()
             End If
         Catch ex As Exception
-            Dim tempEx = ex
-            Dim msg = String.Format("Fallo Iniciar una transacion, Error: {0}", tempEx.Message)
+            Dim msg = String.Format("Fallo Iniciar una transacion, Error: {0}", ex.Message)
             Console.WriteLine(msg)
             Throw New Exception(msg)
         Finally
@@ -80,8 +78,7 @@ Public Class CLS_SqlCommandWithTransaction
                 Me.Transaction.Dispose()
             End If
         Catch ex As Exception
-            Dim tempEx = ex
-            Dim msg = String.Format("No ha sido posible realizar el Rollback de la transacion, Error: {0}", tempEx.Message)
+            Dim msg = String.Format("No ha sido posible realizar el Rollback de la transacion, Error: {0}", ex.Message)
             Console.WriteLine(msg)
             Throw New Exception(msg)
         Finally

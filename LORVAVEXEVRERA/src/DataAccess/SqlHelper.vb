@@ -470,8 +470,7 @@ Namespace DataAccess
             Try
                 If (Not String.IsNullOrEmpty(Query) AndAlso Connection IsNot Nothing) Then
                     Using cmd As New SqlCommand(Query, Connection, Transaction)
-                        Dim res As Object = cmd.ExecuteScalar()
-                        Return res
+                        Return cmd.ExecuteScalar()
                     End Using
                 Else
                     Throw New ArgumentException("Insufficient information to execute the query.")
@@ -534,8 +533,7 @@ Namespace DataAccess
             Try
                 If (Not String.IsNullOrEmpty(Query) AndAlso Connection IsNot Nothing) Then
                     Using cmd As New SqlCommand(Query, Connection, Transaction)
-                        Dim res As SqlDataReader = cmd.ExecuteReader()
-                        Return res
+                        Return cmd.ExecuteReader()
                     End Using
                 Else
                     Throw New ArgumentException("Insufficient information to execute the query.")
@@ -792,8 +790,7 @@ Namespace DataAccess
         Public Shared Function GetSchemaTable(SQLStatement As String, Connection As SqlConnection) As DataTable
             Using Cmd As SqlCommand = New SqlCommand(SQLStatement, Connection)
                 Using rdr As SqlDataReader = Cmd.ExecuteReader()
-                    Dim ST As DataTable = rdr.GetSchemaTable()
-                    Return ST
+                    Return rdr.GetSchemaTable()
                 End Using
             End Using
         End Function
@@ -1249,8 +1246,7 @@ Namespace DataAccess
         ''' </summary>
         Public Shared Function GetLogName(ConnectionString As String) As String
             Try
-                Dim result As String = ExecuteScalar("select name from sys.database_files where type_desc = 'LOG'", ConnectionString).ToString()
-                Return result
+                Return ExecuteScalar("select name from sys.database_files where type_desc = 'LOG'", ConnectionString).ToString()
             Catch ex As Exception
                 Dim sMsg As String = String.Format("Problem finding log name:{0}", ex.Message)
                 Console.WriteLine(sMsg)
