@@ -181,11 +181,11 @@ Namespace BusinessLayer
         ''' <summary> Copia las propiedades de <b>usuario</b> así como el valor asignado a cada de uno de ellas </summary>
         ''' <returns> Retorna un objeto de la clase <see cref="CLS_ConfigCorp"/> </returns>
         Public Function Copy() As CLS_ConfigCorp
-            Dim user As CLS_ConfigCorp
+            Dim Copia As CLS_ConfigCorp
 
-            user = CLS_Reflection.CopyPropertyValues(Me)
+            Copia = CLS_Reflection.CopyPropertyValues(Me)
 
-      Return user
+      Return Copia
     End Function
 
 
