@@ -150,31 +150,31 @@ Namespace Forms
             Dim g As Drawing.Graphics
             Dim strFormat As New Drawing.StringFormat(Drawing.StringFormat.GenericTypographic)
             g = Drawing.Graphics.FromHwnd(DataGrid1.Handle)
-            Dim temp As DataRow
-            Dim temp2 As Drawing.SizeF
+            Dim Fila As DataRow
+            Dim MedidaMayor As Drawing.SizeF
             For Each column As DataColumn In AyudaTblCopia.Columns
                 If column.ColumnName = Columna Then
-                    temp2 = g.MeasureString(Header, DataGrid1.Font, 500, strFormat)
-                    For Each temp In AyudaTbl.Rows
+                    MedidaMayor = g.MeasureString(Header, DataGrid1.Font, 500, strFormat)
+                    For Each Fila In AyudaTbl.Rows
                         ' A null cell is measured as an empty string.
                         Dim texto As String = String.Empty
-                        If Not temp(Columna).Equals(DBNull.Value) Then
-                            texto = CStr(temp(Columna))
+                        If Not Fila(Columna).Equals(DBNull.Value) Then
+                            texto = CStr(Fila(Columna))
                         End If
                         ' A cell wins by its untrimmed width but is stored at its trimmed width.
                         ' Each measure is laid out at most 500 wide.
-                        If g.MeasureString(texto, DataGrid1.Font, 500, strFormat).Width > temp2.Width Then
-                            temp2 = g.MeasureString(texto.TrimEnd, DataGrid1.Font, 500, strFormat)
+                        If g.MeasureString(texto, DataGrid1.Font, 500, strFormat).Width > MedidaMayor.Width Then
+                            MedidaMayor = g.MeasureString(texto.TrimEnd, DataGrid1.Font, 500, strFormat)
                         End If
                     Next
                     Dim column1 = New LORVAVEX.EVRERA.Components.txtEnterEvent
                     column1.MappingName = column.ColumnName
-                    If temp2.Width >= 500 Then
+                    If MedidaMayor.Width >= 500 Then
                         column1.Width = 500
                     Else
                         ' The width is capped at 500, with 7 added as padding. A text 93.4 wide
                         ' gives 100.4, stored as 100. Each width adds to NewWidth.
-                        column1.Width = temp2.Width + 7
+                        column1.Width = MedidaMayor.Width + 7
                     End If
                     NewWidth += column1.Width
                     column1.NullText = String.Empty
@@ -231,34 +231,34 @@ Namespace Forms
             If AyudaTblCopia.Rows.Count = 0 Then
                 MyBase.Dispose()
             Else
-                Dim temp() As DataRow
+                Dim Encontradas() As DataRow
                 ' The current row is found again in the copy from its first one or two grid cells.
                 ' Strings and dates compare with quoted equality, other types with unquoted
                 ' equality. The first match is returned.
                 If (AyudaTbl.Columns(NomColumna1).DataType.Equals(Type.GetType("System.String")) Or AyudaTbl.Columns(NomColumna1).DataType.Equals(Type.GetType("System.DateTime"))) Then
                     If NomColumna2 <> String.Empty Then
                         If (AyudaTbl.Columns(NomColumna2).DataType.Equals(Type.GetType("System.String")) Or AyudaTbl.Columns(NomColumna2).DataType.Equals(Type.GetType("System.DateTime"))) Then
-                            temp = AyudaTblCopia.Select(NomColumna1 & " = '" & Comillas(DataGrid1(DataGrid1.CurrentRowIndex, 0)) & "' and " & NomColumna2 & " = '" & Comillas(DataGrid1(DataGrid1.CurrentRowIndex, 1)) & "'")
+                            Encontradas = AyudaTblCopia.Select(NomColumna1 & " = '" & Comillas(DataGrid1(DataGrid1.CurrentRowIndex, 0)) & "' and " & NomColumna2 & " = '" & Comillas(DataGrid1(DataGrid1.CurrentRowIndex, 1)) & "'")
                         Else
-                            temp = AyudaTblCopia.Select(NomColumna1 & " = '" & Comillas(DataGrid1(DataGrid1.CurrentRowIndex, 0)) & "' and " & NomColumna2 & " = " & DataGrid1(DataGrid1.CurrentRowIndex, 1))
+                            Encontradas = AyudaTblCopia.Select(NomColumna1 & " = '" & Comillas(DataGrid1(DataGrid1.CurrentRowIndex, 0)) & "' and " & NomColumna2 & " = " & DataGrid1(DataGrid1.CurrentRowIndex, 1))
                         End If
                     Else
-                        temp = AyudaTblCopia.Select(NomColumna1 & " = '" & Comillas(DataGrid1(DataGrid1.CurrentRowIndex, 0)) & "'")
+                        Encontradas = AyudaTblCopia.Select(NomColumna1 & " = '" & Comillas(DataGrid1(DataGrid1.CurrentRowIndex, 0)) & "'")
                     End If
                 Else
                     If NomColumna2 <> String.Empty Then
                         If (AyudaTbl.Columns(NomColumna2).DataType.Equals(Type.GetType("System.String")) Or AyudaTbl.Columns(NomColumna2).DataType.Equals(Type.GetType("System.DateTime"))) Then
-                            temp = AyudaTblCopia.Select(NomColumna1 & " = " & DataGrid1(DataGrid1.CurrentRowIndex, 0) & " and " & NomColumna2 & " = '" & Comillas(DataGrid1(DataGrid1.CurrentRowIndex, 1)) & "'")
+                            Encontradas = AyudaTblCopia.Select(NomColumna1 & " = " & DataGrid1(DataGrid1.CurrentRowIndex, 0) & " and " & NomColumna2 & " = '" & Comillas(DataGrid1(DataGrid1.CurrentRowIndex, 1)) & "'")
                         Else
-                            temp = AyudaTblCopia.Select(NomColumna1 & " = " & DataGrid1(DataGrid1.CurrentRowIndex, 0) & " and " & NomColumna2 & " = " & DataGrid1(DataGrid1.CurrentRowIndex, 1))
+                            Encontradas = AyudaTblCopia.Select(NomColumna1 & " = " & DataGrid1(DataGrid1.CurrentRowIndex, 0) & " and " & NomColumna2 & " = " & DataGrid1(DataGrid1.CurrentRowIndex, 1))
                         End If
                     Else
-                        temp = AyudaTblCopia.Select(NomColumna1 & " = " & DataGrid1(DataGrid1.CurrentRowIndex, 0))
+                        Encontradas = AyudaTblCopia.Select(NomColumna1 & " = " & DataGrid1(DataGrid1.CurrentRowIndex, 0))
                     End If
                 End If
                 ' A nonzero length converts to True.
-                If temp.Length Then
-                    RowSelected = temp(0)
+                If Encontradas.Length Then
+                    RowSelected = Encontradas(0)
                 End If
                 MyBase.Dispose()
             End If
