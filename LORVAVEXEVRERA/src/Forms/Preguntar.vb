@@ -122,18 +122,18 @@ Public Class Preguntar
     ''' </summary>
     Private Function fncIni() As Integer
         '    funcion que obtiene el ultimo Folio registrado.
-        Dim x As Integer
+        Dim UltimoFolio As Integer
         Try
             If Not ds Is Nothing Then
                 If ds.Tables(0).Rows.Count > 0 Then
                     Dim dRw As DataRow
                     dRw = ds.Tables(0).Rows(ds.Tables(0).Rows.Count - 1)
-                    x = dRw("C_REVISION")
+                    UltimoFolio = dRw("C_REVISION")
                 End If
             Else
-                x = 0
+                UltimoFolio = 0
             End If
-            fncIni = x
+            fncIni = UltimoFolio
         Catch ex As Exception
             MessageBox.Show("Problemas al Iniciar la Aplicación. " & ex.Message)
         End Try
