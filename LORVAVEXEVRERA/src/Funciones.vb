@@ -1234,7 +1234,7 @@ Public NotInheritable Class Funciones
         Dim Excel
         Dim x, y As Integer
         Dim Columnas(299), MapName(299) As String
-        Dim o As DataGridTableStyle
+        Dim Estilo As DataGridTableStyle
         Dim cll As DataGridColumnStyle
 
         Try
@@ -1247,14 +1247,14 @@ Public NotInheritable Class Funciones
             x = 1
 
             y = 0
-            Dim vv As Integer = 0
+            Dim NumColumnas As Integer = 0
             If Datos.TableStyles(0) IsNot Nothing Then
-                o = Datos.TableStyles(0)
+                Estilo = Datos.TableStyles(0)
 
-                For Each cll In o.GridColumnStyles
-                    Columnas(vv) = cll.HeaderText
-                    MapName(vv) = cll.MappingName
-                    vv += 1
+                For Each cll In Estilo.GridColumnStyles
+                    Columnas(NumColumnas) = cll.HeaderText
+                    MapName(NumColumnas) = cll.MappingName
+                    NumColumnas += 1
                 Next
 
             End If
@@ -1272,12 +1272,12 @@ Public NotInheritable Class Funciones
                 .Worksheets(1).Select()
                 MessageBox.Show("Se iniciará Excel, exportándose los datos.", "Advertencia", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
-                For y = 0 To vv - 1
+                For y = 0 To NumColumnas - 1
                     .Cells(x, y + 1).Formula = Columnas(y)
                 Next
                 x += 1
                 For Each ds As DataRow In DirectCast(Datos.DataSource, DataTable).Rows
-                    For y = 0 To vv - 1
+                    For y = 0 To NumColumnas - 1
                         Try
                             .Cells(x, y + 1).Formula = ds(MapName(y))
                         Catch
