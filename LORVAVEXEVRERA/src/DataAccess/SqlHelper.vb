@@ -870,8 +870,8 @@ Namespace DataAccess
                     Password IsNot Nothing AndAlso Password.Trim() <> String.Empty AndAlso
                     Database IsNot Nothing AndAlso Database.Trim() <> String.Empty Then
 
-                    Using CnnString As New SqlConnection()
-                        With CnnString
+                    Using Conn As New SqlConnection()
+                        With Conn
                             .ConnectionString = "Data Source=" & Server & ";User id=" & User & ";Password=" &
                                                 Password & ";Initial Catalog=" & Database
                             .Open()
@@ -897,8 +897,8 @@ Namespace DataAccess
                 If Server IsNot Nothing AndAlso Server.Trim() <> String.Empty AndAlso
                     Database IsNot Nothing AndAlso Database.Trim() <> String.Empty Then
 
-                    Using CnnString As New SqlConnection()
-                        With CnnString
+                    Using Conn As New SqlConnection()
+                        With Conn
                             .ConnectionString = String.Format("Database={0};Server={1};Integrated Security=True;", Database, Server)
                             .Open()
                             .Close()
@@ -922,11 +922,11 @@ Namespace DataAccess
 
                 If ConnectionString IsNot Nothing AndAlso ConnectionString.Trim() <> String.Empty Then
 
-                    Using CnnString As New SqlConnection()
-                        CnnString.ConnectionString = ConnectionString
+                    Using Conn As New SqlConnection()
+                        Conn.ConnectionString = ConnectionString
                         Try
-                            CnnString.Open()
-                            CnnString.Close()
+                            Conn.Open()
+                            Conn.Close()
                             Return True
                         Catch
                             Return False
@@ -951,11 +951,11 @@ Namespace DataAccess
 
                 If ConnectionString IsNot Nothing AndAlso ConnectionString.Trim() <> String.Empty Then
 
-                    Using CnnString As New SqlConnection(ConnectionString & ";Connection Timeout=" & Timeout.ToString() & ";")
+                    Using Conn As New SqlConnection(ConnectionString & ";Connection Timeout=" & Timeout.ToString() & ";")
                         Try
-                            Console.Write("Connection Timeout: " & CnnString.ConnectionTimeout)
-                            CnnString.Open()
-                            CnnString.Close()
+                            Console.Write("Connection Timeout: " & Conn.ConnectionTimeout)
+                            Conn.Open()
+                            Conn.Close()
                             Return True
                         Catch
                             Return False
