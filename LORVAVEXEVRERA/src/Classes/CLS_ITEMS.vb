@@ -166,25 +166,25 @@ Public Class CLS_ITEMS
     Public Shared Function GetItemByClave_(ByVal cClave As String) As DataRow
         Dim Sql As String
         Dim dtSt As DataTable
-        Dim dt As DataRow = Nothing
+        Dim dr As DataRow = Nothing
         Try
             Sql = "Select * From CFG_MENU Where CveItem01 = '" & EscapeSql(cClave.ToString) & "';"
             dtSt = SqlHelper.ExecuteDatatable(Sql, [GLOBAL].CONFIG.CONN_STRING_SIST)
             If dtSt IsNot Nothing Then
                 If dtSt.Rows.Count > 0 Then
-                    dt = dtSt.Rows(0)
+                    dr = dtSt.Rows(0)
                 Else
-                    dt = Nothing
+                    dr = Nothing
                 End If
             Else
-                dt = Nothing
+                dr = Nothing
             End If
 
         Catch ex As Exception
             MessageBox.Show("Error " & ex.Message)
         End Try
 
-        Return dt
+        Return dr
     End Function
 
     Public Shared Function GetTiposArchivo_() As DataTable
@@ -288,7 +288,7 @@ Public Class CLS_ITEMS
     Public Shared Function GetItemById_(ByVal id As String) As DataRow
         Dim Sql As String
         Dim dtSt As DataTable
-        Dim dt As DataRow = Nothing
+        Dim dr As DataRow = Nothing
 
         Try
             ' Parsing with the invariant culture means only an integer reaches the SQL text.
@@ -299,18 +299,18 @@ Public Class CLS_ITEMS
 
             If dtSt IsNot Nothing Then
                 If dtSt.Rows.Count > 0 Then
-                    dt = dtSt.Rows(0)
+                    dr = dtSt.Rows(0)
                 Else
-                    dt = Nothing
+                    dr = Nothing
                 End If
             Else
-                dt = Nothing
+                dr = Nothing
             End If
         Catch ex As Exception
             MessageBox.Show("Error al consultar la información " & ex.Message)
         End Try
 
-        Return dt
+        Return dr
     End Function
 
 End Class
