@@ -251,10 +251,10 @@ Public Class Preguntar
     Private Sub ayudaF4(ByRef codigo As String, ByRef Nombre As String)
         Try
 
-            Dim ds As DataTable
-            ds = Classes.CLS_TEMA.GetAllSubjects_()
+            Dim dtTemas As DataTable
+            dtTemas = Classes.CLS_TEMA.GetAllSubjects_()
             Dim dRw As DataRow
-            dRw = Funciones.ayudaF4x_(ds, codigo, "CATALOGO DE SUBTEMAS", "C_PS_TEMA_ID", "ID SUBTEMA", "DESCRIPCION", "DESCRIPCIÓN", String.Empty, String.Empty, String.Empty, String.Empty)
+            dRw = Funciones.ayudaF4x_(dtTemas, codigo, "CATALOGO DE SUBTEMAS", "C_PS_TEMA_ID", "ID SUBTEMA", "DESCRIPCION", "DESCRIPCIÓN", String.Empty, String.Empty, String.Empty, String.Empty)
             If (Not dRw Is Nothing) Then
                 codigo = dRw("C_PS_TEMA_ID")
                 Nombre = dRw("DESCRIPCION")
