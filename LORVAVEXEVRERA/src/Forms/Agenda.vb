@@ -47,31 +47,31 @@ Public Class Agenda
     End Sub
 
     Private Sub Ciudad_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TxtTelefonos_Ciudad.KeyPress
-        Dim AscInt As Short
+        Dim Espera As Short
         If e.KeyChar = ChrW(Keys.Return) Then
             ' Enter is passed on as "{TAB}" through Keysend instead of being typed into the box.
-            Keysend.Sendkey("{TAB}", AscInt)
+            Keysend.Sendkey("{TAB}", Espera)
         End If
     End Sub
 
     Private Sub TxtFax_Ciudad_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TxtFax_Ciudad.KeyPress
-        Dim AscInt As Short
+        Dim Espera As Short
         If e.KeyChar = ChrW(Keys.Return) Then
-            Keysend.Sendkey("{TAB}", AscInt)
+            Keysend.Sendkey("{TAB}", Espera)
         End If
     End Sub
 
     Private Sub TxtCodigo_Pais_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TxtCodigo_Pais.KeyPress
-        Dim AscInt As Short
+        Dim Espera As Short
         If e.KeyChar = ChrW(Keys.Return) Then
-            Keysend.Sendkey("{TAB}", AscInt)
+            Keysend.Sendkey("{TAB}", Espera)
         End If
     End Sub
 
     Private Sub TxtCodigo_Departamento_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TxtCodigo_Departamento.KeyPress
-        Dim AscInt As Short
+        Dim Espera As Short
         If e.KeyChar = ChrW(Keys.Return) Then
-            Keysend.Sendkey("{TAB}", AscInt)
+            Keysend.Sendkey("{TAB}", Espera)
         Else
             ' Only digits and control keys such as Backspace get through. Everything else is
             ' swallowed, and Enter is handled above.
@@ -82,9 +82,9 @@ Public Class Agenda
     End Sub
 
     Private Sub TxtNombre_Ciudad_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TxtNombre_Ciudad.KeyPress
-        Dim AscInt As Short
+        Dim Espera As Short
         If e.KeyChar = ChrW(Keys.Return) Then
-            Keysend.Sendkey("{TAB}", AscInt)
+            Keysend.Sendkey("{TAB}", Espera)
         Else
             If Not Char.IsDigit(e.KeyChar) And Not Char.IsControl(e.KeyChar) Then
                 e.Handled = True
@@ -93,9 +93,9 @@ Public Class Agenda
     End Sub
 
     Private Sub TxtCodigo_Ciudad_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TxtCodigo_Ciudad.KeyPress
-        Dim AscInt As Short
+        Dim Espera As Short
         If e.KeyChar = ChrW(Keys.Return) Then
-            Keysend.Sendkey("{TAB}", AscInt)
+            Keysend.Sendkey("{TAB}", Espera)
         Else
             If Not Char.IsDigit(e.KeyChar) And Not Char.IsControl(e.KeyChar) Then
                 e.Handled = True
