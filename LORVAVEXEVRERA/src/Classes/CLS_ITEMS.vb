@@ -232,10 +232,9 @@ Public Class CLS_ITEMS
         Dim Sql As String
         Dim dtSt As DataTable
         Dim dt As DataTable = Nothing
-        Dim bb As Boolean = includeFile
         Try
             Sql = "Select *"
-            If bb Then
+            If includeFile Then
                 Sql += ",""Temp"" = 0 "
             End If
             Sql += " From CFG_MENU Where ID = " & Id.ToString & " Order By OpcItem01;"
