@@ -359,10 +359,10 @@ Public Class CLS_PERMISOS_COLLECTION
         Dim nIndex As Integer = -1
         Try
             Dim i As Integer
-            Dim PermitId As CLS_PERMISOS
+            Dim PermisosSistema As CLS_PERMISOS
             For i = 0 To mList.Count - 1
-                PermitId = CType(mList.Item(i), CLS_PERMISOS)
-                If PermitId.Sistema = nID Then
+                PermisosSistema = CType(mList.Item(i), CLS_PERMISOS)
+                If PermisosSistema.Sistema = nID Then
                     nIndex = i
                     Return nIndex
                 End If
