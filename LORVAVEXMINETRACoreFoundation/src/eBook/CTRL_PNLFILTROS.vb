@@ -7,9 +7,9 @@ Namespace eBook
 ''' </summary>
 Public Class CTRL_PNLFILTROS
 
-    Private cl As System.Data.DataTable
-    Private cm As System.Windows.Forms.Panel
-    Private cn As System.Windows.Forms.Panel
+    Private _Variables As System.Data.DataTable
+    Private _pnlFiltros As System.Windows.Forms.Panel
+    Private _grpAreaTrabajo As System.Windows.Forms.Panel
 
     ''' <summary>
     ''' Prompts come from the CTRL_FILTRO controls on pnlFiltros whose chkPreguntar box is checked.
@@ -38,33 +38,33 @@ Public Class CTRL_PNLFILTROS
 
     Public Property pnlFiltros() As System.Windows.Forms.Panel
         Get
-            Return cm
+            Return _pnlFiltros
         End Get
 
         Set(ByVal value As System.Windows.Forms.Panel)
-            cm = value
+            _pnlFiltros = value
         End Set
 
     End Property
 
     Public Property Variables() As System.Data.DataTable
         Get
-            Return cl
+            Return _Variables
         End Get
 
         Set(ByVal value As System.Data.DataTable)
-            cl = value
+            _Variables = value
         End Set
 
     End Property
 
     Public Property grpAreaTrabajo() As System.Windows.Forms.Panel
         Get
-            Return cn
+            Return _grpAreaTrabajo
         End Get
 
         Set(ByVal value As System.Windows.Forms.Panel)
-            cn = value
+            _grpAreaTrabajo = value
         End Set
 
     End Property
