@@ -13,7 +13,7 @@ Imports System.Windows.Forms
 Namespace eBook.BusinessLayer
 Public Class CLS_ReportBAL
 
-    Private ex As New CLS_Conf_ReportesDAL
+    Private _reportDAL As New CLS_Conf_ReportesDAL
     Private _reportQuestionDAL As New CLS_ReportQuestionDAL
 
     Public Const SPBaseName As String = "usp_RPT_"
@@ -23,11 +23,11 @@ Public Class CLS_ReportBAL
 
     Property ConnectionString As String
         Get
-            Return Me.ex.ConnectionString
+            Return Me._reportDAL.ConnectionString
         End Get
         Set(value As String)
-            If Not Me.ex Is Nothing Then
-                Me.ex.ConnectionString = value
+            If Not Me._reportDAL Is Nothing Then
+                Me._reportDAL.ConnectionString = value
             End If
             If Not Me._reportQuestionDAL Is Nothing Then
                 Me._reportQuestionDAL.ConnectionString = value
@@ -39,11 +39,11 @@ Public Class CLS_ReportBAL
     Public BasicReport As Boolean = False
 
     Public Function GetReport(ByVal ReportId As Integer) As CLS_ReportInfo
-        Return Me.ex.GetReport(ReportId)
+        Return Me._reportDAL.GetReport(ReportId)
     End Function
 
     Public Function GetReport(ByVal ReportName As String) As CLS_ReportInfo
-        Return Me.ex.GetReport(ReportName)
+        Return Me._reportDAL.GetReport(ReportName)
     End Function
 
     Public Function GetReportVariables(ByVal Variable As CLS_ReportQuestionInfo) As List(Of CLS_ReportQuestionInfo)
@@ -133,7 +133,7 @@ Public Class CLS_ReportBAL
 
             If ReportInfo.Id <= 0 Then
 
-                iReportId = ex.Insert(ReportInfo)
+                iReportId = _reportDAL.Insert(ReportInfo)
                 ReportInfo.Id = iReportId
                 If Not ReportQuestionInfo Is Nothing Then
                     For Each Variable In ReportQuestionInfo
@@ -142,9 +142,9 @@ Public Class CLS_ReportBAL
                     Next
                 End If
             Else
-                ex.Update(ReportInfo)
+                _reportDAL.Update(ReportInfo)
                 iReportId = ReportInfo.Id
-                ex.ClearQuestions(ReportInfo)
+                _reportDAL.ClearQuestions(ReportInfo)
                 If Not ReportQuestionInfo Is Nothing Then
                     For Each Variable In ReportQuestionInfo
                         Variable.ReportId = ReportInfo.Id
@@ -154,7 +154,7 @@ Public Class CLS_ReportBAL
 
             End If
             If Not BasicReport Then
-                Me.ex.UpdateBaseStoredProcedure(ReportInfo)
+                Me._reportDAL.UpdateBaseStoredProcedure(ReportInfo)
             End If
 
             Return iReportId
@@ -191,17 +191,17 @@ Public Class CLS_ReportBAL
     End Function
 
     Public Function Delete(ByVal ReportId As Integer) As Integer
-        Return Me.ex.Delete(ReportId)
+        Return Me._reportDAL.Delete(ReportId)
     End Function
 
     Public Function DeleteLogic(ByVal ReportId As Integer) As Integer
-        Return Me.ex.DeleteLogic(ReportId)
+        Return Me._reportDAL.DeleteLogic(ReportId)
     End Function
 
 
     Public Function HasQuestions(ByVal Id As Integer) As Boolean
-        If Not ex Is Nothing Then
-            Return Me.ex.HasQuestion(Id)
+        If Not _reportDAL Is Nothing Then
+            Return Me._reportDAL.HasQuestion(Id)
         End If
     End Function
 
@@ -242,19 +242,19 @@ Public Class CLS_ReportBAL
     End Function
 
     Public Function GetSimpleHelpTable() As DataTable
-        Return ex.GetSimpleHelpTable()
+        Return _reportDAL.GetSimpleHelpTable()
     End Function
 
     Public Function CreateStoredProcedure(ByVal ReportName As String, ByVal ReportQuery As String) As String
-        Return ex.CreateStoredProcedure(ReportName, ReportQuery)
+        Return _reportDAL.CreateStoredProcedure(ReportName, ReportQuery)
     End Function
 
     Public Function FindBy(ByVal ReportInfo As CLS_ReportInfo) As List(Of CLS_ReportInfo)
-        Return ex.FindBy(ReportInfo)
+        Return _reportDAL.FindBy(ReportInfo)
     End Function
 
     Public Function SimpleHelp_findBy(ByVal ReportInfo As CLS_ReportInfo) As CLS_ReportInfo()
-        Return ex.SimpleHelp_findBy(ReportInfo)
+        Return _reportDAL.SimpleHelp_findBy(ReportInfo)
     End Function
 
 
@@ -336,11 +336,11 @@ Public Class CLS_ReportBAL
     End Function
 
     Public Function GetId(ByVal ReportName As String) As Integer
-        Return Me.ex.GetId(ReportName)
+        Return Me._reportDAL.GetId(ReportName)
     End Function
 
     Public Function GetReportName(ByVal ReportId As Integer) As String
-        Dim ReportInfo = Me.ex.GetReport(ReportId)
+        Dim ReportInfo = Me._reportDAL.GetReport(ReportId)
 
         If Not ReportInfo Is Nothing Then
             Return ReportInfo.Name
@@ -349,7 +349,7 @@ Public Class CLS_ReportBAL
     End Function
 
     Public Function LoadRelationships(ByVal dsTabEst As System.Data.DataSet, ByVal dtTabEstNum As System.Data.DataTable, ByVal dtTabEstDat As System.Data.DataTable, ByVal dtTabEstCve As System.Data.DataTable) As System.Data.DataSet
-        Return ex.LoadRelationships(dsTabEst, dtTabEstNum, dtTabEstDat, dtTabEstCve)
+        Return _reportDAL.LoadRelationships(dsTabEst, dtTabEstNum, dtTabEstDat, dtTabEstCve)
     End Function
 
 
@@ -602,7 +602,7 @@ Public Class CLS_ReportBAL
 #End Region
 
     Public Function CleanReportFileAttach(ByVal IdReport As Int32) As Int32
-        Return ex.CleanReportFileAttach(IdReport)
+        Return _reportDAL.CleanReportFileAttach(IdReport)
     End Function
 
 
