@@ -21,7 +21,7 @@ Public Class CLS_CicloDocDevueltoBAL
 
 #Region "Private Members"
 
-    Private fw As New CLS_CicloDocDevueltoDAL
+    Private m_DAL As New CLS_CicloDocDevueltoDAL
 
 #End Region
 
@@ -40,10 +40,10 @@ Public Class CLS_CicloDocDevueltoBAL
     ''' </summary>
     Public Property ConnectionString() As String
         Get
-            Return Me.fw.ConnectionString
+            Return Me.m_DAL.ConnectionString
         End Get
         Set(ByVal value As String)
-            Me.fw.ConnectionString = value
+            Me.m_DAL.ConnectionString = value
         End Set
     End Property
 
@@ -57,7 +57,7 @@ Public Class CLS_CicloDocDevueltoBAL
     ''' </summary>
     Public Function GetEntityObject(ByVal Id As Integer) As CLS_CicloDocDevueltoInfo
         Try
-            Return Me.fw.GetEntityObject(Id)
+            Return Me.m_DAL.GetEntityObject(Id)
         Catch ex As Exception
             Dim resultMessage As String
             resultMessage = String.Format(MSG_ExceptionGenericGetData, ex.Message)
@@ -75,9 +75,9 @@ Public Class CLS_CicloDocDevueltoBAL
                 ' Id 0 means the record is new, and the result is the value Insert returns;
                 ' otherwise the existing Id is returned after the update.
                 If (CicloDocDevueltoInfo.Id = 0) Then
-                    result = fw.Insert(CicloDocDevueltoInfo)
+                    result = m_DAL.Insert(CicloDocDevueltoInfo)
                 Else
-                    fw.Update(CicloDocDevueltoInfo)
+                    m_DAL.Update(CicloDocDevueltoInfo)
                     result = CicloDocDevueltoInfo.Id
                 End If
                 Return result
@@ -93,7 +93,7 @@ Public Class CLS_CicloDocDevueltoBAL
     End Function
 
     Public Function Delete(ByVal Id As Integer) As Integer
-        Return Me.fw.Delete(Id)
+        Return Me.m_DAL.Delete(Id)
     End Function
 
 #End Region
@@ -130,8 +130,8 @@ Public Class CLS_CicloDocDevueltoBAL
 
             trigger.ConnectionString = Me.ConnectionString
 
-            Dim lHeaderTable As String = Me.fw.HeaderTableName
-            Dim lDetailTable As String = Me.fw.DetailTableName
+            Dim lHeaderTable As String = Me.m_DAL.HeaderTableName
+            Dim lDetailTable As String = Me.m_DAL.DetailTableName
             ' Admin and IbDocumento names are header tables; the document book provides both its
             ' header and its detail table name.
             Dim ibActualizacion As String = trigger.GetHeaderTableName(STR_BookAdmin)
@@ -165,7 +165,7 @@ Public Class CLS_CicloDocDevueltoBAL
     End Sub
 
     Public Sub DeleteFieldsIfExists()
-        Me.fw.DeleteFieldIfExists()
+        Me.m_DAL.DeleteFieldIfExists()
     End Sub
 
     ''' <summary>
@@ -175,7 +175,7 @@ Public Class CLS_CicloDocDevueltoBAL
     ''' </summary>
     Public Function CreateDefaultTrigger_A() As Integer
         Try
-            Dim lInsertBook As Boolean = Not Me.fw.ExistsDefaultTrigger_Config()
+            Dim lInsertBook As Boolean = Not Me.m_DAL.ExistsDefaultTrigger_Config()
             Dim triggersSQL As CLS_TriggersSQL_BAL
             Dim triggersSQL_Info As CLS_TriggersSQL_Info
             Dim lId As Integer
@@ -184,7 +184,7 @@ Public Class CLS_CicloDocDevueltoBAL
                 triggersSQL = New CLS_TriggersSQL_BAL
                 triggersSQL_Info = New CLS_TriggersSQL_Info
 
-                Dim lExistBookTrigger As Boolean = Me.fw.ExistsBookTrigger()
+                Dim lExistBookTrigger As Boolean = Me.m_DAL.ExistsBookTrigger()
 
                 With triggersSQL_Info
 
@@ -193,9 +193,9 @@ Public Class CLS_CicloDocDevueltoBAL
                     .Code = String.Format(STR_TriggerCode, .Name)
                     ' An existing book trigger keeps its current script; only without one is the
                     ' resource script used.
-                    .TriggerScript = If(lExistBookTrigger, Me.fw.getTriggerData(m_BookName), My.Resources.CLS_iCicloDocDevuelto_SQL_TRIGGER.ToString())
+                    .TriggerScript = If(lExistBookTrigger, Me.m_DAL.getTriggerData(m_BookName), My.Resources.CLS_iCicloDocDevuelto_SQL_TRIGGER.ToString())
                     ' The trigger is tied to the detail table and fires on insert only.
-                    .BookNameTrigger = Me.fw.DetailTableName
+                    .BookNameTrigger = Me.m_DAL.DetailTableName
                     .IsTriggerInserted = 1
                     .IsTriggerUpdated = 0
                     .IsTriggerDeleted = 0
@@ -220,7 +220,7 @@ Public Class CLS_CicloDocDevueltoBAL
     End Function
 
     Public Sub ActualizaCampoTriggerString()
-        Me.fw.ActualizaCampoTriggerScript()
+        Me.m_DAL.ActualizaCampoTriggerScript()
     End Sub
 
 #Region "Funciones de contrato"
