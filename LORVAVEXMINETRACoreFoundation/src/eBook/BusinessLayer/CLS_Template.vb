@@ -15,7 +15,7 @@ Namespace eBook.BusinessLayer
         ''' Holds the data-layer record from Load by id or name, or the one created by the first
         ''' Save. Save overwrites every column from the properties before writing.
         ''' </summary>
-        Private fb As LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template
+        Private m_TemplateDAL As LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template
         Private m_DefnFields As CLS_Template_Field_Collection
         Private m_Pages As List(Of CLS_TemplateHeaderPageInfo)
         Private m_ComplementaryControls As List(Of CLS_ComplementaryTemplateControlInfo)
@@ -102,7 +102,7 @@ Namespace eBook.BusinessLayer
         End Sub
 
         ''' <summary>
-        ''' Loading from an existing record copies its values but does not keep it in fb. A later
+        ''' Loading from an existing record copies its values but does not keep it in m_TemplateDAL. A later
         ''' Save builds a fresh record, and a non-zero Id still routes it to Update.
         ''' </summary>
         Sub New(Template As DataLayer.CLS_Template)
@@ -113,8 +113,8 @@ Namespace eBook.BusinessLayer
 #Region "Metodos Privados"
         Private Sub Load(ByVal Template_Id As Integer)
             Try
-                fb = New DataLayer.CLS_Template(Template_Id)
-                Load(fb)
+                m_TemplateDAL = New DataLayer.CLS_Template(Template_Id)
+                Load(m_TemplateDAL)
             Catch ex As Exception
                 Dim Message As String = String.Format(Errores.Error_1.Descripcion, ex.Message)
                 Console.WriteLine(Message)
@@ -123,8 +123,8 @@ Namespace eBook.BusinessLayer
         End Sub
         Private Sub Load(ByVal Template_Name As String)
             Try
-                fb = New DataLayer.CLS_Template(Template_Name)
-                Load(fb)
+                m_TemplateDAL = New DataLayer.CLS_Template(Template_Name)
+                Load(m_TemplateDAL)
             Catch ex As Exception
                 Dim Message As String = String.Format(Errores.Error_1.Descripcion, ex.Message)
                 Console.WriteLine(Message)
@@ -173,8 +173,8 @@ Namespace eBook.BusinessLayer
 
         Public Function Save(ConnString As String) As Integer
             Try
-                If fb Is Nothing Then fb = New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template
-                With fb
+                If m_TemplateDAL Is Nothing Then m_TemplateDAL = New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template
+                With m_TemplateDAL
                     .Alto_Pnlenc = Me._PnlHeight
                     .Common_Template = _CommonTemplate
                     .Cve_Bloq = Me._BookId
@@ -189,17 +189,17 @@ Namespace eBook.BusinessLayer
 
                     ' Cve_Doc of zero marks a template never stored, so it is inserted and the
                     ' value Insert returns becomes the new Id.
-                    Dim bNewStruct As Boolean = fb.Cve_Doc = 0
+                    Dim bNewStruct As Boolean = m_TemplateDAL.Cve_Doc = 0
                     Dim Result As Integer
 
                     If bNewStruct Then
-                        Result = fb.Insert(ConnString)
+                        Result = m_TemplateDAL.Insert(ConnString)
                         ' Id must be set before the children below are written, since each one is
                         ' stamped with it.
                         Me._Id = Result
                         .Cve_Doc = Me._Id
                     Else
-                        Result = fb.Update(ConnString)
+                        Result = m_TemplateDAL.Update(ConnString)
                         ' The count or status from Update is discarded, so callers always get the
                         ' template Id back.
                         Result = Me._Id
@@ -226,7 +226,7 @@ Namespace eBook.BusinessLayer
                         Next
                         ' Fields returns the same collection here, because it was checked as
                         ' non-Nothing above.
-                        fb.VerifyTemplateFields(ConnString, Me.Fields.getFieldsList)
+                        m_TemplateDAL.VerifyTemplateFields(ConnString, Me.Fields.getFieldsList)
                     End If
 
                     'Guardar los controles complementarios
@@ -244,7 +244,7 @@ Namespace eBook.BusinessLayer
                     ' Runs only for templates that already existed, and only after pages, fields
                     ' and controls are written.
                     If bNewStruct = False Then
-                        fb.CheckRelatedBookStruct(ConnString)
+                        m_TemplateDAL.CheckRelatedBookStruct(ConnString)
                     End If
 
                     Return Result
@@ -267,8 +267,8 @@ Namespace eBook.BusinessLayer
         ''' </summary>
         Public Function Save(ConnString As String, ByVal byCheckaModule As Boolean) As Integer
             Try
-                If fb Is Nothing Then fb = New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template
-                With fb
+                If m_TemplateDAL Is Nothing Then m_TemplateDAL = New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template
+                With m_TemplateDAL
                     .Alto_Pnlenc = Me._PnlHeight
                     .Common_Template = _CommonTemplate
                     .Cve_Bloq = Me._BookId
@@ -281,15 +281,15 @@ Namespace eBook.BusinessLayer
                     .Tipo_Doc = Me.TemplateType
                     .Version = Me.Version
 
-                    Dim bNewStruct As Boolean = fb.Cve_Doc = 0
+                    Dim bNewStruct As Boolean = m_TemplateDAL.Cve_Doc = 0
                     Dim Result As Integer
 
                     If bNewStruct Then
-                        Result = fb.Insert(ConnString)
+                        Result = m_TemplateDAL.Insert(ConnString)
                         Me._Id = Result
                         .Cve_Doc = Me._Id
                     Else
-                        Result = fb.Update(ConnString)
+                        Result = m_TemplateDAL.Update(ConnString)
                         Result = Me._Id
                     End If
 
@@ -312,7 +312,7 @@ Namespace eBook.BusinessLayer
 
                             End If
                         Next
-                        fb.VerifyTemplateFields(ConnString, Me.Fields.getFieldsList, byCheckaModule)
+                        m_TemplateDAL.VerifyTemplateFields(ConnString, Me.Fields.getFieldsList, byCheckaModule)
                     End If
 
                     'Guardar los controles complementarios
@@ -328,7 +328,7 @@ Namespace eBook.BusinessLayer
 
 
                     If bNewStruct = False Then
-                        fb.CheckRelatedBookStruct(ConnString)
+                        m_TemplateDAL.CheckRelatedBookStruct(ConnString)
                     End If
 
                     Return Result
@@ -346,13 +346,13 @@ Namespace eBook.BusinessLayer
         End Function
 
         ''' <summary>
-        ''' Acts on the record held in fb, or else on the stored template with this instance's Id.
+        ''' Acts on the record held in m_TemplateDAL, or else on the stored template with this instance's Id.
         ''' </summary>
         Public Function DeleteLogic() As Boolean
             Try
-                If fb Is Nothing AndAlso Me._Id > 0 Then fb = New DataLayer.CLS_Template(Me._Id)
-                If fb Is Nothing Then fb = New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template
-                With fb
+                If m_TemplateDAL Is Nothing AndAlso Me._Id > 0 Then m_TemplateDAL = New DataLayer.CLS_Template(Me._Id)
+                If m_TemplateDAL Is Nothing Then m_TemplateDAL = New LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template
+                With m_TemplateDAL
 
                     Return .DeleteLogic
 
@@ -373,8 +373,8 @@ Namespace eBook.BusinessLayer
         ''' </summary>
         Public Function CheckRelatedBookStruct() As Integer
             Try
-                If Not fb Is Nothing AndAlso fb.Cve_Doc > 0 Then
-                    Return fb.CheckRelatedBookStruct()
+                If Not m_TemplateDAL Is Nothing AndAlso m_TemplateDAL.Cve_Doc > 0 Then
+                    Return m_TemplateDAL.CheckRelatedBookStruct()
                 End If
             Catch ex As Exception
 
@@ -606,7 +606,7 @@ Namespace eBook.BusinessLayer
                         Dim ots As DataLayer.CLS_Template() = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.CLS_Template.FindBy(oTpl)
 
                         ' Returns Nothing, not an empty list, when nothing matches. Each row is
-                        ' wrapped through the constructor that does not keep the record in fb.
+                        ' wrapped through the constructor that does not keep the record in m_TemplateDAL.
                         If Not ots Is Nothing AndAlso ots.Length > 0 Then
                             Dim ocoll As New List(Of CLS_Template)
                             For Each it In ots

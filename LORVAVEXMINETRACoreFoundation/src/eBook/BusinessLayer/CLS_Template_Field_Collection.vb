@@ -8,7 +8,7 @@ Namespace eBook.BusinessLayer
 Public Class CLS_Template_Field_Collection
     Implements ICollection
 #Region " Declarations"
-    Private fd As New ArrayList()
+    Private m_Fields As New ArrayList()
 
 #End Region
 #Region " Interfaces Publicas "
@@ -16,17 +16,17 @@ Public Class CLS_Template_Field_Collection
         Get
             ' The cast fails if a non-field object was stored. An out-of-range index throws from
             ' the ArrayList.
-            Return CType(fd(index), CLS_Template_Fields)
+            Return CType(m_Fields(index), CLS_Template_Fields)
         End Get
         Set(ByVal value As CLS_Template_Fields)
-            fd(index) = value
+            m_Fields(index) = value
         End Set
     End Property
 #End Region
 #Region " Properties "
     Public ReadOnly Property Count() As Integer Implements System.Collections.ICollection.Count
         Get
-            Return fd.Count
+            Return m_Fields.Count
         End Get
     End Property
     Public ReadOnly Property IsSynchronized() As Boolean Implements System.Collections.ICollection.IsSynchronized
@@ -44,43 +44,43 @@ Public Class CLS_Template_Field_Collection
 #End Region
 #Region " Methods "
     Public Sub Add(ByVal Field As CLS_Template_Fields)
-        fd.Add(Field)
+        m_Fields.Add(Field)
     End Sub
     Public Sub Remove(ByVal Field As CLS_Template_Fields)
         ' Removes only the first occurrence. Nothing happens if the field is absent.
-        fd.Remove(Field)
+        m_Fields.Remove(Field)
     End Sub
     Public Sub RemoveAt(ByVal index As Integer)
-        fd.RemoveAt(index)
+        m_Fields.RemoveAt(index)
     End Sub
     Public Sub Clear()
-        Me.fd.Clear()
+        Me.m_Fields.Clear()
     End Sub
     Public Function IndexOf(ByVal Field As CLS_Template_Fields) As Integer
         ' Returns -1 when the field is not in the collection.
-        Return fd.IndexOf(Field)
+        Return m_Fields.IndexOf(Field)
     End Function
     ''' <summary>
     ''' Items are written from index onward, so the target needs room for Count elements past that
     ''' position.
     ''' </summary>
     Public Sub CopyTo(ByVal array As System.Array, ByVal index As Integer) Implements System.Collections.ICollection.CopyTo
-        For Each dato As Object In fd
+        For Each dato As Object In m_Fields
             array.SetValue(dato, index)
             index += 1
         Next
     End Sub
     Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
-        Return fd.GetEnumerator
+        Return m_Fields.GetEnumerator
     End Function
     Public Function Contains(ByVal FieldName As String) As Boolean
         Dim result As Boolean = False
         Try
             ' Null entries are skipped, and the first name match stops the search. An empty
             ' collection returns False.
-            Dim Has_Elements As Boolean = (Not Me.fd Is Nothing) AndAlso Me.fd.Count > 0
+            Dim Has_Elements As Boolean = (Not Me.m_Fields Is Nothing) AndAlso Me.m_Fields.Count > 0
             If Has_Elements Then
-                For Each field As CLS_Template_Fields In Me.fd
+                For Each field As CLS_Template_Fields In Me.m_Fields
                     If field IsNot Nothing AndAlso field.FieldName.Trim().ToUpper() = FieldName.Trim().ToUpper() Then
                         result = True
                         Exit For
@@ -150,7 +150,7 @@ Public Class CLS_Template_Field_Collection
         Try
             Dim has_Elements As Boolean = Me.Count > 0
             If has_Elements Then
-                For Each _field As CLS_Template_Fields In Me.fd
+                For Each _field As CLS_Template_Fields In Me.m_Fields
                     ' The name match ignores surrounding spaces and case, but the section must
                     ' match exactly. The first hit is returned, Nothing if none.
                     If _field.FieldName.Trim().ToUpper() = FieldName.Trim().ToUpper AndAlso _field.SectionType = SectionType Then
@@ -169,11 +169,11 @@ Public Class CLS_Template_Field_Collection
         Dim result As CLS_Template_Field_Collection = Nothing
         Dim mgsError As String
         ' An empty collection gives Nothing. A page with no fields gives an empty collection.
-        Dim Has_Elements As Boolean = (Not Me.fd Is Nothing) AndAlso Me.fd.Count > 0
+        Dim Has_Elements As Boolean = (Not Me.m_Fields Is Nothing) AndAlso Me.m_Fields.Count > 0
         If Has_Elements Then
             Try
                 Dim lst As New CLS_Template_Field_Collection
-                For Each field As CLS_Template_Fields In Me.fd
+                For Each field As CLS_Template_Fields In Me.m_Fields
                     If field.PageIndex = PageIndex Then lst.Add(field)
                 Next
                 result = lst
