@@ -4,7 +4,7 @@ Namespace eBook.BusinessLayer
 ''' Wraps one stored column record and maps its coded text fields to typed properties and back.
 ''' </summary>
 Public Class CLS_VirtualBookField
-    Private fh As CLS_FileVirtualConf
+    Private m_VirtualBookColumn As CLS_FileVirtualConf
     Public Property Id As Integer
     Public Property VirtualBookId As Integer
     Public Property TemplateId As Integer
@@ -26,14 +26,14 @@ Public Class CLS_VirtualBookField
         Me.Load(VirtualBookColumn)
     End Sub
     ''' <summary>
-    ''' A Nothing record leaves every property at its default and keeps fh unset, so a later Save
+    ''' A Nothing record leaves every property at its default and keeps m_VirtualBookColumn unset, so a later Save
     ''' inserts when Id is 0.
     ''' </summary>
-    Private Sub Load(l As CLS_FileVirtualConf)
+    Private Sub Load(VirtualBookColumn As CLS_FileVirtualConf)
         Try
-            If l IsNot Nothing Then
-                Me.fh = l
-                With Me.fh
+            If VirtualBookColumn IsNot Nothing Then
+                Me.m_VirtualBookColumn = VirtualBookColumn
+                With Me.m_VirtualBookColumn
                     Me.BookDescription = .Des_Bloq
                     Me.ColumnName = .Nom_Col
                     ' An unrecognised type code leaves ColumnType at its enum default.
@@ -76,8 +76,8 @@ Public Class CLS_VirtualBookField
     Public Function Save() As Integer
         Dim res As Integer
         Try
-            If Me.fh Is Nothing Then Me.fh = New CLS_FileVirtualConf()
-            With Me.fh
+            If Me.m_VirtualBookColumn Is Nothing Then Me.m_VirtualBookColumn = New CLS_FileVirtualConf()
+            With Me.m_VirtualBookColumn
                 .Cve_Bloq = Me.VirtualBookId
                 .Des_Bloq = Me.BookDescription
                 .Hoja_Trabajo = Me.WorkSheet
