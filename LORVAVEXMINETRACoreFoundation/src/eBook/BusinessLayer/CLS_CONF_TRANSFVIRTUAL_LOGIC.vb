@@ -5,7 +5,7 @@ Namespace eBook.BusinessLayer
 ''' CLS_Conf_TransfVirtual object at construction.
 ''' </summary>
 Public Class CLS_CONF_TRANSFVIRTUAL_LOGIC
-    Private ej As CLS_Conf_TransfVirtual
+    Private _ConfTransfVirtual As CLS_Conf_TransfVirtual
     Dim _UId, _UCve_bloq As Integer
     Dim _UServidor As String = String.Empty
     Dim _UUsuario As String = String.Empty
@@ -29,48 +29,48 @@ Public Class CLS_CONF_TRANSFVIRTUAL_LOGIC
     ''' Starts from a new CLS_Conf_TransfVirtual, so every field takes that object's initial values.
     ''' </summary>
     Public Sub New()
-        ej = New CLS_Conf_TransfVirtual
+        _ConfTransfVirtual = New CLS_Conf_TransfVirtual
         load_from_dl()
     End Sub
     ''' <summary>
     ''' Loads the settings stored for the given book. They are read once here and never reread.
     ''' </summary>
     Public Sub New(ByVal bookId As Integer)
-        ej = CLS_Conf_TransfVirtual.getObjectFromBookId(bookId)
+        _ConfTransfVirtual = CLS_Conf_TransfVirtual.getObjectFromBookId(bookId)
         load_from_dl()
     End Sub
 
     ''' <summary>
-    ''' Copies every value from ej into the local fields, replacing the String.Empty initializers
-    ''' above, so a string field holds whatever ej holds. Each assignment is independent, so order
+    ''' Copies every value from _ConfTransfVirtual into the local fields, replacing the String.Empty initializers
+    ''' above, so a string field holds whatever _ConfTransfVirtual holds. Each assignment is independent, so order
     ''' does not matter. A new setting needs a field, a line here and a property.
     ''' </summary>
     Private Sub load_from_dl()
-        _UId = ej.UId
-        _FileName = ej.FileName
-        _UAvanceAct = ej.UAvanceAct
-        _UCve_bloq = ej.UCve_bloq
-        _UDatabase = ej.UDatabase
-        _UKeyCol = ej.UKeyCol
-        _UPassword = ej.UPassword
-        _UseFile = ej.UseFile
-        _UServidor = ej.UServidor
-        _UStoredProcedure = ej.UStoredProcedure
-        _UTabEquiv = ej.UTabEquiv
-        _UTable = ej.UTable
-        _UTableSchema = ej.UTableSchema
-        _UUsuario = ej.UUsuario
-        _WorkSheet = ej.WorkSheet
-        _KeyColNames = ej.KeyColNames
-        _protocol = ej.Protocolo
-        _puerto = ej.Puerto
-        _servicename = ej.Service_Name
-        _ProveedorBD = ej.ProveedorBD
+        _UId = _ConfTransfVirtual.UId
+        _FileName = _ConfTransfVirtual.FileName
+        _UAvanceAct = _ConfTransfVirtual.UAvanceAct
+        _UCve_bloq = _ConfTransfVirtual.UCve_bloq
+        _UDatabase = _ConfTransfVirtual.UDatabase
+        _UKeyCol = _ConfTransfVirtual.UKeyCol
+        _UPassword = _ConfTransfVirtual.UPassword
+        _UseFile = _ConfTransfVirtual.UseFile
+        _UServidor = _ConfTransfVirtual.UServidor
+        _UStoredProcedure = _ConfTransfVirtual.UStoredProcedure
+        _UTabEquiv = _ConfTransfVirtual.UTabEquiv
+        _UTable = _ConfTransfVirtual.UTable
+        _UTableSchema = _ConfTransfVirtual.UTableSchema
+        _UUsuario = _ConfTransfVirtual.UUsuario
+        _WorkSheet = _ConfTransfVirtual.WorkSheet
+        _KeyColNames = _ConfTransfVirtual.KeyColNames
+        _protocol = _ConfTransfVirtual.Protocolo
+        _puerto = _ConfTransfVirtual.Puerto
+        _servicename = _ConfTransfVirtual.Service_Name
+        _ProveedorBD = _ConfTransfVirtual.ProveedorBD
     End Sub
 
     ''' <summary>
     ''' The setters below change only these local fields; nothing in this class writes them back to
-    ''' ej.
+    ''' _ConfTransfVirtual.
     ''' </summary>
     Public Property UId() As Integer
         Get

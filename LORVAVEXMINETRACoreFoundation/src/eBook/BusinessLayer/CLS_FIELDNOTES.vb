@@ -4,7 +4,7 @@ Namespace eBook.BusinessLayer
 ''' Copies values between its own properties and a CPY record.
 ''' </summary>
 Public Class CLS_FIELDNOTES
-    Private et As CPY
+    Private _storedNote As CPY
     Public Sub New()
 
     End Sub
@@ -17,9 +17,9 @@ Public Class CLS_FIELDNOTES
     ''' </summary>
     Private Sub Load(ByVal noteId As Integer)
         Try
-            Me.et = New CPY(noteId)
-            If et.Id > 0 Then
-                With et
+            Me._storedNote = New CPY(noteId)
+            If _storedNote.Id > 0 Then
+                With _storedNote
                     Me._id = .Id
                     Me._bookId = .Cve_Bloq
                     Me._numero_Documento = .Num_Doc
@@ -43,11 +43,11 @@ Public Class CLS_FIELDNOTES
     Public Function Save() As Integer
         Try
             If Me.Id > 0 Then
-                et = New CPY(Me.Id)
+                _storedNote = New CPY(Me.Id)
             Else
-                et = New CPY
+                _storedNote = New CPY
             End If
-            With et
+            With _storedNote
                 .Campo = Me.FieldName
                 .Cve_Bloq = Me.BookId
                 .Nota = Me.Note

@@ -6,7 +6,7 @@ Partial Public Class CLS_HEADERDETAILBOOKIMPORT
     Implements IInternalBook
 
     'Esto para garantizar la conexión entre capas por razones de mantenimiento del código y definición de estándares
-    Private gb As CLS_HEADERDETAIL_IMPORT
+    Private m_Config As CLS_HEADERDETAIL_IMPORT
     Private m_HeaderFieldRelations As List(Of CLS_FIELDRELATION)
     Private m_DetailFieldRelations As List(Of CLS_FIELDRELATION)
     Private m_SourceRelationships As List(Of CLS_FIELDRELATION)
@@ -108,8 +108,8 @@ Partial Public Class CLS_HEADERDETAILBOOKIMPORT
     ''' </summary>
     Private Sub setData(ByVal Id As Integer)
         Try
-            Me.gb = New CLS_HEADERDETAIL_IMPORT(Id)
-            Me.setData(Me.gb)
+            Me.m_Config = New CLS_HEADERDETAIL_IMPORT(Id)
+            Me.setData(Me.m_Config)
         Catch ex As Exception
             Console.WriteLine("Error Get Object Constructor: " & ex.Message)
             Throw ex
@@ -123,7 +123,7 @@ Partial Public Class CLS_HEADERDETAILBOOKIMPORT
     Private Sub setData(ByVal Config As CLS_HEADERDETAIL_IMPORT)
         Try
             If Config IsNot Nothing Then
-                Me.gb = Config
+                Me.m_Config = Config
 
                 DetailBook = Config.DetailBook
                 HeaderBook = Config.HeaderBook
@@ -178,9 +178,9 @@ Partial Public Class CLS_HEADERDETAILBOOKIMPORT
         Dim c As CLS_HEADERDETAIL_IMPORT
         Try
             If Me.validadte Then
-                If Me.gb Is Nothing Then Me.gb = New CLS_HEADERDETAIL_IMPORT
+                If Me.m_Config Is Nothing Then Me.m_Config = New CLS_HEADERDETAIL_IMPORT
 
-                c = Me.gb
+                c = Me.m_Config
                 c.DetailBook = DetailBook
                 c.HeaderBook = HeaderBook
                 c.Id = Id
@@ -255,8 +255,8 @@ Partial Public Class CLS_HEADERDETAILBOOKIMPORT
     Public Function Delete() As Integer
         Dim valor As Integer
         Try
-            If Me.gb IsNot Nothing Then
-                valor = Me.gb.DeleteLogic
+            If Me.m_Config IsNot Nothing Then
+                valor = Me.m_Config.DeleteLogic
             Else
                 valor = -1
             End If
@@ -316,9 +316,9 @@ Partial Public Class CLS_HEADERDETAILBOOKIMPORT
         Dim c As CLS_HEADERDETAIL_IMPORT
         Try
             If Me.validadte Then
-                If Me.gb Is Nothing Then Me.gb = New CLS_HEADERDETAIL_IMPORT
+                If Me.m_Config Is Nothing Then Me.m_Config = New CLS_HEADERDETAIL_IMPORT
 
-                c = Me.gb
+                c = Me.m_Config
                 c.DetailBook = DetailBook
                 c.HeaderBook = HeaderBook
                 c.Id = Id
