@@ -64,15 +64,15 @@ Public Class CLS_Book_Document
     ''' </summary>
     Private Sub InitializeHelper_Book_Document(ByVal BookInfo As CLS_BookInfo, ByVal ConnectionString As String)
         Dim ObjUs As String
-        Me.ei = BookInfo
+        Me.m_BookInfo = BookInfo
         ' A book made without table names has the engine's (CLS_Book.CreateNormalBookTables: bloqenc_<Id>, bloqdet_<Id>).
-        If String.IsNullOrEmpty(ei.HeaderTableName) AndAlso ei.Id > 0 Then ei.HeaderTableName = Functions.GetHeaderTableName(ei.Id, ConnectionString)
-        If String.IsNullOrEmpty(ei.DetailTableName) AndAlso ei.Id > 0 Then ei.DetailTableName = Functions.GetDetailTableName(ei.Id, ConnectionString)
-        If ei.HeaderTableName IsNot Nothing AndAlso ei.HeaderTableName.Trim <> String.Empty Then
-            Me.enc = New eBOOK.DataLayer.CLS_Book_Document(ei.HeaderTableName, ConnectionString)
+        If String.IsNullOrEmpty(m_BookInfo.HeaderTableName) AndAlso m_BookInfo.Id > 0 Then m_BookInfo.HeaderTableName = Functions.GetHeaderTableName(m_BookInfo.Id, ConnectionString)
+        If String.IsNullOrEmpty(m_BookInfo.DetailTableName) AndAlso m_BookInfo.Id > 0 Then m_BookInfo.DetailTableName = Functions.GetDetailTableName(m_BookInfo.Id, ConnectionString)
+        If m_BookInfo.HeaderTableName IsNot Nothing AndAlso m_BookInfo.HeaderTableName.Trim <> String.Empty Then
+            Me.enc = New eBOOK.DataLayer.CLS_Book_Document(m_BookInfo.HeaderTableName, ConnectionString)
         End If
-        If ei.DetailTableName IsNot Nothing AndAlso ei.DetailTableName.Trim <> String.Empty Then
-            Me.det = New eBOOK.DataLayer.CLS_Book_Document(ei.DetailTableName, ConnectionString)
+        If m_BookInfo.DetailTableName IsNot Nothing AndAlso m_BookInfo.DetailTableName.Trim <> String.Empty Then
+            Me.det = New eBOOK.DataLayer.CLS_Book_Document(m_BookInfo.DetailTableName, ConnectionString)
         End If
         PROCNASA.GLOBAL.CONFIG.CLAVE_SISTEMA = "SYSTEM_KEY_PLACEHOLDER"
         If PROCNASA.GLOBAL.gUsuario IsNot Nothing Then
@@ -270,7 +270,7 @@ Public Class CLS_Book_Document
                 ' A null document number marks a new document, which gets creation stamps.
                 ' Otherwise the row gets update stamps and a reset query count.
                 If IsDBNull(mdh.Rows(0)(CLS_BOOK.Column_BOOK_NUM_DOCUMENT)) Then
-                    mdh.Rows(0)(CLS_BOOK.Column_Book_Id) = Me.ei.Id
+                    mdh.Rows(0)(CLS_BOOK.Column_Book_Id) = Me.m_BookInfo.Id
 
                     mdh.Rows(0)(CLS_BOOK.Column_BOOK_CREATION_DATE) = Now
                     mdh.Rows(0)(CLS_BOOK.Column_BOOK_CREATED_BY) = CurrentUserName
@@ -313,7 +313,7 @@ Public Class CLS_Book_Document
                                 ' original ids, header key and creation stamp.
                                 For Each dr In drArr
                                     If IsDBNull(dr(CLS_BOOK.Column_Book_Id)) Then
-                                        dr(CLS_BOOK.Column_Book_Id) = Me.ei.Id
+                                        dr(CLS_BOOK.Column_Book_Id) = Me.m_BookInfo.Id
                                     End If
                                     If IsDBNull(dr(CLS_BOOK.Column_BOOK_HEADER_ID)) Then
                                         dr(CLS_BOOK.Column_BOOK_HEADER_ID) = Me.Cve_Enc
@@ -348,13 +348,13 @@ Public Class CLS_Book_Document
                             ' Failures in the relation-id bookkeeping are swallowed, so they never
                             ' fail a save whose rows are already written.
                             Try
-                                CLS_IDRELACIONAL.Save(Me.ei.Id, NewCode_Enc)
-                                CLS_IDRELACIONAL.Update(Me.ei.Id, NewCode_Enc, Me.Cve_Enc)
+                                CLS_IDRELACIONAL.Save(Me.m_BookInfo.Id, NewCode_Enc)
+                                CLS_IDRELACIONAL.Update(Me.m_BookInfo.Id, NewCode_Enc, Me.Cve_Enc)
                             Catch
                             End Try
                             Dim Bit As New Welravia.BusinessLayer.CLS_Bitacora
                             If Not PROCNASA.GLOBAL.gUsuario Is Nothing Then
-                                Bit.PushBitacora(PROCNASA.GLOBAL.gUsuario.ID, Welravia.EntityObjects.CLS_BitacoraInfo.eType.BOK, String.Format("Created by eBook {0} save. Num_Doc/BookId: {1}", Me.ei.Name, NewCode_Enc))
+                                Bit.PushBitacora(PROCNASA.GLOBAL.gUsuario.ID, Welravia.EntityObjects.CLS_BitacoraInfo.eType.BOK, String.Format("Created by eBook {0} save. Num_Doc/BookId: {1}", Me.m_BookInfo.Name, NewCode_Enc))
                             End If
                             Return NewCode_Enc
                         Else
@@ -496,11 +496,11 @@ Public Class CLS_Book_Document
     ''' </summary>
     Public Function DocumentisUsedbyAnother() As Boolean
         Try
-            If Me.ei.HeaderTableName IsNot Nothing AndAlso Me.ei.HeaderTableName.Trim <> String.Empty _
+            If Me.m_BookInfo.HeaderTableName IsNot Nothing AndAlso Me.m_BookInfo.HeaderTableName.Trim <> String.Empty _
                 AndAlso Not Me.dtEnc Is Nothing AndAlso Me.dtEnc.Rows.Count > 0 _
                 AndAlso Not IsDBNull(Me.dtEnc.Rows(0)(CLS_BOOK.Column_BOOK_HEADER_ID)) AndAlso IsNumeric(Me.dtEnc.Rows(0)(CLS_BOOK.Column_BOOK_HEADER_ID)) _
                 AndAlso CInt(Me.dtEnc.Rows(0)(CLS_BOOK.Column_BOOK_HEADER_ID)) > 0 Then
-                Return eBOOK.DataLayer.CLS_IDRELACIONAL.DocumentisUsedinHelp(Me.ei.HeaderTableName, CInt(Me.dtEnc.Rows(0)(CLS_BOOK.Column_BOOK_HEADER_ID)))
+                Return eBOOK.DataLayer.CLS_IDRELACIONAL.DocumentisUsedinHelp(Me.m_BookInfo.HeaderTableName, CInt(Me.dtEnc.Rows(0)(CLS_BOOK.Column_BOOK_HEADER_ID)))
             End If
         Catch ex As Exception
             Dim Message As String = "(Book_Document.DocumentisUsedbyAnother) " & ex.Message
@@ -509,7 +509,7 @@ Public Class CLS_Book_Document
         End Try
     End Function
 
-    Private ei As CLS_BookInfo
+    Private m_BookInfo As CLS_BookInfo
     Private enc As eBOOK.DataLayer.CLS_Book_Document
     Private det As eBOOK.DataLayer.CLS_Book_Document
     Private gUser_Created As PROCNASA.Classes.CLS_USUARIO
