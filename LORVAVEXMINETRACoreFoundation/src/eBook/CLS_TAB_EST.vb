@@ -253,8 +253,8 @@ Public Class CLS_TAB_EST
         Dim dt As New DataTable
         Dim CIMPLE As DataRow
         Try
-            Dim ab As Boolean = _TAB_ID > 0
-            If ab Then
+            Dim hasId As Boolean = _TAB_ID > 0
+            If hasId Then
                 Dim strsql As String = "select * from bck_tab_est (nolock) where tab_id=" & _TAB_ID
                 Using cn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
                 cn.Open()
@@ -284,8 +284,8 @@ Public Class CLS_TAB_EST
                     _HEADER3 = CIMPLE("HEADER3").ToString().Trim()
                     _HEADER4 = CIMPLE("HEADER4").ToString().Trim()
                     ' A null BLQMULTI keeps the current value, 0 for a new object.
-                    Dim isnul As Boolean = Not IsDBNull(CIMPLE("BLQMULTI"))
-                    If isnul Then
+                    Dim hasBlqMulti As Boolean = Not IsDBNull(CIMPLE("BLQMULTI"))
+                    If hasBlqMulti Then
                         _BLQMULTI = CInt(CIMPLE("BLQMULTI"))
                     End If
                     Return True
@@ -306,10 +306,10 @@ Public Class CLS_TAB_EST
     Public Function ExisteenAyuda(ByVal Value As Object) As Boolean
         Dim dt As New DataTable
         Try
-            Dim ab As Boolean = _TAB_ID > 0
-            If ab Then
-                Dim bc As Boolean = _TABNOM.Trim <> String.Empty AndAlso _CAMPO1.Trim <> String.Empty
-                If bc Then
+            Dim hasId As Boolean = _TAB_ID > 0
+            If hasId Then
+                Dim hasTableAndField As Boolean = _TABNOM.Trim <> String.Empty AndAlso _CAMPO1.Trim <> String.Empty
+                If hasTableAndField Then
                     Dim campo As String = QuoteIdent(_CAMPO1)
                     Dim tabla As String = QuoteIdent(_TABNOM)
                     ' This first query is used to read the column's data type from the filled
@@ -485,8 +485,8 @@ Public Class CLS_TAB_EST
     Public Shared Function isHelpUsed(ByVal idAyuda As Integer) As DataTable
         Dim dt As New DataTable
         Try
-            Dim ab As Boolean = idAyuda > 0
-            If ab Then
+            Dim hasId As Boolean = idAyuda > 0
+            If hasId Then
                 Using cn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
                 cn.Open()
                 Dim comm As New SqlCommand
