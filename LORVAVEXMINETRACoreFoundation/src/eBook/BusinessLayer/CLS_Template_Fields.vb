@@ -389,16 +389,16 @@ Namespace eBook.BusinessLayer
                         Me.Definitive = CType(IIf(.Rel_Def = "S", True, False), Boolean)
                         Me.Description = .Dato_Gen
                         Me.Documentation = .Documentacion
-                        Me.FieldName = CType(.Nombre, String)
+                        Me.FieldName = .Nombre
                         Select Case .F_Obs
                             Case "1"c
-                                Me.FieldType = CType(eFieldTypes.Fecha.ToString, String)
+                                Me.FieldType = eFieldTypes.Fecha.ToString
                             Case "2"c
                                 Me.FieldType = "DECIMAL"
                             Case "3"c
                                 Me.FieldType = "BOOLEAN"
                             Case Else
-                                Me.FieldType = CType(eFieldTypes.Texto.ToString, String)
+                                Me.FieldType = eFieldTypes.Texto.ToString
                         End Select
                         Me.FilterField = .Cmp_Filtro
                         Me.HelpId = .C_Dato
@@ -514,8 +514,8 @@ Namespace eBook.BusinessLayer
                         Me.Definitive = CType(IIf(.Rel_Def = "S", True, False), Boolean)
                         Me.Description = .Dato_Num
                         Me.Documentation = .Documentacion
-                        Me.FieldName = CType(.Nombre, String)
-                        Me.FieldType = CType(eFieldTypes.Numero.ToString, String)
+                        Me.FieldName = .Nombre
+                        Me.FieldType = eFieldTypes.Numero.ToString
                         Me.FilterField = .Cmp_Filtro
                         Me.HelpId = .C_Num
                         Me.Hide = CType(IIf(.Oculto.Trim.ToUpper = eTrueFalse.[TRUE].ToString(), True, False), Boolean)
@@ -877,7 +877,7 @@ Namespace eBook.BusinessLayer
                             .Multilinea = MultiLine
                             .Multiple = CType(IIf(Multiple, "S", "N"), Char)
                             .Nom_Col = FieldName
-                            .Nombre = CType(FieldName, String)
+                            .Nombre = FieldName
                             .O_Dato = CType(IIf(isMandatory, "S", "N"), Char)
                             .Oculto = CType(IIf(Hide, eTrueFalse.[TRUE].ToString, eTrueFalse.[FALSE].ToString), String)
                             .Page_Index = PageIndex
@@ -964,7 +964,7 @@ Namespace eBook.BusinessLayer
                             .LinkVista = View
                             .Llave = CType(IIf(isKeyField, eTrueFalse.[TRUE].ToString, eTrueFalse.[FALSE].ToString), String)
                             .Nom_Col = FieldName
-                            .Nombre = CType(FieldName, String)
+                            .Nombre = FieldName
                             .O_Num = CType(IIf(isMandatory, "S", "N"), Char)
                             .Oculto = CType(IIf(Hide, eTrueFalse.[TRUE].ToString, eTrueFalse.[FALSE].ToString), String)
                             .OrdenCalculo = CalculationOrder
