@@ -8,10 +8,10 @@ Namespace eBook.BusinessLayer
 
     ''' <summary>
     ''' Holds one book's spreadsheet import settings, copied from a CLS_FILE_VIRTUAL_CNF_DATA when
-    ''' the object is built. Setters only change this object's fields and never write back to eu.
+    ''' the object is built. Setters only change this object's fields and never write back to m_StoredConfig.
     ''' </summary>
     Public Class CLS_FILE_VIRTUAL_CNF_LOGIC
-        Dim eu As CLS_FILE_VIRTUAL_CNF_DATA
+        Dim m_StoredConfig As CLS_FILE_VIRTUAL_CNF_DATA
 
         Private WorkSheetNameJ As String
         Private BookNameJ As String
@@ -145,30 +145,30 @@ Namespace eBook.BusinessLayer
         ''' loaded.
         ''' </summary>
         Sub New()
-            eu = New CLS_FILE_VIRTUAL_CNF_DATA()
+            m_StoredConfig = New CLS_FILE_VIRTUAL_CNF_DATA()
             datainit()
         End Sub
         Sub New(BookId As Integer)
-            eu = New CLS_FILE_VIRTUAL_CNF_DATA(BookId)
+            m_StoredConfig = New CLS_FILE_VIRTUAL_CNF_DATA(BookId)
             datainit()
         End Sub
         ''' <summary>
-        ''' Arrays are assigned, not cloned, so this object holds the same array instances that eu's
-        ''' properties return. Must run after eu is created, and both constructors call it last.
+        ''' Arrays are assigned, not cloned, so this object holds the same array instances that m_StoredConfig's
+        ''' properties return. Must run after m_StoredConfig is created, and both constructors call it last.
         ''' </summary>
         Private Sub datainit()
-            Me.bookCode = eu.bookCode
-            Me.BookName = eu.BookName
-            Me.ColumnCode = eu.ColumnCode
-            Me.ColumnName = eu.ColumnName
-            Me.ColumnType = eu.ColumnType
-            Me.IncludeColumn = eu.IncludeColumn
-            Me.KeyColumn = eu.KeyColumn
-            Me.lastFileImported = eu.lastFileImported
-            Me.lastImportDate = eu.lastImportDate
-            Me.templateCode = eu.templateCode
-            Me.WorkSheetName = eu.WorkSheetName
-            Me.OriginalName = eu.OriginalName
+            Me.bookCode = m_StoredConfig.bookCode
+            Me.BookName = m_StoredConfig.BookName
+            Me.ColumnCode = m_StoredConfig.ColumnCode
+            Me.ColumnName = m_StoredConfig.ColumnName
+            Me.ColumnType = m_StoredConfig.ColumnType
+            Me.IncludeColumn = m_StoredConfig.IncludeColumn
+            Me.KeyColumn = m_StoredConfig.KeyColumn
+            Me.lastFileImported = m_StoredConfig.lastFileImported
+            Me.lastImportDate = m_StoredConfig.lastImportDate
+            Me.templateCode = m_StoredConfig.templateCode
+            Me.WorkSheetName = m_StoredConfig.WorkSheetName
+            Me.OriginalName = m_StoredConfig.OriginalName
         End Sub
     End Class
 

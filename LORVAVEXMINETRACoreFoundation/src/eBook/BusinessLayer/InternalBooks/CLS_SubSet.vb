@@ -23,7 +23,7 @@ Public Class CLS_SubSet
     ''' All data access goes through this single instance, so the ConnectionString set on this
     ''' object applies to every later call.
     ''' </summary>
-    Dim gd As New Global.LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Subset()
+    Dim m_DAL As New Global.LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Subset()
     <Global.System.ComponentModel.Bindable(False), Global.System.ComponentModel.ReadOnly(False), Global.System.ComponentModel.Description("Indicates the name of the book."), Global.System.ComponentModel.Category("Configuration"), Global.System.ComponentModel.Browsable(False), Global.System.ComponentModel.DesignOnly(False)>
     Public ReadOnly Property BookName() As String
         Get
@@ -37,31 +37,31 @@ Public Class CLS_SubSet
         End Get
     End Property
     ''' <summary>
-    ''' Reads and writes go straight to gd. Set it before any lookup, save or delete on this object.
+    ''' Reads and writes go straight to m_DAL. Set it before any lookup, save or delete on this object.
     ''' </summary>
     Public Property ConnectionString As String
         Get
-            Return gd.ConnectionString
+            Return m_DAL.ConnectionString
         End Get
         Set(value As String)
-            gd.ConnectionString = value
+            m_DAL.ConnectionString = value
         End Set
     End Property
     ''' <summary>
     ''' Lookup by numeric Id. The overload below looks up by Code.
     ''' </summary>
     Public Function GetSubSetConfiguration(ByVal Id As Integer) As CLS_SubsetInfo
-        Return gd.GetSubSetConfiguration(Id)
+        Return m_DAL.GetSubSetConfiguration(Id)
     End Function
     ''' <summary>
     ''' Returns the processes stored for one subset. Save clears them when it is given an empty
     ''' list.
     ''' </summary>
     Public Function GetSubsetProcessList(ByVal SubsetId As Integer) As List(Of CLS_SubsetProcessInfo)
-        Return gd.GetSubsetProcessList(SubsetId)
+        Return m_DAL.GetSubsetProcessList(SubsetId)
     End Function
     Public Function GetSubSetConfiguration(ByVal Code As String) As CLS_SubsetInfo
-        Return gd.GetSubSetConfiguration(Code)
+        Return m_DAL.GetSubSetConfiguration(Code)
     End Function
     Public Function Save(ByVal SubSetInfo As CLS_SubsetInfo) As Integer
         ' ConfigurationIsValid either returns True or throws, so any invalid input leaves Save
@@ -70,24 +70,24 @@ Public Class CLS_SubSet
             ' Runs after validation, so an empty but non-Nothing process list clears the stored
             ' processes only for a valid subset; a Nothing list leaves them untouched.
             If SubSetInfo.Processes IsNot Nothing AndAlso SubSetInfo.Processes.Count < 1 Then
-                gd.DeleteProcess(SubSetInfo.Id)
+                m_DAL.DeleteProcess(SubSetInfo.Id)
             End If
             ' An Id of 0 marks a subset not yet stored: it is inserted and the value from
-            ' gd.Insert is returned. Any other Id is updated and returned unchanged.
+            ' m_DAL.Insert is returned. Any other Id is updated and returned unchanged.
             If SubSetInfo.Id = 0 Then
-                Return gd.Insert(SubSetInfo)
+                Return m_DAL.Insert(SubSetInfo)
             Else
-                Call gd.Update(SubSetInfo)
+                Call m_DAL.Update(SubSetInfo)
                 Return SubSetInfo.Id
             End If
         End If
         Return False
     End Function
     ''' <summary>
-    ''' Passes gd.Delete's result straight through, with no validation here.
+    ''' Passes m_DAL.Delete's result straight through, with no validation here.
     ''' </summary>
     Public Function Delete(ByVal ConfigurationID As Integer) As Integer
-        Return gd.Delete(ConfigurationID)
+        Return m_DAL.Delete(ConfigurationID)
     End Function
     ''' <summary>
     ''' Checks run in a fixed order and only the first failure is reported: Nothing, then empty
@@ -107,13 +107,13 @@ Public Class CLS_SubSet
         Return True
     End Function
     ''' <summary>
-    ''' The criteria object is handed to gd.FindBy as is.
+    ''' The criteria object is handed to m_DAL.FindBy as is.
     ''' </summary>
     Public Function FindBy(ByVal SubSet As CLS_SubsetInfo) As List(Of CLS_SubsetInfo)
-        Return gd.FindBy(SubSet)
+        Return m_DAL.FindBy(SubSet)
     End Function
     Public Function GetSimpleHelpTable() As DataTable
-        Return gd.GetSimpleHelpTable
+        Return m_DAL.GetSimpleHelpTable
     End Function
     ''' <summary>
     ''' Maps column keys to display labels. Hashtable.Add throws on a repeated key, so each key here
@@ -134,10 +134,10 @@ Public Class CLS_SubSet
         End Try
     End Function
     ''' <summary>
-    ''' Save calls gd.DeleteProcess directly, not this wrapper.
+    ''' Save calls m_DAL.DeleteProcess directly, not this wrapper.
     ''' </summary>
     Private Function DeleteProcess(ByVal SubSetId As Integer) As Integer
-        Return gd.DeleteProcess(SubSetId)
+        Return m_DAL.DeleteProcess(SubSetId)
     End Function
     ''' <summary>
     ''' Resolves a source name to its Id through the book, report or view lookup that matches
@@ -160,7 +160,7 @@ Public Class CLS_SubSet
     End Function
 
     Public Function GetSimpleHelpTableActualizarProyectobyBiblioteca() As DataTable
-        Return gd.GetSimpleHelpTableActualizarProyectobyBiblioteca
+        Return m_DAL.GetSimpleHelpTableActualizarProyectobyBiblioteca
     End Function
 
     ''' <summary>
