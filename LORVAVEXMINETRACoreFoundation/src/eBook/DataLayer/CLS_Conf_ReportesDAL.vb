@@ -66,8 +66,7 @@ Namespace eBOOK.DataLayer
         Public Function ClearQuestions(ReportInfo As CLS_ReportInfo) As Integer
             Try
                 Dim SqlFind As String = String.Format("DELETE FROM CNF_PREGUNTAS_REPORTE WHERE Id_Reporte={0}", ReportInfo.Id)
-                Dim Id As Integer = SqlHelper.ExecuteNonQuery(SqlFind, ConnectionString)
-                Return Id
+                Return SqlHelper.ExecuteNonQuery(SqlFind, ConnectionString)
             Catch ex As Exception
                 Throw New Exception(ex.Message)
 
@@ -378,8 +377,7 @@ Namespace eBOOK.DataLayer
         Public Function CleanReportFileAttach(IdReport As Integer) As Integer
             Try
                 Dim SqlFind As String = String.Format("DELETE FROM CNF_REPORTES_FILE_ATTACH WHERE Id_Reporte={0}", IdReport)
-                Dim Id As Integer = SqlHelper.ExecuteNonQuery(SqlFind, ConnectionString)
-                Return Id
+                Return SqlHelper.ExecuteNonQuery(SqlFind, ConnectionString)
             Catch ex As Exception
                 Throw New Exception(ex.Message)
 

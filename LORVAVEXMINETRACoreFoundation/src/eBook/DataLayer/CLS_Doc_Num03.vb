@@ -183,8 +183,7 @@ Partial Public Class CLS_Doc_Num03
     Public Function Delete() As Integer
         Try
             Dim Query As String = String.Format("DELETE FROM [Doc_num03] WHERE Id_Num = {0}", Me.Id_Num)
-            Dim id As Integer = SqlHelper.ExecuteNonQuery(Query, CONFIG.SystemConnectionString)
-            Return id
+            Return SqlHelper.ExecuteNonQuery(Query, CONFIG.SystemConnectionString)
         Catch ex As Exception
             Dim message As String = String.Format("An error ocurred while trying to delete a Numero record. {0}", ex.Message)
             Console.WriteLine(message)

@@ -267,8 +267,7 @@ Namespace eBOOK.DataLayer.InternalBooks
                 End With
                 valuesdet.Add(other)
             Next
-            Dim how As Integer = UpdateinBook(BookName, values, valuesdet, FirmasPorLote.Id)
-            Return how
+            Return UpdateinBook(BookName, values, valuesdet, FirmasPorLote.Id)
 
         End Function
 
