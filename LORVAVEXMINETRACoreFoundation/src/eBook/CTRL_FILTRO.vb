@@ -240,7 +240,7 @@ Public Class CTRL_FILTRO
                 If esSecc Then
                     ' The header table is used when tipoSec is LINE_ENC. Any other section type
                     ' reads the detail table.
-                    strSQL = STATICS.STR_SELECT & Me.nomCampo & STATICS.STR_FROM & IIf(Me.tipoSec = STATICS.LINE_ENC, Me.Tab_Enc, Me.Tab_Det) & STATICS.STR_WHERE & Me.nomCampo
+                    strSQL = STATICS.STR_SELECT & Me.nomCampo & STATICS.STR_FROM & IIf(Me.tipoSec = STATICS.LINE_ENC, Me.Tab_Enc, Me.Tab_Det) & STATICS.STR_GROUP_BY & Me.nomCampo
                     cn = New SqlClient.SqlConnection(PROCNASA.[GLOBAL].CONFIG.CONN_STRING_BOOK)
                     Try
                         cn.Open()

@@ -11,10 +11,10 @@ Namespace Utils
         ''' Sección de encabezado (tipoSec).
         ''' </summary>
         Public Const LINE_ENC As String = "E"
-        ' Valores distintos de un campo: STR_SELECT campo STR_FROM tabla STR_WHERE campo.
+        ' Valores distintos de un campo: STR_SELECT campo STR_FROM tabla STR_GROUP_BY campo.
         Public Const STR_SELECT As String = "SELECT "
         Public Const STR_FROM As String = " FROM "
-        Public Const STR_WHERE As String = " GROUP BY "
+        Public Const STR_GROUP_BY As String = " GROUP BY "
         ' Operadores de los filtros.
         Public Const LIKE_VL As String = "LIKE"
         Public Const BETWEEN_VL As String = "BETWEEN"
