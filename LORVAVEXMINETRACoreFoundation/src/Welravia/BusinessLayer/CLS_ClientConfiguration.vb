@@ -54,8 +54,8 @@ Namespace Welravia.BusinessLayer
         Public Function ClearImage() As Integer
             Try
                 Dim clsinfo As CLS_WelraviaConfigurationInfo = dal.GetConfig(String.Empty)
-                Dim dometsig As Boolean = Not clsinfo Is Nothing AndAlso clsinfo.Id > 0
-                If dometsig Then
+                Dim HasConfig As Boolean = Not clsinfo Is Nothing AndAlso clsinfo.Id > 0
+                If HasConfig Then
                     ' An empty array rather than Nothing. Readers treat a length of 0 as no stored
                     ' image.
                     Dim imagebytes As Byte() = New Byte() {}
@@ -79,13 +79,13 @@ Namespace Welravia.BusinessLayer
         ''' </summary>
         Public Function GetPublishedImageName(ByVal ConfigInfo As CLS_WelraviaConfigurationInfo) As String
             Dim imagename As String = "minetra_logo.jpg"
-            Dim cleaninfo As Boolean
-            Dim useinfo As Boolean
+            Dim HasConfigInfo As Boolean
+            Dim IsCustomImage As Boolean
             Try
-                cleaninfo = ConfigInfo IsNot Nothing
-                If cleaninfo Then
-                    useinfo = String.Compare(ConfigInfo.ImageName, "minetra_logo.jpg", True) <> 0
-                    If useinfo Then
+                HasConfigInfo = ConfigInfo IsNot Nothing
+                If HasConfigInfo Then
+                    IsCustomImage = String.Compare(ConfigInfo.ImageName, "minetra_logo.jpg", True) <> 0
+                    If IsCustomImage Then
                         Dim infoimagefullpath As String = ConfigInfo.ImageName
                         Dim fileExist As Boolean = IO.File.Exists(infoimagefullpath)
                         If fileExist Then
@@ -138,8 +138,8 @@ Namespace Welravia.BusinessLayer
                 Dim fileExist As Boolean = IO.File.Exists(ImageFullPath)
                 If fileExist Then
                     Dim clsinfo As CLS_WelraviaConfigurationInfo = dal.GetConfig(String.Empty)
-                    Dim dometsig As Boolean = Not clsinfo Is Nothing AndAlso clsinfo.Id > 0
-                    If dometsig Then
+                    Dim HasConfig As Boolean = Not clsinfo Is Nothing AndAlso clsinfo.Id > 0
+                    If HasConfig Then
                         Dim imagename As String = GetPublishedImageName(clsinfo)
                         ' A substring test, so any resolved path that contains the default name
                         ' counts as default.
@@ -174,8 +174,8 @@ Namespace Welravia.BusinessLayer
         Public Function InstallBackgroundImage(ByVal ImageBytes As Byte(), ByVal ImagePath As String) As Boolean
             Try
                 Dim clsinfo As CLS_WelraviaConfigurationInfo = dal.GetConfig(String.Empty)
-                Dim dometsig As Boolean = Not clsinfo Is Nothing AndAlso clsinfo.Id > 0
-                If dometsig Then
+                Dim HasConfig As Boolean = Not clsinfo Is Nothing AndAlso clsinfo.Id > 0
+                If HasConfig Then
                     Dim imagename As String = GetPublishedImageName(clsinfo)
                     Dim needdeleteimagename As Boolean = InStr(imagename, "minetra_logo.jpg") > 0
                     If needdeleteimagename Then
@@ -203,8 +203,8 @@ Namespace Welravia.BusinessLayer
         Public Function ClearLogoImage() As Integer
             Try
                 Dim clsinfo As CLS_WelraviaConfigurationInfo = dal.GetConfig(String.Empty)
-                Dim dometsig As Boolean = Not clsinfo Is Nothing AndAlso clsinfo.Id > 0
-                If dometsig Then
+                Dim HasConfig As Boolean = Not clsinfo Is Nothing AndAlso clsinfo.Id > 0
+                If HasConfig Then
                     Dim imagebytes As Byte() = New Byte() {}
                     clsinfo.LogoFileData = imagebytes
                     clsinfo.LogoFileName = "minetra_logo.jpg"
@@ -225,13 +225,13 @@ Namespace Welravia.BusinessLayer
         Public Function GetPublishedLogoImageName(ByVal ConfigInfo As CLS_WelraviaConfigurationInfo) As String
 
             Dim imagename As String = "minetra_logo.jpg"
-            Dim cleaninfo As Boolean
-            Dim useinfo As Boolean
+            Dim HasConfigInfo As Boolean
+            Dim IsCustomLogo As Boolean
             Try
-                cleaninfo = ConfigInfo IsNot Nothing
-                If cleaninfo Then
-                    useinfo = String.Compare(ConfigInfo.LogoFileName, "minetra_logo.jpg", True) <> 0
-                    If useinfo Then
+                HasConfigInfo = ConfigInfo IsNot Nothing
+                If HasConfigInfo Then
+                    IsCustomLogo = String.Compare(ConfigInfo.LogoFileName, "minetra_logo.jpg", True) <> 0
+                    If IsCustomLogo Then
                         Dim infoimagefullpath As String = ConfigInfo.LogoFileName
                         Dim fileExist As Boolean = IO.File.Exists(infoimagefullpath)
                         If fileExist Then
@@ -275,8 +275,8 @@ Namespace Welravia.BusinessLayer
                 Dim fileExist As Boolean = IO.File.Exists(LogoFullPath)
                 If fileExist Then
                     Dim clsinfo As CLS_WelraviaConfigurationInfo = dal.GetConfig(String.Empty)
-                    Dim dometsig As Boolean = Not clsinfo Is Nothing AndAlso clsinfo.Id > 0
-                    If dometsig Then
+                    Dim HasConfig As Boolean = Not clsinfo Is Nothing AndAlso clsinfo.Id > 0
+                    If HasConfig Then
                         Dim imagename As String = GetPublishedLogoImageName(clsinfo)
                         Dim needdeleteimagename As Boolean = InStr(imagename, "minetra_logo.jpg") > 0
                         If needdeleteimagename Then
