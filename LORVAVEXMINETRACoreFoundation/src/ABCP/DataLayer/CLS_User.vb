@@ -248,18 +248,18 @@ Public Class CLS_User
 
         Try
             If User IsNot Nothing Then
-                Dim and_ As New CLS_UserInfo
+                Dim DefaultUser As New CLS_UserInfo
 
                 Dim _sqlWhere As New StringBuilder()
 
                 With User
 
-                    If .ChiefId <> and_.ChiefId Then
+                    If .ChiefId <> DefaultUser.ChiefId Then
                         If _sqlWhere.ToString().Trim() <> String.Empty Then _sqlWhere.Append(Global.p.a(112639626))
                         _sqlWhere.Append(String.Format(Global.p.a(112639646), Global.p.a(112639541), .ChiefId))
                     End If
 
-                    If .Code.ToString().Trim().ToUpper() <> and_.Code.Trim().ToUpper() Then
+                    If .Code.ToString().Trim().ToUpper() <> DefaultUser.Code.Trim().ToUpper() Then
 
                         If _sqlWhere.ToString().Trim() <> String.Empty Then _sqlWhere.Append(Global.p.a(112639626))
 
@@ -268,57 +268,57 @@ Public Class CLS_User
 
                     End If
 
-                    If .Days.ToString().Trim().ToUpper() <> and_.Days.Trim().ToUpper() Then
+                    If .Days.ToString().Trim().ToUpper() <> DefaultUser.Days.Trim().ToUpper() Then
                         If _sqlWhere.ToString().Trim() <> String.Empty Then _sqlWhere.Append(Global.p.a(112639626))
                         _sqlWhere.Append(String.Format(Global.p.a(112636537), Global.p.a(112639947), sqlEscape(.Days)))
                     End If
 
-                    If .Email.ToString().Trim().ToUpper() <> and_.Email.Trim().ToUpper() Then
+                    If .Email.ToString().Trim().ToUpper() <> DefaultUser.Email.Trim().ToUpper() Then
                         If _sqlWhere.ToString().Trim() <> String.Empty Then _sqlWhere.Append(Global.p.a(112639626))
                         _sqlWhere.Append(String.Format(Global.p.a(112636537), Global.p.a(112639978), sqlEscape(.Email)))
                     End If
 
-                    If .FinalDay <> and_.FinalDay Then
+                    If .FinalDay <> DefaultUser.FinalDay Then
                         If _sqlWhere.ToString().Trim() <> String.Empty Then _sqlWhere.Append(Global.p.a(112639626))
                         _sqlWhere.Append(String.Format(Global.p.a(112639646), Global.p.a(112639998), .FinalDay))
                     End If
 
-                    If .Id <> and_.Id Then
+                    If .Id <> DefaultUser.Id Then
                         If _sqlWhere.ToString().Trim() <> String.Empty Then _sqlWhere.Append(Global.p.a(112639626))
                         _sqlWhere.Append(String.Format(Global.p.a(112639646), Global.p.a(112638117), .Id))
                     End If
 
-                    If .InitialDay <> and_.InitialDay Then
+                    If .InitialDay <> DefaultUser.InitialDay Then
                         If _sqlWhere.ToString().Trim() <> String.Empty Then _sqlWhere.Append(Global.p.a(112639626))
                         _sqlWhere.Append(String.Format(Global.p.a(112639646), Global.p.a(112639891), .InitialDay))
                     End If
 
-                    If .Initials.Trim.ToUpper() <> and_.Initials.Trim.ToUpper() Then
+                    If .Initials.Trim.ToUpper() <> DefaultUser.Initials.Trim.ToUpper() Then
                         If _sqlWhere.ToString().Trim() <> String.Empty Then _sqlWhere.Append(Global.p.a(112639626))
                         _sqlWhere.Append(String.Format(Global.p.a(112636537), Global.p.a(112639912), sqlEscape(.Initials)))
                     End If
 
-                    If .Level <> and_.Level Then
+                    If .Level <> DefaultUser.Level Then
                         If _sqlWhere.ToString().Trim() <> String.Empty Then _sqlWhere.Append(Global.p.a(112639626))
                         _sqlWhere.Append(String.Format(Global.p.a(112639646), Global.p.a(112639931), .Level))
                     End If
 
-                    If .Login.Trim.ToUpper() <> and_.Login.Trim.ToUpper() Then
+                    If .Login.Trim.ToUpper() <> DefaultUser.Login.Trim.ToUpper() Then
                         If _sqlWhere.ToString().Trim() <> String.Empty Then _sqlWhere.Append(Global.p.a(112639626))
                         _sqlWhere.Append(String.Format(Global.p.a(112636537), Global.p.a(112639823), sqlEscape(.Login)))
                     End If
 
-                    If .Name.Trim.ToUpper() <> and_.Name.Trim.ToUpper() Then
+                    If .Name.Trim.ToUpper() <> DefaultUser.Name.Trim.ToUpper() Then
                         If _sqlWhere.ToString().Trim() <> String.Empty Then _sqlWhere.Append(Global.p.a(112639626))
                         _sqlWhere.Append(String.Format(Global.p.a(112636537), Global.p.a(112639827), sqlEscape(.Name)))
                     End If
 
-                    If .Password.Trim.ToUpper() <> and_.Password.Trim.ToUpper() Then
+                    If .Password.Trim.ToUpper() <> DefaultUser.Password.Trim.ToUpper() Then
                         If _sqlWhere.ToString().Trim() <> String.Empty Then _sqlWhere.Append(Global.p.a(112639626))
                         _sqlWhere.Append(String.Format(Global.p.a(112636537), Global.p.a(112639844), sqlEscape(CLS_Encryption.Encrypt(.Password))))
                     End If
 
-                    If .PositionId <> and_.PositionId Then
+                    If .PositionId <> DefaultUser.PositionId Then
                         If _sqlWhere.ToString().Trim() <> String.Empty Then _sqlWhere.Append(Global.p.a(112639626))
                         _sqlWhere.Append(String.Format(Global.p.a(112639646), Global.p.a(112639848), .PositionId))
                     End If
