@@ -61,39 +61,39 @@ Public Class CLS_TASKLIST_LOG
             Dim sql As String = "Select * From OPER_MINETRA_TASKLIST_LOG " _
                                 & "Where TaskList_Id=" & taskListId & " and Event_Date='" & eventDate & "' "
             Dim tb As DataTable = SqlHelper.ExecuteDataTable(sql, [GLOBAL].CONFIG.WelraviaConnectionString)
-            Dim dr As Boolean = (Not tb Is Nothing AndAlso tb.Rows.Count > 0)
-            If dr Then
+            Dim HasRow As Boolean = (Not tb Is Nothing AndAlso tb.Rows.Count > 0)
+            If HasRow Then
                 ' A NULL numeric column leaves the property at its current value, which is 0 for a
                 ' new instance. Text columns turn NULL into an empty string through ToString.
-                Dim drr As Boolean = Not IsDBNull(tb.Rows(0)("TaskList_Id"))
-                If drr Then
+                Dim HasTaskListId As Boolean = Not IsDBNull(tb.Rows(0)("TaskList_Id"))
+                If HasTaskListId Then
                     TaskList_id = tb.Rows(0)("TaskList_Id")
                 End If
                 TaskList_Name = tb.Rows(0)("TaskList_Name").ToString.Trim()
 
-                Dim drr1 As Boolean = Not IsDBNull(tb.Rows(0)("Item_Id"))
-                If drr1 Then
+                Dim HasItemId As Boolean = Not IsDBNull(tb.Rows(0)("Item_Id"))
+                If HasItemId Then
                     Item_Id = tb.Rows(0)("Item_Id")
                 End If
                 Item_Desc = tb.Rows(0)("Item_Desc").ToString.Trim()
-                Dim drr1_1 As Boolean = Not IsDBNull(tb.Rows(0)("Item_Order"))
-                If drr1_1 Then
+                Dim HasItemOrder As Boolean = Not IsDBNull(tb.Rows(0)("Item_Order"))
+                If HasItemOrder Then
                     Item_Order = tb.Rows(0)("Item_Order")
                 End If
 
-                Dim drr2 As Boolean = Not IsDBNull(tb.Rows(0)("Event_Type"))
-                If drr2 Then
+                Dim HasEventType As Boolean = Not IsDBNull(tb.Rows(0)("Event_Type"))
+                If HasEventType Then
                     Event_Type = tb.Rows(0)("Event_Type")
                 End If
 
-                Dim drr3 As Boolean = Not IsDBNull(tb.Rows(0)("Event_Date"))
-                If drr3 Then
+                Dim HasEventDate As Boolean = Not IsDBNull(tb.Rows(0)("Event_Date"))
+                If HasEventDate Then
                     Event_Date = tb.Rows(0)("Event_Date")
                 End If
                 Event_Desc = tb.Rows(0)("Event_Desc").ToString.Trim()
 
-                Dim drr5 As Boolean = Not IsDBNull(tb.Rows(0)("Event_Result"))
-                If drr5 Then
+                Dim HasEventResult As Boolean = Not IsDBNull(tb.Rows(0)("Event_Result"))
+                If HasEventResult Then
                     Event_Result = tb.Rows(0)("Event_Result")
                 End If
 
