@@ -200,8 +200,8 @@ Public Class CLS_TASKLIST_LOG
                 Dim sql As String = "SELECT * FROM OPER_MINETRA_TASKLIST_LOG " & str & " order by Event_Date desc"
 
                 Dim tb As DataTable = SqlHelper.ExecuteDataTable(sql, [GLOBAL].CONFIG.WelraviaConnectionString)
-                Dim dr_tb As Boolean = (Not tb Is Nothing AndAlso tb.Rows.Count > 0)
-                If dr_tb Then
+                Dim HasRows As Boolean = (Not tb Is Nothing AndAlso tb.Rows.Count > 0)
+                If HasRows Then
                     ' Starts as an empty array that grows by one per row. ReDim Preserve copies it
                     ' each time.
                     ReDim arr_cls(-1)
