@@ -47,13 +47,13 @@ Namespace Welravia.DataLayer
         ''' GetConfig().
         ''' </summary>
         Public Function GetConfig(UserName As String) As CLS_WelraviaConfigurationInfo
-            Dim _UserName As Boolean
+            Dim HasUserName As Boolean
             Dim sql As String
             Dim itf As CLS_WelraviaConfigurationInfo = Nothing
             Dim dtConfig As DataTable
             Try
-                _UserName = Not String.IsNullOrEmpty(UserName)
-                If _UserName = True Then
+                HasUserName = Not String.IsNullOrEmpty(UserName)
+                If HasUserName = True Then
                     ' NameOf(UserName) yields "UserName", which is also the column filtered on, so
                     ' renaming the method parameter changes the query. Single quotes are doubled
                     ' so a name like O'Neil becomes 'O''Neil' and stays inside the literal.
@@ -81,11 +81,11 @@ Namespace Welravia.DataLayer
         ''' </summary>
         Public Function GetConfig(Row As DataRow) As CLS_WelraviaConfigurationInfo
             Dim itf As CLS_WelraviaConfigurationInfo = Nothing
-            Dim _result As Boolean
+            Dim HasRow As Boolean
 
             Try
-                _result = Row IsNot Nothing
-                If _result = True Then
+                HasRow = Row IsNot Nothing
+                If HasRow = True Then
                     Dim oItfNew As New CLS_WelraviaConfigurationInfo()
                     With oItfNew
                         ' A null ConfigurationId leaves Id at the entity's default value. Update
@@ -360,8 +360,8 @@ Namespace Welravia.DataLayer
                 If Not dtConfig Is Nothing AndAlso dtConfig.Rows.Count > 0 Then
                     ' The row count is checked again before reading row 0, so an empty table never
                     ' indexes a missing row.
-                    Dim _result As Boolean = If(dtConfig.Rows.Count > 0, Not IsDBNull(dtConfig.Rows(0)("Image")), False)
-                    If _result = True Then
+                    Dim HasImage As Boolean = If(dtConfig.Rows.Count > 0, Not IsDBNull(dtConfig.Rows(0)("Image")), False)
+                    If HasImage = True Then
                         ImageData = dtConfig.Rows(0)("Image")
                     End If
                 End If
@@ -383,8 +383,8 @@ Namespace Welravia.DataLayer
                 Dim sql As String = String.Format("SELECT {0} FROM " & TABLE_NAME_CONFIG, "LogoFileData")
                 dtConfig = SqlHelper.ExecuteDatatable(sql, Me.ConnectionString)
                 If Not dtConfig Is Nothing AndAlso dtConfig.Rows.Count > 0 Then
-                    Dim _result As Boolean = If(dtConfig.Rows.Count > 0, Not IsDBNull(dtConfig.Rows(0)("LogoFileData")), False)
-                    If _result = True Then
+                    Dim HasLogoFileData As Boolean = If(dtConfig.Rows.Count > 0, Not IsDBNull(dtConfig.Rows(0)("LogoFileData")), False)
+                    If HasLogoFileData = True Then
                         LogoFileData = dtConfig.Rows(0)("LogoFileData")
                     End If
                 End If
