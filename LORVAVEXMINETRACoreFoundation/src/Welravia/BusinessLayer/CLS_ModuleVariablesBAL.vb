@@ -60,11 +60,11 @@ Namespace Welravia.BusinessLayer
         ''' <summary>
         ''' Elimina una variable de módulo de la base de datos
         ''' </summary>
-        ''' <param name="ModuleVarianlesInfo">Variable de módulo o sistema a eliminar</param>
+        ''' <param name="ModuleVariablesInfo">Variable de módulo o sistema a eliminar</param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Function Delete(ByVal ModuleVarianlesInfo As CLS_ModuleVariablesInfo) As Integer
-            Return Me.ObjDataLayer.Delete(ModuleVarianlesInfo)
+        Public Function Delete(ByVal ModuleVariablesInfo As CLS_ModuleVariablesInfo) As Integer
+            Return Me.ObjDataLayer.Delete(ModuleVariablesInfo)
         End Function
 
         ''' <summary>

@@ -128,8 +128,8 @@ Namespace Welravia.BusinessLayer
         ''' when none is found, so calling it twice returns the same Id.
         ''' </summary>
         Public Function RibbonAddPage(ByVal PageName As String, ByVal ProgramCode As String) As Integer
-            Dim RoorItem As New CLS_RibbonConfigurationInfo
-            With RoorItem
+            Dim RootItem As New CLS_RibbonConfigurationInfo
+            With RootItem
                 .Descripcion = PageName
                 .ParentId = 0
                 .Order = 0
@@ -137,10 +137,10 @@ Namespace Welravia.BusinessLayer
                 .ProgramCode = ProgramCode
                 .Id = CInt(Me.ObjDataLayer.RibbonGetElementId(.ProgramCode, .ItemType, .Descripcion, .ParentId))
                 If .Id <= 0 Then
-                    .Id = InsertParent(RoorItem)
+                    .Id = InsertParent(RootItem)
                 End If
             End With
-            Return RoorItem.Id
+            Return RootItem.Id
         End Function
 
         ''' <summary>

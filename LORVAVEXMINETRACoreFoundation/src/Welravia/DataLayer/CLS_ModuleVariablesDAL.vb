@@ -63,12 +63,12 @@ Public Class CLS_ModuleVariablesDAL
             Return -1
         End Try
     End Function
-    Public Function Delete(ByVal ModuleVarianlesInfo As CLS_ModuleVariablesInfo) As Integer
+    Public Function Delete(ByVal ModuleVariablesInfo As CLS_ModuleVariablesInfo) As Integer
         Try
             Dim sqlstring As String
             ' Removes only rows matching both ModuleName and VariableName. Any exception gives -1.
-            sqlstring = "DELETE NOMINA65 WHERE ModuleName=" & "'" & Funciones.sqlEscape(ModuleVarianlesInfo.ModuleName) & "'" & " AND " &
-                                               "VariableName=" & "'" & Funciones.sqlEscape(ModuleVarianlesInfo.VariableName) & "'"
+            sqlstring = "DELETE NOMINA65 WHERE ModuleName=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.ModuleName) & "'" & " AND " &
+                                               "VariableName=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.VariableName) & "'"
             Dim i As Integer = LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteNonQuery(sqlstring, [GLOBAL].CONFIG.WelraviaConnectionString)
             Return i
         Catch ex As Exception
