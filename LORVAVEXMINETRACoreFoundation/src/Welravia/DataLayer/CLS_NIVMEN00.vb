@@ -439,10 +439,10 @@ Public Class CLS_NIVMEN00
 
 
                     If Not Result Is Nothing AndAlso Not IsDBNull(Result) AndAlso IsNumeric(Result) Then
-                        Dim rol As New CLS_User
+                        Dim UserData As New CLS_User
 
                         'IF ADD SO DIRECTORY RULES
-                        Dim listUser = rol.FindBy(New CLS_UserInfo With {.Level = 1})
+                        Dim listUser = UserData.FindBy(New CLS_UserInfo With {.Level = 1})
 
                         If Not listUser Is Nothing AndAlso listUser.Count > 0 Then
                             For Each u As CLS_UserInfo In listUser
