@@ -412,8 +412,7 @@ Namespace Welravia.DataLayer
             Try
                 ' CType turns a Nothing result into 0, while a DBNull result fails the cast. Any
                 ' failure is rethrown as a plain Exception carrying only the message text.
-                Dim set1 As Integer = CType(SqlHelper.ExecuteScalar(SQL_GET_CFGLASTOPTION, Me.ConnectionString), Integer)
-                Return set1
+                Return CType(SqlHelper.ExecuteScalar(SQL_GET_CFGLASTOPTION, Me.ConnectionString), Integer)
             Catch exc As Exception
                 Dim mensaje = exc.Message
                 Console.WriteLine($"Se genero un error en GetOptionType: {mensaje}")
@@ -426,8 +425,7 @@ Namespace Welravia.DataLayer
             Try
                 ' Returns whatever single value SQL_SET_CFGLASTOPTION yields, converted to Integer
                 ' under the same rules as GetOptionType.
-                Dim set1 As Integer = CType(SqlHelper.ExecuteScalar(SQL_SET_CFGLASTOPTION, Me.ConnectionString), Integer)
-                Return set1
+                Return CType(SqlHelper.ExecuteScalar(SQL_SET_CFGLASTOPTION, Me.ConnectionString), Integer)
             Catch exc As Exception
                 Dim mensaje = exc.Message
                 Console.WriteLine($"Se genero un error en GetOptionType: {mensaje}")

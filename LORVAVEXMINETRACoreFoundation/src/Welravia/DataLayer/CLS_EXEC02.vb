@@ -156,8 +156,7 @@ Public Class CLS_EXEC02
     End Function
 
     Public Function GetOptionTypeTable() As DataTable
-        Dim dt As DataTable = SqlHelper.ExecuteDatatable("SELECT ID,EXEC_TYPE,EXEC_PATH,EXEC_ICON FROM EJ_CTEXECONF", _connectionString)
-        Return dt
+        Return SqlHelper.ExecuteDatatable("SELECT ID,EXEC_TYPE,EXEC_PATH,EXEC_ICON FROM EJ_CTEXECONF", _connectionString)
     End Function
 
     ' -----------------------------------------------------------------------------

@@ -145,9 +145,7 @@ Public Class CLS_FILE01
         Try
             If MenuOption IsNot Nothing Then
                 Dim sql = String.Format("delete from Opciones_Menu where Id = {0}", MenuOption.Id)
-                Dim OptionId As Integer = SQLDisconectedSchema.ExecuteNonQuery(sql, ConnectionString)
-
-                Return OptionId
+                Return SQLDisconectedSchema.ExecuteNonQuery(sql, ConnectionString)
             Else
                 Throw New Exception("Opcion del menu a insertar NULA!!!")
             End If
@@ -286,8 +284,7 @@ Public Class CLS_FILE01
 
     Public Function GetOptionTable() As DataTable
         Try
-            Dim wdt = SQLDisconectedSchema.ExecuteDatatable("select * from Opciones_Menu", ConnectionString)
-            Return wdt
+            Return SQLDisconectedSchema.ExecuteDatatable("select * from Opciones_Menu", ConnectionString)
         Catch ex As Exception
             Dim Msg = String.Format("Error en GetOptionTable : {0}", ex.Message)
             Console.WriteLine(Msg)
@@ -299,8 +296,7 @@ Public Class CLS_FILE01
         Try
             Dim sql As String = "select " & IIf(IncludeFileData, "*", String.Empty) & " from Opciones_Menu opc, Tipo_Item_Menu tim" _
                 & " where opc.ID_TIPO_ITEM = tim.ID order by opc.RUTA_ARCHIVO"
-            Dim wdt = SQLDisconectedSchema.ExecuteDatatable(sql, ConnectionString)
-            Return wdt
+            Return SQLDisconectedSchema.ExecuteDatatable(sql, ConnectionString)
         Catch ex As Exception
             Dim Msg = String.Format("Error en GetOptionTable : {0}", ex.Message)
             Console.WriteLine(Msg)

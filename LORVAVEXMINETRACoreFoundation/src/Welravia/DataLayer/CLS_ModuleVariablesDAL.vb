@@ -35,8 +35,7 @@ Public Class CLS_ModuleVariablesDAL
                                   "'" & Funciones.sqlEscape(ModuleVariablesInfo.Mode) & "'" & ")"
             ' Any exception is written to the console and turned into -1, so callers must check
             ' for -1 rather than catch.
-            Dim i As Integer = CInt(LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(sqlstring, [GLOBAL].CONFIG.WelraviaConnectionString))
-            Return i
+            Return CInt(LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteScalar(sqlstring, [GLOBAL].CONFIG.WelraviaConnectionString))
         Catch ex As Exception
             Console.WriteLine(" Error GFM.DAL.CLS_ModuleVariablesDAL.Insert -> " & ex.TargetSite.Name & " : " & ex.Message)
             Return -1
@@ -56,8 +55,7 @@ Public Class CLS_ModuleVariablesDAL
                                             "Mode=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.Mode) & "'" & " " &
                                             "WHERE ModuleName=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.ModuleName) & "'" &
                                             " AND VariableName=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.VariableName) & "'"
-            Dim i As Integer = LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteNonQuery(sqlstring, [GLOBAL].CONFIG.WelraviaConnectionString)
-            Return i
+            Return LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteNonQuery(sqlstring, [GLOBAL].CONFIG.WelraviaConnectionString)
         Catch ex As Exception
             Console.WriteLine(" Error GFM.DAL.CLS_ModuleVariablesDAL.Update -> " & ex.TargetSite.Name & " : " & ex.Message)
             Return -1
@@ -69,8 +67,7 @@ Public Class CLS_ModuleVariablesDAL
             ' Removes only rows matching both ModuleName and VariableName. Any exception gives -1.
             sqlstring = "DELETE NOMINA65 WHERE ModuleName=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.ModuleName) & "'" & " AND " &
                                                "VariableName=" & "'" & Funciones.sqlEscape(ModuleVariablesInfo.VariableName) & "'"
-            Dim i As Integer = LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteNonQuery(sqlstring, [GLOBAL].CONFIG.WelraviaConnectionString)
-            Return i
+            Return LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteNonQuery(sqlstring, [GLOBAL].CONFIG.WelraviaConnectionString)
         Catch ex As Exception
             Console.WriteLine(" Error GFM.DAL.CLS_ModuleVariablesDAL.Delete -> " & ex.TargetSite.Name & " : " & ex.Message)
             Return -1
