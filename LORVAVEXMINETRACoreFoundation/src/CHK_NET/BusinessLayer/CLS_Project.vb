@@ -255,45 +255,33 @@ Namespace Chk_Net.BusinessLayer
 
 #Region " Verificar Bases de Datos"
         Public Function EbookDatabaseVerification(ByVal Server As String, ByVal Database As String, ByVal UserName As String, ByVal Password As String) As Boolean
-            Dim _Result As Boolean = _Dal.EbookVerificationScript(Server, Database, UserName, Password)
-
-            Return _Result
+            Return _Dal.EbookVerificationScript(Server, Database, UserName, Password)
         End Function
 
         Public Function WelraviaDatabaseVerification(ByVal Server As String, ByVal Database As String, ByVal UserName As String, ByVal Password As String) As Boolean
-            Dim _Result As Boolean = _Dal.WelraviaVerificationScript(Server, Database, UserName, Password)
-
-            Return _Result
+            Return _Dal.WelraviaVerificationScript(Server, Database, UserName, Password)
         End Function
 
         Public Function PassDatabaseVerification(ByVal Server As String, ByVal Database As String, ByVal UserName As String, ByVal Password As String) As Boolean
-            Dim _Result As Boolean = _Dal.PassVerificationScript(Server, Database, UserName, Password)
-
-            Return _Result
+            Return _Dal.PassVerificationScript(Server, Database, UserName, Password)
         End Function
 
         Public Function FinaleBookVerificationStruct(ByVal Server As String, ByVal Database As String, ByVal UserName As String, ByVal Password As String) As Boolean
-            Dim _Result As Boolean = _Dal.FinaleBookVerificationStruct(Server, Database, UserName, Password)
-
-            Return _Result
+            Return _Dal.FinaleBookVerificationStruct(Server, Database, UserName, Password)
         End Function
 
         ''' <summary>
         ''' Verifica si existen las tablas en una conexion dada (ConnectionString)
         ''' </summary>
         Public Function EbookDatabaseVerification(ByVal ConnectionString As String) As Boolean
-            Dim _Result As Boolean = _Dal.EbookVerificationScript(ConnectionString)
-
-            Return _Result
+            Return _Dal.EbookVerificationScript(ConnectionString)
         End Function
 
         ''' <summary>
         ''' Verifica si existen las tablas en una conexion dada (ConnectionString)
         ''' </summary>
         Public Function WelraviaDatabaseVerification(ByVal ConnectionString As String) As Boolean
-            Dim _Result As Boolean = _Dal.WelraviaVerificationScript(ConnectionString)
-
-            Return _Result
+            Return _Dal.WelraviaVerificationScript(ConnectionString)
         End Function
 
         ''' <summary>
@@ -301,9 +289,7 @@ Namespace Chk_Net.BusinessLayer
         ''' </summary>
         Public Function PassDatabaseVerification(ByVal ConnectionString As String) As Boolean
 
-            Dim _Result As Boolean = _Dal.PassVerificationScript(ConnectionString)
-
-            Return _Result
+            Return _Dal.PassVerificationScript(ConnectionString)
         End Function
 
         ''' <summary>
@@ -311,9 +297,7 @@ Namespace Chk_Net.BusinessLayer
         ''' </summary>
         Public Function FinaleBookVerificationStruct(ByVal ConnectionString As String) As Boolean
 
-            Dim _Result As Boolean = _Dal.FinaleBookVerificationStruct(ConnectionString)
-
-            Return _Result
+            Return _Dal.FinaleBookVerificationStruct(ConnectionString)
         End Function
 
 #End Region
@@ -1197,8 +1181,7 @@ Namespace Chk_Net.BusinessLayer
         Public Function InfoBackUpToRestore(ByVal archivoBAK As String) As DataTable
 
             Try
-                Dim resultado As DataTable = LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLFunctions.InfoBackUpToRestore(archivoBAK)
-                Return resultado
+                Return LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLFunctions.InfoBackUpToRestore(archivoBAK)
 
             Catch ex As Exception
                 Dim msg As String = String.Format(p.a(1344406741), ex.Message)
