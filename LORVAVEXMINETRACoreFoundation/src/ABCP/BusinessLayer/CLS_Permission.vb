@@ -32,11 +32,9 @@ Namespace ABCP.BusinessLayer
       Try
         If PermissionInfo IsNot Nothing Then
           If PermissionInfo.Id = 0 Then
-            Dim Id As Integer = DbObject.Insert(PermissionInfo)
-            Return Id
+            Return DbObject.Insert(PermissionInfo)
           Else
-            Dim Fields As Integer = DbObject.Update(PermissionInfo)
-            Return Fields
+            Return DbObject.Update(PermissionInfo)
           End If
         Else
           Throw New Exception(nsMinetra.CLASS_IS_EMPTY)

@@ -22,11 +22,9 @@ Namespace ABCP.BusinessLayer
       Try
         If SystemInfo IsNot Nothing Then
           If SystemInfo.Id = 0 Then
-            Dim Id As Integer = DbObject.Insert(SystemInfo)
-            Return Id
+            Return DbObject.Insert(SystemInfo)
           Else
-            Dim Fields As Integer = DbObject.Update(SystemInfo)
-            Return Fields
+            Return DbObject.Update(SystemInfo)
           End If
         Else
           Throw New Exception(nsMinetra.CLASS_IS_EMPTY)

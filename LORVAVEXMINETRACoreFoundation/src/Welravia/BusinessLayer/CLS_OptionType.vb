@@ -90,8 +90,7 @@ Namespace Welravia.BusinessLayer
                     ' Id 0 means a new record to insert. Any other Id updates the existing one.
                     If ExeConfig.Id = 0 Then
                         'Es una inserción
-                        Dim Response As Integer = Me.ObjDataLayer.Insert(ExeConfig)
-                        Return Response
+                        Return Me.ObjDataLayer.Insert(ExeConfig)
                     Else
                         'Es una actualización
                         Return Me.ObjDataLayer.Update(ExeConfig)

@@ -21,8 +21,7 @@ Namespace Common.DataLayer.DataAccess.SQL
                     Else
                         SQLSentence = String.Format("SELECT MAX({0}) FROM {1}", FieldName, TableName)
                     End If
-                    Dim Result = LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteScalar(SQLSentence, ConnectionString)
-                    Return Result
+                    Return LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteScalar(SQLSentence, ConnectionString)
                 Else
                     Throw New Exception("Invalid arguments")
                 End If
@@ -61,9 +60,7 @@ Namespace Common.DataLayer.DataAccess.SQL
                 Dim sqlTxtInfoBK As String = String.Empty
                 sqlTxtInfoBK = "RESTORE FILELISTONLY FROM DISK = '" & Replace(archivoBAK, "'", "''") & "'"
 
-                Dim dtInfoBackup = SQLDisconectedSchema.ExecuteDatatable(sqlTxtInfoBK, strConnect)
-
-                Return dtInfoBackup
+                Return SQLDisconectedSchema.ExecuteDatatable(sqlTxtInfoBK, strConnect)
 
             Catch ex As Exception
                 Dim ErrorMessage As String = String.Format("Error: {0}", ex.Message)
