@@ -176,10 +176,10 @@ Namespace Common.DataLayer.DataAccess
         Public Shared Function IsValidDBFFile(ByVal FileFullName As String) As Boolean
             Try
                 Dim _Extension As String = UCase(Path.GetExtension(FileFullName))
-                Dim _Condition1 As Boolean = (_Extension = ".DBF")
+                Dim _IsDbfExtension As Boolean = (_Extension = ".DBF")
                 ' Any other extension falls through, and the function returns its default value,
                 ' False.
-                If _Condition1 Then Return True
+                If _IsDbfExtension Then Return True
             Catch ex As Exception
                 Dim _Message As String = String.Format("Error while checking DBF file validity : {0}", ex.Message)
                 Console.WriteLine(_Message)

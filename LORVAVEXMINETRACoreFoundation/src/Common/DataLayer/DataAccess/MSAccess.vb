@@ -278,11 +278,11 @@ Namespace Common.DataLayer.DataAccess
         Public Shared Function IsValidMSAccessFile(ByVal FileFullName As String) As Boolean
             Try
                 Dim _Extension As String = UCase(Path.GetExtension(FileFullName))
-                Dim _Condition1 As Boolean = (_Extension = ".MDB")
+                Dim _IsMdbExtension As Boolean = (_Extension = ".MDB")
 
                 ' Any other extension falls through, and the function returns its default value,
                 ' False.
-                If _Condition1 Then Return True
+                If _IsMdbExtension Then Return True
             Catch ex As Exception
                 Dim _Message As String = "Error while checking DBF file validity : " & ex.Message
                 Console.WriteLine(_Message)
