@@ -5,8 +5,8 @@ Public Class CLS_System
             ' A null row returns Nothing instead of throwing.
             If Row Is Nothing Then
             Else
-                Dim m As New EntityObjects.CLS_SystemInfo()
-                With m
+                Dim SystemInfo As New EntityObjects.CLS_SystemInfo()
+                With SystemInfo
                     ' Each text column is trimmed, so " AB " is stored on the object as "AB".
                     .Code = Row("Code").ToString.Trim()
                     .Description = Row("Description").ToString().Trim()
@@ -14,7 +14,7 @@ Public Class CLS_System
                     ' CInt throws if Id is DBNull, and that error is rewrapped below.
                     .Id = CInt(Row("Id"))
                 End With
-                Return m
+                Return SystemInfo
             End If
         Catch es As Exception
             Dim strMesage As String = String.Format("Error al convertir objeto {0} ", es.Message)
