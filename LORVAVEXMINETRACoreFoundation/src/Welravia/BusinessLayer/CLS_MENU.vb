@@ -8,16 +8,16 @@ Namespace Welravia.BusinessLayer
 
     ''' <summary>
     ''' Business layer for the navigation menu. Every data call goes through the object built in the
-    ''' constructor, so ed is never Nothing after construction.
+    ''' constructor, so ObjDataLayer is never Nothing after construction.
     ''' </summary>
     Public Class CLS_MENU
-        Private WithEvents ed As CLS_NIVMEN00
+        Private WithEvents ObjDataLayer As CLS_NIVMEN00
 
         Sub New()
-            ed = New CLS_NIVMEN00()
+            ObjDataLayer = New CLS_NIVMEN00()
         End Sub
         Public Sub New(ByVal ConnectionString As String)
-            ed = New CLS_NIVMEN00(ConnectionString)
+            ObjDataLayer = New CLS_NIVMEN00(ConnectionString)
 
         End Sub
         ''' <summary>
@@ -28,11 +28,11 @@ Namespace Welravia.BusinessLayer
         ''' <remarks></remarks>
         Public Property ConnectionString() As String
             Get
-                Return ed.ConnectionString
+                Return ObjDataLayer.ConnectionString
             End Get
             Set(ByVal Value As String)
-                If Not ed Is Nothing Then
-                    ed.ConnectionString = Value
+                If Not ObjDataLayer Is Nothing Then
+                    ObjDataLayer.ConnectionString = Value
                 End If
             End Set
         End Property
@@ -43,11 +43,11 @@ Namespace Welravia.BusinessLayer
         ''' <returns></returns>
         ''' <remarks></remarks>
         Public Function GetEntityObject(ByVal Id As Integer) As CLS_MenuInfo
-            Return ed.GetEntityObject(Id)
+            Return ObjDataLayer.GetEntityObject(Id)
         End Function
 
         Public Function GetMenu() As DataTable
-            Return ed.GetSimpleMenuTable()
+            Return ObjDataLayer.GetSimpleMenuTable()
         End Function
         ''' <summary>
         ''' Elimina un Item de Menú y sus dependencias.
@@ -56,7 +56,7 @@ Namespace Welravia.BusinessLayer
         ''' <returns></returns>
         ''' <remarks></remarks>
         Public Function Delete(ByVal Id As Integer) As Boolean
-            Dim ok As Integer = ed.Delete(Id)
+            Dim ok As Integer = ObjDataLayer.Delete(Id)
             Return ok <> 0
         End Function
         ''' <summary>
@@ -67,7 +67,7 @@ Namespace Welravia.BusinessLayer
         ''' <remarks></remarks>
         Public Function FindBy(ByVal Menu As CLS_MenuInfo) As List(Of CLS_MenuInfo)
 
-            Return ed.FindBy(Menu)
+            Return ObjDataLayer.FindBy(Menu)
 
         End Function
         ''' <summary>
@@ -80,7 +80,7 @@ Namespace Welravia.BusinessLayer
         Public Function CreateMenuItem(ByVal MenuConfig As CLS_MenuInfo, ByVal OptionConfig As CLS_MenuOptionInfo) As Integer
 
 
-            Return ed.CreateMenuItem(MenuConfig, OptionConfig)
+            Return ObjDataLayer.CreateMenuItem(MenuConfig, OptionConfig)
         End Function
         ''' <summary>
         ''' Crea un item de menú tipo grupo de opciones
@@ -219,9 +219,9 @@ Namespace Welravia.BusinessLayer
         ''' </summary>
         Public Function Save(ByVal MenuInfo As CLS_MenuInfo, ByVal OptionInfo As CLS_MenuOptionInfo) As Integer
             If MenuInfo.Id = 0 Then
-                Return ed.CreateMenuItem(MenuInfo, OptionInfo)
+                Return ObjDataLayer.CreateMenuItem(MenuInfo, OptionInfo)
             Else
-                ed.Update(MenuInfo)
+                ObjDataLayer.Update(MenuInfo)
                 If OptionInfo IsNot Nothing AndAlso OptionInfo.Id > 0 Then
                     Dim df01 As New CLS_FILE01
                     df01.Update(OptionInfo)
@@ -315,7 +315,7 @@ Namespace Welravia.BusinessLayer
         End Function
 
         Public Function GetTreeMenuTable() As DataTable
-            Return ed.GetTreeMenuTable()
+            Return ObjDataLayer.GetTreeMenuTable()
         End Function
 
 
@@ -326,7 +326,7 @@ Namespace Welravia.BusinessLayer
         ''' <returns></returns>
         ''' <remarks></remarks>
         Public Function DeleteSatelliteMenu(ByVal ProgramCode As String) As Boolean
-            Return ed.DeleteSatelliteMenu(ProgramCode)
+            Return ObjDataLayer.DeleteSatelliteMenu(ProgramCode)
         End Function
         ''' <summary>
         ''' Maps an option letter to the parameter prefix. "O" and "L" match the prefixes that
@@ -345,7 +345,7 @@ Namespace Welravia.BusinessLayer
         End Function
         Public Function GetIdNIVMEN00(ByVal OptionTypeId) As Integer
 
-            Return ed.GetIdNIVMEN00(OptionTypeId)
+            Return ObjDataLayer.GetIdNIVMEN00(OptionTypeId)
         End Function
 
     End Class
