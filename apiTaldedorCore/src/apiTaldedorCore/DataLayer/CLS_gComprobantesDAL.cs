@@ -230,9 +230,7 @@ namespace apiTaldedorCore.DataLayer
                     ldocs.Add(doc);
                 }
 
-                List<CLS_gComprobantes_Info> response = ldocs;
-
-                return response;
+                return ldocs;
             }
             catch (Exception ex)
             {
