@@ -200,11 +200,11 @@ namespace apiTaldedorCore.BussinesLayer
             {
                 if (getLoproKey(RFCEmisor, FECHAInicio, FECHAFin))
                 {
-                    string str = getLoproID(RFCEmisor);
+                    string id = getLoproID(RFCEmisor);
                     Hashtable parameterTable = new Hashtable();
                     parameterTable.Add("@sd", FECHAInicio);
                     parameterTable.Add("@ed", FECHAFin);
-                    parameterTable.Add("@folioID", str);
+                    parameterTable.Add("@folioID", id);
                     parameterTable.Add("@cancelada", cancelada ? 1 : 0);
                     parameterTable.Add("@serie", serie);
                     parameterTable.Add("@page", page);
