@@ -431,27 +431,27 @@ namespace apiTaldedorCore.BussinesLayer
                     }
                     stringBuilder.Append("],");
                     stringBuilder.Append('[');
-                    for (int index1 = 0; index1 < dataSet.Tables[0].Rows.Count; ++index1)
+                    for (int rowIndex = 0; rowIndex < dataSet.Tables[0].Rows.Count; ++rowIndex)
                     {
                         stringBuilder.Append('{');
-                        for (int index2 = 0; index2 < dataSet.Tables[0].Columns.Count; ++index2)
+                        for (int columnIndex = 0; columnIndex < dataSet.Tables[0].Columns.Count; ++columnIndex)
                         {
-                            if (index2 < dataSet.Tables[0].Columns.Count - 1)
+                            if (columnIndex < dataSet.Tables[0].Columns.Count - 1)
                             {
-                                if (dataSet.Tables[0].Columns[index2].ColumnName.ToString() == "sComplemento" || dataSet.Tables[0].Columns[index2].ColumnName.ToString() == "ProjectInfo")
-                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[index2].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[index1][index2].ToString().Replace('"', '\'') + "\",");
+                                if (dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() == "sComplemento" || dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() == "ProjectInfo")
+                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[rowIndex][columnIndex].ToString().Replace('"', '\'') + "\",");
                                 else
-                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[index2].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[index1][index2].ToString() + "\",");
+                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[rowIndex][columnIndex].ToString() + "\",");
                             }
-                            else if (index2 == dataSet.Tables[0].Columns.Count - 1)
+                            else if (columnIndex == dataSet.Tables[0].Columns.Count - 1)
                             {
-                                if (dataSet.Tables[0].Columns[index2].ColumnName.ToString() == "sComplemento" || dataSet.Tables[0].Columns[index2].ColumnName.ToString() == "ProjectInfo")
-                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[index2].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[index1][index2].ToString().Replace('"', '\'') + "\"");
+                                if (dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() == "sComplemento" || dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() == "ProjectInfo")
+                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[rowIndex][columnIndex].ToString().Replace('"', '\'') + "\"");
                                 else
-                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[index2].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[index1][index2].ToString() + "\"");
+                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[rowIndex][columnIndex].ToString() + "\"");
                             }
                         }
-                        if (index1 == dataSet.Tables[0].Rows.Count - 1)
+                        if (rowIndex == dataSet.Tables[0].Rows.Count - 1)
                             stringBuilder.Append('}');
                         else
                             stringBuilder.Append("},");
