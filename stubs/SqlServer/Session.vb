@@ -209,18 +209,18 @@ Public Class Session
                 params.Add(p)
             End While
             If Program.Verbose Then Console.WriteLine($"[{Spid}] rpc {procName}: " & String.Join(", ", params.Select(Function(x) $"{x.Name}={x.Value}")))
-            Dim status1 = 0
+            Dim doneStatus = 0
             BatchFailed = False : TryDepth = 0
             Try
                 Dim eng As New Engine(Me, New Scope() With {.InProc = True})
                 eng.RunRpc(procName, params)
             Catch ex As Exception
                     WriteError(ex, procName)
-                status1 = 2
+                doneStatus = 2
             End Try
             Dim more = Not r.AtEnd
             If more Then r.B()
-            W.Done(&HFE, status1 Or If(BatchFailed, 2, 0) Or If(more, 1, 0) Or If(TranCount > 0, 4, 0), 0, 0)
+            W.Done(&HFE, doneStatus Or If(BatchFailed, 2, 0) Or If(more, 1, 0) Or If(TranCount > 0, 4, 0), 0, 0)
         End While
         Channel.EndMessage()
     End Sub

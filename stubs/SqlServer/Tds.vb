@@ -389,15 +389,15 @@ Public Class TdsReader
     ''' <summary>Skips ALL_HEADERS and returns the transaction descriptor it carried (0 if none).</summary>
     Public Function SkipAllHeaders() As Long
         Dim total = I32()
-        Dim stop1 = Pos - 4 + total
+        Dim headersEnd = Pos - 4 + total
         Dim descriptor As Long = 0
-        While Pos < stop1
+        While Pos < headersEnd
             Dim hlen = I32()
             Dim htype = U16()
             If htype = 2 Then descriptor = BitConverter.ToInt64(Data, Pos)
             Pos += hlen - 6
         End While
-        Pos = stop1
+        Pos = headersEnd
         Return descriptor
     End Function
 
