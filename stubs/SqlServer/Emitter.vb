@@ -588,7 +588,7 @@ Public Class Emitter
                 Dim d = If(fc.UniqueRowFilter = UniqueRowFilter.Distinct, "DISTINCT ", "")
                 Return $"master._tds_int(COUNT({d}{args()}){over})"
         End Select
-        Return Func2(fc, name, a, arg, args, over)
+        Return OtherFunc(fc, name, a, arg, args, over)
     End Function
 
     Private Function DateDiff(a As IList(Of ScalarExpression)) As String
@@ -608,7 +608,7 @@ Public Class Emitter
                 End Select
     End Function
 
-    Private Function Func2(fc As FunctionCall, name As String, a As IList(Of ScalarExpression), arg As Func(Of Integer, String), args As Func(Of String), over As String) As String
+    Private Function OtherFunc(fc As FunctionCall, name As String, a As IList(Of ScalarExpression), arg As Func(Of Integer, String), args As Func(Of String), over As String) As String
         Select Case name
             Case "YEAR", "MONTH" : Return $"master._tds_int({name}({DateOperand(a(0), True)}))"
             Case "SCOPE_IDENTITY" : Return $"CAST({Param(E.Sc.ScopeIdentity)} AS DECIMAL(38,0))"
