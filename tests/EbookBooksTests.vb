@@ -18,7 +18,7 @@ Public Class EbookBooksTests
         Assert.True(Book.FixedHeaderTable)
         Dim Fields As CLS_Template_Field_Collection = Book.GetTemplateFieldStruct()
         Assert.Equal(3, Fields.Count)
-        Assert.Equal("Descripcion", CType(Fields(0), CLS_Template_Fields).FieldName)
+        Assert.Equal("Descripcion", Fields(0).FieldName)
     End Sub
 
     ' Job 1 (error path): the base class itself is found by the installer too; it has no name and
