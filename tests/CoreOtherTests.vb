@@ -258,12 +258,12 @@ Public Class CoreOtherDatabaseTests
             Dim PageRows = Read.Select("ParentId=0")
             Assert.Single(PageRows.Select(Function(r) CInt(r("Id"))).Distinct())
             Dim PageId As Integer = CInt(PageRows(0)("Id"))
-            Dim GroupId As Integer = CInt(Data.RibbonGetElementId(Page.Item2, 2, Page.Item1, PageId))
+            Dim GroupId As Integer = CInt(Data.RibbonGetElementId(Page.Item2, Welravia.EntityObjects.CLS_RibbonConfigurationInfo.EItemType.GroupZone, Page.Item1, PageId))
             Dim Links = Ribbon.GetOptionMenu().Select("ParentId=" & GroupId, "Orden")
             Assert.Equal({PageId, GroupId}.Concat(Links.Select(Function(r) CInt(r("Id")))).OrderBy(Function(i) i).ToArray(),
                          Read.Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("Id"))).Distinct().OrderBy(Function(i) i).ToArray())
             Assert.Equal(Page.Item3, Links.Select(Function(r) r("Descripcion").ToString()).ToArray())
-            Assert.Equal(Page.Item3.Select(Function(o) CInt(Data.RibbonGetElementId("CAT", 5, o, Catalogo))).ToArray(), Links.Select(Function(r) CInt(r("MenuOptionId"))).ToArray())
+            Assert.Equal(Page.Item3.Select(Function(o) CInt(Data.RibbonGetElementId("CAT", Welravia.EntityObjects.CLS_RibbonConfigurationInfo.EItemType.LinkMenuItem, o, Catalogo))).ToArray(), Links.Select(Function(r) CInt(r("MenuOptionId"))).ToArray())
         Next
     End Sub
 
