@@ -8,7 +8,7 @@ Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks
 
 Public Class EbookBooksTests
 
-    ' Job 1: the installer reads a template-only book (no members of its own declared by the
+    ' Job: the installer reads a template-only book (no members of its own declared by the
     ' contract) through IInternalBook; the base class hands each call to the book's own members.
     <Fact>
     Public Sub TemplateOnlyBookAnswersThroughTheContract()
@@ -21,7 +21,7 @@ Public Class EbookBooksTests
         Assert.Equal("Descripcion", Fields(0).FieldName)
     End Sub
 
-    ' Job 1 (error path): the base class itself is found by the installer too; it has no name and
+    ' Job (error path): the base class itself is found by the installer too; it has no name and
     ' no fields, so VerifyBookStruct leaves it alone.
     <Fact>
     Public Sub BaseInternalBookHasNoNameAndIsNotInstalled()
@@ -33,7 +33,7 @@ Public Class EbookBooksTests
         Assert.False(Created)
     End Sub
 
-    ' Job 2: after a book is created CLS_Book builds every default book and verifies the helps of
+    ' Job: after a book is created CLS_Book builds every default book and verifies the helps of
     ' the one whose Name is the book's name (trimmed, any case): the budget book has nothing to
     ' verify, while the clients book looks for its book and fails without one.
     <Fact>
@@ -67,7 +67,7 @@ Public Class EbookBooksTests
         [GLOBAL].CONFIG = InstalledConfig
     End Sub
 
-    ' Job 1: the internal-book installation finds every book class and creates the template (text fields in DOC_GRL01,
+    ' Job: the internal-book installation finds every book class and creates the template (text fields in DOC_GRL01,
     ' numbers in Doc_Num03), the CL_LIBROS row and the tables named after the book with a column for every field. Every
     ' book whose name and fields are not hidden strings is installed; a second installation leaves the templates' fields
     ' as they were.
@@ -656,7 +656,7 @@ Public Class EbookBooksTests
         Assert.Contains("cannont be empty", Assert.ThrowsAny(Of Exception)(Function() LORVAVEX.MINETRA.CoreFoundation.Front.DataLayer.CLS_StatisticReportsDAL.GetStatisticReport(CloseDate, Hotel, "", "ADR")).Message)
     End Sub
 
-    ' Job 2: a module's default book is verified through CLS_Book: the first time it is created (template, CL_LIBROS
+    ' Job: a module's default book is verified through CLS_Book: the first time it is created (template, CL_LIBROS
     ' row, tables) and its default book verifies its helps; the second time the existing book is found.
     <Fact>
     Public Sub DefaultBookIsCreatedOnceThroughTheBookStructure()
@@ -692,7 +692,7 @@ Public Class EbookBooksTests
         Return New CLS_Book().CreateBook(New CLS_BookStructure("CONTRATOS", Book, String.Empty, Template))
     End Function
 
-    ' Job 3: a document (header and two detail lines) is saved through CLS_Book_Document; its number is the header's key,
+    ' Job: a document (header and two detail lines) is saved through CLS_Book_Document; its number is the header's key,
     ' and the document is read back by that number with its lines tied to the header.
     <Fact>
     Public Sub DocumentIsSavedAndReadBackByItsNumber()
@@ -735,7 +735,7 @@ Public Class EbookBooksTests
         End Try
     End Sub
 
-    ' Job 3: rows added to a book's dataset are stored with the book's key and the user, and a dataset opened with a
+    ' Job: rows added to a book's dataset are stored with the book's key and the user, and a dataset opened with a
     ' filter reads only the rows that are not deleted and meet it.
     <Fact>
     Public Sub BookDatasetStoresRowsAndReadsThemWithAFilter()
@@ -755,7 +755,7 @@ Public Class EbookBooksTests
         Assert.Equal(2, New CLS_BookDataset("CONTRATOS").HeaderTable.Rows.Count)
     End Sub
 
-    ' Job 4: a help over a book's table is saved, found by its Id, lists the table's values and tells which exist (also
+    ' Job: a help over a book's table is saved, found by its Id, lists the table's values and tells which exist (also
     ' a value two records hold).
     <Fact>
     Public Sub HelpIsSavedAndListsItsTable()
@@ -784,7 +784,7 @@ Public Class EbookBooksTests
         Assert.True(Helps.ChkifExistsinHelp(New CLS_TabEstInfo With {.TableName = "CONTRATOS", .Field1 = "USUARIO"}, "admin"))
     End Sub
 
-    ' Job 4: a note on a book's document is saved, read back by table and number, and changed.
+    ' Job: a note on a book's document is saved, read back by table and number, and changed.
     <Fact>
     Public Sub NoteIsSavedReadBackAndChanged()
         ProjectDatabases.Prepare("note")
@@ -802,7 +802,7 @@ Public Class EbookBooksTests
         Assert.Equal(String.Empty, New CLS_Notes("CONTRATOS", 6).Note)
     End Sub
 
-    ' Job 4: session variables are stored under the session, read back by name in any case, overwritten, and gone once
+    ' Job: session variables are stored under the session, read back by name in any case, overwritten, and gone once
     ' the session is closed.
     <Fact>
     Public Sub SessionVariablesLiveUntilTheSessionCloses()
@@ -820,7 +820,7 @@ Public Class EbookBooksTests
         Assert.False(Found)
     End Sub
 
-    ' Job 4: a user's workspace session (prompts, filter, query) is saved, found by report and user, loaded by its Id
+    ' Job: a user's workspace session (prompts, filter, query) is saved, found by report and user, loaded by its Id
     ' and changed.
     <Fact>
     Public Sub WorkspaceSessionIsSavedFoundAndChanged()

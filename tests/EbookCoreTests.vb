@@ -6,7 +6,7 @@ Imports Functions = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.Functions
 Imports Books = LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
 
 Public Class EbookCoreTests
-    ' Job 7: the layouts of the fixed eBook tables, as Chk_Net's VerifyEbookDatabaseSchema takes them.
+    ' Job: the layouts of the fixed eBook tables, as Chk_Net's VerifyEbookDatabaseSchema takes them.
     <Fact>
     Public Sub TableStructHoldsEveryCatalogueLayout()
         Dim Tables As DataSet = CLS_EBOOKSTRUCT.getTableStruct()
@@ -65,7 +65,7 @@ Public Class EbookCoreTests
         Return New Books.CLS_Book().GetBook(New Books.CLS_Book().CreateBook(New Books.CLS_BookStructure("VENTAS", Book, String.Empty, Template)))
     End Function
 
-    ' Job 1: a book row is saved in CL_LIBROS and read back by its new Id.
+    ' Job: a book row is saved in CL_LIBROS and read back by its new Id.
     <Fact>
     Public Sub BookIsSavedAndReadBackById()
         Dim ConnectionString As String = NewEbookDatabase()
@@ -80,7 +80,7 @@ Public Class EbookCoreTests
         Assert.Equal("bloqenc_clientes", Book.HeaderTableName)
     End Sub
 
-    ' Job 1: books are found by example; the final report is one of the criteria.
+    ' Job: books are found by example; the final report is one of the criteria.
     <Fact>
     Public Sub BooksAreFoundByTheirFinalReport()
         Dim ConnectionString As String = NewEbookDatabase()
@@ -91,7 +91,7 @@ Public Class EbookCoreTests
         Assert.Equal("COMPRAS", Found.Single().Name)
     End Sub
 
-    ' Job 2: a template is saved in TB_CONF_DOC and loaded again by its key.
+    ' Job: a template is saved in TB_CONF_DOC and loaded again by its key.
     <Fact>
     Public Sub TemplateIsSavedAndLoadedByKey()
         Dim ConnectionString As String = NewEbookDatabase()
@@ -103,7 +103,7 @@ Public Class EbookCoreTests
         Assert.Equal(CLS_TemplateInfo.eType.classic, Loaded.Tipo_Doc)
     End Sub
 
-    ' Job 5: a record with two lines is saved in a book made through CLS_Book.CreateBook, read back by its number (the
+    ' Job: a record with two lines is saved in a book made through CLS_Book.CreateBook, read back by its number (the
     ' number field a whole number, the decimal field with its cents), changed and deleted (the header row keeps its number negated, the lines go with it).
     <Fact>
     Public Sub RecordIsSavedChangedAndReadBackInItsBook()
@@ -150,7 +150,7 @@ Public Class EbookCoreTests
         Assert.Equal("admin", Deleted.dtEnc.Rows(0)("USR_BAJA").ToString.Trim)
     End Sub
 
-    ' Job 1: a book's header and detail tables get the fixed columns and its template's columns (written to
+    ' Job: a book's header and detail tables get the fixed columns and its template's columns (written to
     ' catalogos.dbo.dic_datos where the fields are saved); a field added to the template later gets its column in
     ' both tables. Made again with only the fixed columns, the header table has no template column.
     <Fact>
@@ -176,7 +176,7 @@ Public Class EbookCoreTests
         Assert.True(Header.Columns.Contains("CVE_ENC") AndAlso Not Header.Columns.Contains("Cliente"))
     End Sub
 
-    ' Job 3: a template's fields are read back with the engine's types (text and dates from DOC_GRL01, numbers from
+    ' Job: a template's fields are read back with the engine's types (text and dates from DOC_GRL01, numbers from
     ' Doc_Num03); a field saved hidden and read-only with base field 12 comes back so, and a search for mandatory fields finds it.
     <Fact>
     Public Sub TemplateFieldsAreReadBackWithTheirTypes()
@@ -194,7 +194,7 @@ Public Class EbookCoreTests
         Assert.Equal("Referencia", Mandatory.Cast(Of Books.CLS_Template_Fields)().Single().FieldName)
     End Sub
 
-    ' Job 4: a first-generation template layout is inserted in TEMPLATECONF, its new key comes back, and it is loaded
+    ' Job: a first-generation template layout is inserted in TEMPLATECONF, its new key comes back, and it is loaded
     ' by that key.
     <Fact>
     Public Sub FirstGenerationLayoutIsSavedWithItsNewKey()
@@ -206,7 +206,7 @@ Public Class EbookCoreTests
         Assert.Equal("Pedidos O'Hara", New CLS_PLANTILLA(Id).DESC_DOC)
     End Sub
 
-    ' Job 4: first-generation blocks of a layout are inserted with their new keys (a name already stored gives its
+    ' Job: first-generation blocks of a layout are inserted with their new keys (a name already stored gives its
     ' block's key); a block without a layout is not inserted.
     <Fact>
     Public Sub FirstGenerationBlocksAreInsertedWithTheirNewKeys()
@@ -228,7 +228,7 @@ Public Class EbookCoreTests
         Assert.Equal(Layout, New CLS_BLOQUE(Returns).CVE_DOC)
     End Sub
 
-    ' Job 4: deleting a first-generation layout's log removes its pages from TEMPLATEENCPAGES and keeps another
+    ' Job: deleting a first-generation layout's log removes its pages from TEMPLATEENCPAGES and keeps another
     ' layout's; with no layout selected it says so.
     <Fact>
     Public Sub FirstGenerationLayoutLogTakesItsPages()
@@ -244,7 +244,7 @@ Public Class EbookCoreTests
         Assert.Equal(1, EvreraProjectTests.CerrandoAvisos(Sub() Call New CLS_PLANTILLA().deletelog()))
     End Sub
 
-    ' Job 15: a file is attached to a record and read back with its data, by section and by Id.
+    ' Job: a file is attached to a record and read back with its data, by section and by Id.
     <Fact>
     Public Sub AttachedFileIsReadBackBySectionAndId()
         Dim ConnectionString As String = NewEbookDatabase()

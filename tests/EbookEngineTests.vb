@@ -12,7 +12,7 @@ Imports SubsetInfo = LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.Interna
 ''' </summary>
 Public Class EbookEngineTests
 
-    ' Job 12: views are templates read through VW_PROCNASA; a view is found by its description, and a description
+    ' Job: views are templates read through VW_PROCNASA; a view is found by its description, and a description
     ' no view has finds nothing.
     <Fact>
     Public Sub ViewIsFoundByItsDescription()
@@ -25,7 +25,7 @@ Public Class EbookEngineTests
         Assert.Null(CLS_View.FindBy(New CLS_View With {.Description = "NOTA DE CREDITO"}))
     End Sub
 
-    ' Job 13: a dashboard is stored in CONF20 with its name and configuration file, read back by its new id and found
+    ' Job: a dashboard is stored in CONF20 with its name and configuration file, read back by its new id and found
     ' by its name, status, workspace, parent menu, Excel paths and document column (no dashboard is stored with a menu
     ' type, so a search by one finds none); a search needs its example.
     <Fact>
@@ -53,7 +53,7 @@ Public Class EbookEngineTests
         Assert.ThrowsAny(Of Exception)(Function() DataLayer.CLS_EFCONF20.FindBy(Nothing))
     End Sub
 
-    ' Job 16: notes on a document's fields are stored with their new id, found by book and document, changed, and a
+    ' Job: notes on a document's fields are stored with their new id, found by book and document, changed, and a
     ' note that does not exist is not changed.
     <Fact>
     Public Sub FieldNotesAreStoredFoundAndChanged()
@@ -74,7 +74,7 @@ Public Class EbookEngineTests
         Assert.Equal(0, New CLS_FIELDNOTES With {.Id = 999, .Note = "x"}.Save())
     End Sub
 
-    ' Job 21: an audit-log row is stored and read back by its id with the columns the insert wrote; an unknown id
+    ' Job: an audit-log row is stored and read back by its id with the columns the insert wrote; an unknown id
     ' reads nothing.
     <Fact>
     Public Sub AuditLogRowIsReadBackById()
@@ -90,7 +90,7 @@ Public Class EbookEngineTests
         Assert.Null(DataLayer.CLS_Bitacora.GetEntityObject(Id + 100))
     End Sub
 
-    ' Job 22: project variables are stored with their text and found by name; a name no variable has finds nothing.
+    ' Job: project variables are stored with their text and found by name; a name no variable has finds nothing.
     <Fact>
     Public Sub ProjectVariableIsStoredAndFoundByName()
         ProjectDatabases.Prepare("pvar")
@@ -107,7 +107,7 @@ Public Class EbookEngineTests
         SqlHelper.ExecuteNonQuery(Sql, [GLOBAL].CONFIG.SystemConnectionString)
     End Sub
 
-    ' Job 20: a book listed in the CRM master list is a CRM list; its master book comes from TR_BOOK_CATALOG and the
+    ' Job: a book listed in the CRM master list is a CRM list; its master book comes from TR_BOOK_CATALOG and the
     ' master fields list gives its fields; a book not listed is no CRM list.
     <Fact>
     Public Sub CrmListIsFoundThroughTheMasterList()
@@ -121,7 +121,7 @@ Public Class EbookEngineTests
         Assert.Equal("RFC", DataLayer.CLS_CRM_LISTMASTERFIELDS.GetFieldsInfo(5).Rows(0)("Field_Name").ToString())
     End Sub
 
-    ' Job 17: the first ten values of a help over CL_LIBROS and over a book's own header table, whose rows are not
+    ' Job: the first ten values of a help over CL_LIBROS and over a book's own header table, whose rows are not
     ' deleted (a record deleted through CLS_Book_Document drops out); no help, no table. The book's last document
     ' number is the highest saved, 0 while it is empty.
     <Fact>
@@ -150,7 +150,7 @@ Public Class EbookEngineTests
         Assert.Null(Helps.GetTop10HelpTable(Nothing))
     End Sub
 
-    ' Job 19: the subsets book is installed like the other internal books; a subset is stored with its process and read
+    ' Job: the subsets book is installed like the other internal books; a subset is stored with its process and read
     ' back by its code and by its id; a subset must be given.
     <Fact>
     Public Sub SubsetIsStoredInItsInternalBook()
@@ -178,7 +178,7 @@ Public Class EbookEngineTests
         Assert.ThrowsAny(Of Exception)(Function() Subsets.Insert(Nothing))
     End Sub
 
-    ' Job 14: a virtual book fed from an Excel file is created with its template (Clave the key, Nombre a text), its
+    ' Job: a virtual book fed from an Excel file is created with its template (Clave the key, Nombre a text), its
     ' CL_LIBROS row marked virtual and its key column, which the book loads again, and its column map, found by its
     ' template; no book, no update.
     <Fact>
