@@ -198,7 +198,7 @@ Public Class CLS_TableStruct
                 task.AllowNull = True
                 task.IsIdentity = False
                 ' A column default applies only to rows inserted after the column exists. Rows
-                ' already in tblData when Nivel is added stay NULL, because the column allows
+                ' already in Data when Nivel is added stay NULL, because the column allows
                 ' NULL. This query gives those rows the default value 1, so old and new rows
                 ' agree. The same pairing of default and backfill is used for the columns below
                 ' that have both.
@@ -289,7 +289,7 @@ Public Class CLS_TableStruct
                 task.DefaultValue = String.Empty
                 task.AllowNull = True
                 task.IsIdentity = False
-                ' Formats to UPDATE tblData SET Expresion = N'' WHERE Expresion IS NULL. N'' is a
+                ' Formats to UPDATE Data SET Expresion = N'' WHERE Expresion IS NULL. N'' is a
                 ' Unicode empty string, so backfilled rows hold empty text rather than NULL. New
                 ' rows still get NULL, because the column has no default.
                 task.InitializeQuery = String.Format("UPDATE Data SET {0} = {1} WHERE {0} IS NULL", "Expresion", "N''")
@@ -610,7 +610,7 @@ Public Class CLS_TableStruct
                 ' the catch below reports it.
                 task("activeRecord") = False
 
-                ' The statement has no WHERE clause, so every existing row of tblDetData gets
+                ' The statement has no WHERE clause, so every existing row of DetData gets
                 ' activeRecord = 0 whenever this query runs, not only rows holding NULL.
                 task.InitializeQuery = "UPDATE DetData set activeRecord = 0 "
 
@@ -870,7 +870,7 @@ Public Class CLS_TableStruct
                 ' activeRecord in the schema table.
                 task("activeRecord") = False
 
-                ' With no WHERE clause, every row of tblHidro is set to activeRecord = 0 each time
+                ' With no WHERE clause, every row of Hidro is set to activeRecord = 0 each time
                 ' this runs.
                 task.InitializeQuery = "UPDATE Hidro set activeRecord = 0 "
 
@@ -972,7 +972,7 @@ Public Class CLS_TableStruct
                 ' table having an activeRecord column.
                 task("activeRecord") = False
 
-                ' Resets activeRecord to 0 on every row of tblCondiciones, since there is no WHERE
+                ' Resets activeRecord to 0 on every row of Condiciones, since there is no WHERE
                 ' clause.
                 task.InitializeQuery = "UPDATE Condiciones set activeRecord = 0 "
 

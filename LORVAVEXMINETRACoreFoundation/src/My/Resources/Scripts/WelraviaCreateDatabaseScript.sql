@@ -272,9 +272,8 @@ CREATE TABLE TBL_BITACORA_RESPALDOS (
     Archivo         nvarchar(500) NULL
 );
 
--- Welravia CLS_TableStruct: DetData, Hidro and Condiciones, which VerifyWelraviaDatabaseSchema verifies. Their structures
--- carry an initial query on tables of another name (tblDetData, tblHidro, tblCondiciones) that would run when the
--- structure created them, so the tables are made here and the structure finds them in place.
+-- Welravia CLS_TableStruct: DetData, Hidro and Condiciones, which VerifyWelraviaDatabaseSchema verifies. The tables are
+-- made here and the structure finds them in place.
 CREATE TABLE DetData (
     idProyecto numeric(18, 0) NOT NULL,
     idEscenario numeric(18, 0) NOT NULL,
