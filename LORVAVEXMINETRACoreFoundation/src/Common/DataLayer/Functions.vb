@@ -62,7 +62,8 @@ Namespace Common.DataLayer
                     cn = New SqlClient.SqlConnection(ConnectionString)
                     cn.Open()
                     Dim FromPart As String = SQLStatement.Substring(System.Text.RegularExpressions.Regex.Match(SQLStatement, "\bFROM\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Index + 4)
-                    If InStrRev(FromPart.ToUpper, "ORDER BY") > 0 Then FromPart = Left(FromPart, InStrRev(FromPart.ToUpper, "ORDER BY") - 1)
+                    Dim OrderPos As Integer = InStrRev(FromPart.ToUpper, "ORDER BY")
+                    If OrderPos > 0 Then FromPart = Left(FromPart, OrderPos - 1)
                     cmd = New SqlClient.SqlCommand("SELECT COUNT (*) FROM" & FromPart, cn)
                     ProgressMaximum = CInt(cmd.ExecuteScalar)
                     ProgressValue = 0
