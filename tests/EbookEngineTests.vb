@@ -202,4 +202,13 @@ Public Class EbookEngineTests
         Assert.ThrowsAny(Of Exception)(Function() CLS_BookVirtual.UpdateVirtualBook(0))
     End Sub
 
+    ' Job: a template filter's WHERE text takes a text field's value with its quotes doubled; the text type is the one
+    ' the filters book gives its own text fields.
+    <Fact>
+    Public Sub FilterTextDoublesTheQuotesOfATextValue()
+        Dim TextType As String = New InternalBooks.CLS_TemplateFilters().GetTemplateFieldStruct()(1).FieldType
+        Dim Client As New CLS_TemplateFilters_Detail With {.FieldName = "Cliente", .FieldBookType = TextType, .Operator = "=", .DefValue = "O'Brien"}
+        Assert.Contains("O''Brien", InternalBooks.CLS_TemplateFilters.GenerateFilterString(New List(Of CLS_TemplateFilters_Detail) From {Client}))
+    End Sub
+
 End Class

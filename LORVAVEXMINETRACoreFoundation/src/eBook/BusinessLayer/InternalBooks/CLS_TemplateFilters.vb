@@ -336,7 +336,7 @@ Namespace eBook.BusinessLayer.InternalBooks
                                                  Detail.FieldName &
                                                  IIf(UseBrackets, p.a(1344461336), String.Empty) &
                                                  p.a(1344507993) &
-                                                 IIf(Detail.Ask = False, Detail.DefValue, Detail.VariableName.Trim) &
+                                                 IIf(Detail.Ask = False, sqlEscape(Detail.DefValue), Detail.VariableName.Trim) &
                                                  p.a(1344507944)
                                     Else
                                         filterstring = IIf(UseBrackets, p.a(1344507969), String.Empty) &
@@ -344,7 +344,7 @@ Namespace eBook.BusinessLayer.InternalBooks
                                                  IIf(UseBrackets, p.a(1344507937), p.a(1344479266)) &
                                                  Detail.Operator &
                                                  p.a(1344507966) &
-                                                 IIf(Detail.Ask = False, Detail.DefValue, Detail.VariableName.Trim) &
+                                                 IIf(Detail.Ask = False, sqlEscape(Detail.DefValue), Detail.VariableName.Trim) &
                                                  p.a(1344458172)
                                     End If
                                 Else
