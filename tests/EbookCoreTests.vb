@@ -244,7 +244,7 @@ Public Class EbookCoreTests
         Assert.Equal(1, EvreraProjectTests.CerrandoAvisos(Sub() Call New CLS_PLANTILLA().deletelog()))
     End Sub
 
-    ' Job: a file is attached to a record and read back with its data, by section and by Id.
+    ' Job: a file is attached to a record and read back with its data, by section and by Id; saved again under its Id, it is replaced.
     <Fact>
     Public Sub AttachedFileIsReadBackBySectionAndId()
         Dim ConnectionString As String = NewEbookDatabase()
@@ -258,6 +258,9 @@ Public Class EbookCoreTests
         Assert.Equal(Data, Found.FileData)
         Assert.Equal(Data, Files.GetFileData(Id))
         Assert.Null(Files.GetFileAttach(Id, False).FileData)
+        Dim Signed As Byte() = System.Text.Encoding.UTF8.GetBytes("contrato firmado por O'Brien")
+        Assert.Equal(Id, Files.Save(New CLS_FileAttachInfo With {.Id = Id, .FileName = "firmado.pdf", .FileData = Signed, .ContentType = "application/pdf", .ProgramSec = "VENTAS", .IdSec = 12}))
+        Assert.Equal(Signed, Files.GetFileData(Id))
     End Sub
 
     ' A file is attached to each of two fields of a record through CLS_FileFieldAttachmentBAL, read back by its key and

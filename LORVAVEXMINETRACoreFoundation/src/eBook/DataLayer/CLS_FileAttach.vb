@@ -93,7 +93,7 @@ Namespace eBOOK.DataLayer
                     .CommandType = CommandType.Text
                     ' Every column is overwritten, FileData included, so the info must carry the
                     ' full content, such as one loaded with IncludeFile = True.
-                    .CommandText = String.Format("UPDATE FileAttach SET FileName = @FileName, FileSize = @FileSize,FileData = @FileData, ContentType = @ContentType,ProgramSec = @ProgramSec,IdSec = @IdSec  WHERE Id = {0} SELECT @@IDENTITY", FileAttachInfo.Id)
+                    .CommandText = String.Format("UPDATE FileAttach SET FileName = @FileName, FileSize = @FileSize,FileData = @FileData, ContentType = @ContentType,ProgramSec = @ProgramSec,IdSec = @IdSec  WHERE Id = {0} SELECT Id FROM FileAttach WHERE Id = {0}", FileAttachInfo.Id)
 
                     .Parameters.Add(New SqlParameter("@FileName", SqlDbType.NVarChar, 255, "FileName"))
                     .Parameters.Add(New SqlParameter("@FileSize", SqlDbType.Real, 4, "FileSize"))
