@@ -220,19 +220,30 @@ Public Class EbookBooksTests
     End Sub
 
     ' Policies and accounts: project variables (the policy series SINF/POLIZAS/SERIE) are saved, found by program,
-    ' section and name and read back by Id; a variable without a name is refused; the accounting systems and the policy
-    ' capture configurations are listed and read back.
+    ' section and name and read back by Id (also read and deleted through their own connection without a global
+    ' configuration); a variable without a name is refused; the accounting systems and the policy capture
+    ' configurations are listed and read back.
     <Fact>
     Public Sub ProjectVariablesAndAccountingSystemsAreSavedAndReadBack()
         InstalledBooks()
         Dim Variables As New CLS_ProjectVariableBAL
         Dim Id As Integer = Variables.Save(New CLS_ProjectVariableInfo With {.ProgramName = "SINF", .SectionName = "POLIZAS", .VariableName = "SERIE", .TextoValue = "PD-O'B", .NumeroValue = 12})
-        Variables.Save(New CLS_ProjectVariableInfo With {.ProgramName = "SINF", .SectionName = "POLIZAS", .VariableName = "FOLIO", .NumeroValue = 7})
+        Dim Folio As Short = Variables.Save(New CLS_ProjectVariableInfo With {.ProgramName = "SINF", .SectionName = "POLIZAS", .VariableName = "FOLIO", .NumeroValue = 7})
         Dim Found As CLS_ProjectVariableInfo = Variables.GetProjectVariable("SINF", "POLIZAS", "SERIE")
         Assert.Equal(Id, Found.Id)
         Assert.Equal("PD-O'B", Variables.GetProjectVariable(Id).TextoValue)
         Assert.Equal(12.0, Variables.GetProjectVariable(Id).NumeroValue)
         Assert.Contains("nombre de la variable", Assert.ThrowsAny(Of Exception)(Function() Variables.Save(New CLS_ProjectVariableInfo With {.ProgramName = "SINF", .VariableName = Nothing})).Message)
+        ' Reads and deletes go through the variables' own connection, also without a global configuration.
+        [GLOBAL].CONFIG = Nothing
+        Try
+            Assert.Equal("PD-O'B", Variables.GetProjectVariable(Id).TextoValue)
+            Assert.Contains(Variables.GetAllProjectVariables(), Function(v) v.Id = Id)
+            Variables.Delete(Folio)
+            Assert.Null(Variables.GetProjectVariable(Folio))
+        Finally
+            [GLOBAL].CONFIG = InstalledConfig
+        End Try
 
         Dim Systems As New CLS_AccountingSystemBAL
         Dim SystemId As Integer = Systems.Save(New CLS_AccountingSystemInfo With {.Clave = "SC1", .Nombre = "Contabilidad general", .IdCatalogoCuentas = 4})

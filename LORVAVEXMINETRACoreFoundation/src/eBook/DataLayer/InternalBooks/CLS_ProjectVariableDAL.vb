@@ -169,11 +169,11 @@ Public Class CLS_ProjectVariableDAL
         Public Function GetAllProjectVariables() As List(Of CLS_ProjectVariableInfo)
             Try
                 Dim TS_ProjectVariables As DataTable
-                ' This method reads through [GLOBAL].CONFIG.SystemConnectionString directly, not
-                ' the ConnectionString property. The lookup by names uses the property instead.
-                Dim TableName As String = DataLayer.Functions.GetHeaderTableName(BookName, [GLOBAL].CONFIG.SystemConnectionString)
+                ' Reads through the ConnectionString property, the connection Insert and Update
+                ' write with.
+                Dim TableName As String = DataLayer.Functions.GetHeaderTableName(BookName, ConnectionString)
                 Dim SQL As String = "SELECT * FROM " & TableName
-                TS_ProjectVariables = SqlHelper.ExecuteDatatable(SQL, [GLOBAL].CONFIG.SystemConnectionString)
+                TS_ProjectVariables = SqlHelper.ExecuteDatatable(SQL, ConnectionString)
 
                 If (TS_ProjectVariables IsNot Nothing AndAlso TS_ProjectVariables.Rows.Count > 0) Then
                     Dim ListProjectVariables As New List(Of CLS_ProjectVariableInfo)
@@ -203,10 +203,10 @@ Public Class CLS_ProjectVariableDAL
         Public Function GetProjectVariable(Id As Short) As CLS_ProjectVariableInfo
             Try
                 Dim TS_ProjectVariables As DataTable
-                Dim TableName As String = DataLayer.Functions.GetHeaderTableName(BookName, [GLOBAL].CONFIG.SystemConnectionString)
+                Dim TableName As String = DataLayer.Functions.GetHeaderTableName(BookName, ConnectionString)
                 ' Id is a Short, so it is formatted into the SQL as a bare number with no quotes.
                 Dim SQL As String = String.Format("SELECT * FROM {0} Where {1} = {2}", TableName, CLS_ProjectVariableInfo.DBFieldName.Id, Id)
-                TS_ProjectVariables = SqlHelper.ExecuteDatatable(SQL, [GLOBAL].CONFIG.SystemConnectionString)
+                TS_ProjectVariables = SqlHelper.ExecuteDatatable(SQL, ConnectionString)
 
                 If (TS_ProjectVariables IsNot Nothing AndAlso TS_ProjectVariables.Rows.Count > 0) Then
 
@@ -269,11 +269,11 @@ Public Class CLS_ProjectVariableDAL
         Public Function DeleteProjectVariable(Id As Integer) As Boolean
             Try
 
-                Dim TableName As String = DataLayer.Functions.GetHeaderTableName(BookName, [GLOBAL].CONFIG.SystemConnectionString)
+                Dim TableName As String = DataLayer.Functions.GetHeaderTableName(BookName, ConnectionString)
                 ' Id is an Integer here but a Short in GetProjectVariable. It is formatted as a
                 ' bare number.
                 Dim SQL As String = String.Format("DELETE {0} Where {1} = {2}", TableName, CLS_ProjectVariableInfo.DBFieldName.Id, Id)
-                SqlHelper.ExecuteDatatable(SQL, [GLOBAL].CONFIG.SystemConnectionString)
+                SqlHelper.ExecuteDatatable(SQL, ConnectionString)
                 ' Returns True whenever no exception is raised, even if no row had this Id. Any
                 ' error is rethrown, so this method never returns False.
                 Return True
