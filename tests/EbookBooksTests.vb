@@ -346,8 +346,8 @@ Public Class EbookBooksTests
         Assert.Contains("ObjetoEntidad", Assert.ThrowsAny(Of Exception)(Function() Layouts.Insert(Nothing)).Message)
     End Sub
 
-    ' Contact directory: two directories are saved, found by code and read back by Id; a second one with a code already
-    ' taken is refused.
+    ' Contact directory: two directories are saved, found by code and read back by Id, and the help lists the public one;
+    ' a second one with a code already taken is refused.
     <Fact>
     Public Sub ContactDirectoriesAreSavedFoundAndReadBack()
         InstalledBooks()
@@ -360,6 +360,7 @@ Public Class EbookBooksTests
         Assert.Equal("Proveedores de O'Brien", Read.Name)
         Assert.True(Read.IsPublic)
         Assert.Equal(5, Directories.GetDirectoryConfig("CLI").BookId)
+        Assert.Equal({"PROV"}, Directories.GetSimpleHelpTable().Rows.Cast(Of DataRow).Select(Function(r) r("Codigo").ToString().Trim()))
         Assert.Contains("Ya existe", Assert.ThrowsAny(Of Exception)(Function() Directories.Save(
             New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ContactDirectoryConfigInfo With {.Code = "PROV", .Name = "Otro", .BookId = 4})).Message)
     End Sub

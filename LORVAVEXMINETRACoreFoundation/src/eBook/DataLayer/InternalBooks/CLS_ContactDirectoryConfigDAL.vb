@@ -181,7 +181,7 @@ Public Class CLS_ContactDirectoryConfigDAL
         Dim Libro As New CLS_MAESTRA
         Libro.ConnectionString = ConnectionString
         Dim Tabla As String = Libro.GetHeaderTableName(BookName)
-        Dim Query As String = String.Format("SELECT {0},{1},{2} FROM {3} WHERE {4}={5}", "CVE_ENC", "Codigo", "Nombre", Tabla, "Libro_Id", "ES_Publico")
+        Dim Query As String = String.Format("SELECT {0},{1},{2} FROM {3} WHERE {4}={5}", "CVE_ENC", "Codigo", "Nombre", Tabla, "ES_Publico", 1)
         Dim DT As DataTable = SqlHelper.ExecuteDatatable(Query, ConnectionString)
 
         Return DT
