@@ -468,6 +468,16 @@ Public Class EbookBooksTests
         Assert.Contains("vacío", Assert.ThrowsAny(Of Exception)(Function() Clients.Save(Nothing)).Message)
     End Sub
 
+    ' Countries: on the installed countries book, still without countries, a search by name or by nothing finds none.
+    <Fact>
+    Public Sub CountrySearchOnTheCountriesBookFindsNoneWhenEmpty()
+        InstalledDefaultBook(Function() New LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.DefaultBooks.Country().GetBookStructure("CRM"))
+        Dim Countries As Func(Of String, Object) = Function(Name) LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.DefaultBooks.Country.FindBy(
+            New LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.DefaultBooks.Country With {.Name04 = Name})
+        Assert.Null(Countries("México"))
+        Assert.Null(Countries(String.Empty))
+    End Sub
+
     ' Suppliers: two suppliers are saved, found by RFC and read back by Id.
     <Fact>
     Public Sub SuppliersAreSavedFoundAndReadBack()

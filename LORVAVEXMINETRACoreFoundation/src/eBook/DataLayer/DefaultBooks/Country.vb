@@ -15,8 +15,8 @@ Namespace eBOOK.DataLayer.DefaultBooks
         Protected m_Id As Integer
 
         ''' <summary>
-        ''' Used unquoted as a column name in every query and insert. It is Shared and writable, so
-        ''' changing it affects all instances.
+        ''' Used as a column name in every query and insert (in brackets in FindBy, as it holds a
+        ''' space). It is Shared and writable, so changing it affects all instances.
         ''' </summary>
         Public Shared NameField As String = "Nombre país"
 
@@ -281,7 +281,7 @@ Namespace eBOOK.DataLayer.DefaultBooks
                                 append.Append(" AND ")
                             End If
 
-                            append.AppendFormat("  {0} = '{1}'", NameField, search.Name04.Replace("'", "''"))
+                            append.AppendFormat("  [{0}] = '{1}'", NameField, search.Name04.Replace("'", "''"))
                         End If
 
                         search = Nothing
@@ -296,7 +296,7 @@ Namespace eBOOK.DataLayer.DefaultBooks
                             append.Append(" 1 = 1")
                         End If
 
-                        Dim query As String = String.Format("SELECT * FROM {0} WHERE {1} ORDER BY {2}", tableName, append.ToString, NameField)
+                        Dim query As String = String.Format("SELECT * FROM {0} WHERE {1} ORDER BY [{2}]", tableName, append.ToString, NameField)
 
                         Dim table As System.Data.DataTable = Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteDatatable(query, Global.LORVAVEX.EVRERA.[GLOBAL].CONFIG.SystemConnectionString)
 
