@@ -17,7 +17,7 @@ Imports LORVAVEX.MINETRA.CoreFoundation.eBook
 Namespace CHK_NET.DataLayer
 Public Class CLS_Project
 	''' <summary>
-	''' Creates the database from the server's default connection, waits until it can be opened,
+	''' Creates the database from the server's default connection, waits until it can be opened (three tries, a second apart),
 	''' then runs InitialScript in it. An empty or Nothing script skips that last step.
 	''' </summary>
 	Public Function CreateProjectDatabase(ByVal Server As String, ByVal Database As String, ByVal UserName As String, ByVal Password As String, ByVal InitialScript As String) As Boolean
@@ -55,8 +55,9 @@ Public Class CLS_Project
 			End If
 
 			' Polls until the new database accepts a connection, so the initial script never runs
-			' against a database that is not yet reachable. The loop exits only after an Open
-			' succeeds; failed attempts are swallowed and retried at once.
+			' against a database that is not yet reachable. A failed attempt is retried a second
+			' later; the third failure is raised and the creation reports False.
+			Dim Tries As Integer
 			Do
                 Try
                     ConMaster.Open()
@@ -64,6 +65,9 @@ Public Class CLS_Project
                     Exit Do
                 Catch ex As Exception
                     ConMaster.Close()
+                    Tries += 1
+                    If Tries >= 3 Then Throw
+                    System.Threading.Thread.Sleep(1000)
                 Finally
 					If ConMaster.State = ConnectionState.Open Then ConMaster.Close()
                 End Try
@@ -117,6 +121,7 @@ Public Class CLS_Project
 
             ConMaster.ConnectionString = String.Format("Initial Catalog={0};Data Source={1};Integrated Security=True;asynchronous processing=True", Database, Server)
 
+            Dim Tries As Integer
             Do
                 Try
                     ConMaster.Open()
@@ -124,6 +129,9 @@ Public Class CLS_Project
                     Exit Do
                 Catch ex As Exception
                     ConMaster.Close()
+                    Tries += 1
+                    If Tries >= 3 Then Throw
+                    System.Threading.Thread.Sleep(1000)
                 Finally
                     If ConMaster.State = ConnectionState.Open Then ConMaster.Close()
                 End Try
