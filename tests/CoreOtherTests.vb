@@ -112,6 +112,14 @@ Public Class CoreOtherTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub HotelCompanyFrameSendsOtro19AndOtro20UnderTheirOwnFieldIds()
+        Dim Company As New CRM.EntityObjects.CLS_HotelCompanyInfo With {.CveCia = "C1", .NomCia = "Hotel", .Otro19 = "AB", .Otro20 = "CD"}
+        Dim Chain As String = CRM.BusinessLayer.CLS_HotelCompanyBAL.GetTabEstChain(Company)
+        Assert.Contains("210{0}3003{0}\OriEmp{0}C{0}1{0}\OriEmp{0}OriEmp{0}0" & Chr(17) & "AB", Chain)
+        Assert.Contains("210{0}3004{0}\OriEmp{0}C{0}1{0}\OriEmp{0}OriEmp{0}0" & Chr(17) & "CD", Chain)
+    End Sub
+
 End Class
 
 ''' <summary>

@@ -30,7 +30,7 @@ Namespace CRM.BusinessLayer
                         SbTabEst.Append(String.Format("{1}{0}{2}{0}", Chr(17), "210{0}3003{0}\OriEmp{0}C{0}1{0}\OriEmp{0}OriEmp{0}0", .Otro19))
                     End If
                     If Not String.IsNullOrEmpty(.Otro20) Then
-                        SbTabEst.Append(String.Format("{1}{0}{2}{0}", Chr(17), "210{0}3003{0}\OriEmp{0}C{0}1{0}\OriEmp{0}OriEmp{0}0", .Otro20))
+                        SbTabEst.Append(String.Format("{1}{0}{2}{0}", Chr(17), "210{0}3004{0}\OriEmp{0}C{0}1{0}\OriEmp{0}OriEmp{0}0", .Otro20))
                     End If
                     SbTabEst.Append(Chr(20))
                     ' The CRC covers the header and all fields. The body's closing Chr(20) is
