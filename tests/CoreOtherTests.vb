@@ -120,6 +120,14 @@ Public Class CoreOtherTests
         Assert.Contains("210{0}3004{0}\OriEmp{0}C{0}1{0}\OriEmp{0}OriEmp{0}0" & Chr(17) & "CD", Chain)
     End Sub
 
+    <Fact>
+    Public Sub CampusBookTemplateGivesEachFieldItsOwnName()
+        For Each Fields As eBook.BusinessLayer.CLS_Template_Field_Collection In {eBook.BusinessLayer.CLS_RH_CAT_CAMPUS.GetTemplateFieldStruct()}
+            Dim Names As List(Of String) = Fields.Cast(Of eBook.BusinessLayer.CLS_Template_Fields).Select(Function(f) f.FieldName).ToList()
+            Assert.Equal(Names.Count, Names.Distinct(StringComparer.OrdinalIgnoreCase).Count())
+        Next
+    End Sub
+
 End Class
 
 ''' <summary>

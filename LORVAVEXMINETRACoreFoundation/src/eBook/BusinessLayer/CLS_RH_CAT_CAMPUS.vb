@@ -49,7 +49,7 @@ Namespace eBook.BusinessLayer
         tmpField.Coord_X = 5
         tmpField.Coord_Y = 5
         tmpField.Description = "Descripcion"
-        tmpField.FieldName = "Descripcion"
+        tmpField.FieldName = "Campus"
         tmpField.FieldType = 1
         tmpField.isMandatory = True
         tmpField.Length = 50
