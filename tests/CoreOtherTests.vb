@@ -121,8 +121,8 @@ Public Class CoreOtherTests
     End Sub
 
     <Fact>
-    Public Sub CampusBookTemplateGivesEachFieldItsOwnName()
-        For Each Fields As eBook.BusinessLayer.CLS_Template_Field_Collection In {eBook.BusinessLayer.CLS_RH_CAT_CAMPUS.GetTemplateFieldStruct()}
+    Public Sub CampusAndTeacherBookTemplatesGiveEachFieldItsOwnName()
+        For Each Fields As eBook.BusinessLayer.CLS_Template_Field_Collection In {eBook.BusinessLayer.CLS_RH_CAT_CAMPUS.GetTemplateFieldStruct(), eBook.BusinessLayer.CLS_RH_Profesor.GetTemplateFieldStruct()}
             Dim Names As List(Of String) = Fields.Cast(Of eBook.BusinessLayer.CLS_Template_Fields).Select(Function(f) f.FieldName).ToList()
             Assert.Equal(Names.Count, Names.Distinct(StringComparer.OrdinalIgnoreCase).Count())
         Next

@@ -57,8 +57,8 @@ Namespace eBook.BusinessLayer
                     .Coord_X = 5
                     .Coord_Y = 25
                     .Description = "Observaciones"
-                    ' The key is CAB_Observaciones, distinct from the CB_Observaciones keys used
-                    ' later in this layout.
+                    ' The key is CAB_Observaciones, distinct from the CB_Observaciones and
+                    ' CB_Observaciones2 keys used later in this layout.
                     .FieldName = "CAB_Observaciones"
                     .FieldType = CLS_Template_Fields.FIELD_TYPE_TEXT
                     .isMandatory = False
@@ -422,7 +422,7 @@ Namespace eBook.BusinessLayer
                     .Coord_X = 600
                     .Coord_Y = 65
                     .Description = "Observaciones"
-                    .FieldName = "CB_Observaciones"
+                    .FieldName = "CB_Observaciones2"
                     .FieldType = CLS_Template_Fields.FIELD_TYPE_TEXT
                     .isMandatory = False
                     .Length = 250
