@@ -98,6 +98,18 @@ Public Class EvreraProjectTests
         Assert.Equal(Format(Fuera, "00") & ":30", SqlHelper.ExecuteScalar("SELECT HORAFIN FROM USUARIO WHERE LOGIN = 'fuera'", [GLOBAL].CONFIG.CONN_STRING_PASS))
     End Sub
 
+    ' Job: deleting a user removes his row and his group links along with his boss links and permissions.
+    <Fact>
+    Public Sub DeletingAUserRemovesHisRowAndHisGroups()
+        ProjectDatabases.Prepare("baja")
+        [GLOBAL].gUsuario = New CLS_USUARIO()
+        Alta("baja", True, 0, 23, 59)
+        Dim Usuario As CLS_USUARIO = CLS_USUARIO.GetUsuaurioByLogin_("baja")
+        Usuario.DeleteUser()
+        Assert.Equal(0, CInt(SqlHelper.ExecuteScalar("SELECT COUNT(*) FROM USUARIO WHERE LOGIN = 'baja'", [GLOBAL].CONFIG.CONN_STRING_PASS)))
+        Assert.Equal(0, CInt(SqlHelper.ExecuteScalar("SELECT COUNT(*) FROM GRUPO_USER WHERE ID_USUARIO = " & Usuario.ID, [GLOBAL].CONFIG.CONN_STRING_PASS)))
+    End Sub
+
     ' Job: updating a position or a group rewrites the permissions of that position or group; the others keep theirs.
     <Fact>
     Public Sub UpdatingAPositionOrAGroupRewritesItsOwnPermissions()

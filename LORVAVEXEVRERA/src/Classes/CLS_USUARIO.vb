@@ -293,7 +293,9 @@ Namespace Classes
         Dim Eliminado As Integer
 
         Try
-            sql = "DELETE FROM USUARIO_JEFE WHERE ID_USUARIO= " & m_ID.ToString & " OR ID_JEFE= " & m_ID.ToString & ""
+            sql = "DELETE FROM USUARIO_JEFE WHERE ID_USUARIO= " & m_ID.ToString & " OR ID_JEFE= " & m_ID.ToString & "; " &
+                  "DELETE FROM GRUPO_USER WHERE ID_USUARIO=" & m_ID.ToString & "; " &
+                  "DELETE FROM USUARIO WHERE ID=" & m_ID.ToString
             Eliminado = SqlHelper.ExecuteNonQuery(sql, CONFIG.CONN_STRING_PASS)
             m_PERMISOS.DeleteByUser(m_ID)
             Return Eliminado
