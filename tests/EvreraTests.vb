@@ -205,6 +205,34 @@ Public Class EvreraTests
         Assert.Equal({"Uno", "Dos"}, sheet.Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()).ToArray())
     End Sub
 
+    ' Job: a catalogue's CSV file is read into the columns its variable defines, and the file is left as it was.
+    <Fact>
+    Public Sub Csv69IsReadWithoutRewritingTheFile()
+        Dim ds As New DataSet
+        Dim variables As DataTable = ds.Tables.Add("tm_variables")
+        variables.Columns.Add("NOMBRE_IC")
+        variables.Columns.Add("ID_VARIABLE")
+        variables.Rows.Add("Municipios", "7")
+        Dim combos As DataTable = ds.Tables.Add("tm_combo")
+        combos.Columns.Add("ID_COMBO")
+        combos.Columns.Add("ID_TABLA")
+        combos.Rows.Add("7", "7")
+        Dim base As DataTable = ds.Tables.Add("t69_base")
+        base.Columns.Add("ID_TABLA")
+        base.Columns.Add("ORDEN", GetType(Integer))
+        base.Columns.Add("ID_PADRE")
+        base.Columns.Add("GLOSA")
+        base.Rows.Add("7", 1, "0", "Clave")
+        base.Rows.Add("7", 2, "0", "Nombre")
+        Dim file As String = Path.Combine(NewTempFolder(), "municipios.csv")
+        Dim text As String = "cod_subir_nivel|glosa_subir_nivel" & vbCrLf & "001|Ciudad de Mexico (CDMX)" & vbCrLf
+        System.IO.File.WriteAllText(file, text)
+
+        Dim table As DataTable = CLS_Excel.GetCSVFile69New(file, ds, "Municipios", "Municipio")
+        Assert.Equal({"001", "CiudaddeMexicoCDMX"}, table.Rows(0).ItemArray.Select(Function(v) v.ToString()).ToArray())
+        Assert.Equal(text, System.IO.File.ReadAllText(file))
+    End Sub
+
     <Fact>
     Public Sub LookupDialogsShowTheColumnsTheyAreGiven()
         Dim table As New DataTable("Clientes")

@@ -705,14 +705,13 @@ Namespace BusinessLayer
                 reader = New StreamReader(CSVFilePath, System.Text.Encoding.Default)
                 Dim strPZ As String = reader.ReadToEnd
                 ' Every whitespace character except line breaks, and every parenthesis, is
-                ' removed. The result is then written back over the input file, so the file on
-                ' disk changes before it is read again below.
+                ' removed. The result is read again below from memory, so the input file on
+                ' disk keeps its content.
                 Dim str = Regex.Replace(strPZ, "([(\t\f\v)]|[^\S\r\n])+", String.Empty)
                 reader.Close()
                 reader.Dispose()
-                IO.File.WriteAllText(CSVFilePath, str, System.Text.Encoding.Default)
 
-                reader = New StreamReader(CSVFilePath, System.Text.Encoding.Default)
+                reader = New StreamReader(New MemoryStream(System.Text.Encoding.Default.GetBytes(str)), System.Text.Encoding.Default)
                 Dim text_rango As Boolean = False
                 ' Lines are skipped until one contains the lowercase text glosa_subir_nivel, and
                 ' the match is case-sensitive. If no line has it, ReadLine returns Nothing at end
