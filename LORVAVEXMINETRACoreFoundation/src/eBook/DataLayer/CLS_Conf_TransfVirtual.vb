@@ -170,6 +170,8 @@ Namespace eBOOK.DataLayer
                 sb.Append(Funciones.sqlEscape(CStr(Puerto)))
                 sb.Append("',[ProveedorBD]='")
                 sb.Append(Funciones.sqlEscape(CStr(ProveedorBD)))
+                sb.Append("' WHERE [UserID]=")
+                sb.Append(UId)
                 sb.Append(";"c)
                 script = sb.ToString()
             Catch ex As Exception
