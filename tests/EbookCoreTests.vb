@@ -355,11 +355,12 @@ Public Class EbookCoreTests
         Return Constructor.Invoke(Constructor.GetParameters().Select(Function(p) CoreArgumentFor(p.ParameterType)).ToArray())
     End Function
 
-    ' Job: a virtual book's key-column setting is loaded by its book, changed and saved again; the other book's setting stays.
+    ' Job: a virtual book's key-column setting is loaded by its book, changed and saved again, keeping its database provider;
+    ' the other book's setting stays.
     <Fact>
     Public Sub VirtualKeyColumnSettingIsSavedAgainInItsOwnRow()
         NewEbookDatabase()
-        Dim Clients As New CLS_Conf_TransfVirtual With {.UCve_bloq = 7, .UKeyCol = "Clave", .UTable = "Clientes", .UseFile = 1, .FileName = "clientes.xlsx", .WorkSheet = "Hoja1"}
+        Dim Clients As New CLS_Conf_TransfVirtual With {.UCve_bloq = 7, .UKeyCol = "Clave", .UTable = "Clientes", .UseFile = 1, .FileName = "clientes.xlsx", .WorkSheet = "Hoja1", .ProveedorBD = 1}
         Clients.Insert()
         Dim Suppliers As New CLS_Conf_TransfVirtual With {.UCve_bloq = 8, .UKeyCol = "Clave", .UTable = "Proveedores", .UseFile = 1, .FileName = "proveedores.xlsx", .WorkSheet = "Hoja1"}
         Suppliers.Insert()
@@ -367,6 +368,7 @@ Public Class EbookCoreTests
         Loaded.UTable = "Clientes 2024"
         Loaded.Update()
         Assert.Equal("Clientes 2024", CLS_Conf_TransfVirtual.getObjectFromBookId(7).UTable)
+        Assert.Equal(1, CLS_Conf_TransfVirtual.getObjectFromBookId(7).ProveedorBD)
         Assert.Equal("Proveedores", CLS_Conf_TransfVirtual.getObjectFromBookId(8).UTable)
     End Sub
 

@@ -297,7 +297,7 @@ Namespace eBOOK.DataLayer
                     If proveedorBDIsNull Then
                         ProveedorBD = 0
                     Else
-                        ProveedorBD = CInt(Service_Name = dtConf.Rows(0)("ProveedorBD").ToString())
+                        ProveedorBD = CInt(dtConf.Rows(0)("ProveedorBD").ToString())
                     End If
 
                 End If
