@@ -355,16 +355,17 @@ Public Class EbookCoreTests
         Return Constructor.Invoke(Constructor.GetParameters().Select(Function(p) CoreArgumentFor(p.ParameterType)).ToArray())
     End Function
 
-    ' Job: a virtual book's key-column setting is loaded by its book, changed and saved again, keeping its database provider;
-    ' the other book's setting stays.
+    ' Job: a virtual book's key-column setting is saved under its new Id, loaded by its book, changed and saved again, keeping
+    ' its database provider; the other book's setting stays.
     <Fact>
     Public Sub VirtualKeyColumnSettingIsSavedAgainInItsOwnRow()
         NewEbookDatabase()
         Dim Clients As New CLS_Conf_TransfVirtual With {.UCve_bloq = 7, .UKeyCol = "Clave", .UTable = "Clientes", .UseFile = 1, .FileName = "clientes.xlsx", .WorkSheet = "Hoja1", .ProveedorBD = 1}
-        Clients.Insert()
+        Dim Id As Integer = Clients.Insert()
         Dim Suppliers As New CLS_Conf_TransfVirtual With {.UCve_bloq = 8, .UKeyCol = "Clave", .UTable = "Proveedores", .UseFile = 1, .FileName = "proveedores.xlsx", .WorkSheet = "Hoja1"}
         Suppliers.Insert()
         Dim Loaded As CLS_Conf_TransfVirtual = CLS_Conf_TransfVirtual.getObjectFromBookId(7)
+        Assert.Equal(Id, Loaded.UId)
         Loaded.UTable = "Clientes 2024"
         Loaded.Update()
         Assert.Equal("Clientes 2024", CLS_Conf_TransfVirtual.getObjectFromBookId(7).UTable)

@@ -110,13 +110,13 @@ Namespace eBOOK.DataLayer
         End Function
 
         ''' <summary>
-        ''' Returns the scalar from the INSERT as the new id, or -1 on any failure. A rethrow from
+        ''' Returns the new row's Id, read with SCOPE_IDENTITY after the INSERT, or -1 on any failure. A rethrow from
         ''' GetInsertScript is caught here too, so script errors also end as -1 and only reach the
         ''' console.
         ''' </summary>
         Public Function Insert() As Integer
             Try
-                Dim sql As String = GetInsertScript()
+                Dim sql As String = GetInsertScript() & "; SELECT CAST(SCOPE_IDENTITY() AS INT)"
                 Dim newId As Integer = SqlHelper.ExecuteScalar(sql, CONFIG.SystemConnectionString)
                 Return newId
             Catch ex As Exception
