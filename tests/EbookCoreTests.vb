@@ -263,6 +263,24 @@ Public Class EbookCoreTests
         Assert.Equal(Signed, Files.GetFileData(Id))
     End Sub
 
+    ' Job: an attached file is found by its attach date, in the search and in its help, also where dates are written day first.
+    <Fact>
+    Public Sub AttachedFileIsFoundByItsAttachDate()
+        Dim ConnectionString As String = NewEbookDatabase()
+        Dim Files As New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.CLS_FileAttach With {.ConnectionString = ConnectionString}
+        Dim Data As Byte() = System.Text.Encoding.UTF8.GetBytes("factura")
+        Dim Id As Integer = Files.Save(New CLS_FileAttachInfo With {.FileName = "factura.pdf", .FileSize = Data.Length, .FileData = Data, .ContentType = "application/pdf", .ProgramSec = "VENTAS", .IdSec = 5})
+        Dim Attached As Date = Files.GetFileAttach(Id, False).AttachDate
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-MX")
+        Try
+            Assert.Equal(Id, Files.FindBy(New CLS_FileAttachInfo With {.AttachDate = Attached}, False).Single().Id)
+            Assert.Equal(Id, Files.SimpleHelpFindBy(New CLS_FileAttachInfo With {.AttachDate = Attached}).Single().Id)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+        End Try
+    End Sub
+
     ' A file is attached to each of two fields of a record through CLS_FileFieldAttachmentBAL, read back by its key and
     ' replaced by a new one; a file without content is refused.
     <Fact>

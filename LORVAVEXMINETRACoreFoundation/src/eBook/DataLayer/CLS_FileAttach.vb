@@ -354,11 +354,11 @@ Namespace eBOOK.DataLayer
                         ' condition goes in without AND.
                         Dim mHasCriteria As Boolean = mCriteria.Trim = String.Empty
                         If mHasCriteria Then
-                            ' Exact match, time part included. The date is written with the
-                            ' current culture's default date format.
-                            mCriteria += String.Format(" AttachDate = '{0}' ", AttachFile.AttachDate)
+                            ' Exact match, time part and milliseconds included. The date is written
+                            ' in ISO 8601 form, which the server reads the same under any culture.
+                            mCriteria += String.Format(Globalization.CultureInfo.InvariantCulture, " AttachDate = '{0:yyyy-MM-ddTHH:mm:ss.fff}' ", AttachFile.AttachDate)
                         Else
-                            mCriteria += String.Format(" AND AttachDate = '{0}' ", AttachFile.AttachDate)
+                            mCriteria += String.Format(Globalization.CultureInfo.InvariantCulture, " AND AttachDate = '{0:yyyy-MM-ddTHH:mm:ss.fff}' ", AttachFile.AttachDate)
                         End If
 
 
@@ -489,9 +489,9 @@ Namespace eBOOK.DataLayer
                     If mCompareAttachDate Then
                         Dim mHasCriteria As Boolean = mCriteria.Trim = String.Empty
                         If mHasCriteria Then
-                            mCriteria += String.Format(" AttachDate = '{0}' ", AttachFile.AttachDate)
+                            mCriteria += String.Format(Globalization.CultureInfo.InvariantCulture, " AttachDate = '{0:yyyy-MM-ddTHH:mm:ss.fff}' ", AttachFile.AttachDate)
                         Else
-                            mCriteria += String.Format(" AND AttachDate = '{0}' ", AttachFile.AttachDate)
+                            mCriteria += String.Format(Globalization.CultureInfo.InvariantCulture, " AND AttachDate = '{0:yyyy-MM-ddTHH:mm:ss.fff}' ", AttachFile.AttachDate)
                         End If
 
 
