@@ -533,6 +533,7 @@ Namespace eBook
         End Function
         'Main Function of the class: Used to get Book Information.
         Public Sub GetDatosBloque(ByVal CVE_BLOQ As Integer)
+            _CVE_BLOQ = CVE_BLOQ
             If _CVE_BLOQ > 0 Then
                 Try
                     Dim _dtDatos As DataTable = New DataTable
