@@ -478,6 +478,19 @@ Public Class EbookBooksTests
         Assert.Null(Countries(String.Empty))
     End Sub
 
+    ' Branches: on the installed branches book a branch is stored, read back by its Id and found by its city.
+    <Fact>
+    Public Sub BranchesAreSavedFoundAndReadBack()
+        InstalledDefaultBook(Function() New DefaultBooks.Sucursal().GetSucursalBookStructure("CRM"))
+        Dim Id As Integer = New LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.DefaultBooks.Sucursal With {.Nombre = "Centro O'Brien", .Calle = "Juárez", .Municipio = "Monterrey", .CP = 64000}.Insert()
+        Dim Read As New LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.DefaultBooks.Sucursal(Id)
+        Assert.Equal("Centro O'Brien", Read.Nombre)
+        Assert.Equal(64000, Read.CP)
+        Dim Found = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.DefaultBooks.Sucursal.FindBy(
+            New LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.DefaultBooks.Sucursal With {.Municipio = "Monterrey"})
+        Assert.Equal(Id, Assert.Single(Found).Id)
+    End Sub
+
     ' Suppliers: two suppliers are saved, found by RFC and read back by Id.
     <Fact>
     Public Sub SuppliersAreSavedFoundAndReadBack()

@@ -94,8 +94,8 @@ Namespace eBOOK.DataLayer.DefaultBooks
                 Dim TableName As String = GetHeaderTableName(BookName)
                 If Not String.IsNullOrEmpty(TableName) Then
                     ' Id is an Integer, so only digits reach the SQL. For example, 42 gives "WHERE
-                    ' H.NU_Id = 42".
-                    Dim Sql As String = String.Format("SELECT H.* FROM [{0}] AS H WHERE H.NU_Id = {1}", TableName, Id)
+                    ' H.CVE_ENC = 42", the book's key.
+                    Dim Sql As String = String.Format("SELECT H.* FROM [{0}] AS H WHERE H.CVE_ENC = {1}", TableName, Id)
                     Dim dtgeneric As DataTable = SQLDisconectedSchema.ExecuteDatatable(Sql, CONFIG.SystemConnectionString)
                     If dtgeneric IsNot Nothing AndAlso dtgeneric.Rows.Count > 0 Then
                         ' Only the first returned row is read.
@@ -114,7 +114,7 @@ Namespace eBOOK.DataLayer.DefaultBooks
         End Sub
 
         ''' <summary>
-        ''' The row must contain NU_Id and every column named by the shared fields. A missing column
+        ''' The row must contain CVE_ENC and every column named by the shared fields. A missing column
         ''' throws and is wrapped. ToString on a DBNull gives an empty string, so null text columns
         ''' load as "".
         ''' </summary>
@@ -125,10 +125,10 @@ Namespace eBOOK.DataLayer.DefaultBooks
                     Colonia = Row(DistrictField).ToString.Trim
                     Email = Row(EmailField).ToString.Trim
                     Fax = Row(FaxField).ToString.Trim
-                    ' Checked because assigning DBNull to an Integer throws. When NU_Id is null,
+                    ' Checked because assigning DBNull to an Integer throws. When CVE_ENC is null,
                     ' Id keeps its previous value.
-                    If Not IsDBNull(Row("NU_Id")) Then
-                        Id = Row("NU_Id")
+                    If Not IsDBNull(Row("CVE_ENC")) Then
+                        Id = Row("CVE_ENC")
                     End If
                     If Not IsDBNull(Row(PostalCodeField)) AndAlso Row(PostalCodeField).ToString.Trim <> String.Empty Then
                         CP = Row(PostalCodeField).ToString.Trim
@@ -159,8 +159,8 @@ Namespace eBOOK.DataLayer.DefaultBooks
 #Region "Data Insert"
 
         ''' <summary>
-        ''' Sends IdEstado, not Estado. RFC, Referencia and Pais are not written, and NU_Id is not
-        ''' sent. The return value is whatever InsertinBook returns.
+        ''' Sends IdEstado, not Estado. RFC, Referencia and Pais are not written, and the key CVE_ENC
+        ''' is not sent. The return value is whatever InsertinBook returns.
         ''' </summary>
         Public Function Insert() As Integer
             Try
@@ -201,8 +201,8 @@ Namespace eBOOK.DataLayer.DefaultBooks
             Dim ex As Exception
             Try
                 Dim FieldsList As New List(Of CLS_FieldValues)
-                ' Same field order as Insert, with NU_Id prepended.
-                FieldsList.Add(New CLS_FieldValues("NU_Id", Id, FieldType.Numero))
+                ' Same field order as Insert, with the key CVE_ENC prepended.
+                FieldsList.Add(New CLS_FieldValues("CVE_ENC", Id, FieldType.Numero))
                 FieldsList.Add(New CLS_FieldValues(StreetField, Calle, FieldType.Texto))
                 FieldsList.Add(New CLS_FieldValues(DistrictField, Colonia, FieldType.Texto))
                 FieldsList.Add(New CLS_FieldValues(PostalCodeField, CP, FieldType.Numero))
@@ -293,7 +293,7 @@ Namespace eBOOK.DataLayer.DefaultBooks
                             If strBuilder.ToString.Trim <> String.Empty Then
                                 strBuilder.Append(" AND ")
                             End If
-                            strBuilder.AppendFormat("(H.NU_Id = {0})", objsucursal.Id)
+                            strBuilder.AppendFormat("(H.CVE_ENC = {0})", objsucursal.Id)
                         End If
                         If aux.Localidad.Trim.ToUpper <> objsucursal.Localidad.Trim.ToUpper Then
                             If strBuilder.ToString.Trim <> String.Empty Then
@@ -360,9 +360,9 @@ Namespace eBOOK.DataLayer.DefaultBooks
                         If dtgeneric IsNot Nothing AndAlso dtgeneric.Rows.Count > 0 Then
                             Dim Lista As New List(Of Sucursal)
                             For Each Row As DataRow In dtgeneric.Rows
-                                ' Rows without an NU_Id are skipped, so the list can be shorter
+                                ' Rows without a CVE_ENC are skipped, so the list can be shorter
                                 ' than the row count.
-                                If Not IsDBNull(Row("NU_Id")) Then
+                                If Not IsDBNull(Row("CVE_ENC")) Then
                                     Lista.Add(New Sucursal(Row))
                                 End If
                             Next
