@@ -478,7 +478,8 @@ Public Class EbookBooksTests
         Assert.Null(Countries(String.Empty))
     End Sub
 
-    ' Branches: on the installed branches book a branch is stored, read back by its Id and found by its city.
+    ' Branches: on the installed branches book a branch is stored, read back by its Id and found by its city; a new
+    ' branch saved twice is stored once and updated.
     <Fact>
     Public Sub BranchesAreSavedFoundAndReadBack()
         InstalledDefaultBook(Function() New DefaultBooks.Sucursal().GetSucursalBookStructure("CRM"))
@@ -489,6 +490,15 @@ Public Class EbookBooksTests
         Dim Found = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.DefaultBooks.Sucursal.FindBy(
             New LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.DefaultBooks.Sucursal With {.Municipio = "Monterrey"})
         Assert.Equal(Id, Assert.Single(Found).Id)
+        ' A new branch saved twice is stored once: the first Save gives it the new record's Id, the second updates that record.
+        Dim Branch As New DefaultBooks.Sucursal With {.Nombre = "Norte", .Municipio = "Apodaca"}
+        Dim BranchId As Integer = Branch.Save()
+        Assert.Equal(BranchId, Branch.Id)
+        Branch.Telefono = "8181234567"
+        Branch.Save()
+        Found = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.DefaultBooks.Sucursal.FindBy(
+            New LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.DefaultBooks.Sucursal With {.Municipio = "Apodaca"})
+        Assert.Equal("8181234567", Assert.Single(Found).Telefono)
     End Sub
 
     ' Suppliers: two suppliers are saved, found by RFC and read back by Id.

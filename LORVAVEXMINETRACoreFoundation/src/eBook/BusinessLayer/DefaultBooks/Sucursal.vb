@@ -307,11 +307,12 @@ Namespace eBook.BusinessLayer.DefaultBooks
                     _Sucursal.RFC = Me.RFC
                     _Sucursal.Telefono = Me.Telefono
                     _Sucursal.Telefono2 = Me.Telefono2
-                    ' Id zero means the branch has not been stored yet, so it is inserted. Any
-                    ' other value updates the row with that Id. Save returns whatever Insert or
-                    ' Update returns.
+                    ' Id zero means the branch has not been stored yet, so it is inserted and takes
+                    ' the new record's Id, which a later Save updates. Any other value updates the
+                    ' row with that Id. Save returns whatever Insert or Update returns.
                     If Id = 0 Then
-                        Return _Sucursal.Insert
+                        Id = _Sucursal.Insert
+                        Return Id
 
                     Else
                         Return _Sucursal.Update
