@@ -1436,16 +1436,16 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 If BF Then
                     If IsDBNull(value) Then
                         ' A DBNull result means no row matched the filter, so numbering starts at
-                        ' "D0000001". Any other non-numeric value never reaches the formatting
+                        ' "00000001". Any other non-numeric value never reaches the formatting
                         ' below.
-                        Return "D0000001"
+                        Return "00000001"
                     Else
                         If IsNumeric(value) Then
-                            If CInt(value) + 1 < 10000 Then
+                            If CInt(value) + 1 < 100000000 Then
                                 ' Worked example: a last key of 41 gives 42, formatted with "D8"
                                 ' as "00000042". A code is produced here only while the next
-                                ' number stays below 10000, so the last one formatted is
-                                ' "00009999".
+                                ' number fits the eight digits, so the last one formatted is
+                                ' "99999999".
                                 Return (CInt(value) + 1).ToString("D8")
                             End If
                         End If
