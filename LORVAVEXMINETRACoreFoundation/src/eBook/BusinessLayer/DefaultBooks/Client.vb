@@ -1431,7 +1431,7 @@ Namespace eBook.BusinessLayer.DefaultBooks
                 ' Reads the last eID among rows with eEstatus = '0' through
                 ' CONFIG.SystemConnectionString. This is a Shared method, so the ConnectionString
                 ' set on an instance does not apply here.
-                value = SQLFunctions.GetLastAssignedKey("eClient", "eID", "Where eEstatus = '0'", CONFIG.SystemConnectionString)
+                value = SQLFunctions.GetLastAssignedKey("eClient", "eID", "eEstatus = '0'", CONFIG.SystemConnectionString)
                 Dim BF As Boolean = value IsNot Nothing
                 If BF Then
                     If IsDBNull(value) Then
