@@ -161,6 +161,23 @@ Public Class EbookBooksTests
         Assert.Equal(First, Read.Id)
     End Sub
 
+    ' Tree configuration: saving one adds the book's parent field, linked to a help on the book's own header table, also
+    ' for two books whose names begin with the same 20 characters. The configurations' own book has a hidden name and is
+    ' not installed, so Save stops after the parent field (README).
+    <Fact>
+    Public Sub TreeConfigurationLinksEachBooksParentFieldToAHelpOnItsOwnTable()
+        ProjectDatabases.Prepare("tree")
+        [GLOBAL].gUsuario = New CLS_USUARIO With {.Login = "admin", .Iniciales = "ADM"}
+        Dim Trees As New CLS_BookTreeStructCfg
+        For Each Name As String In {"CATALOGO_DE_CUENTAS_A", "CATALOGO_DE_CUENTAS_B"}
+            Dim Book As CLS_BookInfo = New CLS_Book().GetBook(UserBook(Name, {"Cuenta", "TEXTO"}, {"Nombre", "TEXTO"}))
+            Assert.ThrowsAny(Of Exception)(Function() Trees.Save(New CLS_BookTreeStructCfgInfo With {.BookId = Book.Id, .Code = "CTAS", .Title = "Cuentas",
+                .ParentFieldName = "CuentaPadre", .FieldCfg = New List(Of CLS_BookTreeStructFieldInfo) From {New CLS_BookTreeStructFieldInfo With {.FieldName = "Cuenta", .FieldDescription = "Cuenta"}}}))
+            Dim Parent As CLS_Template_Fields = CLS_Template_Fields.GetFields(Book.TemplateId).Single(Function(f) f.FieldName = "CuentaPadre")
+            Assert.Equal(Book.HeaderTableName, New CLS_HELP().GetHelp(Parent.HelpId).TableName)
+        Next
+    End Sub
+
     ' Signature history: a seen signature (with its cycle, book and step) and a cancelled one are saved without the dates
     ' they leave unset, listed by group and read back by Id; the seen one, cancelled and then no longer, reads back without
     ' a cancel date; a code that is not a number is refused.

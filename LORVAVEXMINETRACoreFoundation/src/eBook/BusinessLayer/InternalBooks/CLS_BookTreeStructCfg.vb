@@ -173,13 +173,14 @@ Namespace eBook.BusinessLayer.InternalBooks
                 Dim newBook = myBook.GetBook(TreeCfg.BookId)
                 ' Only the first 20 characters of the book name are used; a 30-character name
                 ' contributes its first 20. Books whose names agree in those 20 characters give
-                ' the same description and so find the same help table.
+                ' the same description, so the lookup also takes the book's header table.
                 Dim sTableCode As String = String.Format(p.a(1344482400), Mid(newBook.Name, 1, 20))
 
                 'Buscar si existe la tabla de ayuda asociada
                 Dim t As New CLS_HELP()
                 Dim tObj As New CLS_TabEstInfo()
                 tObj.Description = sTableCode
+                tObj.TableName = newBook.HeaderTableName
                 Dim tList = t.FindBy(tObj)
 
                 'Si no la tiene, entonces crear la tabla de ayuda 
@@ -190,8 +191,8 @@ Namespace eBook.BusinessLayer.InternalBooks
 
                 Else
 
-                    ' The lookup above is by Description. Code is set only when a new table is
-                    ' created.
+                    ' The lookup above is by Description and TableName. Code is set only when a
+                    ' new table is created.
                     tObj.Code = String.Format(p.a(1344428577), TreeCfg.BookId)
                     ' The help table has three columns. With five fields, only the first three are
                     ' shown; any further fields are left out.
@@ -208,7 +209,6 @@ Namespace eBook.BusinessLayer.InternalBooks
                     End If
 
                     tObj.Status = CLS_TabEstInfo.eStatus.Active
-                    tObj.TableName = newBook.HeaderTableName
 
                     ' The Id returned by Save (an insert, Id being 0) becomes the HelpId of the parent field.
                     Return t.Save(tObj)
