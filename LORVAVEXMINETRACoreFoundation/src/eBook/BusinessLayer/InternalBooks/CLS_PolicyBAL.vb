@@ -184,8 +184,8 @@ Namespace eBook.BusinessLayer.InternalBooks
         ''' Returns PreSerie (two year digits + two month digits) followed by the folio left-padded
         ''' to five digits, e.g. 2024, 3, folio 7 gives "2403" &amp; "00007" = 240300007.
         ''' </summary>
-        Public Function GetNextFolio_Serie_AnioMesProceso(ByVal AnioProceso As Integer, ByVal MesProceso As Integer, ByVal m_IdCapturaContable As Integer) As Integer
-            Dim SerieAndFolio As Integer = 0
+        Public Function GetNextFolio_Serie_AnioMesProceso(ByVal AnioProceso As Integer, ByVal MesProceso As Integer, ByVal m_IdCapturaContable As Integer) As Long
+            Dim SerieAndFolio As Long = 0
             Try
                 ' Mid converts the Integer to text and takes characters 3-4, so 2024 gives "24"; a
                 ' year under three digits gives an empty string.
@@ -223,10 +223,10 @@ Namespace eBook.BusinessLayer.InternalBooks
                     vl_MatriculaBAL.UpdateFol(vl_PreSerie)
                 End If
                 Dim vl_folio = vl_FolioAsig.ToString.Trim
-                ' PadLeft never truncates: from folio 100000 the string grows to ten digits and
-                ' CInt can raise OverflowException, e.g. "2403100000" exceeds Integer.MaxValue.
+                ' PadLeft never truncates: from folio 100000 the string grows to ten digits, e.g.
+                ' "2403100000", which is past Integer.MaxValue and so is read as a Long.
                 Dim vl_Serie_Folio_Str As String = (vl_PreSerie + vl_folio.PadLeft(5, "0"c))
-                SerieAndFolio = CInt(vl_Serie_Folio_Str)
+                SerieAndFolio = CLng(vl_Serie_Folio_Str)
 
                 Return SerieAndFolio
             Catch ex As Exception
