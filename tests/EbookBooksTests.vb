@@ -161,6 +161,13 @@ Public Class EbookBooksTests
         Assert.Equal(First, Read.Id)
     End Sub
 
+    ' Signer groups: the book's template gives each field its own place on the screen.
+    <Fact>
+    Public Sub SignerGroupTemplateGivesEachFieldItsOwnPlace()
+        Dim Places As List(Of String) = New CLS_GruposFirmantesBAL().GetTemplateFieldStruct().Cast(Of CLS_Template_Fields).Select(Function(f) f.Coord_X & "," & f.Coord_Y).ToList()
+        Assert.Equal(Places.Count, Places.Distinct().Count())
+    End Sub
+
     ' Tree configuration: saving one adds the book's parent field, linked to a help on the book's own header table, also
     ' for two books whose names begin with the same 20 characters. The configurations' own book has a hidden name and is
     ' not installed, so Save stops after the parent field (README).

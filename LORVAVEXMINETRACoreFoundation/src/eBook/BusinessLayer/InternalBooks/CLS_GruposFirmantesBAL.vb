@@ -162,7 +162,8 @@ Public Class CLS_GruposFirmantesBAL
         m_structField = New CLS_Template_Fields
         With m_structField
             .BaseField = CLS_GruposFirmantes.Template_Field.Ciclo
-            .Coord_X = 5
+            ' In a second column, beside Puesto, which holds X 5 on this row.
+            .Coord_X = 305
             .Coord_Y = 105
             .Description = CStr(p.a(1344528013))
             .FieldName = CStr(p.a(1344528029))
