@@ -374,6 +374,9 @@ Public Class CoreOtherDatabaseTests
         Assert.False(Permits.UserHasPermitionToProject("ALO", 2))
         Assert.True(Permits.UserHasPermitionToProject("OTRO", 2))
         Assert.Equal(2, Permits.GetProjectPermitionsDbMinetra("ALO").Count)
+        ' Project codes given as text are saved with their own value.
+        Permits.SaveProjectPermitions("ALO", New Hashtable From {{"2", True}})
+        Assert.True(Permits.UserHasPermitionToProject("ALO", 2))
     End Sub
 
     <Fact>

@@ -48,17 +48,17 @@ Public Class CLS_ProjectPermit
     End Function
 
     ''' <summary>
-    ''' Each key is converted to Integer by the loop. Each value is written as 1 when true and 0
+    ''' Each key is written as an Integer. Each value is written as 1 when true and 0
     ''' otherwise. All statements go to the server as one batch, and True is returned once it runs.
     ''' </summary>
     Public Function SaveProjectPermitions(Iniciales As String, ProjectPermitions As Hashtable) As Boolean
         Dim strSQL As New System.Text.StringBuilder
         Dim strIniciales As String = If(Iniciales, String.Empty).Replace("'", "''")
-        For Each Permiso As Integer In ProjectPermitions.Keys
-            strSQL.AppendLine(String.Format("Delete From PermisosPro Where cIniciales='{0}' And cPermiso='{1}';", strIniciales, Permiso))
-            strSQL.AppendLine(String.Format("UPDATE PermisosPro SET lPermiso={0} WHERE cIniciales='{1}' AND cPermiso='{2}';", IIf(ProjectPermitions(Permiso), 1, 0), strIniciales, Permiso))
+        For Each Permiso As Object In ProjectPermitions.Keys
+            strSQL.AppendLine(String.Format("Delete From PermisosPro Where cIniciales='{0}' And cPermiso='{1}';", strIniciales, CInt(Permiso)))
+            strSQL.AppendLine(String.Format("UPDATE PermisosPro SET lPermiso={0} WHERE cIniciales='{1}' AND cPermiso='{2}';", IIf(ProjectPermitions(Permiso), 1, 0), strIniciales, CInt(Permiso)))
             strSQL.AppendLine(String.Format(""))
-            strSQL.AppendLine(String.Format("INSERT INTO PermisosPro(cIniciales, cPermiso, lPermiso) VALUES('{0}', '{1}', {2});", strIniciales, Permiso, IIf(ProjectPermitions(Permiso), 1, 0)))
+            strSQL.AppendLine(String.Format("INSERT INTO PermisosPro(cIniciales, cPermiso, lPermiso) VALUES('{0}', '{1}', {2});", strIniciales, CInt(Permiso), IIf(ProjectPermitions(Permiso), 1, 0)))
         Next
         LORVAVEX.EVRERA.DataAccess.SqlHelper.ExecuteNonQuery(strSQL.ToString, Me.ConnectionString)
         Return True
