@@ -214,6 +214,13 @@ Public Class CoreOtherDatabaseTests
         Assert.Equal(2, Found.Id)
         Assert.Equal("Facturas d'Oaxaca", Found.ShortDescription)
         Assert.Contains("No existe la opción de menu", Assert.Throws(Of Exception)(Sub() Files.GetMenuOption(6)).Message)
+        ' Without the file, an option and the option table are read with their other columns.
+        Dim WithoutFile As Welravia.EntityObjects.CLS_MenuOptionInfo = Files.GetEntityObject(2, False)
+        Assert.Equal("facturas.exe", WithoutFile.FileFullPath)
+        Assert.Null(WithoutFile.FileData)
+        Dim Options As DataTable = Files.GetOptionTable(False)
+        Assert.True(Options.Columns.Contains("RUTA_ARCHIVO"))
+        Assert.False(Options.Columns.Contains("file_data"))
     End Sub
 
     ''' <summary>

@@ -160,7 +160,7 @@ Public Class CLS_FILE01
         Dim MenuOption As CLS_MenuOptionInfo = Nothing
         Dim sql As String
         Try
-            sql = String.Format("select {0} from Opciones_Menu where Id = {1}", IIf(IncludeFile, "*", String.Empty), Id)
+            sql = String.Format("select {0} from Opciones_Menu where Id = {1}", IIf(IncludeFile, "*", "Id, Id_Menu, Id_Tipo_Item, RUTA_ARCHIVO, DESCRIPCION_CORTA, DESCRIPCION_LARGA, Parametros, FECHA_CREACION, FECHA_MODIFICACION, USUARIO_CREACION, USUARIO_MODIFICACION, FECHA_ARCHIVO, TAMANO_ARCHIVO, URL_DOCUMENTACION, SOURCE_CODE"), Id)
             Dim wdt As DataTable = SQLDisconectedSchema.ExecuteDatatable(sql, ConnectionString)
 
             If wdt IsNot Nothing AndAlso wdt.Rows.Count > 0 Then
@@ -294,7 +294,7 @@ Public Class CLS_FILE01
 
     Public Function GetOptionTable(IncludeFileData As Boolean) As DataTable
         Try
-            Dim sql As String = "select " & IIf(IncludeFileData, "*", String.Empty) & " from Opciones_Menu opc, Tipo_Item_Menu tim" _
+            Dim sql As String = "select " & IIf(IncludeFileData, "*", "opc.Id, opc.Id_Menu, opc.Id_Tipo_Item, opc.RUTA_ARCHIVO, opc.DESCRIPCION_CORTA, opc.DESCRIPCION_LARGA, opc.Parametros, opc.FECHA_CREACION, opc.FECHA_MODIFICACION, opc.USUARIO_CREACION, opc.USUARIO_MODIFICACION, opc.FECHA_ARCHIVO, opc.TAMANO_ARCHIVO, opc.URL_DOCUMENTACION, opc.SOURCE_CODE, tim.*") & " from Opciones_Menu opc, Tipo_Item_Menu tim" _
                 & " where opc.ID_TIPO_ITEM = tim.ID order by opc.RUTA_ARCHIVO"
             Return SQLDisconectedSchema.ExecuteDatatable(sql, ConnectionString)
         Catch ex As Exception
