@@ -223,6 +223,19 @@ Public Class CoreOtherDatabaseTests
         Assert.False(Options.Columns.Contains("file_data"))
     End Sub
 
+    <Fact>
+    Public Sub MenuOptionIconIsUpdatedInTheDatabaseTheOptionsAreKeptIn()
+        ProjectDatabases.Prepare("menu")
+        Dim Db As String = [GLOBAL].CONFIG.WelraviaConnectionString
+        ProjectDatabases.Prepare("menu")
+        Dim Files As New Welravia.BusinessLayer.CLS_MENU_FILE(Db)
+        Dim MenuOption As New Welravia.EntityObjects.CLS_MenuOptionInfo With {.MenuId = 4, .ItemType = 1, .ShortDescription = "Clientes", .FileFullPath = "clientes.exe", .ProgramCode = "VTA", .Icon = {1, 2, 3}}
+        MenuOption.Id = Files.Save(MenuOption)
+        MenuOption.Icon = {4, 5}
+        Assert.Equal(1, Files.Save(MenuOption))
+        Assert.Equal(New Byte() {4, 5}, Files.GetEntityObject(MenuOption.Id, True).Icon)
+    End Sub
+
     ''' <summary>
     ''' The menu entries of a DbMinetra user: those granted to him, to his position and to his groups (a user in no group
     ''' is in the readers' default group AD), not those of another group.

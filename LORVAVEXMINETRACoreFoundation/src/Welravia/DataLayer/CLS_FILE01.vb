@@ -114,7 +114,7 @@ Public Class CLS_FILE01
 
                     If OptionId > 0 Then
                         If (.Icon IsNot Nothing AndAlso .Icon.Length > 0) OrElse (.FileData IsNot Nothing AndAlso .FileData.Length > 0) Then
-                            Dim dataOption As New CLS_SQL_DATA([GLOBAL].CONFIG.WelraviaConnectionString)
+                            Dim dataOption As New CLS_SQL_DATA(ConnectionString)
                             dataOption.SetDataAdapter_("select * from Opciones_Menu where Id = " & .Id)
                             Dim dt As New DataTable
                             dataOption.DataAdapter.Fill(dt)
