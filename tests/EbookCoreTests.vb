@@ -244,7 +244,8 @@ Public Class EbookCoreTests
         Assert.Equal(1, EvreraProjectTests.CerrandoAvisos(Sub() Call New CLS_PLANTILLA().deletelog()))
     End Sub
 
-    ' Job: a file is attached to a record and read back with its data, by section and by Id; saved again under its Id, it is replaced.
+    ' Job: a file is attached to a record and read back with its data, by section and by Id, and found by its attach date
+    ' (also where dates are written day first); saved again under its Id, it is replaced.
     <Fact>
     Public Sub AttachedFileIsReadBackBySectionAndId()
         Dim ConnectionString As String = NewEbookDatabase()
@@ -258,18 +259,6 @@ Public Class EbookCoreTests
         Assert.Equal(Data, Found.FileData)
         Assert.Equal(Data, Files.GetFileData(Id))
         Assert.Null(Files.GetFileAttach(Id, False).FileData)
-        Dim Signed As Byte() = System.Text.Encoding.UTF8.GetBytes("contrato firmado por O'Brien")
-        Assert.Equal(Id, Files.Save(New CLS_FileAttachInfo With {.Id = Id, .FileName = "firmado.pdf", .FileData = Signed, .ContentType = "application/pdf", .ProgramSec = "VENTAS", .IdSec = 12}))
-        Assert.Equal(Signed, Files.GetFileData(Id))
-    End Sub
-
-    ' Job: an attached file is found by its attach date, in the search and in its help, also where dates are written day first.
-    <Fact>
-    Public Sub AttachedFileIsFoundByItsAttachDate()
-        Dim ConnectionString As String = NewEbookDatabase()
-        Dim Files As New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.CLS_FileAttach With {.ConnectionString = ConnectionString}
-        Dim Data As Byte() = System.Text.Encoding.UTF8.GetBytes("factura")
-        Dim Id As Integer = Files.Save(New CLS_FileAttachInfo With {.FileName = "factura.pdf", .FileSize = Data.Length, .FileData = Data, .ContentType = "application/pdf", .ProgramSec = "VENTAS", .IdSec = 5})
         Dim Attached As Date = Files.GetFileAttach(Id, False).AttachDate
         Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-MX")
@@ -279,6 +268,9 @@ Public Class EbookCoreTests
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = Culture
         End Try
+        Dim Signed As Byte() = System.Text.Encoding.UTF8.GetBytes("contrato firmado por O'Brien")
+        Assert.Equal(Id, Files.Save(New CLS_FileAttachInfo With {.Id = Id, .FileName = "firmado.pdf", .FileData = Signed, .ContentType = "application/pdf", .ProgramSec = "VENTAS", .IdSec = 12}))
+        Assert.Equal(Signed, Files.GetFileData(Id))
     End Sub
 
     ' A file is attached to each of two fields of a record through CLS_FileFieldAttachmentBAL, read back by its key and
