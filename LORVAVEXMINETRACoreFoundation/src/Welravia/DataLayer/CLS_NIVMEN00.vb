@@ -448,6 +448,7 @@ Public Class CLS_NIVMEN00
                             For Each u As CLS_UserInfo In listUser
 
                                 Str = New StringBuilder
+                                Str.AppendLine("BEGIN")
                                 Str.AppendLine(String.Format("INSERT INTO segopc00(menid,codigo) values({1},'{0}')", PROCNASA.Funciones.sqlEscape(u.Initials), Result.ToString()))
 
                                 Str.AppendLine("END;")
@@ -464,10 +465,11 @@ Public Class CLS_NIVMEN00
                             OptionConfig.MenuId = Result
 
                             Str = New StringBuilder
-                            Str.AppendLine(String.Format("OPCFILE NEW WITH MENUID = {0}", Result.ToString()))
+                            Str.AppendLine(String.Format("--OPCFILE NEW WITH MENUID = {0}", Result.ToString()))
                             Str.AppendLine("BEGIN")
                             Str.AppendLine(MenOpcFil.GetInsertString(OptionConfig))
                             Str.AppendLine(";")
+                            Str.AppendLine("END;")
 
 
                             Using cmd As New SqlCommand(Str.ToString(), SQLCon, Trans)
