@@ -161,16 +161,17 @@ Public Class CoreOtherDatabaseTests
     ''' <summary>
     ''' Menu items made by CLS_MENU.CreateMenuItem: the next id and the next code under their parent, read back with
     ''' their fields. CreateMenuItem grants each new item to the level-1 users, whom it looks up through ABCP CLS_User
-    ''' (hidden SQL): on its own transaction that failure rolls the item back, so the items are made inside the
-    ''' shared transactions of EVRERA's CLS_CHKConnections, which CreateMenuItem joins and where the failure is only
-    ''' logged. The screening tree lists none of them (no G code, no option file). An item is deleted once: deleting
-    ''' it again answers False.
+    ''' (hidden SQL): on its own transaction that failure rolls the item back and CreateMenuItem answers 0, so the items
+    ''' are made inside the shared transactions of EVRERA's CLS_CHKConnections, which CreateMenuItem joins and where the
+    ''' failure is only logged. The screening tree lists none of them (no G code, no option file). An item is deleted
+    ''' once: deleting it again answers False.
     ''' </summary>
     <Fact>
     Public Sub MenuItemsAreCreatedUnderTheirParentWithTheNextCode()
         ProjectDatabases.Prepare("menu")
         Dim Menu As New Welravia.BusinessLayer.CLS_MENU
         Dim Ventas, Clientes, Facturas As Integer
+        Assert.Equal(0, Menu.CreateMenuItem(0, "Ventas", "Ventas y cobranza", "VTA"))
         DataAccess.SqlHelper.CHKConnections = New Clases.CLS_CHKConnections
         Try
             DataAccess.SqlHelper.CHKConnections.StartConnectionsAndTransactions()

@@ -497,11 +497,12 @@ Public Class CLS_NIVMEN00
                     'end trans
                     If SqlHelper.CHKConnections Is Nothing Then
                         ' The transaction commits only when a numeric id of zero or more came back
-                        ' and no step failed. Otherwise it rolls back.
+                        ' and no step failed. Otherwise it rolls back and the function returns 0.
                         If Not Result Is Nothing AndAlso Not IsDBNull(Result) AndAlso IsNumeric(Result) AndAlso Result >= 0 AndAlso Not _codeError Then
                             Trans.Commit()
                         Else
                             Trans.Rollback()
+                            Result = Nothing
                         End If
 
                         If Not SQLCon Is Nothing Then
