@@ -159,18 +159,18 @@ Public Class CoreOtherDatabaseTests
     End Sub
 
     ''' <summary>
-    ''' Menu items made by CLS_MENU.CreateMenuItem: the next id and the next code under their parent, read back with
-    ''' their fields. CreateMenuItem grants each new item to the level-1 users, whom it looks up through ABCP CLS_User
-    ''' (hidden SQL): on its own transaction that failure rolls the item back and CreateMenuItem answers 0, so the items
-    ''' are made inside the shared transactions of EVRERA's CLS_CHKConnections, which CreateMenuItem joins and where the
-    ''' failure is only logged. The screening tree lists none of them (no G code, no option file). An item is deleted
-    ''' once: deleting it again answers False.
+    ''' Menu items made by CLS_MENU.CreateMenuItem: the next id and the next code under their parent (the tenth child
+    ''' of A01 is A0110), read back with their fields. CreateMenuItem grants each new item to the level-1 users, whom it
+    ''' looks up through ABCP CLS_User (hidden SQL): on its own transaction that failure rolls the item back and
+    ''' CreateMenuItem answers 0, so the items are made inside the shared transactions of EVRERA's CLS_CHKConnections,
+    ''' which CreateMenuItem joins and where the failure is only logged. The screening tree lists none of them (no G
+    ''' code, no option file). An item is deleted once: deleting it again answers False.
     ''' </summary>
     <Fact>
     Public Sub MenuItemsAreCreatedUnderTheirParentWithTheNextCode()
         ProjectDatabases.Prepare("menu")
         Dim Menu As New Welravia.BusinessLayer.CLS_MENU
-        Dim Ventas, Clientes, Facturas As Integer
+        Dim Ventas, Clientes, Facturas, Tenth As Integer
         Assert.Equal(0, Menu.CreateMenuItem(0, "Ventas", "Ventas y cobranza", "VTA"))
         DataAccess.SqlHelper.CHKConnections = New Clases.CLS_CHKConnections
         Try
@@ -178,6 +178,9 @@ Public Class CoreOtherDatabaseTests
             Ventas = Menu.CreateMenuItem(0, "Ventas", "Ventas y cobranza", "VTA")
             Clientes = Menu.CreateMenuItem(Ventas, "Clientes", "Catálogo de clientes", "VTA")
             Facturas = Menu.CreateMenuItem(Ventas, "Facturas", "Facturas d'Oaxaca", "VTA")
+            For i = 3 To 10
+                Tenth = Menu.CreateMenuItem(Ventas, "Opción " & i, String.Empty, "VTA")
+            Next
             DataAccess.SqlHelper.CHKConnections.CloseWithCommit()
         Finally
             DataAccess.SqlHelper.CHKConnections = Nothing
@@ -191,6 +194,7 @@ Public Class CoreOtherDatabaseTests
         Assert.Equal("Facturas", Item.OptionName)
         Assert.Equal("Facturas d'Oaxaca", Item.Description)
         Assert.Equal("VTA", Item.ProgramCode)
+        Assert.Equal("A0110", Menu.GetEntityObject(Tenth).Code)
         Assert.Equal(0, Menu.GetTreeMenuTable().Rows.Count)
         Assert.True(Menu.Delete(Facturas))
         Assert.False(Menu.Delete(Facturas))

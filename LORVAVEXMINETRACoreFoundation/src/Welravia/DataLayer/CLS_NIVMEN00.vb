@@ -394,12 +394,18 @@ Public Class CLS_NIVMEN00
                     Dim NIVCOD = SqlHelper.ExecuteScalar(Sql, SQLCon, Trans)
 
                     ' The new code takes the greatest sibling code by string order and raises its
-                    ' last character by one, e.g. "A0103" becomes "A0104".
+                    ' last character by one, e.g. "A0103" becomes "A0104"; a last "9" becomes "0"
+                    ' and raises the character before it, e.g. "A0109" becomes "A0110".
                     If Not NIVCOD Is Nothing AndAlso Not IsDBNull(NIVCOD) AndAlso CStr(NIVCOD).Length > 0 Then
                         'get last code
                         Dim chars As Char() = CStr(NIVCOD).ToCharArray()
                         'increment the code
-                        chars.SetValue(Chr(Asc(CStr(NIVCOD)(CStr(NIVCOD).Length - 1)) + 1), chars.Length - 1)
+                        If chars(chars.Length - 1) = "9"c Then
+                            chars.SetValue("0"c, chars.Length - 1)
+                            chars.SetValue(Chr(Asc(chars(chars.Length - 2)) + 1), chars.Length - 2)
+                        Else
+                            chars.SetValue(Chr(Asc(CStr(NIVCOD)(CStr(NIVCOD).Length - 1)) + 1), chars.Length - 1)
+                        End If
 
                         'set the new code
                         NIVCOD = New String(chars)
