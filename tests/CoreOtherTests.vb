@@ -460,6 +460,9 @@ Public Class CoreOtherDatabaseTests
         Assert.Equal(Id, Found.Id)
         Assert.Equal("Cierre de mes", Found.Description)
         Assert.Null(Permissions.GetEntityObject(3, 13))
+        Assert.Equal(Id, Permissions.CreateSystemPermission(3, 12, "Cierre de mes", False))
+        Dim NewId As Integer = Permissions.CreateSystemPermission(3, 13, "Cierre de año", False)
+        Assert.Equal(Permissions.GetEntityObject(3, 13).Id, NewId)
     End Sub
 
 End Class

@@ -189,7 +189,8 @@ Public Class CLS_Permission
                     sql.AppendLine(String.Format("SET @SecurityId=(SELECT Id FROM Security WHERE SystemId={0} AND [Index]={1})", SystemId, Index))
                 End If
                 sql.AppendLine("COMMIT TRAN")
-                sql.AppendLine("SELECT @@IDENTITY")
+                ' The batch answers the Id of the permission, whether just inserted or already there.
+                sql.AppendLine(String.Format("SELECT Id FROM Security WHERE SystemId={0} AND [Index]={1}", SystemId, Index))
                 Dim intId As Integer = PROCNASA.DataAccess.SqlHelper.ExecuteScalar(sql.ToString, ConnectionString)
                 Return intId
             End If
