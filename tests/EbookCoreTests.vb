@@ -366,7 +366,7 @@ Public Class EbookCoreTests
     End Function
 
     ' Job: a virtual book's key-column setting is saved under its new Id, loaded by its book, changed and saved again, keeping
-    ' its database provider; the other book's setting stays.
+    ' its database provider, and loaded by its Id; the other book's setting stays.
     <Fact>
     Public Sub VirtualKeyColumnSettingIsSavedAgainInItsOwnRow()
         NewEbookDatabase()
@@ -379,6 +379,7 @@ Public Class EbookCoreTests
         Loaded.UTable = "Clientes 2024"
         Loaded.Update()
         Assert.Equal("Clientes 2024", CLS_Conf_TransfVirtual.getObjectFromBookId(7).UTable)
+        Assert.Equal("Clientes 2024", New CLS_Conf_TransfVirtual(Id).UTable)
         Assert.Equal(1, CLS_Conf_TransfVirtual.getObjectFromBookId(7).ProveedorBD)
         Assert.Equal("Proveedores", CLS_Conf_TransfVirtual.getObjectFromBookId(8).UTable)
     End Sub

@@ -200,11 +200,11 @@ Namespace eBOOK.DataLayer
 
 #Region "Load"
         Private Sub load(ByVal id As Integer)
-            Dim queryOneIntegrante As String = "SELECT * FROM CPR.CatISMs_Integrantes_RS a WHERE a.UId=" & CStr(id)
+            Dim queryOneIntegrante As String = "SELECT * FROM CPR.CatConexionesVirtuales a WHERE a.UserId=" & CStr(id)
             Me.load(id, queryOneIntegrante)
         End Sub
         Private Sub loadByBook(ByVal bookId As Integer)
-            Dim queryByBookId As String = "SELECT * FROM CPR.CatISMs_Integrantes_RS a WHERE a.cve_bloq=" & CStr(bookId)
+            Dim queryByBookId As String = "SELECT * FROM CPR.CatConexionesVirtuales a WHERE a.cve_bloq=" & CStr(bookId)
             Me.load(bookId, queryByBookId)
         End Sub
         ''' <summary>

@@ -609,8 +609,6 @@ CREATE TABLE CPR.CatConexionesVirtuales (
     Puerto          nvarchar(10) NULL,
     ProveedorBD     nvarchar(50) NULL
 );
--- A virtual book's key columns as CLS_Conf_TransfVirtual loads them again (by UId, the row's UserId, or by cve_bloq).
-EXEC(N'CREATE VIEW CPR.CatISMs_Integrantes_RS AS SELECT c.*, c.UserId AS UId FROM CPR.CatConexionesVirtuales c');
 -- CRM master catalogues (CLS_CRM_LISTCATALOG, CLS_CRM_LISTMASTERFIELDS): the master list and its fields are the tables
 -- the classes name (BookName), found through the extended properties ES_CRM_MASTER / ES_CRM_MASTER_FL.
 CREATE TABLE TR_BOOK_CATALOG (Id int IDENTITY(1,1) PRIMARY KEY, ListId int NULL, Book_Id int NULL);
