@@ -245,7 +245,8 @@ Public Class EbookCoreTests
     End Sub
 
     ' Job: a file is attached to a record and read back with its data, by section and by Id, and found by its attach date
-    ' (also where dates are written day first); saved again under its Id, it is replaced.
+    ' (also where dates are written day first, and in the instance's database while the global one is another); saved
+    ' again under its Id, it is replaced.
     <Fact>
     Public Sub AttachedFileIsReadBackBySectionAndId()
         Dim ConnectionString As String = NewEbookDatabase()
@@ -260,6 +261,7 @@ Public Class EbookCoreTests
         Assert.Equal(Data, Files.GetFileData(Id))
         Assert.Null(Files.GetFileAttach(Id, False).FileData)
         Dim Attached As Date = Files.GetFileAttach(Id, False).AttachDate
+        NewEbookDatabase()
         Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-MX")
         Try

@@ -566,9 +566,8 @@ Namespace eBOOK.DataLayer
 
                     mStatement = "SELECT Id, FileName, ProgramSec, IdSec  from FileAttach " & mCriteria
 
-                    ' Uses the global system connection string directly, not the ConnectionString
-                    ' property, so a value set on this instance has no effect here.
-                    Dim mDataTable As DataTable = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(mStatement, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
+                    ' Uses the ConnectionString property, like the rest of the class.
+                    Dim mDataTable As DataTable = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(mStatement, ConnectionString)
                     Dim mHasRows As Boolean = If(Not mDataTable Is Nothing, mDataTable.Rows.Count > 0, False)
 
                     If mHasRows Then
