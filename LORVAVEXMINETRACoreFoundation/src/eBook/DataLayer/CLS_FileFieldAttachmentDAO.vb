@@ -29,13 +29,13 @@ Namespace eBook.DataLayer
 
         Public Function Insert(FileFieldInfo As CLS_FileFieldAttachInfo) As Integer
 
+            Dim sqlcmd As CLS_SQL_DATA = New CLS_SQL_DATA(ConnectionString)
             Try
                 ' This check sits inside the Try, so a missing entity reaches the caller wrapped,
                 ' as "Error in Inserting the data No Data Entity Provided".
                 If FileFieldInfo Is Nothing Then
                     Throw New Exception("No Data Entity Provided")
                 End If
-                Dim sqlcmd As CLS_SQL_DATA = New CLS_SQL_DATA(ConnectionString)
                 Dim InsertedId As Integer
                 With sqlcmd
                     .SetConnection_()
@@ -79,6 +79,8 @@ Namespace eBook.DataLayer
                 Dim errmsg As String = String.Format("Error in Inserting the data {0}", ex.Message)
                 Console.WriteLine(errmsg)
                 Throw New Exception(errmsg)
+            Finally
+                If sqlcmd.Connection IsNot Nothing Then sqlcmd.Connection.Close()
             End Try
 
         End Function
@@ -86,11 +88,11 @@ Namespace eBook.DataLayer
 
         Public Function Update(FileFieldInfo As CLS_FileFieldAttachInfo) As Integer
 
+            Dim sqlcmd As CLS_SQL_DATA = New CLS_SQL_DATA(ConnectionString)
             Try
                 If FileFieldInfo Is Nothing Then
                     Throw New Exception("No Data Entity Provided")
                 End If
-                Dim sqlcmd As CLS_SQL_DATA = New CLS_SQL_DATA(ConnectionString)
                 Dim InsertedId As Integer
                 With sqlcmd
                     .SetConnection_()
@@ -131,6 +133,8 @@ Namespace eBook.DataLayer
                 Dim errmsg As String = String.Format("Error in Updating the data {0}", ex.Message)
                 Console.WriteLine(errmsg)
                 Throw New Exception(errmsg)
+            Finally
+                If sqlcmd.Connection IsNot Nothing Then sqlcmd.Connection.Close()
             End Try
 
         End Function
