@@ -152,7 +152,8 @@ Namespace eBook.DataLayer.InternalBooks
             ' Id is an Integer, so only its numeric text is placed in the query.
             Dim Query As String = String.Format("SELECT * FROM {0} WHERE " & EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo.FieldName.Id & " = {1}", hTableName, Id)
             Dim DT As DataTable = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(Query, ConnectionString)
-            Dim Info As EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo = GetEntityObject(DT.Rows(0))
+            Dim Info As EntityObjects.InternalBooks.CLS_CicloDeFirmasInfo = Nothing
+            If Not DT Is Nothing AndAlso DT.Rows.Count > 0 Then Info = GetEntityObject(DT.Rows(0))
 
             Return Info
         End Function
