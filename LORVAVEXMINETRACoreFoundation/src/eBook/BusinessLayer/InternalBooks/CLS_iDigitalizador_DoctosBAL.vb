@@ -28,7 +28,8 @@ Namespace eBook.BusinessLayer.InternalBooks
 #End Region
 
         ''' <summary>
-        ''' Every method uses this instance except GetEntityObject, which creates its own.
+        ''' Every method uses this instance except GetEntityObject, which creates its own with this
+        ''' instance's ConnectionString.
         ''' </summary>
         Private m_DAL As New CLS_iDigitalizador_DoctosDAL()
 
@@ -66,9 +67,9 @@ Namespace eBook.BusinessLayer.InternalBooks
                     ) As CLS_iDigitalizador_DoctosInfo
 
             Try
-                ' This read goes through a new DAL instance. The ConnectionString set on this
-                ' object is not copied onto it.
-                Dim loDAL As New CLS_iDigitalizador_DoctosDAL()
+                ' This read goes through a new DAL instance, which takes the ConnectionString set
+                ' on this object.
+                Dim loDAL As New CLS_iDigitalizador_DoctosDAL() With {.ConnectionString = m_DAL.ConnectionString}
                 Dim loResult As CLS_iDigitalizador_DoctosInfo = loDAL.GetEntityObject(Id)
 
                 Return loResult
