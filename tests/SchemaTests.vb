@@ -91,7 +91,7 @@ Public Class SchemaTests
     End Sub
 
     ' Job: a user is saved through EVRERA's CLS_USUARIO in the Pass database and read back by its login, with its
-    ' password, schedule and default group.
+    ' password, schedule and default group; a user saved with a directory identifier has it stored, encoded, in his row.
     <Fact>
     Public Sub UserIsSavedAndReadBack()
         ProjectDatabases.Prepare("user")
@@ -108,6 +108,10 @@ Public Class SchemaTests
         Assert.Equal("Clave#1", Found.Password)
         Assert.Equal("E-17", Found.Codigo)
         Assert.Equal(Id, CLS_USUARIO.GetUsuaurioByIniciales_("AOB").ID)
+
+        Dim Directory As New CLS_USUARIO With {.Iniciales = "DGU", .Nombre = "Dora Gil", .Login = "dgil", .Password = "Clave#2", .ADUserGUID = "6f9619ff-8b86-d011-b42d-00c04fc964ff"}
+        Assert.True(Directory.InsertUser() > 0)
+        Assert.Equal(Funciones.Codifica_("6F9619FF-8B86-D011-B42D-00C04FC964FF"), SqlHelper.ExecuteScalar("SELECT ADUserGUID FROM USUARIO WHERE LOGIN = 'dgil'", [GLOBAL].CONFIG.CONN_STRING_PASS))
     End Sub
 
     ' Job: a book is created through eBook CLS_Book with its template, its row in CL_LIBROS and its header and detail

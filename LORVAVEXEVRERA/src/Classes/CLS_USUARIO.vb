@@ -241,20 +241,20 @@ Namespace Classes
         Try
 
             sql = "INSERT INTO USUARIO " &
-                   "(INICIALES,NOMBRE,LOGIN,PASSWORD,EMAIL,PUESTO,NIVEL,DIAINI,DIAFIN,DIAS,HORAINI,HORAFIN,CODIGO,IdJefe,UseEmail " &
+                   "(INICIALES,NOMBRE,LOGIN,PASSWORD,EMAIL,PUESTO,NIVEL,DIAINI,DIAFIN,DIAS,HORAINI,HORAFIN,CODIGO,IdJefe,UseEmail{0} " &
                    ") " &
                   "OUTPUT INSERTED.ID Values(" &
                    "'" & SqlText(m_INICIALES) & "','" & SqlText(m_NOMBRE) & "','" & SqlText(m_LOGIN) & "','" & SqlText(Codifica_(m_PASS)) & "','" & SqlText(m_EMAIL) & "'," &
                    "" & m_PUESTO.ToString & "," & m_NIVEL.ToString & "," & m_DIAINI.ToString & "," & m_DIAFIN.ToString & ",'" & SqlText(m_DIAS) & "'," &
-                   "'" & Format(m_HORAINI, LOCAL_TIME_FORMAT) & "','" & Format(m_HORAFIN, LOCAL_TIME_FORMAT) & "','" & SqlText(m_CODIGO) & "'," & m_IdJefe & "," & m_UseEmail & ");"
+                   "'" & Format(m_HORAINI, LOCAL_TIME_FORMAT) & "','" & Format(m_HORAFIN, LOCAL_TIME_FORMAT) & "','" & SqlText(m_CODIGO) & "'," & m_IdJefe & "," & m_UseEmail & "{1});"
 
             'Nuevo Bloque:Carga el USUARIO en la BD (FUERA DE TRANSACCION) para obtener el ID del usuario insertado
             Dim UserFieldExist As Boolean = UserFieldExists("ADUserGUID")
             If UserFieldExist Then
                 If String.IsNullOrWhiteSpace(Me.m_ADUserGUID) Then
-                    sql = String.Format(sql, "ADUserGUID", String.Format("'{0}'", String.Empty)) 'Actualiza la consulta SQL para insertar el Identificador único del usuario
+                    sql = String.Format(sql, ",ADUserGUID", String.Format(",'{0}'", String.Empty)) 'Actualiza la consulta SQL para insertar el Identificador único del usuario
                 Else
-                    sql = String.Format(sql, "ADUserGUID", String.Format("'{0}'", SqlText(Codifica_(Me.m_ADUserGUID.ToUpper)))) 'Actualiza la consulta SQL para insertar el Identificador único del usuario
+                    sql = String.Format(sql, ",ADUserGUID", String.Format(",'{0}'", SqlText(Codifica_(Me.m_ADUserGUID.ToUpper)))) 'Actualiza la consulta SQL para insertar el Identificador único del usuario
                 End If
             Else
                 sql = String.Format(sql, String.Empty, String.Empty)
