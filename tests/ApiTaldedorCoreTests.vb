@@ -45,8 +45,9 @@ Public Class ApiTaldedorCoreTests
         Assert.Equal("{[""Error"":""Consulte a su administrador"",""Pages"":""0""],[]}", Answer)
     End Sub
 
-    ' The JSON the BAL answers with: every row object is closed, flNoParent and FileXML are left out, and the quotes
-    ' of sComplemento and ProjectInfo become apostrophes wherever the column stands (here ProjectInfo is last).
+    ' The JSON the BAL answers with: the header stands between [ and ] (also with no rows), every row object is closed,
+    ' flNoParent and FileXML are left out, and the quotes of sComplemento and ProjectInfo become apostrophes wherever
+    ' the column stands (here ProjectInfo is last).
     <Fact>
     Public Sub ResponseJsonClosesEveryRowAndQuotesTheLastColumn()
         Dim Data As New DataTable
@@ -56,9 +57,10 @@ Public Class ApiTaldedorCoreTests
         Data.Rows.Add("1", "U-1", "<n V=""1""/>", "{""LoProID"":""1""}", "1", "<cfdi/>")
         Data.Rows.Add("1", "U-2", "", "{""LoProID"":""1""}", "0", "<cfdi/>")
         Dim Json As String = GetType(CLS_gComprobantesBAL).GetMethod("getResponseJSON", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(New CLS_gComprobantesBAL, {Data})
-        Assert.Equal("{""d"":{""Pages"":""1"",],[" &
+        Assert.Equal("{""d"":[""Pages"":""1"",],[" &
                      "{""Pages"":""1"",""UUIDSAT"":""U-1"",""sComplemento"":""<n V='1'/>"",""ProjectInfo"":""{'LoProID':'1'}""}," &
                      "{""Pages"":""1"",""UUIDSAT"":""U-2"",""sComplemento"":"""",""ProjectInfo"":""{'LoProID':'1'}""}]}", Json)
+        Assert.Equal("{""d"":[""Pages"":""0""],[]}", GetType(CLS_gComprobantesBAL).GetMethod("getResponseJSON", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(New CLS_gComprobantesBAL, {Data.Clone()}))
     End Sub
 
     ' The data layer's batch reads the gComprobantes book's header table (found through ebook_documentos_capturados_enc)

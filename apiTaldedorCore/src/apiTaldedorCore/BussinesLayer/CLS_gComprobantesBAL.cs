@@ -414,7 +414,7 @@ namespace apiTaldedorCore.BussinesLayer
                     stringBuilder.Append('"');
                     stringBuilder.Append('d');
                     stringBuilder.Append('"');
-                    stringBuilder.Append(":{");
+                    stringBuilder.Append(":[");
                     stringBuilder.Append("\"" + dataSet.Tables[0].Columns[0].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[0][0].ToString() + "\",");
                     try
                     {
@@ -465,7 +465,7 @@ namespace apiTaldedorCore.BussinesLayer
             stringBuilder.Append('"');
             stringBuilder.Append('d');
             stringBuilder.Append('"');
-            stringBuilder.Append(":{");
+            stringBuilder.Append(":[");
             stringBuilder.Append("\"Pages\":\"0\"],");
             stringBuilder.Append('[');
             stringBuilder.Append(']');
