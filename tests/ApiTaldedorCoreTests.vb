@@ -47,7 +47,7 @@ Public Class ApiTaldedorCoreTests
 
     ' The JSON the BAL answers with: the header stands between [ and ] (also with no rows), every row object is closed,
     ' flNoParent and FileXML are left out, and the quotes of sComplemento and ProjectInfo become apostrophes wherever
-    ' the column stands (here ProjectInfo is last).
+    ' the column stands (here ProjectInfo is last); backslashes and quotes in other values are escaped.
     <Fact>
     Public Sub ResponseJsonClosesEveryRowAndQuotesTheLastColumn()
         Dim Data As New DataTable
@@ -55,11 +55,11 @@ Public Class ApiTaldedorCoreTests
             Data.Columns.Add(Name)
         Next
         Data.Rows.Add("1", "U-1", "<n V=""1""/>", "{""LoProID"":""1""}", "1", "<cfdi/>")
-        Data.Rows.Add("1", "U-2", "", "{""LoProID"":""1""}", "0", "<cfdi/>")
+        Data.Rows.Add("1", "U-""2\", "", "{""LoProID"":""1""}", "0", "<cfdi/>")
         Dim Json As String = GetType(CLS_gComprobantesBAL).GetMethod("getResponseJSON", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(New CLS_gComprobantesBAL, {Data})
         Assert.Equal("{""d"":[""Pages"":""1"",],[" &
                      "{""Pages"":""1"",""UUIDSAT"":""U-1"",""sComplemento"":""<n V='1'/>"",""ProjectInfo"":""{'LoProID':'1'}""}," &
-                     "{""Pages"":""1"",""UUIDSAT"":""U-2"",""sComplemento"":"""",""ProjectInfo"":""{'LoProID':'1'}""}]}", Json)
+                     "{""Pages"":""1"",""UUIDSAT"":""U-\""2\\"",""sComplemento"":"""",""ProjectInfo"":""{'LoProID':'1'}""}]}", Json)
         Assert.Equal("{""d"":[""Pages"":""0""],[]}", GetType(CLS_gComprobantesBAL).GetMethod("getResponseJSON", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(New CLS_gComprobantesBAL, {Data.Clone()}))
     End Sub
 

@@ -415,7 +415,7 @@ namespace apiTaldedorCore.BussinesLayer
                     stringBuilder.Append('d');
                     stringBuilder.Append('"');
                     stringBuilder.Append(":[");
-                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[0].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[0][0].ToString() + "\",");
+                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[0].ColumnName.ToString() + "\":\"" + jsonString(dataSet.Tables[0].Rows[0][0].ToString()) + "\",");
                     try
                     {
                         columns = dataSet.Tables[0].Columns;
@@ -439,16 +439,16 @@ namespace apiTaldedorCore.BussinesLayer
                             if (columnIndex < dataSet.Tables[0].Columns.Count - 1)
                             {
                                 if (dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() == "sComplemento" || dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() == "ProjectInfo")
-                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[rowIndex][columnIndex].ToString().Replace('"', '\'') + "\",");
+                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() + "\":\"" + jsonString(dataSet.Tables[0].Rows[rowIndex][columnIndex].ToString().Replace('"', '\'')) + "\",");
                                 else
-                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[rowIndex][columnIndex].ToString() + "\",");
+                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() + "\":\"" + jsonString(dataSet.Tables[0].Rows[rowIndex][columnIndex].ToString()) + "\",");
                             }
                             else if (columnIndex == dataSet.Tables[0].Columns.Count - 1)
                             {
                                 if (dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() == "sComplemento" || dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() == "ProjectInfo")
-                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[rowIndex][columnIndex].ToString().Replace('"', '\'') + "\"");
+                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() + "\":\"" + jsonString(dataSet.Tables[0].Rows[rowIndex][columnIndex].ToString().Replace('"', '\'')) + "\"");
                                 else
-                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() + "\":\"" + dataSet.Tables[0].Rows[rowIndex][columnIndex].ToString() + "\"");
+                                    stringBuilder.Append("\"" + dataSet.Tables[0].Columns[columnIndex].ColumnName.ToString() + "\":\"" + jsonString(dataSet.Tables[0].Rows[rowIndex][columnIndex].ToString()) + "\"");
                             }
                         }
                         if (rowIndex == dataSet.Tables[0].Rows.Count - 1)
@@ -471,6 +471,16 @@ namespace apiTaldedorCore.BussinesLayer
             stringBuilder.Append(']');
             stringBuilder.Append('}');
             return stringBuilder.ToString();
+        }
+
+        /// <summary>
+        /// Metodo para escribir un valor dentro de una cadena json
+        /// </summary>
+        /// <param name="value">Valor</param>
+        /// <returns>Valor con sus diagonales invertidas y comillas escapadas</returns>
+        private static string jsonString(string value)
+        {
+            return value.Replace("\\", "\\\\").Replace("\"", "\\\"");
         }
 
         /// <summary>
