@@ -214,6 +214,17 @@ Public Class EbookBooksTests
         Assert.ThrowsAny(Of InvalidCastException)(Function() History.GetEntityObject("LVG"))
     End Sub
 
+    ' Scanned documents of a signing cycle: one saved in the installed project's database is read back by its Id through
+    ' the business object's ConnectionString while [GLOBAL].CONFIG points at another project.
+    <Fact>
+    Public Sub ScannedDocumentIsReadBackThroughItsOwnConnection()
+        InstalledBooks()
+        Dim Documents As New CLS_iDigitalizador_DoctosBAL With {.ConnectionString = InstalledConfig.SystemConnectionString}
+        Dim Id As Integer = Documents.Save(New CLS_iDigitalizador_DoctosInfo With {.CicloId = 5, .GrupoFirmanteId = 3, .DocId = 10, .ArchivoNombre = "acta O'Brien.pdf"})
+        ProjectDatabases.Prepare("doctos")
+        Assert.Equal("acta O'Brien.pdf", Documents.GetEntityObject(Id).ArchivoNombre)
+    End Sub
+
     ' Schedule: an appointment (type Llamada, user, date) is saved, found among the system schedule's appointments, read
     ' back and sent by mail to the SMTP sink; one without an activity type is refused.
     <Fact>
@@ -907,18 +918,5 @@ Public Class EbookBooksTests
         Loaded.Save()
         Assert.Equal("Importe > 20", New CLS_SessionWorkSpace(Id).FilterSelection)
     End Sub
-
-#Region "Internal books 45"
-    ' Scanned documents of a signing cycle: one saved in the installed project's database is read back by its Id through
-    ' the business object's ConnectionString while [GLOBAL].CONFIG points at another project.
-    <Fact>
-    Public Sub ScannedDocumentIsReadBackThroughItsOwnConnection()
-        InstalledBooks()
-        Dim Documents As New CLS_iDigitalizador_DoctosBAL With {.ConnectionString = InstalledConfig.SystemConnectionString}
-        Dim Id As Integer = Documents.Save(New CLS_iDigitalizador_DoctosInfo With {.CicloId = 5, .GrupoFirmanteId = 3, .DocId = 10, .ArchivoNombre = "acta O'Brien.pdf"})
-        ProjectDatabases.Prepare("doctos")
-        Assert.Equal("acta O'Brien.pdf", Documents.GetEntityObject(Id).ArchivoNombre)
-    End Sub
-#End Region
 
 End Class
