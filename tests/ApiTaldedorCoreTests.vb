@@ -56,11 +56,12 @@ Public Class ApiTaldedorCoreTests
         Next
         Data.Rows.Add("1", "U-1", "<n V=""1""/>", "{""LoProID"":""1""}", "1", "<cfdi/>")
         Data.Rows.Add("1", "U-""2\", "", "{""LoProID"":""1""}", "0", "<cfdi/>")
-        Dim Json As String = GetType(CLS_gComprobantesBAL).GetMethod("getResponseJSON", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(New CLS_gComprobantesBAL, {Data})
+        Dim GetResponseJson As MethodInfo = GetType(CLS_gComprobantesBAL).GetMethod("getResponseJSON", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim Json As String = GetResponseJson.Invoke(New CLS_gComprobantesBAL, {Data})
         Assert.Equal("{""d"":[""Pages"":""1"",],[" &
                      "{""Pages"":""1"",""UUIDSAT"":""U-1"",""sComplemento"":""<n V='1'/>"",""ProjectInfo"":""{'LoProID':'1'}""}," &
                      "{""Pages"":""1"",""UUIDSAT"":""U-\""2\\"",""sComplemento"":"""",""ProjectInfo"":""{'LoProID':'1'}""}]}", Json)
-        Assert.Equal("{""d"":[""Pages"":""0""],[]}", GetType(CLS_gComprobantesBAL).GetMethod("getResponseJSON", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(New CLS_gComprobantesBAL, {Data.Clone()}))
+        Assert.Equal("{""d"":[""Pages"":""0""],[]}", GetResponseJson.Invoke(New CLS_gComprobantesBAL, {Data.Clone()}))
     End Sub
 
     ' The data layer's batch reads the gComprobantes book's header table (found through ebook_documentos_capturados_enc)
