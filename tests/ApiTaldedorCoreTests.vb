@@ -6,7 +6,7 @@ Imports apiTaldedorCore.DataLayer
 Imports apiTaldedorCore.EntityObjects
 
 ''' <summary>
-''' apiTaldedorCore (001): CLS_gComprobantesBAL as the web host calls it (the host answers an exception with
+''' apiTaldedorCore: CLS_gComprobantesBAL as the web host calls it (the host answers an exception with
 ''' responseError), and the data layer's CFDI batch on the SQL Server stand-in.
 ''' </summary>
 Public Class ApiTaldedorCoreTests

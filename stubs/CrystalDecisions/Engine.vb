@@ -1,4 +1,4 @@
-' Stand-in for CrystalDecisions.CrystalReports.Engine as the 004 report classes (RPT_Sinf_*, sinf*, Cached*)
+' Stand-in for CrystalDecisions.CrystalReports.Engine as the CoreFoundation report classes (RPT_Sinf_*, sinf*, Cached*)
 ' and CLS_ReportBAL.LoadRPT use it. A plain stand-in: no .rpt layout can be read here, so a report has no
 ' sections, parameter fields, tables or subreports; it keeps the file it was loaded from, the logon
 ' information and the parameter values it is given.

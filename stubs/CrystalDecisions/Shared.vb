@@ -1,4 +1,4 @@
-' Stand-in for CrystalDecisions.Shared and CrystalDecisions.ReportSource as the 004 report classes and
+' Stand-in for CrystalDecisions.Shared and CrystalDecisions.ReportSource as the CoreFoundation report classes and
 ' CLS_ReportBAL use them: logon information, parameter fields, the report cache contract. A plain stand-in.
 Imports CrystalDecisions.CrystalReports.Engine
 

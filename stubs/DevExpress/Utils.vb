@@ -1,5 +1,5 @@
 ' Stand-in for DevExpress.Utils (appearance, text options, image collections) and DevExpress.LookAndFeel
-' (skins): only what the designers of 002-005 set. Appearance values are applied to the WinForms control
+' (skins): only what the designers of EVRERA and CoreFoundation set. Appearance values are applied to the WinForms control
 ' that owns them.
 Imports System.ComponentModel
 

@@ -1,4 +1,4 @@
-' Stand-in for DevExpress.XtraEditors: the forms, labels, buttons and editors that 002-005 use, each built on
+' Stand-in for DevExpress.XtraEditors: the forms, labels, buttons and editors that EVRERA and CoreFoundation use, each built on
 ' the WinForms control that does the same work. What the code sets through Properties and Appearance (text,
 ' font, colours, password char, max length, casing, items, values) is applied to that control.
 Imports System.ComponentModel

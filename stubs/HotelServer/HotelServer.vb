@@ -1,4 +1,4 @@
-' Hotel server stand-in: a plain replacement for the hotel's property-management server that 005
+' Hotel server stand-in: a plain replacement for the hotel's property-management server that EVRERA
 ' BusinessLayer/CLS_Sockets (SimpleMessage, MultipleMessage) talks to for CRM CLS_HotelBAL, which cannot be had here.
 ' It does no more than that client needs:
 ' - it listens on 127.0.0.1:<port>; each connection carries ASCII frames, each ended by its Chr(20) pair (the

@@ -1,4 +1,4 @@
-' ServerZero stand-in: a plain replacement for the ServerZero server that 005 BusinessLayer/CLS_ServerZeroClient
+' ServerZero stand-in: a plain replacement for the ServerZero server that EVRERA BusinessLayer/CLS_ServerZeroClient
 ' talks to (through TcpSocket.CLS_Client), which cannot be had here. It does no more than that client needs:
 ' - it listens on 127.0.0.1:<port> and reads one JSON envelope {Type, Key, Data} per line (UTF-8, ended by LF);
 ' - it appends every line it receives to <folder>/received.log (REGISTER_APPLICATION, REQUEST, RESPONSE);
