@@ -181,11 +181,7 @@ Namespace BusinessLayer
         ''' <summary> Copia las propiedades de <b>usuario</b> así como el valor asignado a cada de uno de ellas </summary>
         ''' <returns> Retorna un objeto de la clase <see cref="CLS_ConfigCorp"/> </returns>
         Public Function Copy() As CLS_ConfigCorp
-            Dim Copia As CLS_ConfigCorp
-
-            Copia = CLS_Reflection.CopyPropertyValues(Me)
-
-      Return Copia
+            Return DirectCast(CLS_Reflection.CopyPropertyValues(Me), CLS_ConfigCorp)
     End Function
 
 
