@@ -112,23 +112,7 @@ Public Class CLS_FILE01
 
                     Dim OptionId As Integer = SqlHelper.ExecuteNonQuery(sql, ConnectionString)
 
-                    If OptionId > 0 Then
-                        If (.Icon IsNot Nothing AndAlso .Icon.Length > 0) OrElse (.FileData IsNot Nothing AndAlso .FileData.Length > 0) Then
-                            Dim dataOption As New CLS_SQL_DATA(ConnectionString)
-                            dataOption.SetDataAdapter_("select * from Opciones_Menu where Id = " & .Id)
-                            Dim dt As New DataTable
-                            dataOption.DataAdapter.Fill(dt)
-
-                            If dt.Rows.Count > 0 Then
-                                For Each row As DataRow In dt.Rows
-                                    If .Icon IsNot Nothing AndAlso .Icon.Length > 0 Then row("icono") = .Icon
-                                    If .FileData IsNot Nothing AndAlso .FileData.Length > 0 Then row("file_data") = .FileData
-                                Next
-
-                                dataOption.DataAdapter.Update(dt)
-                            End If
-                        End If
-                    End If
+                    If OptionId > 0 Then SaveFileAndIconData(.Id, .Icon, .FileData)
 
                     Return OptionId
                 End With
