@@ -9,6 +9,11 @@ Namespace Welravia.DataLayer
 Public Class CLS_FILE01
     Public Property ConnectionString As String
 
+    ''' <summary>
+    ''' The option's columns other than its icon and file, read when the file is not included.
+    ''' </summary>
+    Private Const OptionColumns As String = "opc.Id, opc.Id_Menu, opc.Id_Tipo_Item, opc.RUTA_ARCHIVO, opc.DESCRIPCION_CORTA, opc.DESCRIPCION_LARGA, opc.Parametros, opc.FECHA_CREACION, opc.FECHA_MODIFICACION, opc.USUARIO_CREACION, opc.USUARIO_MODIFICACION, opc.FECHA_ARCHIVO, opc.TAMANO_ARCHIVO, opc.URL_DOCUMENTACION, opc.SOURCE_CODE"
+
     Public Sub New()
         If [GLOBAL].CONFIG IsNot Nothing Then
             ConnectionString = [GLOBAL].CONFIG.WelraviaConnectionString
@@ -144,7 +149,7 @@ Public Class CLS_FILE01
         Dim MenuOption As CLS_MenuOptionInfo = Nothing
         Dim sql As String
         Try
-            sql = String.Format("select {0} from Opciones_Menu where Id = {1}", IIf(IncludeFile, "*", "Id, Id_Menu, Id_Tipo_Item, RUTA_ARCHIVO, DESCRIPCION_CORTA, DESCRIPCION_LARGA, Parametros, FECHA_CREACION, FECHA_MODIFICACION, USUARIO_CREACION, USUARIO_MODIFICACION, FECHA_ARCHIVO, TAMANO_ARCHIVO, URL_DOCUMENTACION, SOURCE_CODE"), Id)
+            sql = String.Format("select {0} from Opciones_Menu opc where opc.Id = {1}", IIf(IncludeFile, "*", OptionColumns), Id)
             Dim wdt As DataTable = SQLDisconectedSchema.ExecuteDatatable(sql, ConnectionString)
 
             If wdt IsNot Nothing AndAlso wdt.Rows.Count > 0 Then
@@ -278,7 +283,7 @@ Public Class CLS_FILE01
 
     Public Function GetOptionTable(IncludeFileData As Boolean) As DataTable
         Try
-            Dim sql As String = "select " & IIf(IncludeFileData, "*", "opc.Id, opc.Id_Menu, opc.Id_Tipo_Item, opc.RUTA_ARCHIVO, opc.DESCRIPCION_CORTA, opc.DESCRIPCION_LARGA, opc.Parametros, opc.FECHA_CREACION, opc.FECHA_MODIFICACION, opc.USUARIO_CREACION, opc.USUARIO_MODIFICACION, opc.FECHA_ARCHIVO, opc.TAMANO_ARCHIVO, opc.URL_DOCUMENTACION, opc.SOURCE_CODE, tim.*") & " from Opciones_Menu opc, Tipo_Item_Menu tim" _
+            Dim sql As String = "select " & IIf(IncludeFileData, "*", OptionColumns & ", tim.*") & " from Opciones_Menu opc, Tipo_Item_Menu tim" _
                 & " where opc.ID_TIPO_ITEM = tim.ID order by opc.RUTA_ARCHIVO"
             Return SQLDisconectedSchema.ExecuteDatatable(sql, ConnectionString)
         Catch ex As Exception
