@@ -15,8 +15,9 @@ Namespace eBOOK.DataLayer.DefaultBooks
         Protected m_Id As Integer
 
         ''' <summary>
-        ''' Used as a column name in every query and insert (in brackets in FindBy, as it holds a
-        ''' space). It is Shared and writable, so changing it affects all instances.
+        ''' Used as a column name in every query and insert (in brackets in FindBy and
+        ''' GetSimpleHelpTable, as it holds a space). It is Shared and writable, so changing it affects
+        ''' all instances.
         ''' </summary>
         Public Shared NameField As String = "Nombre país"
 
@@ -354,7 +355,7 @@ Namespace eBOOK.DataLayer.DefaultBooks
                 If hasValue Then
 
                     ' Columns come back as abbreviation, name, rec_id, sorted by name.
-                    Dim query As String = String.Format("SELECT {0}, {1}, rec_id FROM {2} ORDER BY {1}", AbbreviationField, NameField, tableName)
+                    Dim query As String = String.Format("SELECT {0}, [{1}], rec_id FROM {2} ORDER BY [{1}]", AbbreviationField, NameField, tableName)
                     tableValue = Common.DataLayer.DataAccess.SQL.SQLDisconectedSchema.ExecuteDatatable(query, Global.LORVAVEX.EVRERA.[GLOBAL].CONFIG.SystemConnectionString)
 
                 Else
