@@ -207,7 +207,8 @@ Public Class EbookCoreTests
     End Sub
 
     ' Job: first-generation blocks of a layout are inserted with their new keys (a name already stored gives its
-    ' block's key); a block without a layout is not inserted.
+    ' block's key); a block without a layout is not inserted; a block's data are read by the key given to
+    ' GetDatosBloque, on a block made without a key and on one holding another block's key.
     <Fact>
     Public Sub FirstGenerationBlocksAreInsertedWithTheirNewKeys()
         NewEbookDatabase()
@@ -226,6 +227,16 @@ Public Class EbookCoreTests
         Assert.Equal(0, Unbound)
         Assert.Equal("Pedidos O'Hara", New CLS_BLOQUE(Orders).DES_BLOQ.Trim)
         Assert.Equal(Layout, New CLS_BLOQUE(Returns).CVE_DOC)
+        Dim Fresh As New CLS_BLOQUE
+        Dim Other As New CLS_BLOQUE(Orders)
+        Assert.Equal(0, EvreraProjectTests.CerrandoAvisos(
+            Sub()
+                Fresh.GetDatosBloque(Returns)
+                Other.GetDatosBloque(Returns)
+            End Sub))
+        Assert.Equal("Devoluciones", Fresh.DES_BLOQ.Trim)
+        Assert.Equal("Devoluciones", Other.DES_BLOQ.Trim)
+        Assert.Equal(Returns, Other.CVE_BLOQ)
     End Sub
 
     ' Job: deleting a first-generation layout's log removes its pages from TEMPLATEENCPAGES and keeps another

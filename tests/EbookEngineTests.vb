@@ -211,27 +211,4 @@ Public Class EbookEngineTests
         Assert.Contains("O''Brien", InternalBooks.CLS_TemplateFilters.GenerateFilterString(New List(Of CLS_TemplateFilters_Detail) From {Client}))
     End Sub
 
-    ' Job: a first-generation block's data are read by the key given to GetDatosBloque, on a block made without a
-    ' key and on one holding another block's key.
-    <Fact>
-    Public Sub BlockDataAreReadByTheGivenKey()
-        ProjectDatabases.Prepare("bloque")
-        [GLOBAL].gUsuario = New CLS_USUARIO With {.Login = "admin", .Iniciales = "ADM"}
-        Dim Layout As Integer = New LORVAVEX.MINETRA.CoreFoundation.eBook.CLS_PLANTILLA With {.DESC_DOC = "Pedidos", .ULT_PASW = "admin", .ESTATUS = "A"c}.Save()
-        Dim Orders, Returns As Integer
-        Dim Fresh As New LORVAVEX.MINETRA.CoreFoundation.eBook.CLS_BLOQUE
-        Dim Other As LORVAVEX.MINETRA.CoreFoundation.eBook.CLS_BLOQUE = Nothing
-        Assert.Equal(0, EvreraProjectTests.CerrandoAvisos(
-            Sub()
-                Orders = New LORVAVEX.MINETRA.CoreFoundation.eBook.CLS_BLOQUE With {.CVE_DOC = Layout, .DES_BLOQ = "Pedidos"}.insert()
-                Returns = New LORVAVEX.MINETRA.CoreFoundation.eBook.CLS_BLOQUE With {.CVE_DOC = Layout, .DES_BLOQ = "Devoluciones"}.insert()
-                Fresh.GetDatosBloque(Returns)
-                Other = New LORVAVEX.MINETRA.CoreFoundation.eBook.CLS_BLOQUE(Orders)
-                Other.GetDatosBloque(Returns)
-            End Sub))
-        Assert.Equal("Devoluciones", Fresh.DES_BLOQ.Trim)
-        Assert.Equal("Devoluciones", Other.DES_BLOQ.Trim)
-        Assert.Equal(Returns, Other.CVE_BLOQ)
-    End Sub
-
 End Class
