@@ -203,6 +203,7 @@ Public Class CoreOtherDatabaseTests
     ''' <summary>
     ''' Menu option files saved by CLS_MENU_FILE on an empty table are numbered 1, 2, ..., Save answers that number, their
     ''' icon and file read back by it, and they are found by their menu; a menu with no option is refused with its message.
+    ''' An option saved again takes its new icon.
     ''' </summary>
     <Fact>
     Public Sub MenuOptionFilesAreNumberedFromOneAndFoundByTheirMenu()
@@ -226,19 +227,15 @@ Public Class CoreOtherDatabaseTests
         Dim Options As DataTable = Files.GetOptionTable(False)
         Assert.True(Options.Columns.Contains("RUTA_ARCHIVO"))
         Assert.False(Options.Columns.Contains("file_data"))
-    End Sub
-
-    <Fact>
-    Public Sub MenuOptionIconIsUpdatedInTheDatabaseTheOptionsAreKeptIn()
-        ProjectDatabases.Prepare("menu")
-        Dim Db As String = [GLOBAL].CONFIG.WelraviaConnectionString
-        ProjectDatabases.Prepare("menu")
-        Dim Files As New Welravia.BusinessLayer.CLS_MENU_FILE(Db)
-        Dim MenuOption As New Welravia.EntityObjects.CLS_MenuOptionInfo With {.MenuId = 4, .ItemType = 1, .ShortDescription = "Clientes", .FileFullPath = "clientes.exe", .ProgramCode = "VTA", .Icon = {1, 2, 3}}
-        MenuOption.Id = Files.Save(MenuOption)
-        MenuOption.Icon = {4, 5}
-        Assert.Equal(1, Files.Save(MenuOption))
-        Assert.Equal(New Byte() {4, 5}, Files.GetEntityObject(MenuOption.Id, True).Icon)
+        ' A new icon is written into the database the options are kept in, also without a global configuration.
+        Dim Config As CLS_Config99 = [GLOBAL].CONFIG
+        [GLOBAL].CONFIG = Nothing
+        Try
+            Assert.Equal(1, Files.Save(New Welravia.EntityObjects.CLS_MenuOptionInfo With {.Id = 1, .MenuId = 4, .ItemType = 1, .ShortDescription = "Clientes", .FileFullPath = "clientes.exe", .ProgramCode = "VTA", .Icon = {4, 5}}))
+        Finally
+            [GLOBAL].CONFIG = Config
+        End Try
+        Assert.Equal(New Byte() {4, 5}, Files.GetEntityObject(1, True).Icon)
     End Sub
 
     ''' <summary>
